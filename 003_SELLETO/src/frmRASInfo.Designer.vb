@@ -1,0 +1,426 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmRasInfo
+#Region "Windows Form Designer generated code "
+	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+		MyBase.New()
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+	End Sub
+	'Form overrides dispose to clean up the component list.
+	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		Try
+			If Disposing Then
+				If Not components Is Nothing Then
+					components.Dispose()
+				End If
+			End If
+		Finally
+			MyBase.Dispose(Disposing)
+		End Try
+	End Sub
+	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
+	Public WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents _tbrTools_Button8 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents export As System.Windows.Forms.ToolStripButton
+    Public WithEvents _tbrTools_Button10 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents filter As System.Windows.Forms.ToolStripButton
+    Public WithEvents _tbrTools_Button6 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents preview As System.Windows.Forms.ToolStripButton
+    Public WithEvents _tbrTools_Button2 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents print As System.Windows.Forms.ToolStripButton
+    Public WithEvents _tbrTools_Button4 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents favorites As System.Windows.Forms.ToolStripDropDownButton
+    Public WithEvents applyprofile As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents clearprofile As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents _tbrTools_Button16 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents printplus As System.Windows.Forms.ToolStripButton
+    Public WithEvents _tbrTools_Button12 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents customize As System.Windows.Forms.ToolStripButton
+    Public WithEvents _tbrTools_Button14 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents exportplus As System.Windows.Forms.ToolStripButton
+    Public WithEvents refreshex As System.Windows.Forms.ToolStripButton
+    Public WithEvents lblDescription As System.Windows.Forms.Label
+    Public WithEvents FraDescription As System.Windows.Forms.Panel
+    Friend WithEvents Column1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Public WithEvents Grd1 As System.Windows.Forms.DataGridView
+    Friend WithEvents Column2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Public WithEvents FraBack As System.Windows.Forms.Panel
+    Public WithEvents tabMode As System.Windows.Forms.TabControl
+    Public WithEvents props As System.Windows.Forms.TabPage
+    Public WithEvents cboScanProfiles As System.Windows.Forms.ComboBox
+    Public WithEvents PannelRes As System.Windows.Forms.PictureBox
+    Public WithEvents tvwEnterprise As System.Windows.Forms.TreeView
+    Public WithEvents tbrTools As System.Windows.Forms.ToolStrip
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Me._tbrTools_Button8 = New System.Windows.Forms.ToolStripSeparator
+        Me.export = New System.Windows.Forms.ToolStripButton
+        Me._tbrTools_Button10 = New System.Windows.Forms.ToolStripSeparator
+        Me.filter = New System.Windows.Forms.ToolStripButton
+        Me._tbrTools_Button6 = New System.Windows.Forms.ToolStripSeparator
+        Me.preview = New System.Windows.Forms.ToolStripButton
+        Me._tbrTools_Button2 = New System.Windows.Forms.ToolStripSeparator
+        Me.print = New System.Windows.Forms.ToolStripButton
+        Me._tbrTools_Button4 = New System.Windows.Forms.ToolStripSeparator
+        Me.favorites = New System.Windows.Forms.ToolStripDropDownButton
+        Me.applyprofile = New System.Windows.Forms.ToolStripMenuItem
+        Me.clearprofile = New System.Windows.Forms.ToolStripMenuItem
+        Me._tbrTools_Button16 = New System.Windows.Forms.ToolStripSeparator
+        Me.printplus = New System.Windows.Forms.ToolStripButton
+        Me._tbrTools_Button12 = New System.Windows.Forms.ToolStripSeparator
+        Me.customize = New System.Windows.Forms.ToolStripButton
+        Me._tbrTools_Button14 = New System.Windows.Forms.ToolStripSeparator
+        Me.exportplus = New System.Windows.Forms.ToolStripButton
+        Me.refreshex = New System.Windows.Forms.ToolStripButton
+        Me.lblDescription = New System.Windows.Forms.Label
+        Me.FraDescription = New System.Windows.Forms.Panel
+        Me.Column1 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.Grd1 = New System.Windows.Forms.DataGridView
+        Me.Column2 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.FraBack = New System.Windows.Forms.Panel
+        Me.tabMode = New System.Windows.Forms.TabControl
+        Me.props = New System.Windows.Forms.TabPage
+        Me.cboScanProfiles = New System.Windows.Forms.ComboBox
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.PannelRes = New System.Windows.Forms.PictureBox
+        Me.tvwEnterprise = New System.Windows.Forms.TreeView
+        Me.tbrTools = New System.Windows.Forms.ToolStrip
+        Me.FraDescription.SuspendLayout()
+        CType(Me.Grd1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.FraBack.SuspendLayout()
+        Me.tabMode.SuspendLayout()
+        CType(Me.PannelRes, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.tbrTools.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        '_tbrTools_Button8
+        '
+        Me._tbrTools_Button8.AutoSize = False
+        Me._tbrTools_Button8.Name = "_tbrTools_Button8"
+        Me._tbrTools_Button8.Size = New System.Drawing.Size(10, 22)
+        '
+        'export
+        '
+        Me.export.AutoSize = False
+        Me.export.ForeColor = System.Drawing.Color.Red
+        Me.export.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.export.Name = "export"
+        Me.export.Size = New System.Drawing.Size(65, 22)
+        Me.export.Tag = "export"
+        Me.export.Text = "Export"
+        Me.export.ToolTipText = "Export"
+        '
+        '_tbrTools_Button10
+        '
+        Me._tbrTools_Button10.AutoSize = False
+        Me._tbrTools_Button10.Name = "_tbrTools_Button10"
+        Me._tbrTools_Button10.Size = New System.Drawing.Size(10, 22)
+        '
+        'filter
+        '
+        Me.filter.AutoSize = False
+        Me.filter.ForeColor = System.Drawing.Color.Red
+        Me.filter.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.filter.Name = "filter"
+        Me.filter.Size = New System.Drawing.Size(65, 22)
+        Me.filter.Tag = "filter"
+        Me.filter.Text = "Filter"
+        Me.filter.ToolTipText = "Filter"
+        '
+        '_tbrTools_Button6
+        '
+        Me._tbrTools_Button6.AutoSize = False
+        Me._tbrTools_Button6.Name = "_tbrTools_Button6"
+        Me._tbrTools_Button6.Size = New System.Drawing.Size(10, 22)
+        Me._tbrTools_Button6.Visible = False
+        '
+        'preview
+        '
+        Me.preview.AutoSize = False
+        Me.preview.ForeColor = System.Drawing.Color.Red
+        Me.preview.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.preview.Name = "preview"
+        Me.preview.Size = New System.Drawing.Size(95, 22)
+        Me.preview.Tag = "preview"
+        Me.preview.Text = "Print/Preview"
+        Me.preview.ToolTipText = "Preview"
+        '
+        '_tbrTools_Button2
+        '
+        Me._tbrTools_Button2.AutoSize = False
+        Me._tbrTools_Button2.Name = "_tbrTools_Button2"
+        Me._tbrTools_Button2.Size = New System.Drawing.Size(10, 22)
+        '
+        'print
+        '
+        Me.print.AutoSize = False
+        Me.print.ForeColor = System.Drawing.Color.Red
+        Me.print.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.print.Name = "print"
+        Me.print.Size = New System.Drawing.Size(24, 22)
+        Me.print.Tag = "print"
+        Me.print.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+        Me.print.ToolTipText = "Print"
+        Me.print.Visible = False
+        '
+        '_tbrTools_Button4
+        '
+        Me._tbrTools_Button4.AutoSize = False
+        Me._tbrTools_Button4.Name = "_tbrTools_Button4"
+        Me._tbrTools_Button4.Size = New System.Drawing.Size(10, 22)
+        '
+        'favorites
+        '
+        Me.favorites.AutoSize = False
+        Me.favorites.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.applyprofile, Me.clearprofile})
+        Me.favorites.ForeColor = System.Drawing.Color.Red
+        Me.favorites.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.favorites.Name = "favorites"
+        Me.favorites.Size = New System.Drawing.Size(100, 22)
+        Me.favorites.Tag = "favorites"
+        Me.favorites.Text = "Scan Profiles"
+        Me.favorites.ToolTipText = "Scan Profiles"
+        '
+        'applyprofile
+        '
+        Me.applyprofile.Name = "applyprofile"
+        Me.applyprofile.Size = New System.Drawing.Size(157, 22)
+        Me.applyprofile.Text = "Apply Profile..."
+        '
+        'clearprofile
+        '
+        Me.clearprofile.Name = "clearprofile"
+        Me.clearprofile.Size = New System.Drawing.Size(157, 22)
+        Me.clearprofile.Text = "Clear Profile"
+        '
+        '_tbrTools_Button16
+        '
+        Me._tbrTools_Button16.AutoSize = False
+        Me._tbrTools_Button16.Name = "_tbrTools_Button16"
+        Me._tbrTools_Button16.Size = New System.Drawing.Size(10, 22)
+        Me._tbrTools_Button16.Visible = False
+        '
+        'printplus
+        '
+        Me.printplus.AutoSize = False
+        Me.printplus.ForeColor = System.Drawing.Color.Red
+        Me.printplus.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.printplus.Name = "printplus"
+        Me.printplus.Size = New System.Drawing.Size(24, 22)
+        Me.printplus.Tag = "printplus"
+        Me.printplus.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+        Me.printplus.ToolTipText = "Print Plus"
+        Me.printplus.Visible = False
+        '
+        '_tbrTools_Button12
+        '
+        Me._tbrTools_Button12.AutoSize = False
+        Me._tbrTools_Button12.Name = "_tbrTools_Button12"
+        Me._tbrTools_Button12.Size = New System.Drawing.Size(10, 22)
+        '
+        'customize
+        '
+        Me.customize.AutoSize = False
+        Me.customize.ForeColor = System.Drawing.Color.Red
+        Me.customize.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.customize.Name = "customize"
+        Me.customize.Size = New System.Drawing.Size(85, 22)
+        Me.customize.Tag = "customize"
+        Me.customize.Text = "Customize"
+        Me.customize.ToolTipText = "Customize"
+        '
+        '_tbrTools_Button14
+        '
+        Me._tbrTools_Button14.AutoSize = False
+        Me._tbrTools_Button14.Name = "_tbrTools_Button14"
+        Me._tbrTools_Button14.Size = New System.Drawing.Size(10, 22)
+        Me._tbrTools_Button14.Visible = False
+        '
+        'exportplus
+        '
+        Me.exportplus.AutoSize = False
+        Me.exportplus.ForeColor = System.Drawing.Color.Red
+        Me.exportplus.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.exportplus.Name = "exportplus"
+        Me.exportplus.Size = New System.Drawing.Size(24, 22)
+        Me.exportplus.Tag = "exportplus"
+        Me.exportplus.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+        Me.exportplus.ToolTipText = "Export Plus"
+        Me.exportplus.Visible = False
+        '
+        'refreshex
+        '
+        Me.refreshex.AutoSize = False
+        Me.refreshex.ForeColor = System.Drawing.Color.Red
+        Me.refreshex.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.refreshex.Name = "refreshex"
+        Me.refreshex.Size = New System.Drawing.Size(65, 22)
+        Me.refreshex.Tag = "refresh"
+        Me.refreshex.Text = "Refresh"
+        Me.refreshex.ToolTipText = "Refresh"
+        '
+        'lblDescription
+        '
+        Me.lblDescription.BackColor = System.Drawing.SystemColors.Control
+        Me.lblDescription.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblDescription.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDescription.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblDescription.Location = New System.Drawing.Point(6, 14)
+        Me.lblDescription.Name = "lblDescription"
+        Me.lblDescription.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblDescription.Size = New System.Drawing.Size(359, 19)
+        Me.lblDescription.TabIndex = 6
+        Me.lblDescription.Text = "[No Data Available]"
+        Me.lblDescription.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'FraDescription
+        '
+        Me.FraDescription.BackColor = System.Drawing.SystemColors.Control
+        Me.FraDescription.Controls.Add(Me.lblDescription)
+        Me.FraDescription.Cursor = System.Windows.Forms.Cursors.Default
+        Me.FraDescription.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FraDescription.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.FraDescription.Location = New System.Drawing.Point(54, 120)
+        Me.FraDescription.Name = "FraDescription"
+        Me.FraDescription.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.FraDescription.Size = New System.Drawing.Size(367, 41)
+        Me.FraDescription.TabIndex = 5
+        Me.FraDescription.Visible = False
+        '
+        'Column1
+        '
+        Me.Column1.HeaderText = "Column1"
+        Me.Column1.Name = "Column1"
+        Me.Column1.ReadOnly = True
+        '
+        'Grd1
+        '
+        Me.Grd1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.Grd1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column1, Me.Column2})
+        Me.Grd1.Location = New System.Drawing.Point(2, 22)
+        Me.Grd1.Name = "Grd1"
+        Me.Grd1.ReadOnly = True
+        Me.Grd1.RowHeadersVisible = False
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Grd1.RowsDefaultCellStyle = DataGridViewCellStyle1
+        Me.Grd1.Size = New System.Drawing.Size(481, 315)
+        Me.Grd1.TabIndex = 3
+        '
+        'Column2
+        '
+        Me.Column2.HeaderText = "Column2"
+        Me.Column2.Name = "Column2"
+        Me.Column2.ReadOnly = True
+        '
+        'FraBack
+        '
+        Me.FraBack.BackColor = System.Drawing.SystemColors.Control
+        Me.FraBack.Controls.Add(Me.FraDescription)
+        Me.FraBack.Controls.Add(Me.Grd1)
+        Me.FraBack.Controls.Add(Me.tabMode)
+        Me.FraBack.Cursor = System.Windows.Forms.Cursors.Default
+        Me.FraBack.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.FraBack.Location = New System.Drawing.Point(182, 28)
+        Me.FraBack.Name = "FraBack"
+        Me.FraBack.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.FraBack.Size = New System.Drawing.Size(489, 343)
+        Me.FraBack.TabIndex = 10
+        '
+        'tabMode
+        '
+        Me.tabMode.Controls.Add(Me.props)
+        Me.tabMode.Location = New System.Drawing.Point(0, 0)
+        Me.tabMode.Name = "tabMode"
+        Me.tabMode.SelectedIndex = 0
+        Me.tabMode.Size = New System.Drawing.Size(486, 342)
+        Me.tabMode.TabIndex = 2
+        '
+        'props
+        '
+        Me.props.Location = New System.Drawing.Point(4, 22)
+        Me.props.Name = "props"
+        Me.props.Padding = New System.Windows.Forms.Padding(3)
+        Me.props.Size = New System.Drawing.Size(478, 316)
+        Me.props.TabIndex = 0
+        Me.props.Tag = "props"
+        Me.props.Text = "General  "
+        Me.props.UseVisualStyleBackColor = True
+        '
+        'cboScanProfiles
+        '
+        Me.cboScanProfiles.BackColor = System.Drawing.SystemColors.Window
+        Me.cboScanProfiles.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cboScanProfiles.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboScanProfiles.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboScanProfiles.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cboScanProfiles.Location = New System.Drawing.Point(246, 2)
+        Me.cboScanProfiles.Name = "cboScanProfiles"
+        Me.cboScanProfiles.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cboScanProfiles.Size = New System.Drawing.Size(199, 22)
+        Me.cboScanProfiles.TabIndex = 13
+        Me.cboScanProfiles.Visible = False
+        '
+        'PannelRes
+        '
+        Me.PannelRes.BackColor = System.Drawing.SystemColors.Control
+        Me.PannelRes.Cursor = System.Windows.Forms.Cursors.SizeWE
+        Me.PannelRes.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.PannelRes.Location = New System.Drawing.Point(178, 0)
+        Me.PannelRes.Name = "PannelRes"
+        Me.PannelRes.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.PannelRes.Size = New System.Drawing.Size(1, 345)
+        Me.PannelRes.TabIndex = 11
+        Me.PannelRes.TabStop = False
+        '
+        'tvwEnterprise
+        '
+        Me.tvwEnterprise.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.tvwEnterprise.HideSelection = False
+        Me.tvwEnterprise.Indent = 20
+        Me.tvwEnterprise.ItemHeight = 20
+        Me.tvwEnterprise.Location = New System.Drawing.Point(0, 28)
+        Me.tvwEnterprise.Name = "tvwEnterprise"
+        Me.tvwEnterprise.Size = New System.Drawing.Size(178, 343)
+        Me.tvwEnterprise.TabIndex = 9
+        '
+        'tbrTools
+        '
+        Me.tbrTools.BackColor = System.Drawing.SystemColors.Control
+        Me.tbrTools.CanOverflow = False
+        Me.tbrTools.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.refreshex, Me._tbrTools_Button2, Me.preview, Me._tbrTools_Button4, Me.print, Me._tbrTools_Button6, Me.export, Me._tbrTools_Button8, Me.filter, Me._tbrTools_Button10, Me.customize, Me._tbrTools_Button12, Me.exportplus, Me._tbrTools_Button14, Me.printplus, Me._tbrTools_Button16, Me.favorites})
+        Me.tbrTools.Location = New System.Drawing.Point(0, 0)
+        Me.tbrTools.Name = "tbrTools"
+        Me.tbrTools.Size = New System.Drawing.Size(674, 25)
+        Me.tbrTools.TabIndex = 12
+        '
+        'frmRASInfo
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(674, 371)
+        Me.Controls.Add(Me.FraBack)
+        Me.Controls.Add(Me.cboScanProfiles)
+        Me.Controls.Add(Me.PannelRes)
+        Me.Controls.Add(Me.tvwEnterprise)
+        Me.Controls.Add(Me.tbrTools)
+        Me.Name = "frmRASInfo"
+        Me.Tag = "RASInfo"
+        Me.Text = "frmRASInfo"
+        Me.FraDescription.ResumeLayout(False)
+        CType(Me.Grd1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.FraBack.ResumeLayout(False)
+        Me.tabMode.ResumeLayout(False)
+        CType(Me.PannelRes, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tbrTools.ResumeLayout(False)
+        Me.tbrTools.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+#End Region 
+End Class
