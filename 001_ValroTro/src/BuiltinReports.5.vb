@@ -3,7 +3,6 @@ Imports Microsoft.Win32
 Imports System.DirectoryServices
 Imports System.Security.Principal
 Imports ADS = FenleVex.ARKADSMgr70
-Imports System.String
 
 Partial Public Class BuiltinReports
 

@@ -244,7 +244,7 @@ PrepareReport_Error:
         Dim strWhereClause As String = "[Domain Name] = " & Quotes(mstrDomainName)
         ' Only enumeration mode 0 calls GetComputersInDomain before reading tblServers. Any other
         ' EnumMode reads tblADServers as it already stands.
-        If iScanOption = ScanOption.ScanEntireDomain Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             If Me.EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
                 strSourceDatabase = strDatabaseName
@@ -253,10 +253,10 @@ PrepareReport_Error:
                 strSourceDatabase = strDatabaseName
                 strSourceTable = "tblADServers"
             End If
-        ElseIf iScanOption = ScanOption.ScanHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblDomainSummaryHostsList"
-        ElseIf iScanOption = ScanOption.ScanProfileHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblProfileComputerList"
             strWhereClause = strWhereClause & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -636,7 +636,7 @@ PrepareReport_Error:
         mobjConnectionObject = Nothing
         Enum_Renamed = ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
         Dim strWhereClause As String = "[Domain Name] = " & Quotes(mstrDomainName)
-        If iScanOption = ScanOption.ScanEntireDomain Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             If Me.EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
                 strSourceDatabase = strDatabaseName
@@ -645,10 +645,10 @@ PrepareReport_Error:
                 strSourceDatabase = strDatabaseName
                 strSourceTable = "tblADServers"
             End If
-        ElseIf iScanOption = ScanOption.ScanHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblDomainSummaryHostsList"
-        ElseIf iScanOption = ScanOption.ScanProfileHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblProfileComputerList"
             strWhereClause = strWhereClause & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -836,7 +836,7 @@ PrepareReport_Error:
         mobjConnectionObject = Nothing
         Enum_Renamed = ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
         Dim strWhereClause As String = "[Domain Name] = " & Quotes(mstrDomainName)
-        If iScanOption = ScanOption.ScanEntireDomain Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             If Me.EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
                 strSourceDatabase = strDatabaseName
@@ -845,10 +845,10 @@ PrepareReport_Error:
                 strSourceDatabase = strDatabaseName
                 strSourceTable = "tblADServers"
             End If
-        ElseIf iScanOption = ScanOption.ScanHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblDomainSummaryHostsList"
-        ElseIf iScanOption = ScanOption.ScanProfileHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblProfileComputerList"
             strWhereClause = strWhereClause & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -1065,7 +1065,7 @@ PrepareReport_Error:
         mobjConnectionObject = Nothing
         Enum_Renamed = ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
         Dim strWhereClause As String = "[Domain Name] = " & Quotes(mstrDomainName)
-        If iScanOption = ScanOption.ScanEntireDomain Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             If Me.EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
                 strSourceDatabase = strDatabaseName
@@ -1074,10 +1074,10 @@ PrepareReport_Error:
                 strSourceDatabase = strDatabaseName
                 strSourceTable = "tblADServers"
             End If
-        ElseIf iScanOption = ScanOption.ScanHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblDomainSummaryHostsList"
-        ElseIf iScanOption = ScanOption.ScanProfileHostsInDomainSummary Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strSourceDatabase = strDatabaseName
             strSourceTable = "tblProfileComputerList"
             strWhereClause = strWhereClause & " AND [Profile Name] = " & Quotes(mstrScanProfileName)

@@ -133,12 +133,12 @@ Partial Class frmProgressDialog
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents cmdCancel As System.Windows.Forms.Button
-    Friend WithEvents lblCurrentProcessDescription As System.Windows.Forms.Label
-    Friend WithEvents lblOverallProcessDescription As System.Windows.Forms.Label
-    Friend WithEvents pbrProgress As System.Windows.Forms.ProgressBar
-    Friend WithEvents txtHidden As System.Windows.Forms.TextBox
-    Friend WithEvents txtOverallProcessDescription As System.Windows.Forms.RichTextBox
+    Public WithEvents cmdCancel As System.Windows.Forms.Button
+    Public WithEvents lblCurrentProcessDescription As System.Windows.Forms.Label
+    Public WithEvents lblOverallProcessDescription As System.Windows.Forms.Label
+    Public WithEvents pbrProgress As System.Windows.Forms.ProgressBar
+    Public WithEvents txtHidden As System.Windows.Forms.TextBox
+    Public WithEvents txtOverallProcessDescription As System.Windows.Forms.RichTextBox
     Public WithEvents txtCurrentProcessDescription As System.Windows.Forms.RichTextBox
     Public WithEvents Picture1 As System.Windows.Forms.PictureBox
 End Class

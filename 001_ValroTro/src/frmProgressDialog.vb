@@ -1,6 +1,6 @@
-Friend Class frmProgressDialog
+Public Class frmProgressDialog
 
-    Public gProcessingInfo As ProcessingDialog
+    Public gProcessingInfo As Object
 
 
     Private blnFormActivated As Boolean
@@ -13,7 +13,8 @@ Friend Class frmProgressDialog
         RaiseEvent OnCancelClicked()
     End Sub
 
-    Private Sub frmProgressDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    ' Shown starts the job too, for a dialog that is never activated (no window manager gives it focus).
+    Private Sub frmProgressDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         If blnFormActivated = False Then
             If Not gProcessingInfo Is Nothing Then
                 ' Set before the callback starts, because DoEvents during the long job can raise

@@ -327,7 +327,7 @@ PROC_ERR:
         lngSpaceCount = CShort(90 - Len(aObjectName & "-" & aFunctionName))
         ' The timestamp is written as MM-dd-yyyy HH:mm:ss with zero padding, and Print keeps it on
         ' the same line as the entry.
-        Print(nFileNum, VB6.Support.Format(Month(Now), "0#") & "-" & VB6.Support.Format(Day(Now), "0#") & "-" & VB6.Support.Format(Year(Now), "####"))
+        Print(nFileNum, VB6.Support.Format(Month(Now), "0#") & "-" & VB6.Support.Format(DateAndTime.Day(Now), "0#") & "-" & VB6.Support.Format(Year(Now), "####"))
         Print(nFileNum, " " & VB6.Support.Format(Hour(Now), "0#") & ":" & VB6.Support.Format(Minute(Now), "0#") & ":" & VB6.Support.Format(Second(Now), "0#"))
         PrintLine(nFileNum, Space(3) & aObjectName & "-" & aFunctionName & Space(lngSpaceCount) & aErrorNumber & Chr(9) & aErrorMessage)
         FileClose(nFileNum)
@@ -362,7 +362,7 @@ PROC_ERR:
             PrintLine(nFileNum, "-----------------------------------------------------------------------------------------------------------")
         End If
         lngSpaceCount = CShort(90 - Len(strModuleName & "-" & strFunctionName & Space(8) & strHostName))
-        Print(nFileNum, VB6.Support.Format(Month(Now), "0#") & "-" & VB6.Support.Format(Day(Now), "0#") & "-" & VB6.Support.Format(Year(Now), "####"))
+        Print(nFileNum, VB6.Support.Format(Month(Now), "0#") & "-" & VB6.Support.Format(DateAndTime.Day(Now), "0#") & "-" & VB6.Support.Format(Year(Now), "####"))
         Print(nFileNum, " " & VB6.Support.Format(Hour(Now), "0#") & ":" & VB6.Support.Format(Minute(Now), "0#") & ":" & VB6.Support.Format(Second(Now), "0#"))
         PrintLine(nFileNum, Space(3) & strModuleName & "-" & strFunctionName & Chr(9) & strHostName & Chr(9) & lngErrorNumber & Chr(9) & strErrorMessage & Chr(9) & strErrorItemDescription)
         FileClose(nFileNum)

@@ -42,14 +42,12 @@ Public Class Policie
 
 	ReadOnly Property Categories() As String()
 		Get
-			Categories = New String(5) {}
-			Categories(0) = "Password" : Categories(1) = "Account Lockout" : Categories(2) = "Audit" : Categories(3) = "User Rights Assignment" : Categories(4) = "Security Options" : Categories(5) = "IP Security"
+			Categories = New String() {"Password", "Account Lockout", "Audit", "User Rights Assignment", "Security Options", "IP Security"}
 		End Get
 	End Property
 	ReadOnly Property CompCategories() As String()
 		Get
-			CompCategories = New String(5) {}
-			CompCategories(0) = "Password" : CompCategories(1) = "Account Lockout" : CompCategories(2) = "Audit" : CompCategories(3) = "User Rights Assignment" : CompCategories(4) = "Security Options" : CompCategories(5) = "IP Security"
+			CompCategories = New String() {"Password", "Account Lockout", "Audit", "User Rights Assignment", "Security Options", "IP Security"}
 		End Get
 	End Property
 
@@ -119,23 +117,17 @@ Public Class Policie
 			Dim strTab As String = Replace(MObj_DataHandler.GStr_Tab, "Policies-", "")
 
 			If strTab = "Password" Then
-				Tables = New String(0) {}
-				Tables(0) = "tblPasswordPolicy"
+				Tables = New String() {"tblPasswordPolicy"}
 			ElseIf strTab = "Account Lockout" Then
-				Tables = New String(0) {}
-				Tables(0) = "tblLockoutPolicy"
+				Tables = New String() {"tblLockoutPolicy"}
 			ElseIf strTab = "Audit" Then
-				Tables = New String(0) {}
-				Tables(0) = "tblAuditPolicy"
+				Tables = New String() {"tblAuditPolicy"}
 			ElseIf strTab = "User Rights Assignment" Then
-				Tables = New String(0) {}
-				Tables(0) = "tblPrivileges"
+				Tables = New String() {"tblPrivileges"}
 			ElseIf strTab = "Security Options" Then
-				Tables = New String(0) {}
-				Tables(0) = "tblSecPolicy"
+				Tables = New String() {"tblSecPolicy"}
 			ElseIf strTab = "IP Security" Then
-				Tables = New String(0) {}
-				Tables(0) = "tblIpPolicy"
+				Tables = New String() {"tblIpPolicy"}
 			End If
 		End Get
 	End Property
@@ -398,9 +390,8 @@ Public Class PrinterInfo
 
 	ReadOnly Property Categories() As String()
 		Get
-			Categories = New String(0) {}
-			' A single category, so UBound is 0 and "Printers" is element 0.
-			Categories(UBound(Categories)) = "Printers"
+			' A single category, "Printers".
+			Categories = New String() {"Printers"}
 		End Get
 	End Property
 
@@ -478,9 +469,8 @@ ErrHandl:
 			Select Case strTab
 
 				Case "Printers"
-					Tables = New String(0) {}
 					' The name is bracketed here because it is passed straight into Zap.
-					Tables(0) = "[tblPrinters]"
+					Tables = New String() {"[tblPrinters]"}
 
 			End Select
 

@@ -10,7 +10,7 @@ Partial Public Class DataHandler
     ''' GStr_Path, so GStr_Path must already end with a path separator. Any unlisted resource
     ''' returns an empty string.
     ''' </summary>
-    Public Function DbName(ByVal AStr_Resource As String) As String
+    Public Function DbName(Optional ByVal AStr_Resource As String = ".") As String
         ' Return name of database according to resource
 
         If AStr_Resource = "." Then AStr_Resource = GStr_Resource

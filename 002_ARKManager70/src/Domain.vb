@@ -278,7 +278,7 @@ Public Class Domain
         Else
 
             AStr_Status = GetReportStatus(MObj_DataHandler.GStr_Domain, MObj_DataHandler.CollectionKey, _
-                                          MObj_DataHandler.DbName(""), (MObj_DataHandler.GStr_Interactive = "Y"))
+                                          MObj_DataHandler.DbName("."), (MObj_DataHandler.GStr_Interactive = "Y"))
 
 
             If AStr_Status = "Error" Then
@@ -303,10 +303,10 @@ Public Class Domain
                     ElseIf LInt_ChoiceResult = MsgBoxResult.Yes Then
 
                         For LInt_Tab = 0 To UBound(Tables) Step 1
-                            Zap(Tables(LInt_Tab), MObj_DataHandler.DbName(""), "[Domain Name]=" & Quotes(MObj_DataHandler.GStr_Domain))
+                            Zap(Tables(LInt_Tab), MObj_DataHandler.DbName("."), "[Domain Name]=" & Quotes(MObj_DataHandler.GStr_Domain))
                         Next
 
-                        Zap("tblStatus", MObj_DataHandler.DbName(""), "Src=" & Quotes(MObj_DataHandler.GStr_Domain) & " And " & _
+                        Zap("tblStatus", MObj_DataHandler.DbName("."), "Src=" & Quotes(MObj_DataHandler.GStr_Domain) & " And " & _
                             "ReportName=" & Quotes(MObj_DataHandler.CollectionKey))
                     End If
 
@@ -323,7 +323,7 @@ Public Class Domain
         LObj_Info.ErrorLogFileName = MObj_DataHandler.GStr_Path & "SELLETOErrorLog.Log"
 
         LObj_Info.GetDomainDetails(MObj_DataHandler.GStr_Domain, MObj_DataHandler.CollectionKey, _
-            MObj_DataHandler.DbName(""), AScanOption, strScanProfileName)
+            MObj_DataHandler.DbName("."), AScanOption, strScanProfileName)
 
         If MObj_DataHandler.CollectionKey = "Applications1" Then
             objDomain = New ValroTro.Domains
@@ -340,7 +340,7 @@ Public Class Domain
                 objDomain.IsInteractive = False
             End If
             objDomain.Collectdata(MObj_DataHandler.GStr_Domain, _
-               MObj_DataHandler.CollectionKey, MObj_DataHandler.DbName(""), AScanOption, strScanProfileName)
+               MObj_DataHandler.CollectionKey, MObj_DataHandler.DbName("."), AScanOption, strScanProfileName)
             objDomain = Nothing
         ElseIf MObj_DataHandler.CollectionKey = "Summary" Then
             objDomain = New ValroTro.Domains
@@ -359,11 +359,11 @@ Public Class Domain
                 objDomain.IsInteractive = False
             End If
             objDomain.Collectdata(MObj_DataHandler.GStr_Domain, _
-               MObj_DataHandler.CollectionKey, MObj_DataHandler.DbName(""), AScanOption, strScanProfileName)
+               MObj_DataHandler.CollectionKey, MObj_DataHandler.DbName("."), AScanOption, strScanProfileName)
             objDomain = Nothing
         End If
         AStr_Status = GetReportStatus(MObj_DataHandler.GStr_Domain, MObj_DataHandler.CollectionKey, _
-                                      MObj_DataHandler.DbName(""), (MObj_DataHandler.GStr_Interactive = "Y"))
+                                      MObj_DataHandler.DbName("."), (MObj_DataHandler.GStr_Interactive = "Y"))
 
 
         LObj_Info = Nothing

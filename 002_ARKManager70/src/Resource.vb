@@ -164,29 +164,19 @@ Imports Microsoft.VisualBasic.Compatibility
 				' These three tabs share one table list, so clearing any of them deletes the rows
 				' of all four tables for the host.
 				Case "Shares", "Disks", "Others"
-					ReDim Tables(3)
-					Tables(0) = "tblDisk"
-                    Tables(1) = "tblDiskSecurity"
-                    Tables(2) = "tblDrive"
-                    Tables(3) = "tblOther"
+					Tables = New String() {"tblDisk", "tblDiskSecurity", "tblDrive", "tblOther"}
 				Case "Printers"
-					ReDim Tables(0)
-					Tables(0) = "tblPrinter"
+					Tables = New String() {"tblPrinter"}
 				Case "Scheduled Tasks"
-					ReDim Tables(0)
-					Tables(0) = "tblScheduledTasks"
+					Tables = New String() {"tblScheduledTasks"}
 				Case "Current Sessions"
-					ReDim Tables(0)
-					Tables(0) = "tblCurent"
+					Tables = New String() {"tblCurent"}
 				Case "Replication"
-					ReDim Tables(0)
-					Tables(0) = "tblReplications"
+					Tables = New String() {"tblReplications"}
 				Case "Open Files"
-					ReDim Tables(0)
-					Tables(0) = "tblOpenFiles"
+					Tables = New String() {"tblOpenFiles"}
 				Case "Data Sources"
-					ReDim Tables(0)
-					Tables(0) = "tblDSN"
+					Tables = New String() {"tblDSN"}
 			End Select
 		End Get
 	End Property

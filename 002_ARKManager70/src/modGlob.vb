@@ -358,7 +358,7 @@ Err:
         ' Each line reads month-day-year, a 24-hour time, the object-function name, then the error
         ' number and a tab before the message. Print writes no line end; PrintLine ends the
         ' record.
-        Print(intFileNo, VB6.Format(Month(Now), "0#") & "-" & VB6.Format(Day(Now), "0#") & "-" & VB6.Format(Year(Now), "####"))
+        Print(intFileNo, VB6.Format(Month(Now), "0#") & "-" & VB6.Format(DateAndTime.Day(Now), "0#") & "-" & VB6.Format(Year(Now), "####"))
         Print(intFileNo, " " & VB6.Format(Hour(Now), "0#") & ":" & VB6.Format(Minute(Now), "0#") & ":" & VB6.Format(Second(Now), "0#"))
         PrintLine(intFileNo, Space(3) & aObjectName & "-" & aFunctionName & Space(lngSpaceLen) & aErrorNumber & vbTab & aErrorMessage)
         FileClose(intFileNo)

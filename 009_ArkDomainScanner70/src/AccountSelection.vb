@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.Compatibility.VB6
 Imports Pelvera.Office.Application.UI
 Imports Pelvera.Office.Application
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 
 ''' <summary>
 ''' Wizard page that collects a profile name and the accounts it covers. It offers Back, Cancel and

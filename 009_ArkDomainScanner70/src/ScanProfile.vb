@@ -3068,7 +3068,7 @@ ErrHandler:
 
                     While Not objRs.EOF
 
-                        strDomainName = Nvl(UCase(objRs("Domain Name").Value))
+                        strDomainName = Nvl(UCase(objRs("Domain Name").Value), "")
 
                         varDomains(lngCtr) = strDomainName
                         lngCtr = lngCtr + 1
@@ -3396,7 +3396,7 @@ ErrHandler:
                     objHostInfoMgr.AddIPAddress( _
                     strIPAddress, _
                     strDomain, _
-                    strHost)
+                    strHost, 0, Nothing)
 
                     objRs.MoveNext()
 
@@ -3464,7 +3464,7 @@ ErrHandler:
 
                     objHostInfoMgr.AddHost( _
                     strDomain, _
-                    strHost)
+                    strHost, 0, Nothing)
 
                     objRs.MoveNext()
 
@@ -3542,6 +3542,8 @@ ErrHandler:
 
                 intErrNumber = 0
                 strerrDesc = Nothing
+                strDomainName = ""
+                strHostName = ""
 
                 ' Lines that are not valid IP addresses are skipped. Addresses whose lookup fails
                 ' are still added, with the error number and text taken from varUserData.

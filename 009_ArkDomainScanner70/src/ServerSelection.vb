@@ -550,8 +550,8 @@ ErrorHandler:
         Dim intProfileIndex As Integer
 
         If mblnFormActivated Then
-            If UserProfInfoObject.OperationMode = mVariables.Mode.ModeInteractive Then
-                If UserProfInfoObject.ScanProfileMode = mVariables.ProfileMode.modeSelectScanProfile Then
+            If UserProfInfoObject.OperationMode = UserProfileInfo.Modes.Edit Then
+                If UserProfInfoObject.ScanProfileMode = UserProfileInfo.ProfileType.ScanProfile Then
                     If optSelectProfile.Checked = True Then
                         If cboScanprofiles.Items.Count > 0 Then
                             intProfileIndex = cboScanprofiles.FindStringExact(UserProfInfoObject.SelectedScanProfileName.ToString)
@@ -584,14 +584,14 @@ ErrorHandler:
         End If
         LoadSavedProfiles(cboScanprofiles, UserProfInfoObject.ErrorLogFileName, UserProfInfoObject.AppPath)
 
-        If UserProfInfoObject.OperationMode = mVariables.Mode.ModeInteractive Then
+        If UserProfInfoObject.OperationMode = UserProfileInfo.Modes.Edit Then
 
             ' In interactive mode the previous choice is restored: saved servers are re-ticked, or
             ' the saved profile is reselected.
-            If UserProfInfoObject.ScanProfileMode = mVariables.ProfileMode.modeSelectServers Then
+            If UserProfInfoObject.ScanProfileMode = UserProfileInfo.ProfileType.Server Then
                 SelectServers()
 
-            ElseIf UserProfInfoObject.ScanProfileMode = mVariables.ProfileMode.modeSelectScanProfile Then
+            ElseIf UserProfInfoObject.ScanProfileMode = UserProfileInfo.ProfileType.ScanProfile Then
                 If String.IsNullOrEmpty(UserProfInfoObject.SelectedScanProfileName) = False Then
                     optSelectProfile.Checked = True
                     If cboScanprofiles.Items.Count > 0 Then
@@ -751,7 +751,7 @@ ErrorHandler:
                 End If
             End If
             ' In non-interactive mode every change is saved straight away.
-            If UserProfInfoObject.OperationMode = mVariables.Mode.ModeNonInteractive Then
+            If UserProfInfoObject.OperationMode = UserProfileInfo.Modes.Create Then
                 Save()
             End If
         Catch ex As Exception
@@ -776,7 +776,7 @@ ErrorHandler:
         cmdNewProfile.Enabled = optSelectProfile.Checked
         tvwEnterprise.Enabled = optServers.Checked
 
-        If UserProfInfoObject.OperationMode = mVariables.Mode.ModeNonInteractive Then
+        If UserProfInfoObject.OperationMode = UserProfileInfo.Modes.Create Then
             Save()
         End If
 

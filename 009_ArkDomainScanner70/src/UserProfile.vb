@@ -127,9 +127,8 @@ Public Class UserProfile
 
     Public Function InvokeUserProfileManager() As Boolean
         Try
-            InitializeUserProfileDB()
-            Dim objfrmAccount As New frmAccountProfile()
-            objfrmAccount.ShowDialog()
+            Dim strNewProfileName As String = String.Empty
+            CreateNewAccountProfile(strNewProfileName)
         Catch objException As Exception
             WriteToLogFile(mstrErrorLogFileName, Err.Number, Err.Description, MODULE_NAME, "InvokeUserProfileManager")
         End Try

@@ -54,10 +54,10 @@ Friend Class frmSampleScreen
 
 		'Now, make the appropriate image visible
 		Select Case mScanProfileType
-			Case ScanProfileTypeEnum.ComputerList
+			Case ScanProfileTypeEnum.spTypeImportedComputerList
 				Me.Text = CAPTION_COMPUTER_LIST
 				Me.imgComputerList.Visible = True
-			Case ScanProfileTypeEnum.IPAddressList
+			Case ScanProfileTypeEnum.spTypeImportedIPAddressList
 				Me.Text = CAPTION_IPADDRESS_LIST
 				Me.imgIPAddressList.Visible = True
 			' Any other profile type keeps the plain "Sample" caption.

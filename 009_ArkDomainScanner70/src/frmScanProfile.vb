@@ -174,7 +174,7 @@ ErrHandler:
         If mobjHostInfoManager Is Nothing Then mobjHostInfoManager = New HostInfoManager
         ' This reloads a saved profile's imported entries from SavedProfiles.dat rather than from
         ' the original text file.
-        LoadImportedEntriesFromDB = mobjScanProfile.ImportData(strProfileName, profileTypeValue, mobjHostInfoManager, mVariables.ImportDataSourceEnum.ImportDataFromDB, CurrentPath("SavedProfiles.dat"))
+        LoadImportedEntriesFromDB = mobjScanProfile.ImportData(strProfileName, profileTypeValue, mobjHostInfoManager, mVariables.ImportDataSourceEnum.ImportDataFromDatabase, CurrentPath("SavedProfiles.dat"))
     End Function
 
     Public Property Flags() As Integer

@@ -403,16 +403,16 @@ ErrorHandler:
         ' The button starts with the down image, which means collapsed.
         cmdAbout.Image = pbDown.Image
 
-        ' spStyleMgrShowClose hides Apply and leaves only Close. The other styles relabel the two
+        ' spDialogStyleClose hides Apply and leaves only Close. The other styles relabel the two
         ' buttons.
         Select Case mDialogStyle
-            Case ScanProfile.ScanProfileDialogStyleEnum.spStyleMgrHideCloseResetAddOKCancel
+            Case ScanProfile.ScanProfileDialogStyleEnum.spDialogStyleApplyCancel
                 cmdApply.Text = BUTTON_CAPTION_APPLY
                 cmdCancel.Text = BUTTON_CAPTION_CANCEL
-            Case ScanProfile.ScanProfileDialogStyleEnum.spStyleMgrHideCloseResetApplyOKCancel
+            Case ScanProfile.ScanProfileDialogStyleEnum.spDialogStyleOKCancel
                 cmdApply.Text = BUTTON_CAPTION_OK
                 cmdCancel.Text = BUTTON_CAPTION_CANCEL
-            Case ScanProfile.ScanProfileDialogStyleEnum.spStyleMgrShowClose
+            Case ScanProfile.ScanProfileDialogStyleEnum.spDialogStyleClose
                 cmdCancel.Text = BUTTON_CAPTION_CLOSE
                 cmdApply.Visible = False
             Case Else

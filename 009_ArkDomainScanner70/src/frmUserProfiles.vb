@@ -163,7 +163,7 @@ Public Class frmUserProfiles
                 UserProfileInfoObject.SelectedUserAccounts = objUserAcc
                 ' Mode, name and accounts are set before the frmAccountProfile is built, because
                 ' it receives this same object.
-                UserProfileInfoObject.OperationMode = modMain.OperationMode.EditProfile
+                UserProfileInfoObject.OperationMode = UserProfileInfo.Modes.Edit
                 UserProfileInfoObject.ProfileName = profileName
 
                 GetSavedUserProfilesDetails(profileName, UserProfileInfoObject.DatabasePath, UserProfileInfoObject, UserProfileInfoObject.ErrorLogFileName)
@@ -194,7 +194,7 @@ Public Class frmUserProfiles
             objUserProfileInfoObject.IsGlobalGroup = True
             objUserProfileInfoObject.IsLocalGroup = True
             objUserProfileInfoObject.IsUserAccount = True
-            objUserProfileInfoObject.OperationMode = modMain.OperationMode.None
+            objUserProfileInfoObject.OperationMode = UserProfileInfo.Modes.Create
             objUserProfileInfoObject.ProfileName = String.Empty
             objUserProfileInfoObject.ScanProfileMode = 0
             objUserProfileInfoObject.SelectedScanProfileName = String.Empty
@@ -376,7 +376,7 @@ L1:
                         GetUserProfileSavedAccounts(lstProfiles.SelectedItem.ToString, UserProfileInfoObject.DatabasePath, objUserAcc, UserProfileInfoObject.ErrorLogFileName)
 
                         UserProfileInfoObject.SelectedUserAccounts = objUserAcc
-                        UserProfileInfoObject.OperationMode = modMain.OperationMode.EditProfile
+                        UserProfileInfoObject.OperationMode = UserProfileInfo.Modes.Edit
                         UserProfileInfoObject.ProfileName = lstProfiles.SelectedItem.ToString
 
                         GetSavedUserProfilesDetails(lstProfiles.SelectedItem.ToString, UserProfileInfoObject.DatabasePath, UserProfileInfoObject, UserProfileInfoObject.ErrorLogFileName)

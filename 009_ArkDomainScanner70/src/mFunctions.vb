@@ -8,7 +8,7 @@ Imports Microsoft.Win32
 Imports System.IO
 Imports System.Windows.Forms
 Imports System.Collections
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Imports System.Reflection
 
 Module mFunctions
@@ -39,7 +39,7 @@ Module mFunctions
             Nvl = varData
         End If
     End Function
-    Public Sub WriteToLogFile(ByVal strLogFilePathName As String, ByVal lngErrorNumber As Integer, ByVal strErrorMessage As String, ByVal strModuleName As String, ByVal strFunctionName As String, ByVal strHostName As String)
+    Public Sub WriteToLogFile(ByVal strLogFilePathName As String, ByVal lngErrorNumber As Integer, ByVal strErrorMessage As String, ByVal strModuleName As String, ByVal strFunctionName As String, Optional ByVal strHostName As String = "")
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         'PURPOSE: This sub lets the calling procedure to write the details of passed error to a specified
         '         log file.
@@ -904,10 +904,10 @@ LogError:
     ''' Open failed, dbConnection holds an unopened connection that CloseOLEDBConnection can
     ''' release.
     ''' </summary>
-    Public Function OpenOLEDBConnection(ByRef dbConnection As System.Data.OleDb.OleDbConnection, ByVal DataSource As String) As Boolean
+    Public Function OpenOLEDBConnection(ByRef dbConnection As ADODB.OleDb.OleDbConnection, ByVal DataSource As String) As Boolean
         Dim result As Boolean = False
         Try
-            dbConnection = New OleDb.OleDbConnection("Provider = Microsoft.jet.oledb.4.0; data source = " _
+            dbConnection = New ADODB.OleDb.OleDbConnection("Provider = Microsoft.jet.oledb.4.0; data source = " _
                                                      + DataSource)
             dbConnection.Open()
             result = True
@@ -921,7 +921,7 @@ LogError:
     ''' dbConnection always ends up Nothing. A Nothing argument raises inside the Try and is
     ''' swallowed.
     ''' </summary>
-    Public Sub CloseOLEDBConnection(ByRef dbConnection As System.Data.OleDb.OleDbConnection)
+    Public Sub CloseOLEDBConnection(ByRef dbConnection As ADODB.OleDb.OleDbConnection)
         Try
             If dbConnection.State = ConnectionState.Open Then
                 dbConnection.Close()
@@ -997,7 +997,7 @@ LogError:
             If OpenConnection(cnn, strDatabaseName, mstrErrorLogFileName) Then
                 ' DISTINCT and ORDER BY give unique names in sorted order. The Contains check
                 ' below still guards against duplicates.
-                If OpenRecordSet(rstSavedProfile, "SELECT distinct [Profile Name] FROM [tblUserSavedProfiles] ORDER BY [Profile Name]", cnn, 0, mVariables.CursorTypeEnum.adOpenKeyset, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
+                If OpenRecordSet(rstSavedProfile, "SELECT distinct [Profile Name] FROM [tblUserSavedProfiles] ORDER BY [Profile Name]", cnn, mstrErrorLogFileName, mVariables.CursorTypeEnum.adOpenKeyset, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
                     If rstSavedProfile.Eof Then
                         ' An empty table is logged with error number 0 as an informational entry.
                         ' Exit Function still runs the Finally, which closes the recordset and
@@ -1052,7 +1052,7 @@ LogError:
         GetUserProfileSavedAccounts = False
         Try
             If OpenConnection(cnn, strDatabaseName, mstrErrorLogFileName) Then
-                If OpenRecordSet(rstSavedProfile, "SELECT distinct [Account Name],[Account Type],[Host Name] FROM [tblUserSavedProfileDetails] where [Profile Name]=" & Quotes(strprofilename), cnn, 0, mVariables.CursorTypeEnum.adOpenKeyset, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
+                If OpenRecordSet(rstSavedProfile, "SELECT distinct [Account Name],[Account Type],[Host Name] FROM [tblUserSavedProfileDetails] where [Profile Name]=" & Quotes(strprofilename), cnn, mstrErrorLogFileName, mVariables.CursorTypeEnum.adOpenKeyset, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
                     While Not rstSavedProfile.EOF
                         ' Only the first row per account name is kept. For example, rows (svc1, T,
                         ' HOST1) and (svc1, T, HOST2) give {svc1: [T, HOST1]}.
@@ -1215,7 +1215,7 @@ LogError:
         intIterator = 0
         blnIsScanProfileFound = False
         If OpenConnection(cnn, strDatabaseName, mstrErrorLogFileName) Then
-            If OpenRecordSet(rstProfile, "SELECT * FROM [tblUserSavedProfiles] where [Profile Name]=" & Quotes(strProfileName), cnn, 0, mVariables.CursorTypeEnum.adOpenKeyset, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
+            If OpenRecordSet(rstProfile, "SELECT * FROM [tblUserSavedProfiles] where [Profile Name]=" & Quotes(strProfileName), cnn, mstrErrorLogFileName, mVariables.CursorTypeEnum.adOpenKeyset, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
 
 
                 Do While Not rstProfile.EOF

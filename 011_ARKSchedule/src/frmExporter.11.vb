@@ -162,7 +162,7 @@ Partial Friend Class frmExporter
                     Else
                         IsZipFormat = False
                     End If
-                    SendPowerMail(.GStr_ExportPath, toaddress, fromaddress, mailserver, mailsubject, mailbody, emailformat, IsZipFormat, strEmailReportTitle, strHeader, gobj_Resource.DefaultQuery, strReportDBName)
+                    SendPowerMail(.GStr_ExportPath, toaddress, fromaddress, mailserver, mailsubject, mailbody, emailformat, IsZipFormat, strEmailReportTitle, strHeader, gobj_Resource.DefaultQuery, strReportDBName, False, "")
 
                 End If
 

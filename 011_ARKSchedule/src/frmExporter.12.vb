@@ -34,7 +34,7 @@ ErrTrap:
         Resume ExitHere
     End Sub
 
-    Private Sub frmExporter_Activated1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub frmExporter_Activated1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
         ' With Resume Next, a failure in any step falls through to the end log entry and Close, so
         ' the process still exits.
         On Error Resume Next
@@ -42,8 +42,8 @@ ErrTrap:
         ' the process without running any export.
         If mblnContinue = False Then End
 
-        ' Activated fires each time the form gains focus, so this flag makes the export run only
-        ' once.
+        ' Activated fires each time the form gains focus, and Shown once (where no window manager
+        ' activates the form, Shown is the only one), so this flag makes the export run only once.
         If Me.IsActivated Then Exit Sub
         Me.IsActivated = True
 
@@ -54,7 +54,7 @@ ErrTrap:
         HideCaret(ptr1.ToInt32())
 
         'CollectReport'
-        mobjScheduledReportsRs.Open("Select * From tblScheduledReports Where lcase(TaskName) = " & Quotes(LCase(mstr_SrcTask)), mobj_Cn, User_Access.ADODB.CursorTypeEnum.adOpenForwardOnly, User_Access.ADODB.LockTypeEnum.adLockReadOnly)
+        mobjScheduledReportsRs.Open("Select * From tblScheduledReports Where lcase(TaskName) = " & Quotes(LCase(mstr_SrcTask)), mobj_Cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
 
         gobj_DataHandler = New ARKManager70.DataHandler
         With gobj_DataHandler
@@ -84,8 +84,8 @@ ErrTrap:
         Me.IsActivated = False
         mblnContinue = True
         blnfrmLoaded = True
-        ' Only Built-in tasks set the category below, so a Standard task keeps 0 and skips both
-        ' progress setups.
+        ' Only Built-in tasks set the category below, so a Standard task keeps 0 (Resources) and
+        ' gets the progress setup over its tblSchedules rows.
         mScheduledReportCategory = 0
         mstr_SrcTask = VB.Command()
         Me.Text = "SELLETO - Power Export Task - " & mstr_SrcTask
@@ -108,9 +108,9 @@ ErrTrap:
         mobj_Cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentPath("ARKInfo.src", True))
         ' A client-side cursor gives a usable RecordCount, which the progress maximum below
         ' depends on.
-        mobjScheduledReportsRs.CursorLocation = User_Access.ADODB.CursorLocationEnum.adUseClient
+        mobjScheduledReportsRs.CursorLocation = CursorLocationEnum.adUseClient
 
-        mobjScheduledReportsRs.Open("Select * from tblScheduleMain where lcase(TaskName) = " & Quotes(LCase(mstr_SrcTask)), mobj_Cn, User_Access.ADODB.CursorTypeEnum.adOpenDynamic, User_Access.ADODB.LockTypeEnum.adLockOptimistic)
+        mobjScheduledReportsRs.Open("Select * from tblScheduleMain where lcase(TaskName) = " & Quotes(LCase(mstr_SrcTask)), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
         mstr_SrcTaskType = (mobjScheduledReportsRs("TaskType").value)
 
@@ -122,7 +122,7 @@ ErrTrap:
         End If
 
         If mScheduledReportCategory = clsScheduler.ScheduledReportCategory.Resources Or mScheduledReportCategory = clsScheduler.ScheduledReportCategory.Reports Then
-            mobjScheduledReportsRs.Open("Select * From tblSchedules Where lcase(TaskName) = " & Quotes(LCase(mstr_SrcTask)), mobj_Cn, User_Access.ADODB.CursorTypeEnum.adOpenDynamic, User_Access.ADODB.LockTypeEnum.adLockOptimistic)
+            mobjScheduledReportsRs.Open("Select * From tblSchedules Where lcase(TaskName) = " & Quotes(LCase(mstr_SrcTask)), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
             If mobjScheduledReportsRs.EOF Then
                 ' End stops the process at once, so the close handler is called by hand first to

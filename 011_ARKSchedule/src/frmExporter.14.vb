@@ -139,7 +139,7 @@ Exit_Proc:
         Conn = CreateObject("ADODB.Connection")
         Rs = CreateObject("ADODB.Recordset")
 
-        Conn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & My.Application.Info.DirectoryPath & "\ArkMain.lst")
+        Conn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentPath("ARKMain.lst", True))
         ' The result stays "" when the connection is not open or no DC row exists.
         If Conn.State Then
             Rs.Open("Select * from tblServers where [Domain Name]='" & Replace(strDomainName, "'", "''") & "' and [Server Type] = 'DC'", Conn, 0, 1)

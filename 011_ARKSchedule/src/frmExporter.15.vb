@@ -96,32 +96,6 @@ LoadHostsListForDomain_Error:
 		
 	End Sub
 	''' <summary>
-	''' Builds a text command whose ? markers are bound to vValues in the order given, so the
-	''' argument order must match the markers in strSql.
-	''' </summary>
-	Private Function CreateTextCommand(cnConnection As Object, strSql As String, ParamArray vValues() As Object) As Object
-		Dim cmd As Object
-		Dim lngSize As Integer
-		cmd = CreateObject("ADODB.Command")
-		cmd.ActiveConnection = cnConnection
-		cmd.CommandText = strSql
-		' 1 is adCmdText, so strSql is sent as literal SQL text.
-		cmd.CommandType = 1
-		For Each vValue As Object In vValues
-			' A variable-length parameter needs a size of at least 1, so Nothing and DBNull values
-			' get size 1.
-			If vValue Is Nothing OrElse IsDBNull(vValue) Then
-				lngSize = 1
-			Else
-				lngSize = Math.Max(Len(CStr(vValue)), 1)
-			End If
-			' 202 is adVarWChar and 1 is adParamInput, so every value is sent as a Unicode string
-			' input parameter.
-			cmd.Parameters.Append(cmd.CreateParameter("", 202, 1, lngSize, vValue))
-		Next
-		CreateTextCommand = cmd
-	End Function
-	''' <summary>
 	''' Returns 0 when the connection does not open or no row matches. Rows are matched on the
 	''' form's source task.
 	''' </summary>
@@ -142,7 +116,7 @@ LoadHostsListForDomain_Error:
 		
 		If Rec.State Then
 			
-			rs = CreateTextCommand(Rec, "Select * from tblDomainScanOption Where lcase(TaskName) = ? and lcase([Domain Name]) = ? and lcase([Report Name]) = ?", LCase(mstr_SrcTask), LCase(strDomainName), strReport).Execute()
+			rs = CreateTextCommand(Rec, "Select * from tblDomainScanOption Where lcase(TaskName) = ? and lcase([Domain Name]) = ? and lcase([Report Name]) = ?", LCase(mstr_SrcTask), LCase(strDomainName), LCase(strReport)).Execute()
 			
 			If rs.State Then
 				If Not rs.EOF Then

@@ -10,7 +10,7 @@ Imports ArkExcludeReports
 Imports ArkSecurityCore
 Imports ArkSharedScan
 Imports System.Data
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Imports System.Security.Cryptography
 Imports System.Math
 
@@ -34,7 +34,7 @@ Partial Friend Class frmExporter
         On Error Resume Next
         Dim objReports As Object
         Dim gstr_ExportSourcePath As String
-        gstr_ExportSourcePath = gobj_DataHandler.GStr_ExportPath & "\" & mstr_SrcTask
+        gstr_ExportSourcePath = mobjScheduledReportsRs("Export Path").value & "\" & mstr_SrcTask
 
         ' MkDir raises an error when the task folder already exists; that error is ignored and
         ' then cleared.
@@ -49,6 +49,7 @@ Partial Friend Class frmExporter
                                           Replace(TimeOfDay, ":", ".")
 
         MkDir(gobj_DataHandler.GStr_ExportPath)
+        ReportExportPath = gobj_DataHandler.GStr_ExportPath
         Do While mobjScheduledReportsRs.EOF = False 'Looping through Recodset
             ' creating object of Reports Class.
             objReports = New ARKManager70.Reports

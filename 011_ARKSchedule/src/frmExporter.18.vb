@@ -3,7 +3,7 @@ Imports ARKManager70
 Imports System.Data
 Imports System.IO
 Imports System.Security.Cryptography
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 
 Partial Friend Class frmExporter
     Inherits System.Windows.Forms.Form
@@ -99,6 +99,7 @@ ErrHandler:
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        FennodexProgressControl.ProgBar = fennodexProgBar
     End Sub
 
     Public Function ShowReportViewerEX(ByVal strReportTitle As String, ByVal StrQuery As String,
@@ -249,7 +250,7 @@ ErrHandler:
         End Try
     End Sub
 
-    Public Function OpenOLEDBConnection(ByRef dbConnection As OleDb.OleDbConnection,
+    Public Function OpenOLEDBConnection(ByRef dbConnection As ADODB.OleDb.OleDbConnection,
                              ByVal DataSource As String) As Boolean
         OpenOLEDBConnection = False
         Try

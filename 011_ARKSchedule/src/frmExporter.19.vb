@@ -1,5 +1,5 @@
 Imports System.IO
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Partial Friend Class frmExporter
     Inherits System.Windows.Forms.Form
 

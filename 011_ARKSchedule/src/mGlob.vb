@@ -582,7 +582,7 @@ Error_Handler:
         intSpaces = REPORT_FIELD_LEN - Len(strModuleName & "-" & strFunctionName)
         ' Print writes the date and time without ending the line. PrintLine below completes the
         ' row as "MM-DD-YYYY HH:MM:SS   Module-Function<tab>Host<tab>Number<tab>Message".
-        Print(intFileNo, VB6.Format(Month(Now), "0#") & "-" & VB6.Format(Day(Now), "0#") & "-" & VB6.Format(Year(Now), "####"))
+        Print(intFileNo, VB6.Format(Month(Now), "0#") & "-" & VB6.Format(DateAndTime.Day(Now), "0#") & "-" & VB6.Format(Year(Now), "####"))
 
         Print(intFileNo, " " & VB6.Format(Hour(Now), "0#") & ":" & VB6.Format(Minute(Now), "0#") & ":" & VB6.Format(Second(Now), "0#"))
 
@@ -918,9 +918,9 @@ Err_Handler:
 
         Dim strMailerErrorMessage As String = ""
         ShowReportViewer_Email = False
-        Dim mcn As OleDb.OleDbConnection = Nothing
+        Dim mcn As ADODB.OleDb.OleDbConnection = Nothing
         Dim CommandText As String
-        Dim dbAdapter As OleDb.OleDbDataAdapter = Nothing
+        Dim dbAdapter As ADODB.OleDb.OleDbDataAdapter = Nothing
         Dim dbDataSet As DataSet = Nothing
         Dim objMailer As Mailer
         Dim isEval As Boolean
@@ -938,7 +938,7 @@ Err_Handler:
             strReportTitle = strReportTitle.Replace("/", "-")
             strReportTitle = strReportTitle.Replace("=", "-")
             If OpenOLEDBConnection(mcn, strDBFullPath) Then
-                dbAdapter = New OleDb.OleDbDataAdapter(StrQuery, mcn)
+                dbAdapter = New ADODB.OleDb.OleDbDataAdapter(StrQuery, mcn)
                 dbDataSet = New DataSet()
                 isEval = False
                 ' CheckEval refreshes gblnFullVersion before the mailer is built. When it fails,
@@ -1353,8 +1353,8 @@ Err_Handler:
     Public Function ShowReportViewerEX_Email(ByVal strReportTitle As String, ByVal strQuery As String, ByVal strDBFullPath As String, ByVal strTimeStampFolderPath As String, ByVal strExportFormat As String, ByVal ToAddress As String, ByVal senderaddress As String, ByVal smtpServerName As String, ByVal Subject As String, ByVal body As String, ByVal IsZipNeed As Boolean, Optional ByVal FieldDisplayName As String = "", Optional ByVal strDomainName As String = "Nothing", Optional ByVal strHostName As String = "Nothing") As Boolean
 
 
-        Dim dbConnection As OleDb.OleDbConnection = Nothing
-        Dim dbAdapter As OleDb.OleDbDataAdapter = Nothing
+        Dim dbConnection As ADODB.OleDb.OleDbConnection = Nothing
+        Dim dbAdapter As ADODB.OleDb.OleDbDataAdapter = Nothing
         Dim dtExportTable As String = String.Empty
         Dim dataset As DataSet = Nothing
         Dim objDialog As Object = Nothing
@@ -1383,7 +1383,7 @@ Err_Handler:
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             If OpenOLEDBConnection(dbConnection, strDBFullPath) Then
 
-                dbAdapter = New OleDb.OleDbDataAdapter(strQuery, dbConnection)
+                dbAdapter = New ADODB.OleDb.OleDbDataAdapter(strQuery, dbConnection)
                 dataset = New DataSet()
 
                 dbAdapter.Fill(dataset, "ResultTable")
@@ -1424,12 +1424,12 @@ Err_Handler:
 
     End Function
 
-    Public Function OpenOLEDBConnection(ByRef dbConnection As OleDb.OleDbConnection, ByVal DataSource As String) As Boolean
+    Public Function OpenOLEDBConnection(ByRef dbConnection As ADODB.OleDb.OleDbConnection, ByVal DataSource As String) As Boolean
         OpenOLEDBConnection = False
         Try
 
             ' The Jet 4.0 OLE DB provider is available only to 32-bit processes.
-            dbConnection = New OleDb.OleDbConnection("Provider = Microsoft.jet.oledb.4.0; data source = " & DataSource)
+            dbConnection = New ADODB.OleDb.OleDbConnection("Provider = Microsoft.jet.oledb.4.0; data source = " & DataSource)
             dbConnection.Open()
             OpenOLEDBConnection = True
         Catch ex As Exception
@@ -1438,7 +1438,7 @@ Err_Handler:
         End Try
     End Function
 
-    Public Sub CloseOLEDBConnection(ByRef dbConnection As OleDb.OleDbConnection)
+    Public Sub CloseOLEDBConnection(ByRef dbConnection As ADODB.OleDb.OleDbConnection)
         Try
             ' A Nothing connection raises on State here, and the Catch turns that into a silent
             ' return.

@@ -552,7 +552,7 @@ Friend Class E_MailWindow
 
     End Function
 
-    Private Function SendEmail(ByVal sender As String, ByVal recipients As String, ByVal subject As String, ByVal body As String, ByVal attachmentFormat As String, ByVal smtpServerName As String, ByVal attachmentPath As String _
+    Friend Function SendEmail(ByVal sender As String, ByVal recipients As String, ByVal subject As String, ByVal body As String, ByVal attachmentFormat As String, ByVal smtpServerName As String, ByVal attachmentPath As String _
                                      , ByVal IsZipNeeded As Boolean, ByVal ZipfilePathName As String, Optional ByRef ReportStatus As String = "", Optional ByVal SenderDisplayName As String = "") As Boolean
 
         Dim FailedEmailStatus As String = ""
@@ -618,7 +618,10 @@ Friend Class E_MailWindow
 
                 objMemoryStream = New MemoryStream
 
-                PicPelveraLogo.Image.Save(objMemoryStream, PicPelveraLogo.Image.RawFormat)
+                ' The logo comes from the form's resources, which hold no images in this build.
+                If Not PicPelveraLogo.Image Is Nothing Then
+                    PicPelveraLogo.Image.Save(objMemoryStream, PicPelveraLogo.Image.RawFormat)
+                End If
 
                 ConvertedBinaryData = objMemoryStream.ToArray
 
@@ -880,7 +883,7 @@ Friend Class E_MailWindow
 
     End Function
 
-    Private Shared Function EscapeLdapFilterValue(ByVal Value As String) As String
+    Friend Shared Function EscapeLdapFilterValue(ByVal Value As String) As String
         If String.IsNullOrEmpty(Value) Then
             Return Value
         End If

@@ -5,7 +5,7 @@ Imports System.DirectoryServices
 Friend Class RecipientPickerDialog
 
     Private mcolRecipientInfo As Collection(Of RecipientSelectionInfo)
-    Dim mErrLogFileName As String
+    Dim mErrLogFileName As String = gErrorLogFileName
 
     Dim blnFormActivated As Boolean
 

@@ -7,7 +7,7 @@ Imports System.Threading
 Imports System.Globalization
 Imports Microsoft.Reporting.WinForms
 Imports System.Data
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Imports System.Drawing
 Imports System.Drawing.Printing
 Imports System.Drawing.Imaging

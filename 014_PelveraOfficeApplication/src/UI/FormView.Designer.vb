@@ -29,7 +29,7 @@ Partial Class FormView
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents FormViewError As System.Windows.Forms.ErrorProvider
+    Protected Friend WithEvents FormViewError As System.Windows.Forms.ErrorProvider
 
 End Class
 

@@ -1,4 +1,9 @@
 Public Class FennodexProgressControl
+    ''' <summary>
+    ''' The program's one-row progress grid that every instance fills; each program sets it once
+    ''' to its own fennodexProgBar (SELLETO's main window, ARKSchedule's frmExporter).
+    ''' </summary>
+    Public Shared ProgBar As DataGridView
     Private iMax As Integer
     Private iCurrentValue As Integer
     Private iResumtantValue As Integer
@@ -15,16 +20,16 @@ Public Class FennodexProgressControl
     Public Sub Initialize()
         ' Dropping to zero columns first discards the previous run's cells and colours before the
         ' 50 fresh ones.
-        frmExporter.fennodexProgBar.ColumnCount = 0
-        frmExporter.fennodexProgBar.RowCount = 1
-        frmExporter.fennodexProgBar.ColumnCount = 50
-        frmExporter.fennodexProgBar.Rows.Item(0).Height = frmExporter.fennodexProgBar.Height
-        frmExporter.fennodexProgBar.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-        frmExporter.fennodexProgBar.DefaultCellStyle.BackColor = frmExporter.fennodexProgBar.BackgroundColor
-        frmExporter.fennodexProgBar.AllowUserToResizeColumns = False
-        frmExporter.fennodexProgBar.AllowUserToResizeRows = False
-        frmExporter.fennodexProgBar.CellBorderStyle = DataGridViewCellBorderStyle.None
-        frmExporter.fennodexProgBar.Columns.Item(25).Width = 25
+        ProgBar.ColumnCount = 0
+        ProgBar.RowCount = 1
+        ProgBar.ColumnCount = 50
+        ProgBar.Rows.Item(0).Height = ProgBar.Height
+        ProgBar.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+        ProgBar.DefaultCellStyle.BackColor = ProgBar.BackgroundColor
+        ProgBar.AllowUserToResizeColumns = False
+        ProgBar.AllowUserToResizeRows = False
+        ProgBar.CellBorderStyle = DataGridViewCellBorderStyle.None
+        ProgBar.Columns.Item(25).Width = 25
     End Sub
 
     Public ReadOnly Property Value() As Integer
@@ -41,20 +46,20 @@ Public Class FennodexProgressControl
         iResumtantValue = CInt((iCurrentValue / iMax) * 100 / 2)
         If iResumtantValue > 0 Then
             For Index As Integer = 0 To iResumtantValue - 1
-                frmExporter.fennodexProgBar.Rows.Item(0).Cells(Index).Style.BackColor = Drawing.Color.DarkBlue
+                ProgBar.Rows.Item(0).Cells(Index).Style.BackColor = Drawing.Color.DarkBlue
             Next
-            frmExporter.fennodexProgBar.Rows.Item(0).Cells(25).Value = iResumtantValue * 2
+            ProgBar.Rows.Item(0).Cells(25).Value = iResumtantValue * 2
             ' Repaints only when the shown percentage changes.
             If iPreviousValue <> iResumtantValue * 2 Then
                 iPreviousValue = iResumtantValue * 2
-                frmExporter.fennodexProgBar.Refresh()
+                ProgBar.Refresh()
             End If
             If iResumtantValue = 25 Then
                 ' At half, the middle cell is filled dark blue under its text.
-                frmExporter.fennodexProgBar.Rows.Item(0).Cells(25).Style.ForeColor = Drawing.Color.White
+                ProgBar.Rows.Item(0).Cells(25).Style.ForeColor = Drawing.Color.White
             End If
             If iResumtantValue = 50 Then
-                frmExporter.fennodexProgBar.Rows.Item(0).Cells(25).Value = String.Empty
+                ProgBar.Rows.Item(0).Cells(25).Value = String.Empty
             End If
         End If
     End Sub

@@ -6,10 +6,9 @@ Imports System.ComponentModel
 Imports System.Security.Principal
 Imports System.Windows.Forms
 Imports SELLETOCommon
-Imports IxtaVik.CredentialManager
+Imports ValroTro.CredentialManager
 Imports System.Text
 
-Namespace IxtaVik
     Public Class RegistryEnumeration
         Public Const MODULE_NAME As String = "RegistryEnumeration"
         Public Const REGISTRY_FILE_NAME As String = "Registrykeys.xml"
@@ -26,7 +25,7 @@ Namespace IxtaVik
         ''' Declared WithEvents so the cancel handler is attached. Each collection entry point
         ''' creates a new instance.
         ''' </summary>
-        Private WithEvents objProcessingDlg As ProcessingDlg
+        Private WithEvents objProcessingDlg As ProcessingDialog
         Private m_Iscancelpressed As Boolean = False
         Private m_ProcessorProgressStatus As Boolean = False
         Private m_Savedreportstatus As String = String.Empty
@@ -182,8 +181,8 @@ L0:
             RegPathToEnumerate = Currentkey
 
 
-            objProcessingDlg = New ProcessingDlg
-            Dim objProgressDlg As New ProgressDlg
+            objProcessingDlg = New ProcessingDialog
+            Dim objProgressDlg As New frmProgressDialog
             objProgressDlg.Text = "Working"
             objProcessingDlg.ProgressDialog = objProgressDlg
             objProcessingDlg.ShowProgressBar(True)
@@ -214,8 +213,8 @@ L0:
             m_ReportPath = Displaytpe
             RegPathToEnumerate = Currentkey
 
-            objProcessingDlg = New ProcessingDlg
-            Dim objProgressDlg As New ProgressDlg
+            objProcessingDlg = New ProcessingDialog
+            Dim objProgressDlg As New frmProgressDialog
             objProgressDlg.Text = "Working"
             objProcessingDlg.ProgressDialog = objProgressDlg
             objProcessingDlg.ShowProgressBar(False)
@@ -243,8 +242,8 @@ L0:
             m_Databasename = strDatabasename
             m_TableName = "RegistryKeys"
             RegPathToEnumerate = Currentkey
-            objProcessingDlg = New ProcessingDlg
-            Dim objProgressDlg As New ProgressDlg
+            objProcessingDlg = New ProcessingDialog
+            Dim objProgressDlg As New frmProgressDialog
             objProgressDlg.Text = "Working"
             objProcessingDlg.ProgressDialog = objProgressDlg
             objProcessingDlg.ShowProgressBar(True)
@@ -358,8 +357,8 @@ L1:
         ''' </summary>
         Public Sub GetRegistryKeys_WMI_Temp()
             Try
-                objProcessingDlg = New ProcessingDlg
-                Dim objProgressDlg As New ProgressDlg
+                objProcessingDlg = New ProcessingDialog
+                Dim objProgressDlg As New frmProgressDialog
                 objProgressDlg.Text = "Working"
                 objProcessingDlg.ProgressDialog = objProgressDlg
                 objProcessingDlg.ShowProgressBar(True)
@@ -368,7 +367,7 @@ L1:
                 objProcessingDlg.CancelButtonEnabled() = False
                 objProcessingDlg.ShowDialog()
 
-                If (CheckSessionStatusWithHandle(CurrentHandle, m_ServerName, m_IsInteractive) = True) Then
+                If (CheckSessionStatus_WithHandle(CurrentHandle, m_ServerName, m_IsInteractive) = True) Then
                     'checking the registry access permissions
                     'If the  Registry access is permfrmed the enumaration is processed and stored in database
                     If (IsRegistryAccessAllowed(m_ServerName, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall") = True) Then
@@ -394,7 +393,7 @@ L1:
 
         Public Sub GetRegistryKeys_WMI_6_5_2010()
             Try
-                If (CheckSessionStatusWithHandle(CurrentHandle, m_ServerName, m_IsInteractive) = True) Then
+                If (CheckSessionStatus_WithHandle(CurrentHandle, m_ServerName, m_IsInteractive) = True) Then
                     'checking the registry access permissions
                     'If the  Registry access is permfrmed the enumaration is processed and stored in database
                     If (IsRegistryAccessAllowed(m_ServerName, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall") = True) Then
@@ -428,7 +427,7 @@ L1:
 
 
             Try
-                If (CheckSessionStatusWithHandle(CurrentHandle, m_ServerName, m_IsInteractive) = True) Then
+                If (CheckSessionStatus_WithHandle(CurrentHandle, m_ServerName, m_IsInteractive) = True) Then
                     'checking the registry access permissions
                     'If the  Registry access is permfrmed the enumaration is processed and stored in database
                     If (IsRegistryAccessAllowed(m_ServerName, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall") = True) Then
@@ -966,11 +965,11 @@ L1:
             Dim objConnection As Object = Nothing
             Dim objnewconnection As Object = Nothing
             Dim detailflag As Boolean = False
-            Dim Connectiontype As ConMGRConnectionStatus
+            Dim Connectiontype As ConMGRConnectionStatusEnum
 
             Try
                 EnableRoleBased = True
-                Connectiontype = ConMGRConnectionStatus.ConMGRConnectionStatusNotConnected
+                Connectiontype = ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
                 statusFlag = ConnectToComputer_WMIRegistry(m_conmgr_Object, m_DomainName, m_ServerName, "root\cimv2", m_wmi_Username, m_wmi_Password, strErrorDescription, EnableRoleBased, Me.CurrentHandle, Connectiontype, ErrorCode, objnewconnection, Me.CollectionFormOwner)
                 If ErrorCode Then
                     'Getting the connection object for the appropriate connection
@@ -1771,4 +1770,3 @@ L1:
             Me.m_Iscancelpressed = True
         End Sub
     End Class
-End Namespace

@@ -1,0 +1,459 @@
+' Stand-in for the maker's COM helper ARKSupport70.ARKInfo (not in the tree): the domain and
+' computer lists, accounts, shares, services, policies, event logs, folders, files and registry of
+' one network, this machine in the workgroup WORKGROUP. Each member writes the rows its callers
+' read into the Jet database they name, computed from this machine. For any other host it writes
+' the "network path not found" error row (or log entry) the callers already handle.
+Namespace ARKSupport70
+
+    <ProgId("ARKSupport70.ARKInfo")> _
+    Public Class ARKInfo
+
+        Public Property ErrorLogFileName As String = ""
+        Public Property bstrInteractive As String = "Y"
+        Public Property WindowHWND As Integer
+
+        ' Domains of the network into tblDomains; the count written.
+        Public Function GetDomainList(ByVal strDbName As String) As Integer
+            Return WriteDomains(strDbName, "tblDomains")
+        End Function
+
+        ' The same into tblDomains1 of the built-in reports database.
+        Public Function GetDomainListx(ByVal strDbName As String) As Integer
+            Return WriteDomains(strDbName, "tblDomains1")
+        End Function
+
+        ' Computers of a domain into tblServers; the count written.
+        Public Function GetComputersInDomain(ByVal strDomain As String, ByVal strDbName As String, Optional ByVal intFlag As Integer = 0) As Integer
+            Return WriteComputers(strDomain, strDbName, "tblServers")
+        End Function
+
+        Public Function GetComputersInDomainx(ByVal strDomain As String, ByVal strDbName As String) As Integer
+            Return WriteComputers(strDomain, strDbName, "tblServers1")
+        End Function
+
+        ' Opens a session to a domain; in a workgroup there is nothing to sign in to.
+        Public Function Conn(ByVal strDomain As String) As Boolean
+            If IsThisDomain(strDomain) Then Return True
+            LogError(ErrorLogFileName, ERROR_BAD_NETPATH, MSG_BAD_NETPATH & " (" & strDomain & ")", "ARKInfo-Conn")
+            Return False
+        End Function
+
+        ' The operating system of a host, as its name and version.
+        Public Function GetOs(ByVal strServer As String) As String
+            If Not IsThisMachine(strServer) Then
+                LogError(ErrorLogFileName, ERROR_BAD_NETPATH, MSG_BAD_NETPATH & " (" & strServer & ")", "ARKInfo-GetOs")
+                Return ""
+            End If
+            Return OSRelease("PRETTY_NAME") & " (" & KernelVersion() & ")"
+        End Function
+
+        ' The NetBIOS computer and domain names of a host; 0 or the Windows error number.
+        Public Function GetNETBIOSName(ByVal strComputer As String, ByVal strUser As String, ByVal strPassword As String, ByVal blnShowDialog As Boolean, ByRef strNetbiosComputer As String, ByRef strNetbiosDomain As String, ByRef strError As String) As Integer
+            If Not IsThisMachine(strComputer) Then
+                strError = MSG_BAD_NETPATH
+                Return ERROR_BAD_NETPATH
+            End If
+            strNetbiosComputer = HostName()
+            strNetbiosDomain = WORKGROUP
+            Return 0
+        End Function
+
+        ' The shares of a host into tblShares of the resources database.
+        Public Sub GetSharesInComputer(ByVal strComputer As String, ByVal strDbName As String)
+            If Not IsThisMachine(strComputer) Then
+                LogError(ErrorLogFileName, ERROR_BAD_NETPATH, MSG_BAD_NETPATH & " (" & strComputer & ")", "ARKInfo-GetSharesInComputer")
+                Exit Sub
+            End If
+            Dim objDb As New JetRows(strDbName)
+            For Each varShare As String() In Shares()
+                objDb.Add("tblShares", "Host Name", "\\" & strComputer, "Shares Name", varShare(0), "Shares Path", varShare(1))
+            Next
+            objDb.Close()
+        End Sub
+
+        ' The accounts ("Enumeration-UserGroups") or shares ("Enumeration-Shares") of a server
+        ' into tblAllAccounts / tblShares of Enumeration.ark.
+        Public Sub EnumerateObjects(ByVal strServer As String, ByVal strKey As String, ByVal strDbName As String)
+            Dim objDb As New JetRows(strDbName)
+            Dim strSrc As String = "\\" & strServer
+            If Not IsThisMachine(strServer) Then
+                objDb.NotReachableRow(strSrc, strKey, strServer)
+            ElseIf strKey = "Enumeration-Shares" Then
+                For Each varShare As String() In Shares()
+                    objDb.Add("tblShares", "DomainName", WORKGROUP, "ServerName", strSrc, "Share Name", varShare(0), "Share Path", varShare(1))
+                Next
+                objDb.Status(strSrc, strKey, "D")
+            Else
+                For Each varUser As String() In ColonRecords("/etc/passwd")
+                    objDb.Add("tblAllAccounts", "DomainName", WORKGROUP, "ServerName", strSrc, "Account Name", varUser(0), "Account Type", "User", "Account SID", "S-1-22-1-" & varUser(2))
+                Next
+                For Each varGroup As String() In ColonRecords("/etc/group")
+                    objDb.Add("tblAllAccounts", "DomainName", WORKGROUP, "ServerName", strSrc, "Account Name", varGroup(0), "Account Type", "Local Group", "Account SID", "S-1-22-2-" & varGroup(2))
+                Next
+                objDb.Status(strSrc, strKey, "D")
+            End If
+            objDb.Close()
+        End Sub
+
+        ' Users and groups of a host: "General" into tblUserMain, "Groups" into tblUsers,
+        ' tblAllGroups and tblGroups, "Privileges" into tblPrivileges.
+        Public Sub GetUserDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String, ByVal strDomain As String)
+            Dim objDb As New JetRows(strDbName)
+            Dim strSrc As String = "\\" & strHost
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strSrc, strKey, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Select Case strKey
+                Case "General"
+                    For Each varUser As String() In ColonRecords("/etc/passwd")
+                        objDb.Add("tblUserMain", "Host Name", strSrc, "User Name", varUser(0), "Full Name", Split(varUser(4), ",")(0), "Description", varUser(4), _
+                                  "User Type", If(IsAdministrator(varUser), "Administrator", "User"), "Home Path", varUser(5), "Logon Script", varUser(6), _
+                                  "Account Disabled", If(IsDisabled(varUser), "Yes", "No"), "Groups", String.Join(",", GroupNames(GroupsOfUser(varUser))))
+                    Next
+                Case "Groups"
+                    For Each varUser As String() In ColonRecords("/etc/passwd")
+                        objDb.Add("tblUsers", "Server Name", strSrc, "User Name", varUser(0))
+                    Next
+                    For Each varGroup As String() In ColonRecords("/etc/group")
+                        objDb.Add("tblAllGroups", "Server Name", strSrc, "Group Name", varGroup(0), "Description", "")
+                        For Each strMember As String In MembersOfGroup(varGroup)
+                            objDb.Add("tblGroups", "Host Name", strSrc, "Member of", varGroup(0), "Membership Group Description", "", "Account Name", strMember, "Display Name", strMember, "Group Type", "Local")
+                        Next
+                    Next
+                Case "Privileges"
+                    For Each varUser As String() In ColonRecords("/etc/passwd")
+                        If IsAdministrator(varUser) Then objDb.Add("tblPrivileges", "Host Name", strSrc, "Privilege", "Administer the computer (root or sudo)", "User Name", varUser(0))
+                    Next
+            End Select
+            objDb.Status(strSrc, strKey, "D")
+            objDb.Close()
+        End Sub
+
+        ' Policies of a host: "Password" from /etc/login.defs, "Account Lockout" from faillock.conf.
+        Public Sub GetPolicyDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
+            Dim objDb As New JetRows(strDbName)
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strHost, strKey, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Select Case strKey
+                Case "Password"
+                    Dim colDefs As Dictionary(Of String, String) = Settings("/etc/login.defs", " ")
+                    objDb.Add("tblPasswordPolicy", "Host Name", strHost, "Enforce password history (passwords remembered)", 0, _
+                              "Maximum password age (days)", Val(Setting(colDefs, "PASS_MAX_DAYS")), "Minimum password age (days)", Val(Setting(colDefs, "PASS_MIN_DAYS")), _
+                              "Minimum password length (characters)", Val(Setting(colDefs, "PASS_MIN_LEN")), "Password must meet complexity requirements", "Disabled", _
+                              "Store password using reversible encryption for all domain users", "Disabled")
+                Case "Account Lockout"
+                    Dim colLock As Dictionary(Of String, String) = Settings("/etc/security/faillock.conf", "=")
+                    objDb.Add("tblLockoutPolicy", "Host Name", strHost, "Account lockout duration (minutes)", CStr(Val(Setting(colLock, "unlock_time")) \ 60), _
+                              "Account lockout threshold (invalid logon attempts)", Val(Setting(colLock, "deny")), "Reset Account Lockout Counter After (minutes)", Val(Setting(colLock, "fail_interval")) \ 60)
+            End Select
+            objDb.Status(strHost, strKey, "D")
+            objDb.Close()
+        End Sub
+
+        ' The services of a host (its init scripts) into tblServices.
+        Public Sub GetServiceDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
+            Dim objDb As New JetRows(strDbName)
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strHost, strKey, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Dim colRunning As List(Of String) = RunningProcesses()
+            If System.IO.Directory.Exists("/etc/init.d") Then
+                For Each strScript As String In System.IO.Directory.GetFiles("/etc/init.d")
+                    Dim strName As String = System.IO.Path.GetFileName(strScript)
+                    If strName.StartsWith(".") OrElse strName = "README" OrElse strName = "skeleton" Then Continue For
+                    objDb.Add("tblServices", "Host Name", strHost, "Display Name", ScriptDescription(strScript, strName), "Service Name", strName, _
+                              "StartUp", If(System.IO.Directory.GetFiles("/etc", "S??" & strName, System.IO.SearchOption.AllDirectories).Length > 0, "Automatic", "Manual"), _
+                              "Service Type", "Own Process", "Error Control", "Normal", "Path", strScript, _
+                              "Current State", If(colRunning.Contains(strName) OrElse colRunning.Contains(strName & "d"), "Running", "Stopped"), "Account", "root", "Group", "")
+                Next
+            End If
+            objDb.Status(strHost, strKey, "D")
+            objDb.Close()
+        End Sub
+
+        ' The event log of a host ("System", "Security", "Application") from its system logs.
+        Public Sub GetEventDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal strEventLogFile As String = "")
+            Dim objDb As New JetRows(strDbName)
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strHost, strKey, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Dim strFile As String = strEventLogFile
+            Select Case strKey
+                Case "System" : strFile = If(System.IO.File.Exists("/var/log/syslog"), "/var/log/syslog", "/var/log/messages")
+                Case "Security" : strFile = "/var/log/auth.log"
+                Case "Application" : strFile = "/var/log/dpkg.log"
+            End Select
+            For Each strLine As String In ReadLines(strFile)
+                Dim dtmWhen As Date
+                Dim strText As String = strLine
+                If Len(strLine) > 19 AndAlso Date.TryParse(Left(strLine, 19), dtmWhen) Then
+                    strText = Mid(strLine, 21)
+                ElseIf Len(strLine) > 15 AndAlso Date.TryParse(Left(strLine, 15), dtmWhen) Then
+                    strText = Mid(strLine, 17)
+                Else
+                    Continue For
+                End If
+                Dim strSource As String = Split(Split(strText, ":")(0), " ")(0)
+                objDb.Add("tbl" & strKey, "Host Name", strHost, "Source Name", strSource, "Computer Name", HostName(), "User Name", "N/A", _
+                          "Event Date", dtmWhen.Date, "Event Time", dtmWhen, "Event ID", "0", "Event Type", "Information", "Category", "None", "Description", strText)
+            Next
+            objDb.Status(strHost, strKey, "D")
+            objDb.Close()
+        End Sub
+
+        ' Shares and disks of a host ("Resources"), its printers ("Printers").
+        Public Sub GetResourceDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
+            Dim objDb As New JetRows(strDbName)
+            Dim strSrc As String = "\\" & strHost
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strSrc, strKey, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Select Case strKey
+                Case "Resources"
+                    For Each varShare As String() In Shares()
+                        objDb.Add("tblDisk", "Host Name", strSrc, "Share Name", varShare(0), "Share Type", "Disk", "Comment", "", "Provider", "Samba", "Path", varShare(1), "Current Uses", "0", "Maximum Uses", "Unlimited")
+                        For Each varStat As String() In StatFiles(New List(Of String)(New String() {varShare(1)}))
+                            For Each varEntry As String() In Permissions(varStat)
+                                objDb.Add("tblDiskSecurity", "Host Name", strSrc, "SecShareName", varShare(0), "User Name", varEntry(0), "Security", varEntry(1))
+                            Next
+                        Next
+                    Next
+                    For Each objDrive As System.IO.DriveInfo In FixedDrives()
+                        objDb.Add("tblDrive", "Host Name", strSrc, "Drive", objDrive.Name, "Capacity", CSng(objDrive.TotalSize / 1048576), _
+                                  "Space Used (MB)", CStr((objDrive.TotalSize - objDrive.TotalFreeSpace) \ 1048576), "Space Free (MB)", CStr(objDrive.TotalFreeSpace \ 1048576), "File System", objDrive.DriveFormat)
+                    Next
+                Case "Printers"
+                    For Each strPrinter As String In System.Drawing.Printing.PrinterSettings.InstalledPrinters
+                        objDb.Add("tblPrinter", "Host Name", strSrc, "Printer Name", strPrinter, "Port Name", "", "Driver Name", "", "Comment", "", "Share Name", strPrinter, "Location", "")
+                    Next
+            End Select
+            objDb.Status(strSrc, strKey, "D")
+            objDb.Close()
+        End Sub
+
+        ' The folders under the chosen shares ("Name|Path|Name|Path...") into tblFolders and
+        ' their permissions (owner, group, everyone from the mode) into tblFolderSecurity.
+        Public Sub GetFolderDetails(ByVal strHost As String, ByVal strKey As String, ByVal strShares As String, ByVal strListOption As String, ByVal intListWhat As Integer, ByVal blnEnumerate As Boolean, ByVal intLevel As Integer, ByVal strHide As String, ByVal strDbName As String)
+            WriteTree(strHost, strKey, strShares, blnEnumerate, intLevel, strDbName, False)
+        End Sub
+
+        ' The same for folders and files into tblFiles / tblFileSecurity.
+        Public Sub GetFileDetails(ByVal strHost As String, ByVal strKey As String, ByVal strShares As String, ByVal blnEnumerate As Boolean, ByVal intLevel As Integer, ByVal strHide As String, ByVal strDbName As String)
+            WriteTree(strHost, strKey, strShares, blnEnumerate, intLevel, strDbName, True)
+        End Sub
+
+        ' The domain tabs: "Summary" (its computers) and "Shares" into ArkDom.ark.
+        Public Sub GetDomainDetails(ByVal strDomain As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal intScanOption As Integer = 0, Optional ByVal strProfileName As String = "")
+            Dim objDb As New JetRows(strDbName)
+            If Not IsThisDomain(strDomain) Then
+                objDb.NotReachableRow(strDomain, strKey, strDomain)
+                objDb.Close()
+                Exit Sub
+            End If
+            Select Case strKey
+                Case "Summary"
+                    objDb.Add("tblDomainSummary", "Domain Name", strDomain, "Host Name", HostName(), "Attribute", "Server")
+                Case "Shares"
+                    For Each varShare As String() In Shares()
+                        objDb.Add("tblDisk", "Domain Name", strDomain, "Host Name", "\\" & HostName(), "Share Name", varShare(0), "Share Type", "Disk", "Comment", "", "Provider", "Samba", "Path", varShare(1), "Current Uses", "0", "Maximum Uses", "Unlimited")
+                        For Each varStat As String() In StatFiles(New List(Of String)(New String() {varShare(1)}))
+                            For Each varEntry As String() In Permissions(varStat)
+                                objDb.Add("tblDiskSecurity", "Domain Name", strDomain, "Server Name", "\\" & HostName(), "SecShareName", varShare(0), "User Name", varEntry(0), "Security", varEntry(1))
+                            Next
+                        Next
+                    Next
+            End Select
+            objDb.Status(strDomain, strKey, "D")
+            objDb.Close()
+        End Sub
+
+        ' The values of a registry key of a host (Mono's registry of this machine) into tblRegistry.
+        Public Sub GetRegistryInfo(ByVal strDomain As String, ByVal strHost As String, ByVal strKeyPath As String, ByVal strDbName As String, ByVal strDisplayType As String)
+            Dim objDb As New JetRows(strDbName)
+            Dim strSrc As String = If(strDisplayType = "Value", "V", "P") & strDomain & If(strHost <> "", "\" & strHost, "")
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strSrc, strKeyPath, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Dim objKey As Microsoft.Win32.RegistryKey = OpenKey(strKeyPath)
+            If objKey Is Nothing Then
+                objDb.ErrorRow(strSrc, strKeyPath, 2, strKeyPath, "The system cannot find the file specified.")
+            Else
+                If strDisplayType = "Value" Then
+                    For Each strValue As String In objKey.GetValueNames()
+                        objDb.Add("tblRegistry", "Host Name", strHost, "Domain Name", strDomain, "Key Path", strKeyPath, "Value Name", strValue, "Value Data", CStr(objKey.GetValue(strValue) & ""))
+                    Next
+                End If
+                objKey.Close()
+                objDb.Status(strSrc, strKeyPath, "D")
+            End If
+            objDb.Close()
+        End Sub
+
+        ' The sub keys of a registry root key of a host into tblRegistryEnum.
+        Public Sub EnumRegistryKey(ByVal strHost As String, ByVal strKeyPath As String, ByVal strDbName As String, ByVal strDisplayType As String)
+            Dim objDb As New JetRows(strDbName)
+            Dim strSrc As String = "\\" & strHost
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strSrc, strKeyPath, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Dim objKey As Microsoft.Win32.RegistryKey = OpenKey(strKeyPath)
+            If objKey IsNot Nothing Then
+                For Each strSub As String In objKey.GetSubKeyNames()
+                    objDb.Add("tblRegistryEnum", "Host Name", strSrc, "Root Key", strKeyPath, "Sub Key", strSub, "Key Type", "Key")
+                Next
+                objKey.Close()
+            End If
+            objDb.Status(strSrc, strKeyPath, "D")
+            objDb.Close()
+        End Sub
+
+        Private Function WriteDomains(ByVal strDbName As String, ByVal strTable As String) As Integer
+            Dim objDb As New JetRows(strDbName)
+            objDb.Add(strTable, "Domain Name", WORKGROUP)
+            objDb.Close()
+            Return 1
+        End Function
+
+        Private Function WriteComputers(ByVal strDomain As String, ByVal strDbName As String, ByVal strTable As String) As Integer
+            If Not IsThisDomain(strDomain) Then
+                LogError(ErrorLogFileName, ERROR_BAD_NETPATH, MSG_BAD_NETPATH & " (" & strDomain & ")", "ARKInfo-GetComputersInDomain")
+                Return 0
+            End If
+            Dim objDb As New JetRows(strDbName)
+            objDb.Add(strTable, "Domain Name", WORKGROUP, "Host Name", HostName(), "Server Type", "Server")
+            objDb.Close()
+            Return 1
+        End Function
+
+        Private Sub WriteTree(ByVal strHost As String, ByVal strKey As String, ByVal strShares As String, ByVal blnEnumerate As Boolean, ByVal intLevel As Integer, ByVal strDbName As String, ByVal blnFiles As Boolean)
+            Dim objDb As New JetRows(strDbName)
+            Dim strSrc As String = "\\" & strHost
+            If Not IsThisMachine(strHost) Then
+                objDb.NotReachableRow(strSrc, strKey, strHost)
+                objDb.Close()
+                Exit Sub
+            End If
+            Dim varShares() As String = Split(strShares & "", "|")
+            For intShare As Integer = 0 To UBound(varShares) - 1 Step 2
+                Dim colPaths As New List(Of String)
+                Dim strRoot As String = ShareFolder(varShares(intShare), varShares(intShare + 1))
+                If System.IO.Directory.Exists(strRoot) Then CollectPaths(strRoot, If(blnEnumerate, intLevel, 0), blnFiles, colPaths)
+                For Each varStat As String() In StatFiles(colPaths)
+                    Dim strName As String = System.IO.Path.GetFileName(varStat(0))
+                    If blnFiles Then
+                        objDb.Add("tblFiles", "Host Name", strSrc, "Share Name", varShares(intShare), "Folder/File Name", strName, "Folder/File Type", If(System.IO.Directory.Exists(varStat(0)), "Folder", "File"), "Folder/File Path", varStat(0), "Owner", varStat(1), "SNo", colPaths.IndexOf(varStat(0)))
+                    Else
+                        objDb.Add("tblFolders", "Host Name", strSrc, "Share Name", varShares(intShare), "Sub-Folders", strName, "Folder Path", varStat(0), "Owner", varStat(1))
+                    End If
+                    For Each varEntry As String() In Permissions(varStat)
+                        If blnFiles Then
+                            objDb.Add("tblFileSecurity", "Host Name", strSrc, "SecShareName", varShares(intShare), "SecFolder/FileName", strName, "SecFolder/FilePath", varStat(0), "User Name", varEntry(0), "Security", varEntry(1), "Inherited", "No", "Apply To", "This object only")
+                        Else
+                            objDb.Add("tblFolderSecurity", "Host Name", strSrc, "SecShareName", varShares(intShare), "SecFolderName", strName, "SecFolderPath", varStat(0), "User Name", varEntry(0), "Security", varEntry(1), "Inherited", "No", "Apply To", "This folder only")
+                        End If
+                    Next
+                Next
+            Next
+            objDb.Status(strSrc, strKey, "D")
+            objDb.Close()
+        End Sub
+
+        ' A share's folder: its path when given as one, else the path the share names.
+        Private Function ShareFolder(ByVal strName As String, ByVal strPath As String) As String
+            If System.IO.Directory.Exists(strPath) Then Return strPath
+            For Each varShare As String() In Shares()
+                If LCase(varShare(0)) = LCase(strName) Then Return varShare(1)
+            Next
+            Return strPath
+        End Function
+
+        Private Sub CollectPaths(ByVal strFolder As String, ByVal intLevel As Integer, ByVal blnFiles As Boolean, ByVal colPaths As List(Of String))
+            colPaths.Add(strFolder)
+            Try
+                If blnFiles Then colPaths.AddRange(System.IO.Directory.GetFiles(strFolder))
+                If intLevel > 0 Then
+                    For Each strSub As String In System.IO.Directory.GetDirectories(strFolder)
+                        CollectPaths(strSub, intLevel - 1, blnFiles, colPaths)
+                    Next
+                End If
+            Catch ex As UnauthorizedAccessException
+            End Try
+        End Sub
+
+        Private Function GroupNames(ByVal colGroups As List(Of String())) As String()
+            Dim colNames As New List(Of String)
+            For Each varGroup As String() In colGroups
+                colNames.Add(varGroup(0))
+            Next
+            Return colNames.ToArray()
+        End Function
+
+        ' "NAME value" or "name = value" settings of a configuration file.
+        Private Function Settings(ByVal strFile As String, ByVal strSeparator As String) As Dictionary(Of String, String)
+            Dim colSettings As New Dictionary(Of String, String)
+            For Each strLine As String In ReadLines(strFile)
+                Dim strTrim As String = Trim(Replace(strLine, vbTab, " "))
+                If strTrim = "" OrElse strTrim.StartsWith("#") OrElse InStr(strTrim, strSeparator) = 0 Then Continue For
+                colSettings(Trim(Left(strTrim, InStr(strTrim, strSeparator) - 1))) = Trim(Mid(strTrim, InStr(strTrim, strSeparator) + 1))
+            Next
+            Return colSettings
+        End Function
+
+        Private Function Setting(ByVal colSettings As Dictionary(Of String, String), ByVal strName As String) As String
+            Return If(colSettings.ContainsKey(strName), colSettings(strName), "0")
+        End Function
+
+        Private Function RunningProcesses() As List(Of String)
+            Dim colNames As New List(Of String)
+            For Each strDir As String In System.IO.Directory.GetDirectories("/proc")
+                If IsNumeric(System.IO.Path.GetFileName(strDir)) AndAlso System.IO.File.Exists(strDir & "/comm") Then
+                    Try
+                        colNames.Add(Trim(System.IO.File.ReadAllText(strDir & "/comm")))
+                    Catch
+                    End Try
+                End If
+            Next
+            Return colNames
+        End Function
+
+        Private Function ScriptDescription(ByVal strScript As String, ByVal strName As String) As String
+            For Each strLine As String In ReadLines(strScript)
+                If strLine.StartsWith("# Short-Description:") Then Return Trim(Mid(strLine, 22))
+            Next
+            Return strName
+        End Function
+
+        ' Opens "HKEY_LOCAL_MACHINE\Software\..." (or HKLM\...) read-only; Nothing if absent.
+        Private Function OpenKey(ByVal strKeyPath As String) As Microsoft.Win32.RegistryKey
+            Dim strRoot As String = UCase(Split(strKeyPath, "\")(0))
+            Dim strSub As String = Mid(strKeyPath, Len(strRoot) + 2)
+            Dim objRoot As Microsoft.Win32.RegistryKey
+            Select Case strRoot
+                Case "HKEY_LOCAL_MACHINE", "HKLM" : objRoot = Microsoft.Win32.Registry.LocalMachine
+                Case "HKEY_CURRENT_USER", "HKCU" : objRoot = Microsoft.Win32.Registry.CurrentUser
+                Case "HKEY_USERS", "HKU" : objRoot = Microsoft.Win32.Registry.Users
+                Case "HKEY_CLASSES_ROOT", "HKCR" : objRoot = Microsoft.Win32.Registry.ClassesRoot
+                Case Else : Return Nothing
+            End Select
+            If strSub = "" Then Return objRoot
+            Return objRoot.OpenSubKey(strSub)
+        End Function
+
+    End Class
+
+End Namespace

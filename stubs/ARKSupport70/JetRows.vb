@@ -1,0 +1,57 @@
+' Stand-in support for the network stand-ins in stubs/ (linked into the projects that fill tables):
+' writes rows into the Jet databases the callers name, through ADODB created late-bound exactly as
+' the callers create it, with the status and error rows the callers read back (tblStatus, tblError).
+Friend Class JetRows
+
+    Private mobjConn As Object
+
+    Public Sub New(ByVal strDbName As String)
+        mobjConn = CreateObject("ADODB.Connection")
+        mobjConn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDbName)
+    End Sub
+
+    ' Adds one row to a table: column names and values in pairs.
+    Public Sub Add(ByVal strTable As String, ByVal ParamArray varPairs() As Object)
+        Dim objRs As Object = CreateObject("ADODB.Recordset")
+        objRs.Open("Select * from [" & strTable & "] where 1=0", mobjConn, 1, 3)
+        objRs.AddNew()
+        For intPair As Integer = 0 To UBound(varPairs) - 1 Step 2
+            objRs.Fields(varPairs(intPair)).Value = varPairs(intPair + 1)
+        Next
+        objRs.Update()
+        objRs.Close()
+    End Sub
+
+    ' Removes the rows whose columns hold the given values (names and values in pairs).
+    Public Sub Remove(ByVal strTable As String, ByVal ParamArray varPairs() As Object)
+        Dim objCmd As Object = CreateObject("ADODB.Command")
+        Dim strWhere As String = ""
+        objCmd.ActiveConnection = mobjConn
+        For intPair As Integer = 0 To UBound(varPairs) - 1 Step 2
+            strWhere &= If(strWhere = "", " where ", " and ") & "[" & varPairs(intPair) & "] = ?"
+            objCmd.Parameters.Append(objCmd.CreateParameter("p" & intPair, 202, 1, 255, varPairs(intPair + 1)))
+        Next
+        objCmd.CommandText = "Delete from [" & strTable & "]" & strWhere
+        objCmd.Execute()
+    End Sub
+
+    ' The collection of a report for a source ended: "D" done, "C" cancelled.
+    Public Sub Status(ByVal strSrc As String, ByVal strReportName As String, ByVal strStatus As String)
+        Add("tblStatus", "Src", strSrc, "ReportName", strReportName, "ReportStatus", strStatus)
+    End Sub
+
+    Public Sub ErrorRow(ByVal strSrc As String, ByVal strReportName As String, ByVal lngNumber As Integer, ByVal strItem As String, ByVal strMessage As String)
+        Add("tblError", "Src", strSrc, "ReportName", strReportName, "ErrorNumber", lngNumber, "ErrorItemName", strItem, "ErrorMessage", strMessage)
+    End Sub
+
+    ' A host other than this machine: the error row the callers show, as for an unreachable host.
+    Public Sub NotReachableRow(ByVal strSrc As String, ByVal strReportName As String, ByVal strHost As String)
+        ErrorRow(strSrc, strReportName, ERROR_BAD_NETPATH, strHost, MSG_BAD_NETPATH)
+    End Sub
+
+    Public Sub Close()
+        If mobjConn.State Then mobjConn.Close()
+        mobjConn = Nothing
+    End Sub
+
+End Class

@@ -1,0 +1,144 @@
+Imports ARKManager70
+Imports ArkDomainScanner70
+
+''' <summary>
+''' The program's own database code (002 DataHandler, 009 ScanProfile) on the Jet/Access stand-in
+''' (stubs/ADODB): files made with ADOX, Jet SQL through ADODB, recordsets written and read back.
+''' </summary>
+''' Paths joined with "\" need MONO_IOMAP=all, as .ci/run sets.
+Public Class JetStandInTests
+
+    Private Shared Function NewFolder() As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "jet-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    Private Shared Function NewHandler(ByVal folder As String, ByVal resource As String) As DataHandler
+        Dim handler As New DataHandler
+        handler.GStr_Path = folder & "/"
+        handler.GStr_Resource = resource
+        Return handler
+    End Function
+
+    ''' <summary>Rows of a query, read the way the program reads them (late bound).</summary>
+    Private Shared Function ReadColumn(ByVal file As String, ByVal sql As String) As List(Of Object)
+        Dim values As New List(Of Object)
+        Dim cn As Object = CreateObject("ADODB.Connection")
+        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
+        Dim rs As Object = cn.Execute(sql)
+        Do While Not rs.EOF
+            values.Add(rs(0).Value)
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        cn.Close()
+        Return values
+    End Function
+
+    <Fact>
+    Public Sub CheckDbCreatesTheScheduleDatabaseWithItsDefaultRowsOnce()
+        Dim folder As String = NewFolder()
+        Dim handler As DataHandler = NewHandler(folder, "Schedule")
+
+        Assert.True(handler.CheckDb("Schedule"))
+        Dim file As String = handler.DbName("Schedule")
+        Assert.True(IO.File.Exists(file))
+        Assert.Equal(New Object() {"ShowActionPane", "AutoHideMode", "ActionPaneAlertMSG", "ShowConfigPane", "EnumMode"},
+                     ReadColumn(file, "Select [Property Name] from tblCustomPropertySettings").ToArray())
+        Assert.Equal(New Object() {"Y"}, ReadColumn(file, "Select * from tblTipSetting").ToArray())
+
+        ' A second call finds the file, checks it for newer tables and adds no second set.
+        Assert.True(handler.CheckDb("Schedule"))
+        Assert.Equal(5, ReadColumn(file, "Select [Property Name] from tblCustomPropertySettings").Count)
+        Assert.Single(ReadColumn(file, "Select * from tblTipSetting"))
+    End Sub
+
+    <Fact>
+    Public Sub CheckDbAddsTheServerTypeColumnMissingFromAnOlderServerList()
+        Dim folder As String = NewFolder()
+        Dim handler As DataHandler = NewHandler(folder, "DomainList")
+        Dim file As String = handler.DbName("DomainList")
+        Dim catalog As Object = CreateObject("ADOX.Catalog")
+        catalog.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
+        catalog.ActiveConnection.Execute("Create Table [tblServers] ([Domain Name] Text(25), [Host Name] Text(65))", , 128)
+        catalog.ActiveConnection.Execute("Create Table [tblDomains] ([Domain Name] Text(25))", , 128)
+        catalog.ActiveConnection.Close()
+
+        ' FieldExists sees the missing column through Jet's "no value given" error.
+        handler.CheckDb("DomainList")
+
+        Assert.Empty(ReadColumn(file, "Select [Server Type] from tblServers"))
+    End Sub
+
+    <Fact>
+    Public Sub ScanProfileSavesAComputerListAndReadsItBackPerDomain()
+        Dim folder As String = NewFolder()
+        Dim profile As New ScanProfile
+        Assert.True(profile.Initialize(folder, folder & "/scan.log", "7.0"))
+        Assert.True(IO.File.Exists(folder & "/SavedProfiles.dat"))
+        Assert.True(IO.File.Exists(folder & "/Hosts.lst"))
+
+        Assert.True(profile.CreateProfileFromComputerList("Lab's PCs", ScanProfile.ScanProfileTypeEnum.spTypeSelectedComputerList,
+                    ScanProfile.ScanProfileCreationDispositionEnum.spDispositionCreateNew, New String() {"WORKGROUP\alpha", "WORKGROUP\beta", "OTHER\gamma"}))
+        Assert.True(profile.ScanProfileExists("Lab's PCs"))
+        Assert.False(profile.ScanProfileExists("Lab"))
+
+        Dim computers As Object = Nothing
+        Dim count As Object = Nothing
+        Assert.True(profile.GetProfileComputerList("Lab's PCs", "WORKGROUP", computers, count))
+        Assert.Equal(2, CInt(count))
+        Assert.Equal(New String() {"alpha", "beta"}, CType(computers, Object()).Select(Function(c) CStr(c)).OrderBy(Function(c) c).ToArray())
+
+        ' The same name again is refused as an existing profile.
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() profile.CreateProfileFromComputerList("Lab's PCs", ScanProfile.ScanProfileTypeEnum.spTypeSelectedComputerList,
+                    ScanProfile.ScanProfileCreationDispositionEnum.spDispositionCreateNew, New String() {"WORKGROUP\delta"}))
+        Assert.Contains("already exists", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub EventQueryWithADateFilterSelectsTheLaterEvents()
+        Dim folder As String = NewFolder()
+        Dim handler As DataHandler = NewHandler(folder, "Events")
+        Assert.True(handler.CheckDb("Filter"))
+        Assert.True(handler.CheckDb("Events"))
+        handler.GStr_Tab = "Events-System"
+        handler.GStr_Host = "host1"
+
+        ' A stored event log, and a filter row as the Filter dialog writes one for a date column.
+        Dim cn As Object = CreateObject("ADODB.Connection")
+        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & handler.DbName("Events"))
+        Dim rs As Object = CreateObject("ADODB.Recordset")
+        rs.Open("Select * from [tblSystem] where 1=2", cn, 0, 3)
+        For Each day As Date In {#11/20/2026 8:00:00 AM#, #12/5/2026 9:30:00 PM#}
+            rs.AddNew()
+            rs("Host Name") = "HOST1"
+            rs("Event Date") = day
+            rs("Description") = "event of " & day.ToString("d", Globalization.CultureInfo.InvariantCulture)
+            rs.Update()
+        Next
+        rs.Close()
+        cn.Close()
+        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & handler.DbName("Filter"))
+        rs.Open("Select * from tblFilter where 1=2", cn, 0, 3)
+        rs.AddNew()
+        rs("RLevel") = "Events"
+        rs("STab") = "Events-System"
+        rs("Host Name") = "host1"
+        rs("Sno") = 1
+        rs("Conditions") = "[Event Date] >= #12/1/2026#"
+        rs.Update()
+        rs.Close()
+        cn.Close()
+
+        Dim events As New Event_Renamed
+        events.GObj_DataHandler = handler
+        Dim query As String = events.Query
+        Assert.Contains("#12/1/2026#", query)
+
+        Dim found As List(Of Object) = ReadColumn(handler.DbName("Events"), query)
+        Assert.Equal(1, found.Count)
+        Assert.Equal(#12/5/2026 9:30:00 PM#, found(0))
+    End Sub
+
+End Class
