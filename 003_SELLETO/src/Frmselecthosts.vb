@@ -216,8 +216,8 @@ L0:
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         If GStrSrcTaskName = "" Then
-            mdiARK.ActiveMdiChild.ScanOption = miScanOption
-            mdiARK.ActiveMdiChild.IsCancelled = True
+            CObj(mdiARK.ActiveMdiChild).ScanOption = miScanOption
+            CObj(mdiARK.ActiveMdiChild).IsCancelled = True
         End If
 
         GB_IsCancelled = True
@@ -348,9 +348,9 @@ L0:
         Call SaveComputerListForDomain(GStrDomain)
 
         If GStrSrcTaskName = "" Then
-            mdiARK.ActiveMdiChild.ScanOption = miScanOption
-            mdiARK.ActiveMdiChild.IsCancelled = False
-            mdiARK.ActiveMdiChild.ScanProfileName = strScanProfile ' CAS-28628 ' v7.4 patch 2
+            CObj(mdiARK.ActiveMdiChild).ScanOption = miScanOption
+            CObj(mdiARK.ActiveMdiChild).IsCancelled = False
+            CObj(mdiARK.ActiveMdiChild).ScanProfileName = strScanProfile ' CAS-28628 ' v7.4 patch 2
         End If
 
         Me.Close()
@@ -475,7 +475,7 @@ Err_Renamed:
                                 MsgBox("No servers/workstations found in " & Quotes(GStrDomain), MsgBoxStyle.Information, "SELLETO")
                                 Dim tvwNode As System.Windows.Forms.TreeNode = Nothing
                                 If GStrSrcTaskName = "" Then
-                                    tvwNode = mdiARK.ActiveMdiChild.tvwEnterprise.SelectedNode
+                                    tvwNode = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode
                                 End If
                                 If Not tvwNode Is Nothing Then
                                     tvwNode.ImageKey = "domainerror"
@@ -515,7 +515,7 @@ Err_Renamed:
 
         ' bug 9659
         If GStrSrcTaskName = "" Then
-            mdiARK.ActiveMdiChild.IsCancelled = True
+            CObj(mdiARK.ActiveMdiChild).IsCancelled = True
         End If
         GB_IsCancelled = False
         mb_FormActivated = False
@@ -538,14 +538,14 @@ Err_Renamed:
 
         'bug 9659
         If GStrSrcTaskName = "" Then
-            GStrDomain = mdiARK.ActiveMdiChild.tvwEnterprise.SelectedNode.Text
+            GStrDomain = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode.Text
         End If
 
         Me.Text = "Scan option for '" & GStrDomain & "'"
 
         ' bug fix 9930
         If ISEmpty(GStrSrcTaskName) Then
-            mstrReportName = Trim(mdiARK.ActiveMdiChild.tabMode.SelectedTab.Text) ' CAS-28481
+            mstrReportName = Trim(CObj(mdiARK.ActiveMdiChild).tabMode.SelectedTab.Text) ' CAS-28481
             ' bug fix 9840 init unconditionally
             mstrReportRootName = Trim(mdiARK.ActiveMdiChild.Text)
         Else ' CAS-28545
@@ -575,7 +575,7 @@ Err_Renamed:
     Private Sub SetImageForDomain()
         Dim tvwNode As System.Windows.Forms.TreeNode = Nothing
         If GStrSrcTaskName = "" Then
-            tvwNode = mdiARK.ActiveMdiChild.tvwEnterprise.SelectedNode
+            tvwNode = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode
         End If
         If tvwNode Is Nothing Then
             Exit Sub
@@ -620,7 +620,7 @@ Err_Renamed:
         'UPGRADE_WARNING: Event frmSelectHosts.Unload may fire when Me is canceled. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="28BC613D-35DD-4811-89DA-A78E0BDFCA55"'
         If UnloadMode = System.Windows.Forms.CloseReason.None Then
             If GStrSrcTaskName = "" Then
-                mdiARK.ActiveMdiChild.IsCancelled = True
+                CObj(mdiARK.ActiveMdiChild).IsCancelled = True
             End If
         End If
         eventArgs.Cancel = Cancel

@@ -6,8 +6,6 @@ Partial Friend Class frmARKBuiltinReport
     ' Form is being used for builtin reports via menu and contextmenu
     ' Form is also being used for user created reports from menu
 
-    Public Property ReportViewerSQLQuery As String
-    Public Property ReportDBName As String
 
     Private Sub txtDomName_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtDomName.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)

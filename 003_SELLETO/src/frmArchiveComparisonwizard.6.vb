@@ -16,7 +16,6 @@ Imports Microsoft.VisualBasic
 Partial Public Class frmArchiveComparisonwizard
     Inherits System.Windows.Forms.Form
 
-    Public IsUserInput As Boolean
 #Region "report selection"
     ''' <summary>
     ''' Keeps the text before the first "-" only, because of the limit of 2: "Server-Disk-Usage"

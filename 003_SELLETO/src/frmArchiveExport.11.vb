@@ -224,7 +224,7 @@ Partial Friend Class frmArchiveExport
 
         ' Only the permissions category lists every report group. Any other category shows a
         ' single group, either the one already chosen or one derived from the report name.
-        If iCategoryId = BuiltinReportCategoryEnum.brcPermissionsReports Then
+        If iCategoryId = BuiltinReportCategoryEnum.BuiltinReportCategory_PERMISSIONS_REPORTS Then
             arrReportID = objReportsClass.GetReportCategoryNamesForID(iCategoryId)
         Else
             If Not ISEmpty(strSelectedBuiltinReportName) Then
@@ -271,7 +271,7 @@ Partial Friend Class frmArchiveExport
         If tvwReports.Nodes.Count > 0 Then
             tvwReports.Nodes.Item(0).EnsureVisible()
             tvwReports.Refresh()
-            If iCategoryId = BuiltinReportCategoryEnum.brcPermissionsReports Then
+            If iCategoryId = BuiltinReportCategoryEnum.BuiltinReportCategory_PERMISSIONS_REPORTS Then
                 tvwReports.SelectedNode = tvwReports.Nodes(0)
                 ' The click handler is called directly so the first node's selection state is set
                 ' up as if the user had clicked it.

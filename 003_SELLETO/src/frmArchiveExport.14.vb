@@ -120,7 +120,7 @@ Partial Friend Class frmArchiveExport
             'set the caption
             mobjProcessingDialog.DialogCaption = "Importing..."
             mobjProcessingDialog.DataCollectorObject = Me
-            mobjProcessingDialog.ProgressDialog = frmProgressDialog
+            mobjProcessingDialog.ProgressDialog = New frmProgressDialog
             mobjProcessingDialog.ShowDialog()
         End If
 

@@ -93,8 +93,8 @@ Partial Friend Class frmArchiveExport
 
     Public Sub LoadAllAccountsListToListView_Profile(ByRef objgrdview As DataGridView, ByRef Servernames As List(Of String), ByRef strFilter As String, ByRef strDBName As String)
         On Error Resume Next
-        Dim cmd As OleDb.OleDbDataAdapter
-        Dim conn As OleDb.OleDbConnection
+        Dim cmd As ADODB.OleDb.OleDbDataAdapter
+        Dim conn As ADODB.OleDb.OleDbConnection
         Dim ds As DataSet
         Dim strSQL As String
         Dim ServerNames_InClause As String
@@ -124,7 +124,7 @@ Partial Friend Class frmArchiveExport
         objgrdview.DataSource = Nothing
 
         If (OpenOLEDBConnection(conn, strDBName)) Then
-            cmd = New OleDb.OleDbDataAdapter(strSQL, conn)
+            cmd = New ADODB.OleDb.OleDbDataAdapter(strSQL, conn)
             ds = New DataSet
             cmd.Fill(ds, "ResultTable")
 

@@ -10,9 +10,6 @@ Partial Friend Class frmArchiveExport
 	'Action Captions
 
 	'Description Captions
-    Private Const DESC_SPECIFY_EXPORTOPTIONS As String = " " & _
-    "Select the report delivery options. You can Export the reports using the options below. In case of export option, for each task, a sub-folder with the task name will be created under the specified export path. " & _
-    "All selected reports will be exported to a time-stamped folder in the format ""yyyy-mm-dd hh.mm.ss"" under the task name folder."
 
 #End Region
 

@@ -156,7 +156,7 @@ Partial Friend Class frmArchiveExport1
 
 		' Only the permissions category lists every report name. Other categories get one entry:
 		' the selected name, or else the title from GetBuiltinReportTitleFromName.
-		If iCategoryId = BuiltinReportCategoryEnum.PermissionsReports Then
+		If iCategoryId = BuiltinReportCategoryEnum.BuiltinReportCategory_PERMISSIONS_REPORTS Then
 			vBuiltinReportsList = objActiveReport.GetReportCategoryNamesForID(iCategoryId)
 		Else
 			
@@ -205,7 +205,7 @@ Partial Friend Class frmArchiveExport1
 		If tvwReports.Nodes.Count > 0 Then
 			tvwReports.Nodes.Item(0).EnsureVisible()
 			tvwReports.Refresh()
-			If iCategoryId = BuiltinReportCategoryEnum.PermissionsReports Then
+			If iCategoryId = BuiltinReportCategoryEnum.BuiltinReportCategory_PERMISSIONS_REPORTS Then
 				tvwReports.SelectedNode = tvwReports.Nodes.Item(0)
 				' Calls the click handler directly for the first root node, as if it were clicked.
 				' The button is None and the coordinates are zero.

@@ -150,7 +150,7 @@ Partial Friend Class frmArchiveExport1
             mobjProcessingDialog = New ProcessingDialog
             mobjProcessingDialog.DialogCaption = "Importing..."
             mobjProcessingDialog.DataCollectorObject = Me
-            mobjProcessingDialog.ProgressDialog = frmProgressDialog
+            mobjProcessingDialog.ProgressDialog = New frmProgressDialog
             mobjProcessingDialog.ShowDialog()
         End If
 

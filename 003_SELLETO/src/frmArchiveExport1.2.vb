@@ -5,8 +5,6 @@ Imports Microsoft.Win32
 Partial Friend Class frmArchiveExport1
     Inherits System.Windows.Forms.Form
 
-    Private Const DESC_SELECT_REPORT_CATEGORY As String = "Note: The reports have been categorized based on the steps that the wizard follows for certain reports. " & _
-               "Reports for which the steps are similar have been grouped together."
 
     ''' <summary>
     ''' When set, this report is preselected in tvwReports once the specific reports category is

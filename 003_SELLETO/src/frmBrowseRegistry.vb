@@ -26,11 +26,11 @@ Friend Class frmBrowseRegistry
 							' root and the text after it is the key. For example,
 							' "HKEY_LOCAL_MACHINE\SOFTWARE\X" gives root "HKEY_LOCAL_MACHINE" and
 							' key "SOFTWARE\X".
-							mdiARK.ActiveMdiChild.cmbkey.Text = Mid(.SelectedNode.FullPath, InStr(.SelectedNode.FullPath, "\") + 1)
-							mdiARK.ActiveMdiChild.CmbRoot.Text = Mid(.SelectedNode.FullPath, 1, InStr(.SelectedNode.FullPath, "\") - 1)
+							CObj(mdiARK.ActiveMdiChild).cmbkey.Text = Mid(.SelectedNode.FullPath, InStr(.SelectedNode.FullPath, "\") + 1)
+							CObj(mdiARK.ActiveMdiChild).CmbRoot.Text = Mid(.SelectedNode.FullPath, 1, InStr(.SelectedNode.FullPath, "\") - 1)
 						Else
-							mdiARK.ActiveMdiChild.CmbRoot.Text = .SelectedNode.Text
-							mdiARK.ActiveMdiChild.cmbkey.Text = ""
+							CObj(mdiARK.ActiveMdiChild).CmbRoot.Text = .SelectedNode.Text
+							CObj(mdiARK.ActiveMdiChild).cmbkey.Text = ""
 						End If
 					End If
 				End If
@@ -38,8 +38,8 @@ Friend Class frmBrowseRegistry
 		Else
 			' Useful key names are expected in the form "ROOT\path" and are split the same way as
 			' tree paths.
-			mdiARK.ActiveMdiChild.cmbkey.Text = Mid(Me.tvwUsefulKeys.SelectedNode.Text, InStr(Me.tvwUsefulKeys.SelectedNode.Text, "\") + 1)
-			mdiARK.ActiveMdiChild.CmbRoot.Text = Mid(Me.tvwUsefulKeys.SelectedNode.Text, 1, InStr(Me.tvwUsefulKeys.SelectedNode.Text, "\") - 1)
+			CObj(mdiARK.ActiveMdiChild).cmbkey.Text = Mid(Me.tvwUsefulKeys.SelectedNode.Text, InStr(Me.tvwUsefulKeys.SelectedNode.Text, "\") + 1)
+			CObj(mdiARK.ActiveMdiChild).CmbRoot.Text = Mid(Me.tvwUsefulKeys.SelectedNode.Text, 1, InStr(Me.tvwUsefulKeys.SelectedNode.Text, "\") - 1)
 		End If
 		Me.Close()
 	End Sub
@@ -81,7 +81,7 @@ Friend Class frmBrowseRegistry
 		optKeyValOptions0.Checked = True
 		tvwEnterprise.ImageList = mdiARK.img16by16
 		
-		With mdiARK.ActiveMdiChild.tvwEnterprise
+		With CObj(mdiARK.ActiveMdiChild).tvwEnterprise
 			' A domain node has an empty Name and the "computers" image. For a single computer, a
 			' "DOMAIN\HOST" label is cut to the part after the backslash.
 			If .SelectedNode.Name = "" And .SelectedNode.ImageKey = "computers" Then
@@ -259,7 +259,7 @@ Friend Class frmBrowseRegistry
 			objReg.ClientWindowHandle = Me.Handle.ToInt32
 			objReg.CurrentOWner = Me
 			objReg.ConnectionMGRObject = mVariables.gobjConnectionMGR
-			keystring = mdiARK.ActiveMdiChild.DisplayType
+			keystring = CObj(mdiARK.ActiveMdiChild).DisplayType
 			Synchronous = objReg.Collect(Regaction, False, keystring)
 			System.Windows.Forms.Application.DoEvents()
 

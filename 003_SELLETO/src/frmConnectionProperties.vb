@@ -68,10 +68,10 @@ Friend Class frmConnectionProperties
 
         ' For the database option this only resets the headers and loads no rows. Any other
         ' returned option leaves the grid unchanged.
-        If lngRetVal = HostListOptionEnum.lstUseDB Then
+        If lngRetVal = ReportHostInputOptionEnum.HostInputOptionFromNetwork Then
             'Setting data grid...
             SetGridProperties(True, DEFAULT_HEADER, 2)
-        ElseIf lngRetVal = HostListOptionEnum.lstUseScanProfile Then
+        ElseIf lngRetVal = ReportHostInputOptionEnum.HostInputOptionFromScanProfile Then
             LoadAppliedScanProfileForReport(strReportID, strProfName, eProfileType)
         End If
     End Sub

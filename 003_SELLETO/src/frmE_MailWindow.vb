@@ -894,8 +894,8 @@ Outloop:
     Public Function ShowReportViewerEX_Email(ByVal strReportTitle As String, ByVal strQuery As String, ByVal strDBFullPath As String, ByVal strTimeStampFolderPath As String, ByVal strExportFormat As String, Optional ByVal FieldDisplayName As String = "", Optional ByVal strDomainName As String = "Nothing", Optional ByVal strHostName As String = "Nothing") As Boolean
         Dim intFldLoop As Integer
         Dim adoConn As Object
-        Dim adoConnnew As OleDb.OleDbConnection = Nothing
-        Dim adoRsnew As OleDb.OleDbDataAdapter = Nothing
+        Dim adoConnnew As ADODB.OleDb.OleDbConnection = Nothing
+        Dim adoRsnew As ADODB.OleDb.OleDbDataAdapter = Nothing
         Dim strConnectionString As String = String.Empty
         Dim dsNew As DataSet = Nothing
         Dim adoRs As Object = Nothing
@@ -924,7 +924,7 @@ Outloop:
 
             If OpenOLEDBConnection(adoConnnew, strDBFullPath) = True Then
 
-                adoRsnew = New OleDb.OleDbDataAdapter(strQuery, adoConnnew)
+                adoRsnew = New ADODB.OleDb.OleDbDataAdapter(strQuery, adoConnnew)
                 dsNew = New DataSet
                 adoRsnew.Fill(dsNew, "ResultTable")
                 Err.Clear()

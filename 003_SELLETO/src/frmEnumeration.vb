@@ -140,7 +140,7 @@ Public Class frmEnumeration
            Try
                Me.cboUserName.Items.Clear()
 
-               arrProfiles = Utilities.ProfileManagment.GetProfiles
+               arrProfiles = ProfileManagment.GetProfiles
                Me.cboUserName.Items.AddRange(arrProfiles.ToArray)
 
                'Shows the default credential selection.
@@ -367,8 +367,8 @@ Public Class frmEnumeration
                        objProfiles = Me.cboUserName.Text.ToString()
 
                        ' A saved profile takes priority over the temporary per-domain entry.
-                       If Utilities.ProfileManagment.IsProfileExists(objProfiles) Then
-                           Me.txtPassword.Text = Utilities.ProfileManagment.GetPasswordForProfile(Me.cboUserName.Text.ToString())
+                       If ProfileManagment.IsProfileExists(objProfiles) Then
+                           Me.txtPassword.Text = ProfileManagment.GetPasswordForProfile(Me.cboUserName.Text.ToString())
                        Else
                            If TempProfileTable.Rows.Count > 0 Then
                                datarow = Nothing
@@ -729,13 +729,13 @@ Public Class frmEnumeration
                    ' updating an existing one, keeps the password just used. The temporary
                    ' per-domain entry is then removed because the profile now holds the password.
                    If blnIsSaveAplet Then
-                       Utilities.ProfileManagment.AddProfile(strUserName, strPassword)
+                       ProfileManagment.AddProfile(strUserName, strPassword)
                        objADconnectionManager.RemoveEntryFromTempTable(strDomainName)
                    Else
                        'Check if user had chosen to save credentials earlier then remove the profile and update them.
-                       If Utilities.ProfileManagment.IsProfileExists(strUserName) Then
+                       If ProfileManagment.IsProfileExists(strUserName) Then
 
-                           Utilities.ProfileManagment.AddProfile(strUserName, strPassword)
+                           ProfileManagment.AddProfile(strUserName, strPassword)
                            objADconnectionManager.RemoveEntryFromTempTable(strDomainName)
 
                        End If
@@ -805,7 +805,7 @@ Public Class frmEnumeration
                    If ProfileManagment.IsProfileExists(strProfile) Then
                        ' A saved profile takes priority. Otherwise the temporary entry for the
                        ' domain is used, and column 2 holds the password.
-                       Me.txtPassword.Text = Utilities.ProfileManagment.GetPasswordForProfile(Me.cboUserName.SelectedItem.ToString())
+                       Me.txtPassword.Text = ProfileManagment.GetPasswordForProfile(Me.cboUserName.SelectedItem.ToString())
                    Else
                        If TempProfileTable.Rows.Count > 0 Then
                            datarow = Nothing

@@ -77,7 +77,7 @@ Partial Friend Class frmEvents
 
         Select Case Button.Name
             Case "applyprofile"
-                blnProfileAppliedSuccess = InvokeScanProfileMgr(ScanProfileDialogStyleEnum.ScanProfileDialogStyleApplyProfile, lngScanProfileDialogResult, cboScanProfiles, ScanProfileName, strComputerNameField)
+                blnProfileAppliedSuccess = InvokeScanProfileMgr(ScanProfileDialogStyleEnum.spDialogStyleApplyCancel, lngScanProfileDialogResult, cboScanProfiles, ScanProfileName, strComputerNameField)
                 ' The tree is rebuilt if the dialog returned Apply or the profile manager reported
                 ' success. Refresh repaints the form first, before the rebuild, which can be slow.
                 If lngScanProfileDialogResult = ScanProfileDialogResultEnum.spDialogResultApply Or blnProfileAppliedSuccess Then
@@ -275,7 +275,7 @@ Partial Friend Class frmEvents
                     tvwEnterprise.Focus()
                     blnFocused = True
                 End If
-                If blnFocused = True Then RefreshData(KeyCodeConstants.vbKeyF5, SourceControlEnum.SourceControlNothing)
+                If blnFocused = True Then RefreshData(System.Windows.Forms.Keys.F5, SourceControlEnum.SourceControlNothing)
                 DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
             Case "export"
                 Call GetDomain_Host(tvwEnterprise, GObj_DataHandler.gstr_resource, strComputerNameField, strDomainNameField)

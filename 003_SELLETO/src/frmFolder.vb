@@ -44,7 +44,7 @@ Friend Class frmFolder
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		' With no shares loaded, the computer node in the enterprise tree shows the error icon;
 		' otherwise it shows the green one.
-		Dim SelNode As System.Windows.Forms.TreeNode = mdiARK.ActiveMdiChild.tvwEnterprise.SelectedNode
+		Dim SelNode As System.Windows.Forms.TreeNode = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode
 		If tvwShares.Nodes.Count = 0 Then
 			If Not SelNode Is Nothing Then
 				SelNode.ImageKey = "computererror"
@@ -57,7 +57,7 @@ Friend Class frmFolder
 			End If
 		End If
 		
-		mdiARK.ActiveMdiChild.IsCancelled = True
+		CObj(mdiARK.ActiveMdiChild).IsCancelled = True
 		mb_Iscancelled = True
 		Me.Close()
 	End Sub
@@ -162,12 +162,12 @@ Friend Class frmFolder
                 level = 0
             End If
 
-        mdiARK.ActiveMdiChild.ListOfShares = ListOfShares
-        mdiARK.ActiveMdiChild.ListOption = lstr_ListOption
-        mdiARK.ActiveMdiChild.SubFolderLevel = level
-        mdiARK.ActiveMdiChild.Enumerate = (chkinclude.CheckState = System.Windows.Forms.CheckState.Checked)
-        mdiARK.ActiveMdiChild.HideIdenticalPermissions = (chkHideIdenticalPermissions.CheckState = System.Windows.Forms.CheckState.Checked)
-        NodeTreeView = mdiARK.ActiveMdiChild.tvwEnterprise.SelectedNode
+        CObj(mdiARK.ActiveMdiChild).ListOfShares = ListOfShares
+        CObj(mdiARK.ActiveMdiChild).ListOption = lstr_ListOption
+        CObj(mdiARK.ActiveMdiChild).SubFolderLevel = level
+        CObj(mdiARK.ActiveMdiChild).Enumerate = (chkinclude.CheckState = System.Windows.Forms.CheckState.Checked)
+        CObj(mdiARK.ActiveMdiChild).HideIdenticalPermissions = (chkHideIdenticalPermissions.CheckState = System.Windows.Forms.CheckState.Checked)
+        NodeTreeView = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode
 
         If Not NodeTreeView Is Nothing Then
             NodeTreeView.ImageKey = "greencomputer"
@@ -195,7 +195,7 @@ Friend Class frmFolder
 	
 	Private Sub frmFolder_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Dim TmpImage As System.Drawing.Bitmap
-		mdiARK.ActiveMdiChild.IsCancelled = True
+		CObj(mdiARK.ActiveMdiChild).IsCancelled = True
         If objectType = ObjectTypeEnum.ObjectTypeFiles Then
             Me.Text = CAPTION_FILES
             Me.lblHideIdenticalPerm.Text = "&Do not display files that have the same permissions as the parent folder"
@@ -215,7 +215,7 @@ Friend Class frmFolder
         mb_Iscancelled = False
         mb_FormActivated = False
 
-        mdiARK.ActiveMdiChild.IsCancelled = False
+        CObj(mdiARK.ActiveMdiChild).IsCancelled = False
 
 
         tvwShares.ImageList = mdiARK.img16by16
@@ -275,7 +275,7 @@ Friend Class frmFolder
 		Select Case UnloadMode
 			
 			Case System.Windows.Forms.CloseReason.None
-				mdiARK.ActiveMdiChild.IsCancelled = True
+				CObj(mdiARK.ActiveMdiChild).IsCancelled = True
 			Case System.Windows.Forms.CloseReason.FormOwnerClosing
 			Case System.Windows.Forms.CloseReason.MdiFormClosing
 			Case System.Windows.Forms.CloseReason.UserClosing
@@ -326,7 +326,7 @@ Friend Class frmFolder
         Dim ADO_Rs As Object
         Dim NewNode As System.Windows.Forms.TreeNode
         Dim lstrComputer As String
-        Dim tmpEnterprise As Object = mdiARK.ActiveMdiChild.tvwEnterprise
+        Dim tmpEnterprise As Object = CObj(mdiARK.ActiveMdiChild).tvwEnterprise
 
         System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 

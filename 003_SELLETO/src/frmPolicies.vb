@@ -101,7 +101,7 @@ Friend Class frmPolicies
             Case "applyprofile"
 
                 lblnDialogReturnValue = InvokeScanProfileMgr( _
-                                            mVariables.ScanProfileDialogStyleEnum.spStyleComputerScope, _
+                                            mVariables.ScanProfileDialogStyleEnum.spDialogStyleApplyCancel, _
                                             lenumScanProfileDialogResult, _
                                             Me.cboScanProfiles, _
                                             ScanProfileName, _

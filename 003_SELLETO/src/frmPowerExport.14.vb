@@ -145,7 +145,7 @@ Partial Friend Class frmPowerExport
             mobjProcessingDialog = New ProcessingDialog
             mobjProcessingDialog.DialogCaption = "Importing..."
             mobjProcessingDialog.DataCollectorObject = Me
-            mobjProcessingDialog.ProgressDialog = frmProgressDialog
+            mobjProcessingDialog.ProgressDialog = New frmProgressDialog
             mobjProcessingDialog.ShowDialog()
         End If
         Exit Sub

@@ -106,7 +106,7 @@ Partial Friend Class frmPowerExport
         ' next line.
         On Error Resume Next
         Dim strQuery As String
-        Dim objConn As System.Data.OleDb.OleDbConnection
+        Dim objConn As ADODB.OleDb.OleDbConnection
         Dim strServers As String = String.Empty
         Dim strserver As String
         'Loads all the Users, Machines, Group accounts into the List box
@@ -138,12 +138,12 @@ Partial Friend Class frmPowerExport
         End If
 
         objConn = Nothing
-        Dim oleAdapter As System.Data.OleDb.OleDbDataAdapter = Nothing
+        Dim oleAdapter As ADODB.OleDb.OleDbDataAdapter = Nothing
         ' The grid is unbound first, so if the connection fails to open, the grid is left empty
         ' instead of showing the previous results.
         objgrdview.DataSource = Nothing
         If OpenOLEDBConnection(objConn, strDBName) Then
-            oleAdapter = New System.Data.OleDb.OleDbDataAdapter(strQuery, objConn)
+            oleAdapter = New ADODB.OleDb.OleDbDataAdapter(strQuery, objConn)
             Dim oleDs As New DataSet
             oleAdapter.Fill(oleDs, "ResultTable")
             objgrdview.DataSource = oleDs.Tables("ResultTable")

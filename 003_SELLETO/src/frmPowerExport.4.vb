@@ -13,14 +13,6 @@ Partial Friend Class frmPowerExport
 
 #Region "Declarations"
 
-	Const DESC_SELECT_REPORT As String = "Select the desired report(s) using the checkboxes given below."
-	Const DESC_SELECT_DOMAIN As String = "For each of the following reports, please select the list of domains for which you would like to generate the report. Double-click on a Report or click Add Domains. The report for each of the selected domains will be exported as a separate file."
-	Const DESC_SELECT_SERVER As String = "For each of the following reports, please select the list of servers for which you would like to generate the report. Double-click on a Report or click Add Servers. The report for each of the selected servers will be exported as a separate file."
-	Const DESC_SPECIFY_CRITERIA As String = "You may specify a criteria for each of the following reports to filter data. Click Next to keep the current criteria as described under Criteria Description or click Edit Criteria to modify it."
-	Const DESC_SPECIFY_EXPORTOPTIONS As String = " Select the report delivery options. You can Export, E-mail and Print the reports using the options below. In case of export option, for each task, a sub-folder with the task name will be created under the specified export path. All selected reports will be exported to a time-stamped folder in the format ""yyyy-mm-dd hh.mm.ss"" under the task name folder."
-    Const DESC_SPECIFY_SCHEDULE As String = "Enter a unique task name and specify its schedule settings. "
-	Const DESC_TASK_SUMMARY As String = "Click Finish to save the task details."
-    Const DESC_SELECT_MULTIPLE_REPORTS As String = "More than one report may be selected in this category."
 
 #End Region
 

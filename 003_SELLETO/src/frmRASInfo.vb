@@ -88,7 +88,7 @@ Friend Class frmRasInfo
             Case "applyprofile"
                 'LoadScanProfile
 
-                bolSpLoaded = InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleLoadSaveDelete, lngScanProfileDialogResult, cboScanProfiles, ScanProfileName, strProfileName)
+                bolSpLoaded = InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleApplyCancel, lngScanProfileDialogResult, cboScanProfiles, ScanProfileName, strProfileName)
                 ' A profile is applied when the dialog returns Apply or when it reports that a
                 ' profile was loaded.
                 If lngScanProfileDialogResult = mVariables.ScanProfileDialogResultEnum.spDialogResultApply Or bolSpLoaded = True Then

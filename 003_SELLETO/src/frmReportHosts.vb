@@ -69,13 +69,13 @@ Friend Class frmReportHosts
 
         ' Any other return value leaves the grid with no columns.
         Select Case iRetValue
-            Case DEFAULT_SELECTION 'Default option
+            Case ReportHostInputOptionEnum.HostInputOptionFromNetwork 'Default option
                 ' Resets to the default two-column headers. LoadHostsForReport later changes only
                 ' the column count.
                 Call SetGridProperties(True)
                 Call LoadHostsForReport(strDBName, strTaskName, strReportID, blnOnlyDomainReport)
 
-            Case APPLIED_SCAN_PROFILE
+            Case ReportHostInputOptionEnum.HostInputOptionFromScanProfile
 
                 Call LoadAppliedScanProfileForReport(strReportID, strProfileName, ProfileType)
 

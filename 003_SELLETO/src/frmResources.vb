@@ -219,7 +219,7 @@ Friend Class frmResources
             Case "applyprofile"
                 Dim blnProfileApplied As Boolean
 
-                blnProfileApplied = InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.ShowApplyScanProfileOption, eProfileDialogResult, cboScanProfiles, Me.ScanProfileName, strComputers)
+                blnProfileApplied = InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleApplyCancel, eProfileDialogResult, cboScanProfiles, Me.ScanProfileName, strComputers)
 
                 ' The tree is rebuilt when the user chose Apply or the manager reports the profile
                 ' as applied. Repainting first clears the closed dialog from the screen.

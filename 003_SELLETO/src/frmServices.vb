@@ -78,7 +78,7 @@ Friend Class frmServices
         Dim strMsg As String = ""
         Select Case Button.Tag
             Case "apply profile"
-                blnProfileApplied = InvokeScanProfileMgr(ScanProfileDialogStyleEnum.spDialogStyleNeutral, ScanProfileDialogResult, cboScanProfiles, ScanProfileName, strSelectedScanProfileName)
+                blnProfileApplied = InvokeScanProfileMgr(ScanProfileDialogStyleEnum.spDialogStyleApplyCancel, ScanProfileDialogResult, cboScanProfiles, ScanProfileName, strSelectedScanProfileName)
                 ' The tree is rebuilt either when the dialog returned Apply or when the manager
                 ' reports that a profile was applied.
                 If ScanProfileDialogResult = ScanProfileDialogResultEnum.spDialogResultApply Or blnProfileApplied Then

@@ -100,7 +100,7 @@ Friend Class frmUser
 
 		Select Case mnuToolEvent.Name
 			Case "applyprofile"
-				pblnRetVal = InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleApply, peDialogResult, cboScanProfiles, Me.ScanProfileName, pstrProfileName)
+				pblnRetVal = InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleApplyCancel, peDialogResult, cboScanProfiles, Me.ScanProfileName, pstrProfileName)
 
 				' The tree is updated when the dialog returns Apply or when the manager call
 				' itself returns True.

@@ -268,16 +268,7 @@ Error_Handler:
 
     End Sub
 
-    Public Declare Function EnableWindow Lib "user32" (ByVal hwnd As Integer, ByVal fEnable As Integer) As Integer
-    Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As String) As Integer
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Long) As Integer
 
-    Public Const WS_DISABLED As Integer = &H8000000
-    ''' <summary>
-    ''' TV_FIRST (&amp;H1100) + 25.
-    ''' </summary>
-    Public Const TVM_GETTOOLTIPS As Int32 = &H1119
 
     'Determines if a point lies within a given cell of a MSFlexGrid
     Public Function IsCellInBounds(ByRef Grid As Object, ByVal ALRow As Integer, ByRef ALCol As Integer, ByRef x As Single, ByRef y As Single) As Boolean

@@ -88,8 +88,8 @@ Partial Module mGlob
 		' Initial		DD-MMM-YY
 		'-------------------------------------------------------------------------------------
 		On Error Resume Next
-		Dim objOleDbAdp As OleDb.OleDbDataAdapter
-		Dim objOleDbConn As OleDb.OleDbConnection
+		Dim objOleDbAdp As ADODB.OleDb.OleDbDataAdapter
+		Dim objOleDbConn As ADODB.OleDb.OleDbConnection
 		Dim dtsData As DataSet
 		Dim strSQL As String
 
@@ -108,7 +108,7 @@ Partial Module mGlob
 
 		objgrdview.DataSource = Nothing
 		If OpenOLEDBConnection(objOleDbConn, strDBName) Then
-			objOleDbAdp = New OleDb.OleDbDataAdapter(strSQL, objOleDbConn)
+			objOleDbAdp = New ADODB.OleDb.OleDbDataAdapter(strSQL, objOleDbConn)
 			dtsData = New DataSet
 			objOleDbAdp.Fill(dtsData, "ResultTable")
 			objgrdview.DataSource = dtsData.Tables("ResultTable")

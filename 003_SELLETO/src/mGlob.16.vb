@@ -307,7 +307,7 @@ Done:
         End If
         objConn = VB.CreateObject("ADODB.Connection")
         If OpenConnection(objConn, strDB) Then
-            objConn.Execute(strCriteria, , ExecuteOptionEnum.adExecuteNoRecords)
+            objConn.Execute(strCriteria, , adExecuteNoRecords)
             objRs = VB.CreateObject("ADODB.Recordset")
             ' 1=2 matches nothing. The recordset opens empty but with the table's columns, ready
             ' for AddNew.

@@ -4,10 +4,6 @@ Option Explicit On
 Partial Module mGlob
 
 #Region "Module Level Variable Declarations"
-	''' <summary>
-	''' Written into every log entry from this module to show where the error came from.
-	''' </summary>
-	Private Const MODULE_NAME As String = "SELLETO-" & "mGlob"
 
 #End Region
 #Region "Public Functions"
@@ -230,7 +226,7 @@ ErrorHandler:
 		End If
 
 		If (blnRequestRefresh) Then
-			Call RefreshData((sdDatasources.sdScanProfile), SourceControlEnum.SourceControlTreeView)
+			Call RefreshData(System.Windows.Forms.Keys.F5, SourceControlEnum.SourceControlTreeView)
 		End If
 
 		' Also True when nothing was applied; False only when an error was raised.

@@ -5,7 +5,6 @@ Imports System.Text
 
 Partial Module mGlob
 
-    Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As Integer) As Integer
 
     ''' <summary>
     ''' Appends strDomainName to the caller's list. The array is reallocated and handed back
@@ -152,7 +151,7 @@ ErrHandler:
         strPathName = CurrentPath("ARKevn.dat", True)
         If OpenConnection(conAppEvaluation, strPathName) Then
             rsAppEvaluation = CreateObject("ADODB.Recordset")
-            rsAppEvaluation.CursorLocation = adUseClient
+            rsAppEvaluation.CursorLocation = CursorLocationEnum.adUseClient
 
             If OpenRecordSet(rsAppEvaluation, "SELECT * FROM [tblEvalInfo]", conAppEvaluation, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
                 If Not rsAppEvaluation.EOF And Not rsAppEvaluation.Bof Then

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Imports System.data
 Imports System.data.SqlClient
 
@@ -312,7 +312,7 @@ ErrorHandler:
     ''' The connection is taken ByRef, so the caller's variable is cleared. A Nothing connection
     ''' throws on the State check, and the empty Catch ignores it.
     ''' </summary>
-    Public Sub CloseOLEDBConnection(ByRef dbConnection As OleDb.OleDbConnection)
+    Public Sub CloseOLEDBConnection(ByRef dbConnection As ADODB.OleDb.OleDbConnection)
         Try
             If dbConnection.State = ConnectionState.Open Then
                 dbConnection.Close()
@@ -333,11 +333,11 @@ ErrorHandler:
     ''' and dbConnection may still hold the unopened connection, which CloseOLEDBConnection also
     ''' releases.
     ''' </summary>
-    Public Function OpenOLEDBConnection(ByRef dbConnection As OleDb.OleDbConnection, ByVal DataSource As String) As Boolean
+    Public Function OpenOLEDBConnection(ByRef dbConnection As ADODB.OleDb.OleDbConnection, ByVal DataSource As String) As Boolean
         OpenOLEDBConnection = False
 
         Try
-            dbConnection = New OleDb.OleDbConnection("Provider = Microsoft.jet.oledb.4.0; data source = " & DataSource)
+            dbConnection = New ADODB.OleDb.OleDbConnection("Provider = Microsoft.jet.oledb.4.0; data source = " & DataSource)
             dbConnection.Open()
             OpenOLEDBConnection = True
         Catch ex As Exception

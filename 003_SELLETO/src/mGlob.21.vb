@@ -221,9 +221,9 @@ tryErr1:
             End If
         End If
         ' Any other enumeration mode leaves the tree with only the root, or empty.
-        If EnumerationMode = modEnumerationMode.DOM Then
+        If EnumerationMode = EnumMode.NetBrowser Then
             GetDomainsEX(ATTreeView, ABOnlyDomains, ABWithRoot, AStr_SelPict, AB_Forced)
-        ElseIf EnumerationMode = modEnumerationMode.DOTNET Then
+        ElseIf EnumerationMode = EnumMode.ADSearch Then
             objADconnectionManager.GetADDomainsEX(ATTreeView, ABOnlyDomains, ABWithRoot, AStr_SelPict, AB_Forced)
         End If
         If ABWithRoot Then
@@ -246,9 +246,9 @@ tryErr1:
         ATTreeView.Refresh()
         LockWindowUpdate(ATTreeView.FindForm().Handle.ToInt32)  'Fix#:=BugID:= D-03003
         Processing = True
-        If EnumerationMode = modEnumerationMode.DOM Then
+        If EnumerationMode = EnumMode.NetBrowser Then
             GetComputersInDomainEX(ATTreeView, ANodeDomain, ABWithSelectedPicture, AStr_SelPict, AStr_DomainName, ABWithRoot)
-        ElseIf EnumerationMode = modEnumerationMode.DOTNET Then
+        ElseIf EnumerationMode = EnumMode.ADSearch Then
             LocalDomainName = String.Empty
             ' With a root the domain comes from the node text; otherwise the caller passes it in
             ' AStr_DomainName.

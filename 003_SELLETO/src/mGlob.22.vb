@@ -159,9 +159,9 @@ Err:
                     strErrorMessage = ex.Message
                     strApplicationDataPath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "SELLETO 7.x")
                 Finally
-                    'Flush the stream and close it 
+                    'Close the stream (read only, so there is nothing to flush; the formatter may
+                    'already have closed it)
                     If Not stream Is Nothing Then
-                        stream.Flush()
                         stream.Close()
                         stream = Nothing
                     End If

@@ -10,9 +10,9 @@ Imports System.Data.SqlClient
 Imports System.Security.Permissions
 Imports System.Security.AccessControl
 Imports System.Runtime.InteropServices
-Imports System.Data.OleDb.OleDbParameter
-Imports System.Data.OleDb.OleDbConnection
-Imports System.Data.OleDb.OleDbDataReader
+Imports ADODB.OleDb.OleDbParameter
+Imports ADODB.OleDb.OleDbConnection
+Imports ADODB.OleDb.OleDbDataReader
 Imports System.Drawing.Drawing2D
 Imports System.Drawing
 Imports System.Windows.Forms

@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Imports Microsoft.VisualBasic.Compatibility
 Imports System.Data.Common
 Imports VB = Microsoft.VisualBasic

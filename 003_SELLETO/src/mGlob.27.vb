@@ -143,7 +143,7 @@ Partial Module mGlob
 
     Public Sub SearchData(ByVal SearchKey As String, ByVal dgGrid As DataGridView)
         Try
-            Dim objFindData As New SELLETO.FindData
+            Dim objFindData As New ArkDomainScanner70.FindData
             ' An empty or Nothing key does nothing, so earlier highlights stay in place.
             If Not String.IsNullOrEmpty(SearchKey) Then
                 'Before Search Operation set the color to default setting                

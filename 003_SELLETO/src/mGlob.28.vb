@@ -38,9 +38,9 @@ Partial Module mGlob
     End Enum
 #End Region
 #Region "Variables declared for ServerEnumeration "
-    Public Enum ServerEnumeration
-        BrowserService = 0
-        ActiveDirectory = 1
+    Public Enum EnumMode
+        NetBrowser = 0
+        ADSearch = 1
     End Enum
 #End Region
 

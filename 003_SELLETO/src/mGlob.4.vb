@@ -298,8 +298,8 @@ ErrHandler:
 			Else
 				' Errors are ignored, so a child without Grd1 leaves both flags False. Preview and
 				' Export need at least one row, and Customize and Filter need at least one column.
-				lB_EnableAllExceptExport = CBool(.ActiveMdiChild.Grd1.RowCount >= 1)
-				lB_EnableCustomFilter = CBool(.ActiveMdiChild.Grd1.ColumnCount > 0)
+				lB_EnableAllExceptExport = CBool(CObj(.ActiveMdiChild).Grd1.RowCount >= 1)
+				lB_EnableCustomFilter = CBool(CObj(.ActiveMdiChild).Grd1.ColumnCount > 0)
 			End If
 			
 			.MnuPopupRefresh.Visible = Not CBool(AStr_Type = "Main") 'Visibility
@@ -354,7 +354,7 @@ ErrHandler:
         If KeyCode <> System.Windows.Forms.Keys.F5 Then Exit Sub
         If Not mdiARK.ActiveMdiChild.ActiveControl Is Nothing Then lstrControl = mdiARK.ActiveMdiChild.ActiveControl.Name
         If mdiARK.ActiveMdiChild.Name = "frmBuiltinReport" Then
-            mdiARK.ActiveMdiChild.Collect(True)
+            CObj(mdiARK.ActiveMdiChild).Collect(True)
         Else
             'If called from toolbar the reports will come as Domain not relevent to current domain...
             If refreshWhat = SourceControlEnum.SourceControlTreeView Or lstrControl = "tvwEnterprise" Then
@@ -366,16 +366,16 @@ ErrHandler:
                 ' Report categories skip the scan profile. Other categories use the child's
                 ' profile if one is set, and all domains when it is empty.
                 If Not lblnIsReportCategory Then
-                    lstrProfileName = mdiARK.ActiveMdiChild.ScanProfileName()
+                    lstrProfileName = CObj(mdiARK.ActiveMdiChild).ScanProfileName()
                 End If
                 If ISEmpty(lstrProfileName) Then
-                    FillTreeWithDomains(mdiARK.ActiveMdiChild.tvwEnterprise, lblnIsReportCategory, True, "computers", True)
+                    FillTreeWithDomains(CObj(mdiARK.ActiveMdiChild).tvwEnterprise, lblnIsReportCategory, True, "computers", True)
                 Else
-                    LoadDomainsForProfile(lstrProfileName, mdiARK.ActiveMdiChild.tvwEnterprise, lblnIsReportCategory, True, "computers")
+                    LoadDomainsForProfile(lstrProfileName, CObj(mdiARK.ActiveMdiChild).tvwEnterprise, lblnIsReportCategory, True, "computers")
                 End If
-                mdiARK.ActiveMdiChild.tvwEnterprise.Nodes(0).Expand()
+                CObj(mdiARK.ActiveMdiChild).tvwEnterprise.Nodes(0).Expand()
                 ' The module-level refresh time is copied into the child after the tree reload.
-                mdiARK.ActiveMdiChild.GDt_TreeLastRefresh = TreeLastRefreshed
+                CObj(mdiARK.ActiveMdiChild).GDt_TreeLastRefresh = TreeLastRefreshed
                 SetTabSel(mdiARK.ActiveMdiChild, GObj_DataHandler.gstr_resource, True)
             End If
             NodeClicked(mdiARK.ActiveMdiChild, True, True)

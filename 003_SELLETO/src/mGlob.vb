@@ -202,9 +202,9 @@ Partial Friend Module mGlob
         End If
         ' Any other enumeration mode adds no domains, so the tree shows only the root, if one was
         ' added.
-        If mMain.EnumerationMode = enumerator_Mode.NT Then
+        If mMain.EnumerationMode = EnumMode.NetBrowser Then
             GetDomains(ATTreeView, ABOnlyDomains, ABWithRoot, AStr_SelPict, AB_Forced)
-        ElseIf mMain.EnumerationMode = enumerator_Mode.Active_Directory Then
+        ElseIf mMain.EnumerationMode = EnumMode.ADSearch Then
             objADconnectionManager.GetDomainsAD(ATTreeView, ABOnlyDomains, ABWithRoot, AStr_SelPict, AB_Forced)
         End If
         If ABWithRoot = True Then
@@ -226,9 +226,9 @@ Partial Friend Module mGlob
         ATTreeView.Refresh()
         LockWindowUpdate(ATTreeView.FindForm.Handle.ToInt32)
         Processing = True
-        If mMain.EnumerationMode = enumerator_Mode.NT Then
+        If mMain.EnumerationMode = EnumMode.NetBrowser Then
             GetComputersInDomain(ATTreeView, ANodeDomain, ABWithSelectedPicture, AStr_SelPict, AStr_DomainName, ABWithRoot)
-        ElseIf mMain.EnumerationMode = enumerator_Mode.Active_Directory Then
+        ElseIf mMain.EnumerationMode = EnumMode.ADSearch Then
             strComputerName = String.Empty
             ' With a root and a domain node, the node's text is the domain name. Otherwise the
             ' caller must pass AStr_DomainName.

@@ -115,7 +115,7 @@ Module mMain
         objLic = CreateObject("FennodexARK70Lic.Fennodex_ARK70Evaluation")
         If Not objLic Is Nothing Then
             With objLic
-                .SetAppPath(CurrentPath())
+                .SetAppPath(CurrentPath(""))
                 .PRODUCTLONGNAME = gCStrProductLongName
                 .ProductShortName = gCStrProductShortName
                 .ProductVersion = "7.4.1"    ' Don't change this is used in hotfix process 
@@ -430,7 +430,7 @@ err_trap:
         ' combined name is longer than 90, Space gets a negative count and raises an error. The
         ' error path then closes the file with the entry incomplete.
         iIdxBlank = 90 - Len(aObjectName & "-" & aFunctionName)
-        Print(iFileNo, VB6.Format(Month(Now), "0#") & "-" & VB6.Format(Day(Now), "0#") & "-" & VB6.Format(Year(Now), "####"))
+        Print(iFileNo, VB6.Format(Month(Now), "0#") & "-" & VB6.Format(DateAndTime.Day(Now), "0#") & "-" & VB6.Format(Year(Now), "####"))
         Print(iFileNo, " " & VB6.Format(Hour(Now), "0#") & ":" & VB6.Format(Minute(Now), "0#") & ":" & VB6.Format(Second(Now), "0#"))
         PrintLine(iFileNo, Space(3) & aObjectName & "-" & aFunctionName & Space((iIdxBlank)) & aErrorNumber & vbTab & aErrorMessage)
 close_file:
@@ -551,7 +551,7 @@ err_trap:
 
         ' The data handler is pointed at the application folder before the default databases are
         ' checked.
-        objDataHandler.GStr_Path = CurrentPath()
+        objDataHandler.GStr_Path = CurrentPath("")
 
         objDataHandler.CheckDB("DomainList")
         objDataHandler.CheckDB("Filter")
@@ -616,7 +616,7 @@ err_trap:
         HasPrinter()
 
         'Create the Filter Database.
-        GObj_DataHandler.GStr_Path = CurrentPath()
+        GObj_DataHandler.GStr_Path = CurrentPath("")
         GObj_DataHandler.CheckDB("Filter")
 
         frmSplash.Lbldbcheck.Text = "Creating databases..."

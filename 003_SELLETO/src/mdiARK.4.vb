@@ -21,6 +21,7 @@ Partial Friend Class mdiARK
     Catch Exception As Exception
       MsgBox(Exception.Message)
     End Try
+    FennodexProgressControl.ProgBar = fennodexProgBar
   End Sub
   ''' <summary>
   ''' These fields are assigned in InitializeComponent. Because they are WithEvents, any Handles

@@ -16,7 +16,7 @@ Partial Friend Class mdiARK
             Case "frmsysteminfo"
                 ' All system info windows share one form class, so the category comes from the
                 ' child instead of a fixed string.
-                Call FormActivate(Me.ActiveMdiChild, Me.ActiveMdiChild.ResourceCategoryName)
+                Call FormActivate(Me.ActiveMdiChild, CObj(Me.ActiveMdiChild).ResourceCategoryName)
             Case "frmservices"
                 Call FormActivate(Me.ActiveMdiChild, "Services")
             Case "frmresources"
@@ -206,13 +206,13 @@ hell:
         Else
             ' Refresh needs at least one column, while print, preview, export and email need at
             ' least one row.
-            MnuReportRefresh.Enabled = (Me.ActiveMdiChild.Grd1.columncount > 0)
-            print.Enabled = (Me.ActiveMdiChild.Grd1.RowCount >= 1)
-            MnuReportPrint.Enabled = (Me.ActiveMdiChild.Grd1.RowCount >= 1)
-            preview.Enabled = (Me.ActiveMdiChild.Grd1.RowCount >= 1)
-            export.Enabled = (Me.ActiveMdiChild.Grd1.RowCount >= 1)
-            MnuToolExport.Enabled = (Me.ActiveMdiChild.Grd1.RowCount >= 1)
-            EmailToolStripMenuItem.Enabled = (Me.ActiveMdiChild.Grd1.RowCount >= 1)
+            MnuReportRefresh.Enabled = (CObj(Me.ActiveMdiChild).Grd1.columncount > 0)
+            print.Enabled = (CObj(Me.ActiveMdiChild).Grd1.RowCount >= 1)
+            MnuReportPrint.Enabled = (CObj(Me.ActiveMdiChild).Grd1.RowCount >= 1)
+            preview.Enabled = (CObj(Me.ActiveMdiChild).Grd1.RowCount >= 1)
+            export.Enabled = (CObj(Me.ActiveMdiChild).Grd1.RowCount >= 1)
+            MnuToolExport.Enabled = (CObj(Me.ActiveMdiChild).Grd1.RowCount >= 1)
+            EmailToolStripMenuItem.Enabled = (CObj(Me.ActiveMdiChild).Grd1.RowCount >= 1)
         End If
 
         Exit Sub
@@ -382,9 +382,9 @@ ErrHandler:
     Public Sub MnuNewReports_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         'FILE | NEW | REPORT - create a new Reports window
 
-        frmViewBuiltinReports.MdiParent = Me
+        frmBuiltinReport.MdiParent = Me
         Me.Refresh()
-        frmViewBuiltinReports.Show()
+        frmBuiltinReport.Show()
 
     End Sub
 
@@ -461,17 +461,17 @@ ErrHandler:
             ' Permission reports are first saved into TempPermissionForPrint.ark, then the viewer
             ' reads tblPermissions from it, so the save must come before the viewer call. The
             ' "Nothing" arguments are literal text, not null references.
-            If Me.ActiveMdiChild.BRSelectionInfoObject.IspermissionReport = True Then
-                Call ActiveMdiChild.SavePermissionDataInMDBForReportViwer(Me.ActiveMdiChild.Grd1)
-                Call ShowReportViewerEX(Me.ActiveMdiChild, "SELECT * FROM [tblPermissions]", CurrentPath("TempPermissionForPrint.ark", True), ReportViewerShowTypeEnum.ShowReportViewWindow, Me.ActiveMdiChild.FieldDisplayName, "Nothing", "Nothing")
+            If CObj(Me.ActiveMdiChild).BRSelectionInfoObject.IspermissionReport = True Then
+                Call CObj(ActiveMdiChild).SavePermissionDataInMDBForReportViwer(CObj(Me.ActiveMdiChild).Grd1)
+                Call ShowReportViewerEX(Me.ActiveMdiChild, "SELECT * FROM [tblPermissions]", CurrentPath("TempPermissionForPrint.ark", True), ReportViewerShowTypeEnum.ShowReportViewWindow, CObj(Me.ActiveMdiChild).FieldDisplayName, "Nothing", "Nothing")
             Else
-                Call ShowReportViewerEX(Me.ActiveMdiChild, Me.ActiveMdiChild.ReportViewerSQLQuery, Me.ActiveMdiChild.ReportDBName, ReportViewerShowTypeEnum.ShowReportViewWindow, Me.ActiveMdiChild.FieldDisplayName, "Nothing", "Nothing")
+                Call ShowReportViewerEX(Me.ActiveMdiChild, CObj(Me.ActiveMdiChild).ReportViewerSQLQuery, CObj(Me.ActiveMdiChild).ReportDBName, ReportViewerShowTypeEnum.ShowReportViewWindow, CObj(Me.ActiveMdiChild).FieldDisplayName, "Nothing", "Nothing")
             End If
         Else
             ' Domain and host are filled through the ByRef arguments from the child's tree for the
             ' current resource before the viewer is opened.
-            GetDomain_Host(Me.ActiveMdiChild.tvwEnterprise, GObj_DataHandler.gstr_resource, strDomain, Strhost)
-            Call ShowReportViewerEX(Me.ActiveMdiChild, Me.ActiveMdiChild.ReportViewerSQLQuery, Me.ActiveMdiChild.ReportDBName, ReportViewerShowTypeEnum.ShowReportViewWindow, "", strDomain, Strhost)
+            GetDomain_Host(CObj(Me.ActiveMdiChild).tvwEnterprise, GObj_DataHandler.gstr_resource, strDomain, Strhost)
+            Call ShowReportViewerEX(Me.ActiveMdiChild, CObj(Me.ActiveMdiChild).ReportViewerSQLQuery, CObj(Me.ActiveMdiChild).ReportDBName, ReportViewerShowTypeEnum.ShowReportViewWindow, "", strDomain, Strhost)
         End If
 
         Call LockWindowUpdate(0)

@@ -28,21 +28,21 @@ Partial Class mdiARK
         ' read directly.
         LockWindowUpdate(ActiveMdiChild.Handle.ToInt32)
         If ActiveMdiChild.Name = "frmBuiltinReport" Then
-            If ActiveMdiChild.BRSelectionInfoObject.IspermissionReport Then
+            If CObj(ActiveMdiChild).BRSelectionInfoObject.IspermissionReport Then
                 ' The permission grid is written to the temporary file first. The viewer then
                 ' queries tblPermissions in that same file, so this call must come before
                 ' ShowReportViewerEX.
-                ActiveMdiChild.SavePermissionDataInMDBForReportViwer(ActiveMdiChild.Grd1)
+                CObj(ActiveMdiChild).SavePermissionDataInMDBForReportViwer(CObj(ActiveMdiChild).Grd1)
                 ' The last two arguments are the literal text "Nothing", not a null reference.
-                ShowReportViewerEX(ActiveMdiChild, "SELECT * FROM [tblPermissions]", mGlob.CurrentPath("TempPermissionForPrint.ark", True), mVariables.ReportViewerShowTypeEnum.ShowExportDialog, ActiveMdiChild.FieldDisplayName, "Nothing", "Nothing")
+                ShowReportViewerEX(ActiveMdiChild, "SELECT * FROM [tblPermissions]", mGlob.CurrentPath("TempPermissionForPrint.ark", True), mVariables.ReportViewerShowTypeEnum.ShowExportDialog, CObj(ActiveMdiChild).FieldDisplayName, "Nothing", "Nothing")
             Else
-                ShowReportViewerEX(ActiveMdiChild, ActiveMdiChild.ReportViewerSQLQuery, ActiveMdiChild.ReportDBName, mVariables.ReportViewerShowTypeEnum.ShowExportDialog, ActiveMdiChild.FieldDisplayName, "Nothing", "Nothing")
+                ShowReportViewerEX(ActiveMdiChild, CObj(ActiveMdiChild).ReportViewerSQLQuery, CObj(ActiveMdiChild).ReportDBName, mVariables.ReportViewerShowTypeEnum.ShowExportDialog, CObj(ActiveMdiChild).FieldDisplayName, "Nothing", "Nothing")
             End If
         Else
             ' LstrDomain and LstrServer start empty. Only this branch passes a domain and server
             ' to the viewer.
-            GetDomain_Host(ActiveMdiChild.tvwEnterprise, GObj_DataHandler.gstr_resource, LstrDomain, LstrServer)
-            ShowReportViewerEX(ActiveMdiChild, ActiveMdiChild.ReportViewerSQLQuery, ActiveMdiChild.ReportDBName, mVariables.ReportViewerShowTypeEnum.ShowExportDialog, "", LstrDomain, LstrServer)
+            GetDomain_Host(CObj(ActiveMdiChild).tvwEnterprise, GObj_DataHandler.gstr_resource, LstrDomain, LstrServer)
+            ShowReportViewerEX(ActiveMdiChild, CObj(ActiveMdiChild).ReportViewerSQLQuery, CObj(ActiveMdiChild).ReportDBName, mVariables.ReportViewerShowTypeEnum.ShowExportDialog, "", LstrDomain, LstrServer)
         End If
         LockWindowUpdate(0)
     End Sub
@@ -298,7 +298,7 @@ Partial Class mdiARK
         Dim ObjPrinter As Object
         ' Only the "Resources" category uses the _MSH printer class. Every other category uses the
         ' standard one.
-        If ActiveMdiChild.ResourceCategoryName <> "Resources" Then
+        If CObj(ActiveMdiChild).ResourceCategoryName <> "Resources" Then
             ObjPrinter = CreateObject("ARKPreview.IARKPrinter")
         Else
             ObjPrinter = CreateObject("ARKPreview_MSH.IARKPrinter_MSH")
@@ -313,9 +313,9 @@ Partial Class mdiARK
         Dim CurrTitle As String
         'Find Domain/Server Name and assign it to CurrTitle
         If Not ActiveMdiChild Is Nothing And GObj_DataHandler.gstr_resource <> "Reports" Then
-            Dim LfrmTempActiveformTreeView As TreeView = ActiveMdiChild.tvwEnterprise
+            Dim LfrmTempActiveformTreeView As TreeView = CObj(ActiveMdiChild).tvwEnterprise
             SetDomain_Host(LfrmTempActiveformTreeView, GObj_DataHandler.gstr_resource)
-            ActiveMdiChild.tvwEnterprise = LfrmTempActiveformTreeView
+            CObj(ActiveMdiChild).tvwEnterprise = LfrmTempActiveformTreeView
         End If
         ' A domain name takes precedence over the host. The title reads, for example, "Domain : X
         ' Resource : Y", with five spaces before "Resource".
@@ -331,7 +331,7 @@ Partial Class mdiARK
         ' The date is formatted with the current culture's short date pattern.
         ObjPrinter.Title3("Date: " & Today, 1, , 10)
         ObjPrinter.TitleSeprator = True
-        ObjPrinter.SourceGrid = ActiveMdiChild.Grd1
+        ObjPrinter.SourceGrid = CObj(ActiveMdiChild).Grd1
         Cursor.Current = System.Windows.Forms.Cursors.Default
 
         ObjPrinter.ShowPreview()

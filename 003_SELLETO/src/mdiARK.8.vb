@@ -472,7 +472,7 @@ Partial Friend Class mdiARK
         Dim objSender As System.Windows.Forms.ComboBox = Nothing
         ' This opens the scan profile manager in manage style, with no combo box to update
         ' afterwards.
-        bRet = InvokeScanProfileMgr(ScanProfileDialogStyleEnum.ScanprofileUI_MANAGE, eScanDlgRes, _
+        bRet = InvokeScanProfileMgr(ScanProfileDialogStyleEnum.spDialogStyleClose, eScanDlgRes, _
                                     objSender, "IsMissing", "IsMissing")
     End Sub
 

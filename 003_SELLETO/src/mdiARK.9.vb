@@ -224,14 +224,14 @@ Partial Friend Class mdiARK
         Dim dialogResult As mVariables.ScanProfileDialogResultEnum
         Dim defaultScaneprofile As String = ""
         Dim sender1 As String = ""
-        blnResult = mGlob.InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.ScanProfileListbox_ADD_EDIT_DELETE, dialogResult)
+        blnResult = mGlob.InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleClose, dialogResult)
 
     End Sub
 
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
         ' Failures here are written to the log under the name MnuToolScanProfiles_Click.
         On Error GoTo ErrHandler
-        mGlob.InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.ScanProfileListbox_ADD_EDIT_DELETE)
+        mGlob.InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleClose, Nothing)
         Exit Sub
 ErrHandler:
         WriteToLog(Err.Number, Err.Description, Me.Name, "MnuToolScanProfiles_Click")
@@ -242,7 +242,7 @@ ErrHandler:
         Dim objUserProfile As ArkDomainScanner70.UserProfile
         Try
             objUserProfile = New ArkDomainScanner70.UserProfile
-            objUserProfile.AppPath = CurrentPath
+            objUserProfile.AppPath = CurrentPath("")
             ' The error log file is placed in the application path.
             objUserProfile.ErrorLogFileName = CurrentPath("SELLETOErrorLog.Log", True)
             objUserProfile.InvokeUserProfileDialog()
@@ -254,7 +254,7 @@ ErrHandler:
     Private Sub ToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
         Dim objUserProfile As ArkDomainScanner70.UserProfile
         objUserProfile = New ArkDomainScanner70.UserProfile
-        objUserProfile.AppPath = CurrentPath
+        objUserProfile.AppPath = CurrentPath("")
         objUserProfile.ErrorLogFileName = CurrentPath("SELLETOErrorLog.Log", True)
         objUserProfile.InvokeUserProfileDialog()
     End Sub

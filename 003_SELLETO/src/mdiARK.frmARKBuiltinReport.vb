@@ -529,7 +529,7 @@ ErrorHandler:
             mobjProcessingDialog = New ProcessingDialog
             mobjProcessingDialog.DialogCaption = "Importing..."
             mobjProcessingDialog.DataCollectorObject = Me
-            mobjProcessingDialog.ProgressDialog = frmProgressDialog
+            mobjProcessingDialog.ProgressDialog = New frmProgressDialog
             mobjProcessingDialog.ShowDialog()
         End If
 

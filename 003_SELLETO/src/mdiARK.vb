@@ -25,7 +25,6 @@ Partial Friend Class mdiARK
     ''' is visible no further than the assembly.
     ''' </summary>
     Public ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents custom As System.Windows.Forms.ToolStripStatusLabel
     ''' <summary>
     ''' Like ToolTip1, this is Public without WithEvents, so its events can only be handled through
     ''' AddHandler.

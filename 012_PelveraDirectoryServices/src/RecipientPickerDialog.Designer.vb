@@ -215,8 +215,6 @@ Partial Class RecipientPickerDialog
         'imgListReports
         '
         Me.imgListReports.ImageStream = CType(resources.GetObject("imgListReports.ImageStream"), System.Windows.Forms.ImageListStreamer)
-        ' The resources hold no images in this build: blank placeholders keep the keys below.
-        If Me.imgListReports.Images.Count = 0 Then Me.imgListReports.Images.AddStrip(New System.Drawing.Bitmap(16 * 38, 16))
         Me.imgListReports.TransparentColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.imgListReports.Images.SetKeyName(0, "SiteConnector")
         Me.imgListReports.Images.SetKeyName(1, "Check_CR")

@@ -9,7 +9,6 @@ Namespace ADODB
 
         Public Property CommandText As String = ""
         Public Property CommandType As Integer = 1
-        Public Property CommandTimeout As Integer = 30
         Public ReadOnly Property Parameters As New Parameters()
 
         ''' <summary>A Connection, or a connection string that opens one.</summary>
@@ -49,7 +48,6 @@ Namespace ADODB
     End Class
 
     Public Class Parameters
-        Implements IEnumerable
 
         Private ReadOnly mItems As New List(Of Parameter)
 
@@ -57,25 +55,8 @@ Namespace ADODB
             mItems.Add(DirectCast([Object], Parameter))
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mItems.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Parameter
-            Get
-                If TypeOf Index Is String Then Return mItems.First(Function(p) String.Equals(p.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
-                Return mItems(CInt(Index))
-            End Get
-        End Property
-
         Friend Function Values() As IList(Of Object)
             Return mItems.Select(Function(p) p.Value).ToList()
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mItems.GetEnumerator()
         End Function
 
     End Class

@@ -9,7 +9,6 @@ Namespace ADODB
         Public Property ConnectionString As String = ""
         Public Property Provider As String = "MSDASQL"
         Public Property CursorLocation As Integer = 2
-        Public Property CommandTimeout As Integer = 30
 
         ''' <summary>1 (adStateOpen) or 0 (adStateClosed).</summary>
         Public ReadOnly Property State As Integer

@@ -74,12 +74,6 @@ Namespace ADODB.OleDb
             Return rs.Fields(0).Value
         End Function
 
-        Public Function ExecuteNonQuery() As Integer
-            Dim affected As Object = Nothing
-            Connection.Connection.Run(CommandText, Parameters.Values(), affected, Nothing)
-            Return CInt(affected)
-        End Function
-
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
 
@@ -93,12 +87,6 @@ Namespace ADODB.OleDb
             mItems.Add(p)
             Return p
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mItems.Count
-            End Get
-        End Property
 
         Friend Function Values() As IList(Of Object)
             Return mItems.Select(Function(p) p.Value).ToList()
@@ -120,7 +108,6 @@ Namespace ADODB.OleDb
 
     ''' <summary>The rows of a query, read forward.</summary>
     Public Class OleDbDataReader
-        Implements IDisposable
 
         Private ReadOnly mReader As DataTableReader
 
@@ -140,10 +127,6 @@ Namespace ADODB.OleDb
 
         Public Sub Close()
             mReader.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
     End Class
 

@@ -356,7 +356,6 @@ Namespace ADODB
 
     ''' <summary>Recordset.Fields: the columns of the recordset's current row.</summary>
     Public Class Fields
-        Implements IEnumerable
 
         Private ReadOnly mRecordset As Recordset
 
@@ -375,10 +374,6 @@ Namespace ADODB
                 Return New Field(mRecordset, mRecordset.ColumnIndex(Index))
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Enumerable.Range(0, Count).Select(Function(i) Item(i)).GetEnumerator()
-        End Function
 
     End Class
 

@@ -335,7 +335,11 @@ Namespace ARKSupport70
                 Return 0
             End If
             Dim objDb As New JetRows(strDbName)
-            objDb.Add(strTable, "Domain Name", WORKGROUP, "Host Name", HostName(), "Server Type", "Server")
+            If objDb.HasColumn(strTable, "Server Type") Then
+                objDb.Add(strTable, "Domain Name", WORKGROUP, "Host Name", HostName(), "Server Type", "Server")
+            Else
+                objDb.Add(strTable, "Domain Name", WORKGROUP, "Host Name", HostName())
+            End If
             objDb.Close()
             Return 1
         End Function

@@ -4,6 +4,7 @@
 Friend Class JetRows
 
     Private mobjConn As Object
+    Private ReadOnly mcolTables As New Dictionary(Of String, Object)
 
     Public Sub New(ByVal strDbName As String)
         mobjConn = CreateObject("ADODB.Connection")
@@ -12,15 +13,31 @@ Friend Class JetRows
 
     ' Adds one row to a table: column names and values in pairs.
     Public Sub Add(ByVal strTable As String, ByVal ParamArray varPairs() As Object)
-        Dim objRs As Object = CreateObject("ADODB.Recordset")
-        objRs.Open("Select * from [" & strTable & "] where 1=0", mobjConn, 1, 3)
+        Dim objRs As Object = Table(strTable)
         objRs.AddNew()
         For intPair As Integer = 0 To UBound(varPairs) - 1 Step 2
             objRs.Fields(varPairs(intPair)).Value = varPairs(intPair + 1)
         Next
         objRs.Update()
-        objRs.Close()
     End Sub
+
+    ' True when the table has the column (the same table name holds other columns in some files).
+    Public Function HasColumn(ByVal strTable As String, ByVal strColumn As String) As Boolean
+        Dim objFields As Object = Table(strTable).Fields
+        For intField As Integer = 0 To objFields.Count - 1
+            If LCase(objFields(intField).Name) = LCase(strColumn) Then Return True
+        Next
+        Return False
+    End Function
+
+    ' The table opened once for adding rows.
+    Private Function Table(ByVal strTable As String) As Object
+        If Not mcolTables.ContainsKey(strTable) Then
+            mcolTables(strTable) = CreateObject("ADODB.Recordset")
+            mcolTables(strTable).Open("Select * from [" & strTable & "] where 1=0", mobjConn, 1, 3)
+        End If
+        Return mcolTables(strTable)
+    End Function
 
     ' Removes the rows whose columns hold the given values (names and values in pairs).
     Public Sub Remove(ByVal strTable As String, ByVal ParamArray varPairs() As Object)
@@ -50,6 +67,9 @@ Friend Class JetRows
     End Sub
 
     Public Sub Close()
+        For Each objRs As Object In mcolTables.Values
+            objRs.Close()
+        Next
         If mobjConn.State Then mobjConn.Close()
         mobjConn = Nothing
     End Sub

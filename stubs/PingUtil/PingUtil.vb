@@ -3,7 +3,6 @@
 ' workgroup WORKGROUP; any other host is not reachable (a COMException the callers' error path reads).
 Namespace VSSUTILITY70Lib
 
-    <ProgId("VSSUTILITY70Lib.PingUtil")> _
     Public Class PingUtil
 
         ' Resolves an IP address to the NetBIOS domain and computer name of the host that holds it.

@@ -34,9 +34,10 @@ Namespace VSSSCHEDULEMGR
             End Set
         End Property
 
+        ' The program, without the quotes that may delimit it when it is set.
         Public Property ApplicationName As String
             Get
-                Return Value("ApplicationName")
+                Return Value("ApplicationName").Trim().Trim(""""c)
             End Get
             Set(ByVal value As String)
                 Values("ApplicationName") = value

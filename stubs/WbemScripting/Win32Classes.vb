@@ -1,7 +1,7 @@
 ' Stand-in for the Win32_ classes of WMI (root\cimv2) that the collectors query, each built from
 ' this machine's real facts: /etc/os-release, /proc (cpuinfo, meminfo, swaps, uptime, loadavg),
-' /sys/class/dmi and /sys/block, DriveInfo, NetworkInterface, /etc/resolv.conf, /etc/passwd and
-' the printers Mono sees. A class with nothing to show on this machine returns no instances.
+' /sys/class/dmi and /sys/block, DriveInfo, NetworkInterface, /etc/resolv.conf, /etc/passwd, `who`,
+' and the printers and screens Mono sees. A class with nothing to show on this machine returns no instances.
 Namespace WbemScripting
 
     Friend Module Win32Classes
@@ -22,6 +22,7 @@ Namespace WbemScripting
                 Case "win32_networkloginprofile" : Return LoginProfiles()
                 Case "win32_printer" : Return Printers()
                 Case "win32_logonsession" : Return LogonSessions()
+                Case "win32_desktopmonitor", "win32_videocontroller" : Return Screens()
                 Case "win32_pingstatus" : Return One(PingStatus(If(colConditions.ContainsKey("Address"), colConditions("Address"), "")))
                 Case Else : Return New List(Of SWbemObject)
             End Select
@@ -319,6 +320,25 @@ Namespace WbemScripting
                 Next
                 objProc.WaitForExit()
             End Using
+            Return colItems
+        End Function
+
+        ' The screens of the display this program runs on (none without a display).
+        Private Function Screens() As List(Of SWbemObject)
+            Dim colItems As New List(Of SWbemObject)
+            Try
+                For Each objScreen As System.Windows.Forms.Screen In System.Windows.Forms.Screen.AllScreens
+                    Dim objItem As New SWbemObject
+                    objItem("Name") = objScreen.DeviceName
+                    objItem("ScreenWidth") = objScreen.Bounds.Width
+                    objItem("ScreenHeight") = objScreen.Bounds.Height
+                    objItem("CurrentBitsPerPixel") = objScreen.BitsPerPixel
+                    objItem("VideoModeDescription") = objScreen.Bounds.Width & " x " & objScreen.Bounds.Height & " x " & CLng(2 ^ objScreen.BitsPerPixel) & " colors"
+                    colItems.Add(objItem)
+                Next
+            Catch ex As Exception
+                colItems.Clear()
+            End Try
             Return colItems
         End Function
 

@@ -1,6 +1,13 @@
 Imports System.IO
 Imports ARKManager70
 
+' DataHandler keeps its data path in one shared field, which the other test classes set in
+' parallel; this test runs apart from them.
+<CollectionDefinition("ARKSchedule", DisableParallelization:=True)>
+Public Class ARKScheduleCollection
+End Class
+
+<Collection("ARKSchedule")>
 Public Class ARKScheduleTests
     Implements IDisposable
 

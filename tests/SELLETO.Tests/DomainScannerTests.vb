@@ -44,7 +44,7 @@ Public Class DomainScannerTests
         Dim manager As New HostInfoManager
         Dim file As String = ListFile("WORKGROUP\" & LCase(_host), "CORP\" & _host, "WORKGROUP\faraway", "justahost", "WORK GROUP\pc1")
 
-        Assert.True(_profiles.ImportData("Imported", ScanProfileTypeEnum.spTypeImportedComputerList, manager, mVariables.ImportDataSourceEnum.ImportDataFromTextFile, file))
+        Assert.True(_profiles.ImportData("Imported", ScanProfileTypeEnum.spTypeImportedComputerList, manager, ArkDomainScanner70.mVariables.ImportDataSourceEnum.ImportDataFromTextFile, file))
 
         Dim items As List(Of HostInfo) = Entries(manager)
         Assert.Equal(3, manager.TotalItemsCount)
@@ -62,7 +62,7 @@ Public Class DomainScannerTests
         Dim manager As New HostInfoManager
         Dim file As String = ListFile("127.0.0.1", "10.255.255.1", "not.an.ip")
 
-        Assert.True(_profiles.ImportData("Addresses", ScanProfileTypeEnum.spTypeImportedIPAddressList, manager, mVariables.ImportDataSourceEnum.ImportDataFromTextFile, file))
+        Assert.True(_profiles.ImportData("Addresses", ScanProfileTypeEnum.spTypeImportedIPAddressList, manager, ArkDomainScanner70.mVariables.ImportDataSourceEnum.ImportDataFromTextFile, file))
         Dim items As List(Of HostInfo) = Entries(manager)
         Assert.Equal(2, items.Count)
         Assert.Equal("WORKGROUP\" & _host, items(0).DomainName & "\" & items(0).HostName)
@@ -72,7 +72,7 @@ Public Class DomainScannerTests
 
         Assert.True(_profiles.CreateProfile("Addresses", ScanProfileTypeEnum.spTypeImportedIPAddressList, ScanProfileCreationDispositionEnum.spDispositionCreateNew, file, Nothing, manager))
         Dim saved As New HostInfoManager
-        Assert.True(_profiles.ImportData("Addresses", ScanProfileTypeEnum.spTypeImportedIPAddressList, saved, mVariables.ImportDataSourceEnum.ImportDataFromDatabase, _folder & "\SavedProfiles.dat"))
+        Assert.True(_profiles.ImportData("Addresses", ScanProfileTypeEnum.spTypeImportedIPAddressList, saved, ArkDomainScanner70.mVariables.ImportDataSourceEnum.ImportDataFromDatabase, _folder & "\SavedProfiles.dat"))
         Assert.Equal(New String() {"127.0.0.1"}, Entries(saved).Select(Function(h) h.IPAddress).ToArray())
     End Sub
 

@@ -37,19 +37,21 @@ Public Class JetStandInTests
     End Function
 
     <Fact>
-    Public Sub CheckDbCreatesTheScheduleDatabaseWithItsDefaultRowsOnce()
+    Public Sub StartupCheckDbCreatesTheDatabasesWithTheirDefaultRowsOnce()
         Dim folder As String = NewFolder()
-        Dim handler As DataHandler = NewHandler(folder, "Schedule")
+        Dim handler As DataHandler = NewHandler(folder, "Filter")
 
-        Assert.True(handler.CheckDb("Schedule"))
-        Dim file As String = handler.DbName("Schedule")
-        Assert.True(IO.File.Exists(file))
+        ' The order the program's start uses.
+        Assert.True(handler.CheckDb("DomainList"))
+        Assert.True(handler.CheckDb("Filter"))
+        Dim file As String = handler.DbName("Filter")
+        Assert.True(IO.File.Exists(handler.DbName("DomainList")))
         Assert.Equal(New Object() {"ShowActionPane", "AutoHideMode", "ActionPaneAlertMSG", "ShowConfigPane", "EnumMode"},
                      ReadColumn(file, "Select [Property Name] from tblCustomPropertySettings").ToArray())
         Assert.Equal(New Object() {"Y"}, ReadColumn(file, "Select * from tblTipSetting").ToArray())
 
-        ' A second call finds the file, checks it for newer tables and adds no second set.
-        Assert.True(handler.CheckDb("Schedule"))
+        ' The next start finds the file, checks it for newer tables and adds no second set.
+        Assert.True(handler.CheckDb("Filter"))
         Assert.Equal(5, ReadColumn(file, "Select [Property Name] from tblCustomPropertySettings").Count)
         Assert.Single(ReadColumn(file, "Select * from tblTipSetting"))
     End Sub

@@ -35,6 +35,8 @@ Namespace My
                 frmSplash.Show()
                 CheckMDAC()
                 Initialize()
+                ' The wizard and status classes of Pelvera.Office.Application log into the program's own error log.
+                Global.Pelvera.Office.Application.Logging.ErrorLog.ActiveErrorLogWriter = New Global.Pelvera.Office.Application.Logging.ErrorLogWriter(CurrentPath("SELLETOErrorLog.Log"), gCStrProductShortName, gCStrProductLongName, "7.4.1")
 
                 ' Must use the same folder and file name that shutdown writes, or saved connection
                 ' details are not found.
