@@ -369,10 +369,14 @@ Namespace ADODB
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Field
+        ''' <summary>.Fields("name") = value sets the Field's Value, as ADO's default member does.</summary>
+        Default Public Property Item(ByVal Index As Object) As Object
             Get
                 Return New Field(mRecordset, mRecordset.ColumnIndex(Index))
             End Get
+            Set(ByVal value As Object)
+                Item(Index).Value = value
+            End Set
         End Property
 
     End Class
