@@ -156,8 +156,8 @@ Partial Class frmEvents
         'Grd1
         '
         Me.Grd1.AllowUserToResizeRows = False
-        Me.Grd1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.Grd1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column1, Me.Column2})
+        Me.Grd1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.Grd1.Location = New System.Drawing.Point(2, 22)
         Me.Grd1.Name = "Grd1"
         Me.Grd1.ReadOnly = True
