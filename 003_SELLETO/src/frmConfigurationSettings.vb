@@ -10,19 +10,11 @@ Friend Class frmConfigurationSettings
     Inherits System.Windows.Forms.Form
 
     Private Const MODULE_NAME As String = "SELLETO-frmConfigurationSettings"
-    Private mstrToSelectNodeTag As String = String.Empty
 
     ''' <summary>
     ''' Tag of the settings page selected when the window opens, e.g. "enumeration".
     ''' </summary>
-    Public Property ToSelectNodeTag() As String
-        Get
-            ToSelectNodeTag = mstrToSelectNodeTag
-        End Get
-        Set(ByVal Value As String)
-            mstrToSelectNodeTag = Value
-        End Set
-    End Property
+    Public ToSelectNodeTag As String = String.Empty
 
     Private Sub frmConfigurationSettings_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim strShowConfigPane As String = String.Empty
@@ -34,7 +26,7 @@ Friend Class frmConfigurationSettings
             End If
             If EnumerationMode = EnumMode.NetBrowser Then optNetBrowser.Checked = True Else optAD.Checked = True
             For Each objNode As TreeNode In tvwSettings.Nodes
-                If CStr(objNode.Tag) = mstrToSelectNodeTag Then tvwSettings.SelectedNode = objNode
+                If CStr(objNode.Tag) = ToSelectNodeTag Then tvwSettings.SelectedNode = objNode
             Next
             If tvwSettings.SelectedNode Is Nothing Then tvwSettings.SelectedNode = tvwSettings.Nodes(0)
         Catch ex As Exception

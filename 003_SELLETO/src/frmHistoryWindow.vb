@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 ''' <summary>
 ''' Archive Manager > History: the archive exports recorded in tblArchiveHistory (Archive.src),
-''' newest first. Double-clicking a row opens its export folder.
+''' newest first.
 ''' </summary>
 Friend Class frmHistoryWindow
     Inherits System.Windows.Forms.Form
@@ -16,12 +16,5 @@ Friend Class frmHistoryWindow
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "frmHistoryWindow_Load")
         End Try
-    End Sub
-
-    Private Sub Grd1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Grd1.CellDoubleClick
-        Dim strPath As String
-        If e.RowIndex < 0 Then Exit Sub
-        strPath = CStr(Grd1.Rows(e.RowIndex).Cells(Grd1.ColumnCount - 1).Value & "")
-        If System.IO.Directory.Exists(strPath) Then System.Diagnostics.Process.Start(strPath)
     End Sub
 End Class

@@ -12,7 +12,6 @@ Public Class frmServerSelection
     Public Event OnApplytoreportsClicked()
 
     Private mblnIsReference As Boolean
-    Private mblnIsUserInput As Boolean
 
     ''' <summary>
     ''' True while only one item may be checked (the reference).
@@ -27,17 +26,9 @@ Public Class frmServerSelection
     End Property
 
     ''' <summary>
-    ''' True when the last check change came from the user's click, False after the wizard set the
-    ''' checks itself.
+    ''' Cleared by the wizard after it set the checks itself.
     ''' </summary>
-    Public Property IsUserInput_Checkbox() As Boolean
-        Get
-            IsUserInput_Checkbox = mblnIsUserInput
-        End Get
-        Set(ByVal Value As Boolean)
-            mblnIsUserInput = Value
-        End Set
-    End Property
+    Public IsUserInput_Checkbox As Boolean
 
     ''' <summary>
     ''' Fills the list with the given names, none checked.
@@ -57,7 +48,6 @@ Public Class frmServerSelection
     End Sub
 
     Private Sub chklstServer_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles chklstServer.ItemCheck
-        mblnIsUserInput = chklstServer.Focused
         ' A reference is a single pick, so checking one item unchecks the others.
         If mblnIsReference And e.NewValue = CheckState.Checked Then
             For i As Integer = 0 To chklstServer.Items.Count - 1

@@ -127,8 +127,9 @@ Public Class UserProfile
 
     Public Function InvokeUserProfileManager() As Boolean
         Try
-            Dim strNewProfileName As String = String.Empty
-            CreateNewAccountProfile(strNewProfileName)
+            InitializeUserProfileDB()
+            Dim objfrmAccount As New frmAccountProfile()
+            objfrmAccount.ShowDialog()
         Catch objException As Exception
             WriteToLogFile(mstrErrorLogFileName, Err.Number, Err.Description, MODULE_NAME, "InvokeUserProfileManager")
         End Try

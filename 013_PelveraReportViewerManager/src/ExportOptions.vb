@@ -8,14 +8,14 @@ Friend Class ExportOptions
     Private _main As Main
 
     Private lblFormat As Label
-    Private WithEvents cboFormat As ComboBox
+    Private cboFormat As ComboBox
     Private lblFolder As Label
     Private txtFolder As TextBox
     Private WithEvents cmdBrowse As Button
     Private lblFileName As Label
     Private txtFileName As TextBox
     Private WithEvents cmdOK As Button
-    Private WithEvents cmdCancel As Button
+    Private cmdCancel As Button
 
     Public Sub New(ByVal main As Main)
         _main = main

@@ -6,9 +6,8 @@ Namespace ADODB
 
         Friend Db As SqliteConnection
 
-        Public Property ConnectionString As String = ""
-        Public Property Provider As String = "MSDASQL"
-        Public Property CursorLocation As Integer = 2
+        ' Set by the callers before Open; the file is found by the Data Source alone.
+        Public Property Provider As String = ""
 
         ''' <summary>1 (adStateOpen) or 0 (adStateClosed).</summary>
         Public ReadOnly Property State As Integer
@@ -19,40 +18,34 @@ Namespace ADODB
 
         Public Sub Open(Optional ByVal ConnectionString As Object = Nothing, Optional ByVal UserID As Object = Nothing, Optional ByVal Password As Object = Nothing, Optional ByVal Options As Object = Nothing)
             If Db IsNot Nothing Then Throw AdoError(adErrObjectOpen, "Operation is not allowed when the object is open.")
-            If Not IsMissing(ConnectionString) Then Me.ConnectionString = CStr(ConnectionString)
-            Dim m As Match = Regex.Match(Me.ConnectionString, "Provider\s*=\s*([^;]+)", RegexOptions.IgnoreCase)
-            If m.Success Then Provider = m.Groups(1).Value.Trim()
-            Db = OpenFile(DataSourcePath(Me.ConnectionString), True)
+            Db = OpenFile(DataSourcePath(CStr(ConnectionString)), True)
         End Sub
 
         ''' <summary>Runs one statement. A row-returning statement gives an open Recordset; with
         ''' Options 128 (adExecuteNoRecords) nothing is returned.</summary>
-        Public Function Execute(ByVal CommandText As String, Optional ByRef RecordsAffected As Object = Nothing, Optional ByVal Options As Object = Nothing) As Recordset
-            Return Run(CommandText, Nothing, RecordsAffected, Options)
+        Public Function Execute(ByVal CommandText As String, Optional ByVal RecordsAffected As Object = Nothing, Optional ByVal Options As Object = Nothing) As Recordset
+            Return Run(CommandText, Nothing, Options)
         End Function
 
-        Friend Function Run(ByVal CommandText As String, ByVal values As IList(Of Object), ByRef RecordsAffected As Object, ByVal Options As Object) As Recordset
+        Friend Function Run(ByVal CommandText As String, ByVal values As IList(Of Object), ByVal Options As Object) As Recordset
             If Db Is Nothing Then Throw AdoError(adErrObjectClosed, "Operation is not allowed when the object is closed.")
             Dim noRecords As Boolean = Not IsMissing(Options) AndAlso (CInt(Options) And 128) <> 0
             Dim sql As String = Translate(CommandText)
             If sql IsNot Nothing AndAlso Regex.IsMatch(sql, "^\(*\s*SELECT\b", RegexOptions.IgnoreCase) Then
                 Dim rs As New Recordset()
                 rs.Load(Me, CommandText, values)
-                RecordsAffected = -1
                 If noRecords Then Return Nothing
                 Return rs
             End If
-            Dim count As Integer = 0
             If sql IsNot Nothing Then
                 Try
                     Using cmd As SqliteCommand = NewCommand(Db, sql, values)
-                        count = cmd.ExecuteNonQuery()
+                        cmd.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception
                     Throw JetError(ex)
                 End Try
             End If
-            RecordsAffected = count
             If noRecords Then Return Nothing
             Return New Recordset()
         End Function

@@ -7,14 +7,10 @@ Namespace ADODB.OleDb
         Implements IDisposable
 
         Friend Connection As ADODB.Connection
-
-        Public Property ConnectionString As String = ""
-
-        Public Sub New()
-        End Sub
+        Private ReadOnly mConnectionString As String
 
         Public Sub New(ByVal connectionString As String)
-            Me.ConnectionString = connectionString
+            mConnectionString = connectionString
         End Sub
 
         Public ReadOnly Property State As ConnectionState
@@ -25,7 +21,7 @@ Namespace ADODB.OleDb
 
         Public Sub Open()
             Dim cn As New ADODB.Connection()
-            cn.Open(ConnectionString)
+            cn.Open(mConnectionString)
             Connection = cn
         End Sub
 
@@ -43,29 +39,20 @@ Namespace ADODB.OleDb
     Public Class OleDbCommand
         Implements IDisposable
 
-        Public Property CommandText As String = ""
-        Public Property Connection As OleDbConnection
+        Private ReadOnly mCommandText As String
+        Private ReadOnly mConnection As OleDbConnection
         Public ReadOnly Property Parameters As New OleDbParameterCollection()
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
-            CommandText = cmdText
-            Me.Connection = connection
+            mCommandText = cmdText
+            mConnection = connection
         End Sub
 
         Friend Function OpenRecordset() As ADODB.Recordset
-            If Connection Is Nothing OrElse Connection.Connection Is Nothing Then Throw New InvalidOperationException("ExecuteReader requires an open and available Connection.")
+            If mConnection Is Nothing OrElse mConnection.Connection Is Nothing Then Throw New InvalidOperationException("The command requires an open and available Connection.")
             Dim rs As New ADODB.Recordset()
-            rs.Load(Connection.Connection, CommandText, Parameters.Values())
+            rs.Load(mConnection.Connection, mCommandText, Parameters.Values)
             Return rs
-        End Function
-
-        Public Function ExecuteReader() As OleDbDataReader
-            Dim table As New DataTable()
-            OpenRecordset().FillTable(table)
-            Return New OleDbDataReader(table)
         End Function
 
         Public Function ExecuteScalar() As Object
@@ -79,73 +66,39 @@ Namespace ADODB.OleDb
 
     End Class
 
+    ''' <summary>The values of the positional ("?") parameters, in the order they are added.</summary>
     Public Class OleDbParameterCollection
-        Private ReadOnly mItems As New List(Of OleDbParameter)
+        Friend ReadOnly Values As New List(Of Object)
 
-        Public Function AddWithValue(ByVal parameterName As String, ByVal value As Object) As OleDbParameter
-            Dim p As New OleDbParameter(parameterName, value)
-            mItems.Add(p)
-            Return p
-        End Function
-
-        Friend Function Values() As IList(Of Object)
-            Return mItems.Select(Function(p) p.Value).ToList()
-        End Function
+        Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
+            Values.Add(value)
+        End Sub
     End Class
 
+    ''' <summary>OleDbParameter and OleDbDataReader: only named, by the Imports lines of 003's
+    ''' mGlob.24.vb; nothing uses a member of them.</summary>
     Public Class OleDbParameter
-        Public Property ParameterName As String = ""
-        Public Property Value As Object
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal name As String, ByVal value As Object)
-            ParameterName = name
-            Me.Value = value
-        End Sub
     End Class
 
-    ''' <summary>The rows of a query, read forward.</summary>
     Public Class OleDbDataReader
-
-        Private ReadOnly mReader As DataTableReader
-
-        Friend Sub New(ByVal table As DataTable)
-            mReader = table.CreateDataReader()
-        End Sub
-
-        Public Function Read() As Boolean
-            Return mReader.Read()
-        End Function
-
-        Default Public ReadOnly Property Item(ByVal name As String) As Object
-            Get
-                Return mReader(name)
-            End Get
-        End Property
-
-        Public Sub Close()
-            mReader.Close()
-        End Sub
     End Class
 
     Public Class OleDbDataAdapter
         Implements IDisposable
 
-        Public Property SelectCommand As OleDbCommand
+        Private ReadOnly mSelectCommand As OleDbCommand
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal selectCommandText As String, ByVal selectConnection As OleDbConnection)
-            SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
+            mSelectCommand = New OleDbCommand(selectCommandText, selectConnection)
         End Sub
 
         ''' <summary>Adds the query's rows to dataSet's table srcTable (made when missing).</summary>
         Public Function Fill(ByVal dataSet As DataSet, ByVal srcTable As String) As Integer
             If Not dataSet.Tables.Contains(srcTable) Then dataSet.Tables.Add(srcTable)
-            Return SelectCommand.OpenRecordset().FillTable(dataSet.Tables(srcTable))
+            Return mSelectCommand.OpenRecordset().FillTable(dataSet.Tables(srcTable))
         End Function
 
         ''' <summary>Adds the rows of an ADODB Recordset, from its current row on.</summary>

@@ -6,7 +6,6 @@ Namespace ADODB
     <ComVisible(True), ProgId("ADODB.Recordset")>
     Public Class Recordset
 
-        Private mConnection As Connection
         Private mSource As String
         Private mValues As IList(Of Object)
         Private mTable As String
@@ -29,21 +28,7 @@ Namespace ADODB
             mFields = New Fields(Me)
         End Sub
 
-        ''' <summary>A Connection, or a connection string that opens one.</summary>
-        Public Property ActiveConnection As Object
-            Get
-                Return mConnection
-            End Get
-            Set(ByVal value As Object)
-                If TypeOf value Is String Then
-                    Dim cn As New Connection()
-                    cn.Open(value)
-                    mConnection = cn
-                Else
-                    mConnection = DirectCast(value, Connection)
-                End If
-            End Set
-        End Property
+        Public Property ActiveConnection As Connection
 
         Public ReadOnly Property State As Integer
             Get
@@ -64,18 +49,18 @@ Namespace ADODB
             If Not IsMissing(ActiveConnection) Then Me.ActiveConnection = ActiveConnection
             If Not IsMissing(CursorType) Then Me.CursorType = CInt(CursorType)
             If Not IsMissing(LockType) Then Me.LockType = CInt(LockType)
-            If mConnection Is Nothing OrElse mConnection.State = 0 Then
+            If Me.ActiveConnection Is Nothing OrElse Me.ActiveConnection.State = 0 Then
                 Throw AdoError(adErrInvalidConnection, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.")
             End If
             Dim sql As String = CStr(Source).Trim()
             If (Not IsMissing(Options) AndAlso CInt(Options) = 2) OrElse Not Regex.IsMatch(sql, "\s") Then
                 sql = "SELECT * FROM [" & sql.Trim("["c, "]"c) & "]"
             End If
-            Load(mConnection, sql, values)
+            Load(Me.ActiveConnection, sql, values)
         End Sub
 
         Friend Sub Load(ByVal cn As Connection, ByVal source As String, ByVal values As IList(Of Object))
-            mConnection = cn
+            ActiveConnection = cn
             mSource = source
             mValues = values
             Dim sql As String = Translate(source)
@@ -96,7 +81,7 @@ Namespace ADODB
         Private Sub Read(ByVal sql As String, ByVal withRowId As Boolean)
             Dim first As Integer = If(withRowId, 1, 0)
             Try
-                Using cmd As SqliteCommand = NewCommand(mConnection.Db, sql, mValues), reader As SqliteDataReader = cmd.ExecuteReader()
+                Using cmd As SqliteCommand = NewCommand(ActiveConnection.Db, sql, mValues), reader As SqliteDataReader = cmd.ExecuteReader()
                     Dim n As Integer = reader.FieldCount - first
                     Names = New String(n - 1) {}
                     DeclTypes = New String(n - 1) {}
@@ -257,15 +242,15 @@ Namespace ADODB
                 values.Add(mIds(mPosition))
             End If
             Try
-                Using cmd As SqliteCommand = NewCommand(mConnection.Db, sql, values)
+                Using cmd As SqliteCommand = NewCommand(ActiveConnection.Db, sql, values)
                     cmd.ExecuteNonQuery()
                 End Using
                 If mEditMode = 2 Then
-                    Using cmd As SqliteCommand = NewCommand(mConnection.Db, "SELECT last_insert_rowid()", Nothing)
+                    Using cmd As SqliteCommand = NewCommand(ActiveConnection.Db, "SELECT last_insert_rowid()", Nothing)
                         mIds(mPosition) = CLng(cmd.ExecuteScalar())
                     End Using
                     ' Defaults and counters the table filled in.
-                    Using cmd As SqliteCommand = NewCommand(mConnection.Db, "SELECT * FROM " & mTable & " WHERE rowid = ?", New Object() {mIds(mPosition)}), reader As SqliteDataReader = cmd.ExecuteReader()
+                    Using cmd As SqliteCommand = NewCommand(ActiveConnection.Db, "SELECT * FROM " & mTable & " WHERE rowid = ?", New Object() {mIds(mPosition)}), reader As SqliteDataReader = cmd.ExecuteReader()
                         If reader.Read() Then
                             For j As Integer = 0 To reader.FieldCount - 1
                                 For i As Integer = 0 To Names.Length - 1
@@ -305,7 +290,7 @@ Namespace ADODB
                 Exit Sub
             End If
             Try
-                Using cmd As SqliteCommand = NewCommand(mConnection.Db, "DELETE FROM " & mTable & " WHERE rowid = ?", New Object() {mIds(mPosition)})
+                Using cmd As SqliteCommand = NewCommand(ActiveConnection.Db, "DELETE FROM " & mTable & " WHERE rowid = ?", New Object() {mIds(mPosition)})
                     cmd.ExecuteNonQuery()
                 End Using
             Catch ex As Exception
@@ -317,7 +302,7 @@ Namespace ADODB
 
         Public Sub Requery(Optional ByVal Options As Object = Nothing)
             CheckOpen()
-            Load(mConnection, mSource, mValues)
+            Load(ActiveConnection, mSource, mValues)
         End Sub
 
         Public Sub Close()
@@ -430,71 +415,71 @@ Namespace ADODB
             Return DirectCast(Value, IConvertible)
         End Function
 
-        Public Function GetTypeCode() As TypeCode Implements IConvertible.GetTypeCode
+        Private Function GetTypeCode() As TypeCode Implements IConvertible.GetTypeCode
             Return Convertible().GetTypeCode()
         End Function
 
-        Public Function ToBoolean(ByVal provider As IFormatProvider) As Boolean Implements IConvertible.ToBoolean
+        Private Function ToBoolean(ByVal provider As IFormatProvider) As Boolean Implements IConvertible.ToBoolean
             Return Convertible().ToBoolean(provider)
         End Function
 
-        Public Function ToByte(ByVal provider As IFormatProvider) As Byte Implements IConvertible.ToByte
+        Private Function ToByte(ByVal provider As IFormatProvider) As Byte Implements IConvertible.ToByte
             Return Convertible().ToByte(provider)
         End Function
 
-        Public Function ToChar(ByVal provider As IFormatProvider) As Char Implements IConvertible.ToChar
+        Private Function ToChar(ByVal provider As IFormatProvider) As Char Implements IConvertible.ToChar
             Return Convertible().ToChar(provider)
         End Function
 
-        Public Function ToDateTime(ByVal provider As IFormatProvider) As Date Implements IConvertible.ToDateTime
+        Private Function ToDateTime(ByVal provider As IFormatProvider) As Date Implements IConvertible.ToDateTime
             Return Convertible().ToDateTime(provider)
         End Function
 
-        Public Function ToDecimal(ByVal provider As IFormatProvider) As Decimal Implements IConvertible.ToDecimal
+        Private Function ToDecimal(ByVal provider As IFormatProvider) As Decimal Implements IConvertible.ToDecimal
             Return Convertible().ToDecimal(provider)
         End Function
 
-        Public Function ToDouble(ByVal provider As IFormatProvider) As Double Implements IConvertible.ToDouble
+        Private Function ToDouble(ByVal provider As IFormatProvider) As Double Implements IConvertible.ToDouble
             Return Convertible().ToDouble(provider)
         End Function
 
-        Public Function ToInt16(ByVal provider As IFormatProvider) As Short Implements IConvertible.ToInt16
+        Private Function ToInt16(ByVal provider As IFormatProvider) As Short Implements IConvertible.ToInt16
             Return Convertible().ToInt16(provider)
         End Function
 
-        Public Function ToInt32(ByVal provider As IFormatProvider) As Integer Implements IConvertible.ToInt32
+        Private Function ToInt32(ByVal provider As IFormatProvider) As Integer Implements IConvertible.ToInt32
             Return Convertible().ToInt32(provider)
         End Function
 
-        Public Function ToInt64(ByVal provider As IFormatProvider) As Long Implements IConvertible.ToInt64
+        Private Function ToInt64(ByVal provider As IFormatProvider) As Long Implements IConvertible.ToInt64
             Return Convertible().ToInt64(provider)
         End Function
 
-        Public Function ToSByte(ByVal provider As IFormatProvider) As SByte Implements IConvertible.ToSByte
+        Private Function ToSByte(ByVal provider As IFormatProvider) As SByte Implements IConvertible.ToSByte
             Return Convertible().ToSByte(provider)
         End Function
 
-        Public Function ToSingle(ByVal provider As IFormatProvider) As Single Implements IConvertible.ToSingle
+        Private Function ToSingle(ByVal provider As IFormatProvider) As Single Implements IConvertible.ToSingle
             Return Convertible().ToSingle(provider)
         End Function
 
-        Public Overloads Function ToString(ByVal provider As IFormatProvider) As String Implements IConvertible.ToString
+        Private Function ToStringOf(ByVal provider As IFormatProvider) As String Implements IConvertible.ToString
             Return Convertible().ToString(provider)
         End Function
 
-        Public Function ToType(ByVal conversionType As System.Type, ByVal provider As IFormatProvider) As Object Implements IConvertible.ToType
+        Private Function ToType(ByVal conversionType As System.Type, ByVal provider As IFormatProvider) As Object Implements IConvertible.ToType
             Return Convertible().ToType(conversionType, provider)
         End Function
 
-        Public Function ToUInt16(ByVal provider As IFormatProvider) As UShort Implements IConvertible.ToUInt16
+        Private Function ToUInt16(ByVal provider As IFormatProvider) As UShort Implements IConvertible.ToUInt16
             Return Convertible().ToUInt16(provider)
         End Function
 
-        Public Function ToUInt32(ByVal provider As IFormatProvider) As UInteger Implements IConvertible.ToUInt32
+        Private Function ToUInt32(ByVal provider As IFormatProvider) As UInteger Implements IConvertible.ToUInt32
             Return Convertible().ToUInt32(provider)
         End Function
 
-        Public Function ToUInt64(ByVal provider As IFormatProvider) As ULong Implements IConvertible.ToUInt64
+        Private Function ToUInt64(ByVal provider As IFormatProvider) As ULong Implements IConvertible.ToUInt64
             Return Convertible().ToUInt64(provider)
         End Function
 

@@ -22,11 +22,11 @@ Namespace ARKRpt70
 
         ' Report2: OS, service pack and build of each computer.
         Public Sub GetHostsInfo(ByVal varDomains As Object)
-            WriteEach(varDomains, True, "tblOSDetails", Sub(objDb, d, s) objDb.Add("tblOSDetails", "DomainName", d, "ServerName", s, "SPack", "", "BNumber", KernelVersion()))
+            WriteEach(varDomains, True, "tblOSDetails", AddressOf AddOSDetails)
         End Sub
 
         Public Sub GetADHostInfo(ByVal varDomains As Object, ByVal varServers As Object, ByVal blnFlag As Boolean)
-            GetHostsInfo(varServers)
+            WriteEach(varServers, False, "tblOSDetails", AddressOf AddOSDetails)
         End Sub
 
         ' Report3 and Report4: the OS and role of each computer.
@@ -51,7 +51,8 @@ Namespace ARKRpt70
             WriteEach(varServers, False, "tblAppServers", AddressOf AddAppServers)
         End Sub
 
-        ' Report6: whether each computer offers TCP/IP, Telnet and FTP (listening ports 23, 21).
+        ' Report6: whether each computer offers TCP/IP (its kernel's TCP table), Telnet and FTP
+        ' (listening ports 23, 21).
         Public Sub GetServiceInfo(ByVal varDomains As Object)
             WriteEach(varDomains, True, "tblService", AddressOf AddServices)
         End Sub
@@ -69,6 +70,10 @@ Namespace ARKRpt70
             WriteEach(varServers, False, "tblAudit", AddressOf AddAudit)
         End Sub
 
+        Private Sub AddOSDetails(ByVal objDb As JetRows, ByVal strDomain As String, ByVal strServer As String)
+            objDb.Add("tblOSDetails", "DomainName", strDomain, "ServerName", strServer, "SPack", "", "BNumber", KernelVersion())
+        End Sub
+
         Private Sub AddAppServers(ByVal objDb As JetRows, ByVal strDomain As String, ByVal strServer As String)
             Dim colRunning As List(Of String) = RunningPrograms()
             objDb.Add("tblAppServers", "DomainName", strDomain, "ServerName", strServer, _
@@ -78,7 +83,7 @@ Namespace ARKRpt70
         End Sub
 
         Private Sub AddServices(ByVal objDb As JetRows, ByVal strDomain As String, ByVal strServer As String)
-            objDb.Add("tblService", "DomainName", strDomain, "ServerName", strServer, "TCPService", "Running", _
+            objDb.Add("tblService", "DomainName", strDomain, "ServerName", strServer, "TCPService", If(System.IO.File.Exists("/proc/net/tcp"), "Running", "Stopped"), _
                       "TelnetService", If(Listens(23), "Running", "Stopped"), "FTPService", If(Listens(21), "Running", "Stopped"))
         End Sub
 

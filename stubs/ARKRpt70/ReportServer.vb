@@ -35,37 +35,6 @@ Namespace ARKRpt70
             Return If(Val(varUser(2)) < 1000 OrElse Val(varUser(2)) = 65534, "Built-in User", "Custom User")
         End Function
 
-        ' Runs a command of this machine and gives its output lines.
-        Protected Function CommandLines(ByVal strCommand As String, ByVal strArguments As String) As List(Of String)
-            Dim colLines As New List(Of String)
-            Try
-                Dim objInfo As New System.Diagnostics.ProcessStartInfo(strCommand, strArguments)
-                objInfo.UseShellExecute = False
-                objInfo.RedirectStandardOutput = True
-                objInfo.RedirectStandardError = True
-                Using objProc As System.Diagnostics.Process = System.Diagnostics.Process.Start(objInfo)
-                    colLines.AddRange(Split(objProc.StandardOutput.ReadToEnd(), vbLf))
-                    objProc.WaitForExit()
-                End Using
-            Catch ex As System.ComponentModel.Win32Exception
-                LogError(ErrorLogFileName, ex.NativeErrorCode, ex.Message, "ARKRpt70-" & strCommand)
-            End Try
-            colLines.RemoveAll(Function(s) Trim(s) = "")
-            Return colLines
-        End Function
-
-        ' The names of the programs running on this machine.
-        Protected Function RunningPrograms() As List(Of String)
-            Dim colNames As New List(Of String)
-            For Each strDir As String In System.IO.Directory.GetDirectories("/proc")
-                Try
-                    If IsNumeric(System.IO.Path.GetFileName(strDir)) Then colNames.Add(Trim(System.IO.File.ReadAllText(strDir & "/comm")))
-                Catch
-                End Try
-            Next
-            Return colNames
-        End Function
-
         ' True when this machine listens on the TCP port (/proc/net/tcp and tcp6, state 0A).
         Protected Function Listens(ByVal intPort As Integer) As Boolean
             For Each strFile As String In New String() {"/proc/net/tcp", "/proc/net/tcp6"}

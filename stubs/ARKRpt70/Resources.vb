@@ -121,20 +121,6 @@ Namespace ARKRpt70
             objDb.Close()
         End Sub
 
-        Private Sub AddPaths(ByVal strFolder As String, ByVal intLevels As Integer, ByVal blnFiles As Boolean, ByVal colPaths As List(Of String))
-            If Not System.IO.Directory.Exists(strFolder) Then Exit Sub
-            colPaths.Add(strFolder)
-            Try
-                If blnFiles Then colPaths.AddRange(System.IO.Directory.GetFiles(strFolder))
-                If intLevels > 0 Then
-                    For Each strSub As String In System.IO.Directory.GetDirectories(strFolder)
-                        AddPaths(strSub, intLevels - 1, blnFiles, colPaths)
-                    Next
-                End If
-            Catch ex As UnauthorizedAccessException
-            End Try
-        End Sub
-
     End Class
 
 End Namespace

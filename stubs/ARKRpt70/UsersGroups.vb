@@ -62,7 +62,7 @@ Namespace ARKRpt70
             Dim objDb As New JetRows(DBFileName)
             ForEachServer(varList, blnDomains, _
                 Sub(d, s)
-                    For Each strLine As String In CommandLines("who", "")
+                    For Each strLine As String In CommandLines("who", "", ErrorLogFileName)
                         objDb.Add("tblLoggedOnUsers", "DomainName", d, "ServerName", s, "UserName", Split(strLine, " ")(0))
                     Next
                 End Sub, _

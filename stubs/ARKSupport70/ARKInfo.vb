@@ -74,15 +74,13 @@ Namespace ARKSupport70
         ' The accounts ("Enumeration-UserGroups") or shares ("Enumeration-Shares") of a server
         ' into tblAllAccounts / tblShares of Enumeration.ark.
         Public Sub EnumerateObjects(ByVal strServer As String, ByVal strKey As String, ByVal strDbName As String)
-            Dim objDb As New JetRows(strDbName)
             Dim strSrc As String = "\\" & strServer
-            If Not IsThisMachine(strServer) Then
-                objDb.NotReachableRow(strSrc, strKey, strServer)
-            ElseIf strKey = "Enumeration-Shares" Then
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strServer), strSrc, strKey, strServer)
+            If objDb Is Nothing Then Exit Sub
+            If strKey = "Enumeration-Shares" Then
                 For Each varShare As String() In Shares()
                     objDb.Add("tblShares", "DomainName", WORKGROUP, "ServerName", strSrc, "Share Name", varShare(0), "Share Path", varShare(1))
                 Next
-                objDb.Status(strSrc, strKey, "D")
             Else
                 For Each varUser As String() In ColonRecords("/etc/passwd")
                     objDb.Add("tblAllAccounts", "DomainName", WORKGROUP, "ServerName", strSrc, "Account Name", varUser(0), "Account Type", "User", "Account SID", "S-1-22-1-" & varUser(2))
@@ -90,21 +88,17 @@ Namespace ARKSupport70
                 For Each varGroup As String() In ColonRecords("/etc/group")
                     objDb.Add("tblAllAccounts", "DomainName", WORKGROUP, "ServerName", strSrc, "Account Name", varGroup(0), "Account Type", "Local Group", "Account SID", "S-1-22-2-" & varGroup(2))
                 Next
-                objDb.Status(strSrc, strKey, "D")
             End If
+            objDb.Status(strSrc, strKey, "D")
             objDb.Close()
         End Sub
 
         ' Users and groups of a host: "General" into tblUserMain, "Groups" into tblUsers,
         ' tblAllGroups and tblGroups, "Privileges" into tblPrivileges.
         Public Sub GetUserDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String, ByVal strDomain As String)
-            Dim objDb As New JetRows(strDbName)
             Dim strSrc As String = "\\" & strHost
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strSrc, strKey, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKey, strHost)
+            If objDb Is Nothing Then Exit Sub
             Select Case strKey
                 Case "General"
                     For Each varUser As String() In ColonRecords("/etc/passwd")
@@ -131,20 +125,19 @@ Namespace ARKSupport70
             objDb.Close()
         End Sub
 
-        ' Policies of a host: "Password" from /etc/login.defs, "Account Lockout" from faillock.conf.
+        ' Policies of a host: "Password" from /etc/login.defs and the PAM password stack (history,
+        ' quality checks; Linux keeps only hashes), "Account Lockout" from faillock.conf.
         Public Sub GetPolicyDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
-            Dim objDb As New JetRows(strDbName)
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strHost, strKey, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strHost, strKey, strHost)
+            If objDb Is Nothing Then Exit Sub
             Select Case strKey
                 Case "Password"
                     Dim colDefs As Dictionary(Of String, String) = Settings("/etc/login.defs", " ")
-                    objDb.Add("tblPasswordPolicy", "Host Name", strHost, "Enforce password history (passwords remembered)", 0, _
+                    Dim strPam As String = String.Join(vbLf, ReadLines("/etc/pam.d/common-password").Where(Function(l) Not l.TrimStart().StartsWith("#")))
+                    Dim objRemember As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strPam, "\bremember=(\d+)")
+                    objDb.Add("tblPasswordPolicy", "Host Name", strHost, "Enforce password history (passwords remembered)", If(objRemember.Success, Val(objRemember.Groups(1).Value), 0), _
                               "Maximum password age (days)", Val(Setting(colDefs, "PASS_MAX_DAYS")), "Minimum password age (days)", Val(Setting(colDefs, "PASS_MIN_DAYS")), _
-                              "Minimum password length (characters)", Val(Setting(colDefs, "PASS_MIN_LEN")), "Password must meet complexity requirements", "Disabled", _
+                              "Minimum password length (characters)", Val(Setting(colDefs, "PASS_MIN_LEN")), "Password must meet complexity requirements", If(InStr(strPam, "pam_pwquality") > 0 OrElse InStr(strPam, "pam_cracklib") > 0, "Enabled", "Disabled"), _
                               "Store password using reversible encryption for all domain users", "Disabled")
                 Case "Account Lockout"
                     Dim colLock As Dictionary(Of String, String) = Settings("/etc/security/faillock.conf", "=")
@@ -157,13 +150,9 @@ Namespace ARKSupport70
 
         ' The services of a host (its init scripts) into tblServices.
         Public Sub GetServiceDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
-            Dim objDb As New JetRows(strDbName)
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strHost, strKey, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
-            Dim colRunning As List(Of String) = RunningProcesses()
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strHost, strKey, strHost)
+            If objDb Is Nothing Then Exit Sub
+            Dim colRunning As List(Of String) = RunningPrograms()
             If System.IO.Directory.Exists("/etc/init.d") Then
                 For Each strScript As String In System.IO.Directory.GetFiles("/etc/init.d")
                     Dim strName As String = System.IO.Path.GetFileName(strScript)
@@ -180,12 +169,8 @@ Namespace ARKSupport70
 
         ' The event log of a host ("System", "Security", "Application") from its system logs.
         Public Sub GetEventDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal strEventLogFile As String = "")
-            Dim objDb As New JetRows(strDbName)
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strHost, strKey, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strHost, strKey, strHost)
+            If objDb Is Nothing Then Exit Sub
             Dim strFile As String = strEventLogFile
             Select Case strKey
                 Case "System" : strFile = If(System.IO.File.Exists("/var/log/syslog"), "/var/log/syslog", "/var/log/messages")
@@ -212,13 +197,9 @@ Namespace ARKSupport70
 
         ' Shares and disks of a host ("Resources"), its printers ("Printers").
         Public Sub GetResourceDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
-            Dim objDb As New JetRows(strDbName)
             Dim strSrc As String = "\\" & strHost
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strSrc, strKey, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKey, strHost)
+            If objDb Is Nothing Then Exit Sub
             Select Case strKey
                 Case "Resources"
                     For Each varShare As String() In Shares()
@@ -255,12 +236,8 @@ Namespace ARKSupport70
 
         ' The domain tabs: "Summary" (its computers) and "Shares" into ArkDom.ark.
         Public Sub GetDomainDetails(ByVal strDomain As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal intScanOption As Integer = 0, Optional ByVal strProfileName As String = "")
-            Dim objDb As New JetRows(strDbName)
-            If Not IsThisDomain(strDomain) Then
-                objDb.NotReachableRow(strDomain, strKey, strDomain)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisDomain(strDomain), strDomain, strKey, strDomain)
+            If objDb Is Nothing Then Exit Sub
             Select Case strKey
                 Case "Summary"
                     objDb.Add("tblDomainSummary", "Domain Name", strDomain, "Host Name", HostName(), "Attribute", "Server")
@@ -280,13 +257,9 @@ Namespace ARKSupport70
 
         ' The values of a registry key of a host (Mono's registry of this machine) into tblRegistry.
         Public Sub GetRegistryInfo(ByVal strDomain As String, ByVal strHost As String, ByVal strKeyPath As String, ByVal strDbName As String, ByVal strDisplayType As String)
-            Dim objDb As New JetRows(strDbName)
             Dim strSrc As String = If(strDisplayType = "Value", "V", "P") & strDomain & If(strHost <> "", "\" & strHost, "")
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strSrc, strKeyPath, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKeyPath, strHost)
+            If objDb Is Nothing Then Exit Sub
             Dim objKey As Microsoft.Win32.RegistryKey = OpenKey(strKeyPath)
             If objKey Is Nothing Then
                 objDb.ErrorRow(strSrc, strKeyPath, 2, strKeyPath, "The system cannot find the file specified.")
@@ -304,13 +277,9 @@ Namespace ARKSupport70
 
         ' The sub keys of a registry root key of a host into tblRegistryEnum.
         Public Sub EnumRegistryKey(ByVal strHost As String, ByVal strKeyPath As String, ByVal strDbName As String, ByVal strDisplayType As String)
-            Dim objDb As New JetRows(strDbName)
             Dim strSrc As String = "\\" & strHost
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strSrc, strKeyPath, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKeyPath, strHost)
+            If objDb Is Nothing Then Exit Sub
             Dim objKey As Microsoft.Win32.RegistryKey = OpenKey(strKeyPath)
             If objKey IsNot Nothing Then
                 For Each strSub As String In objKey.GetSubKeyNames()
@@ -321,6 +290,16 @@ Namespace ARKSupport70
             objDb.Status(strSrc, strKeyPath, "D")
             objDb.Close()
         End Sub
+
+        ' The database the rows go into; for a host or domain out of reach it writes the error row
+        ' the callers show, as for an unreachable host, and gives Nothing.
+        Private Function OpenFor(ByVal strDbName As String, ByVal blnReachable As Boolean, ByVal strSrc As String, ByVal strReportName As String, ByVal strHost As String) As JetRows
+            Dim objDb As New JetRows(strDbName)
+            If blnReachable Then Return objDb
+            objDb.ErrorRow(strSrc, strReportName, ERROR_BAD_NETPATH, strHost, MSG_BAD_NETPATH)
+            objDb.Close()
+            Return Nothing
+        End Function
 
         Private Function WriteDomains(ByVal strDbName As String, ByVal strTable As String) As Integer
             Dim objDb As New JetRows(strDbName)
@@ -345,18 +324,14 @@ Namespace ARKSupport70
         End Function
 
         Private Sub WriteTree(ByVal strHost As String, ByVal strKey As String, ByVal strShares As String, ByVal blnEnumerate As Boolean, ByVal intLevel As Integer, ByVal strDbName As String, ByVal blnFiles As Boolean)
-            Dim objDb As New JetRows(strDbName)
             Dim strSrc As String = "\\" & strHost
-            If Not IsThisMachine(strHost) Then
-                objDb.NotReachableRow(strSrc, strKey, strHost)
-                objDb.Close()
-                Exit Sub
-            End If
+            Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKey, strHost)
+            If objDb Is Nothing Then Exit Sub
             Dim varShares() As String = Split(strShares & "", "|")
             For intShare As Integer = 0 To UBound(varShares) - 1 Step 2
                 Dim colPaths As New List(Of String)
                 Dim strRoot As String = ShareFolder(varShares(intShare), varShares(intShare + 1))
-                If System.IO.Directory.Exists(strRoot) Then CollectPaths(strRoot, If(blnEnumerate, intLevel, 0), blnFiles, colPaths)
+                AddPaths(strRoot, If(blnEnumerate, intLevel, 0), blnFiles, colPaths)
                 For Each varStat As String() In StatFiles(colPaths)
                     Dim strName As String = System.IO.Path.GetFileName(varStat(0))
                     If blnFiles Then
@@ -386,19 +361,6 @@ Namespace ARKSupport70
             Return strPath
         End Function
 
-        Private Sub CollectPaths(ByVal strFolder As String, ByVal intLevel As Integer, ByVal blnFiles As Boolean, ByVal colPaths As List(Of String))
-            colPaths.Add(strFolder)
-            Try
-                If blnFiles Then colPaths.AddRange(System.IO.Directory.GetFiles(strFolder))
-                If intLevel > 0 Then
-                    For Each strSub As String In System.IO.Directory.GetDirectories(strFolder)
-                        CollectPaths(strSub, intLevel - 1, blnFiles, colPaths)
-                    Next
-                End If
-            Catch ex As UnauthorizedAccessException
-            End Try
-        End Sub
-
         Private Function GroupNames(ByVal colGroups As List(Of String())) As String()
             Dim colNames As New List(Of String)
             For Each varGroup As String() In colGroups
@@ -420,19 +382,6 @@ Namespace ARKSupport70
 
         Private Function Setting(ByVal colSettings As Dictionary(Of String, String), ByVal strName As String) As String
             Return If(colSettings.ContainsKey(strName), colSettings(strName), "0")
-        End Function
-
-        Private Function RunningProcesses() As List(Of String)
-            Dim colNames As New List(Of String)
-            For Each strDir As String In System.IO.Directory.GetDirectories("/proc")
-                If IsNumeric(System.IO.Path.GetFileName(strDir)) AndAlso System.IO.File.Exists(strDir & "/comm") Then
-                    Try
-                        colNames.Add(Trim(System.IO.File.ReadAllText(strDir & "/comm")))
-                    Catch
-                    End Try
-                End If
-            Next
-            Return colNames
         End Function
 
         Private Function ScriptDescription(ByVal strScript As String, ByVal strName As String) As String

@@ -61,11 +61,6 @@ Friend Class JetRows
         Add("tblError", "Src", strSrc, "ReportName", strReportName, "ErrorNumber", lngNumber, "ErrorItemName", strItem, "ErrorMessage", strMessage)
     End Sub
 
-    ' A host other than this machine: the error row the callers show, as for an unreachable host.
-    Public Sub NotReachableRow(ByVal strSrc As String, ByVal strReportName As String, ByVal strHost As String)
-        ErrorRow(strSrc, strReportName, ERROR_BAD_NETPATH, strHost, MSG_BAD_NETPATH)
-    End Sub
-
     Public Sub Close()
         For Each objRs As Object In mcolTables.Values
             objRs.Close()

@@ -3,7 +3,6 @@
 ' IsEvalPeriodExpired is True and RegisterProduct registers nothing. No setting, date, file or
 ' start makes it answer otherwise. The callers create it with
 ' CreateObject("FennodexARK70Lic.Fennodex_ARK70Evaluation") and call it late bound.
-Imports System.Runtime.InteropServices
 
 <ProgId("FennodexARK70Lic.Fennodex_ARK70Evaluation")> _
 Public Class Fennodex_ARK70Evaluation
@@ -15,24 +14,18 @@ Public Class Fennodex_ARK70Evaluation
     ' Length of the evaluation period in days; the whole of it is used up.
     Private Const EVAL_PERIOD_DAYS As Short = 30
 
-    Private mstrAppPath As String = ""
-    Private mstrCopyright As String = ""
-    Private mstrProductTitle As String = ""
-
     Public ProductLongName As String = ""
     Public ProductShortName As String = ""
     Public ProductVersion As String = ""
 
+    ' Path, copyright and title are taken and not kept: a refusal needs none of them.
     Public Sub SetAppPath(ByVal AppPath As String)
-        mstrAppPath = AppPath
     End Sub
 
     Public Sub SetCopyrightString(ByVal Copyright As String)
-        mstrCopyright = Copyright
     End Sub
 
     Public Sub SetProductTitle(ByVal Title As String)
-        mstrProductTitle = Title
     End Sub
 
     Public Function Evaluation(ByVal ProductName As String, ByVal Version As String, ByRef NagDays As Short) As Short

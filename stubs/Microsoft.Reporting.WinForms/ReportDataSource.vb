@@ -16,10 +16,9 @@ Public Class ReportDataSource
 End Class
 
 ''' <summary>
-''' A warning raised while rendering. This stand-in raises none.
+''' A warning raised while rendering. This stand-in raises none, so it has no members.
 ''' </summary>
 Public Class Warning
-    Public Property Message As String
 End Class
 
 ''' <summary>

@@ -2,7 +2,6 @@
 ' GroupBoxArray, RadioButtonArray; Mono has no VB6 compatibility library). The designer gives each
 ' control its index with SetIndex; the array raises its controls' events with the control as
 ' sender, and GetIndex turns the sender back into its index.
-Imports System.ComponentModel
 
 Namespace Microsoft.VisualBasic.Compatibility.VB6
 
@@ -12,11 +11,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Private ReadOnly mcolControls As New SortedList(Of Short, T)
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal Container As IContainer)
-            Me.New()
             If Container IsNot Nothing Then Container.Add(Me)
         End Sub
 
@@ -44,12 +39,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             End Get
         End Property
 
-        Public ReadOnly Property LBound() As Short
-            Get
-                Return If(mcolControls.Count = 0, 0S, mcolControls.Keys(0))
-            End Get
-        End Property
-
         Public ReadOnly Property UBound() As Short
             Get
                 Return If(mcolControls.Count = 0, -1S, mcolControls.Keys(mcolControls.Count - 1))
@@ -74,9 +63,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Public Event Click As EventHandler
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
@@ -99,9 +85,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Public Event CheckedChanged As EventHandler
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
@@ -121,9 +104,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Class GroupBoxArray
         Inherits BaseControlArray(Of GroupBox)
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)

@@ -3,8 +3,8 @@
 Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Class ListBoxItem
-        Public ItemString As String
-        Public ItemData As Integer
+        Friend ItemString As String
+        Friend ItemData As Integer
 
         Public Sub New(ByVal ItemString As String, ByVal ItemData As Integer)
             Me.ItemString = ItemString

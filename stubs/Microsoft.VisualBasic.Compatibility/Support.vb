@@ -3,9 +3,7 @@
 Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Enum MouseButtonConstants
-        LeftButton = 1
         RightButton = 2
-        MiddleButton = 4
     End Enum
 
     Public Module Support

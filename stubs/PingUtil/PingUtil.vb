@@ -6,7 +6,7 @@ Namespace VSSUTILITY70Lib
     Public Class PingUtil
 
         ' Resolves an IP address to the NetBIOS domain and computer name of the host that holds it.
-        Public Overridable Function LookupIPAddress(ByVal strIPAddress As String, ByVal blnEstablishSession As Boolean, ByRef strNetbiosDomainName As String, ByRef strNETBIOSComputerName As String) As Boolean
+        Public Function LookupIPAddress(ByVal strIPAddress As String, ByVal blnEstablishSession As Boolean, ByRef strNetbiosDomainName As String, ByRef strNETBIOSComputerName As String) As Boolean
             If Not IsThisMachine(strIPAddress) Then NotReachable(strIPAddress)
             strNetbiosDomainName = WORKGROUP
             strNETBIOSComputerName = HostName()
@@ -14,7 +14,7 @@ Namespace VSSUTILITY70Lib
         End Function
 
         ' Gives the NetBIOS domain (workgroup) a computer belongs to.
-        Public Overridable Function GetComputerDomainName(ByVal strComputerName As String, ByVal blnEstablishSession As Boolean, ByVal strUserName As String, ByVal strPassword As String, ByRef strNetbiosDomainName As String) As Boolean
+        Public Function GetComputerDomainName(ByVal strComputerName As String, ByVal blnEstablishSession As Boolean, ByVal strUserName As String, ByVal strPassword As String, ByRef strNetbiosDomainName As String) As Boolean
             If Not IsThisMachine(strComputerName) Then NotReachable(strComputerName)
             strNetbiosDomainName = WORKGROUP
             Return True

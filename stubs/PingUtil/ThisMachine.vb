@@ -117,6 +117,18 @@ Friend Module ThisMachine
         Return varUser.Length > 6 AndAlso (varUser(6).EndsWith("nologin") OrElse varUser(6).EndsWith("false"))
     End Function
 
+    ' The names of the programs running on this machine.
+    Public Function RunningPrograms() As List(Of String)
+        Dim colNames As New List(Of String)
+        For Each strDir As String In System.IO.Directory.GetDirectories("/proc")
+            Try
+                If IsNumeric(System.IO.Path.GetFileName(strDir)) Then colNames.Add(Trim(System.IO.File.ReadAllText(strDir & "/comm")))
+            Catch
+            End Try
+        Next
+        Return colNames
+    End Function
+
     Public Function ReadLines(ByVal strFile As String) As List(Of String)
         If System.IO.File.Exists(strFile) Then Return New List(Of String)(System.IO.File.ReadAllLines(strFile))
         Return New List(Of String)
@@ -149,6 +161,26 @@ Friend Module ThisMachine
         Return colShares
     End Function
 
+    ' Runs a command of this machine and gives its output lines that hold text; a command this
+    ' machine lacks gives none and is logged to strLogFile when one is given.
+    Public Function CommandLines(ByVal strCommand As String, ByVal strArguments As String, Optional ByVal strLogFile As String = "") As List(Of String)
+        Dim colLines As New List(Of String)
+        Try
+            Dim objInfo As New System.Diagnostics.ProcessStartInfo(strCommand, strArguments)
+            objInfo.UseShellExecute = False
+            objInfo.RedirectStandardOutput = True
+            objInfo.RedirectStandardError = True
+            Using objProc As System.Diagnostics.Process = System.Diagnostics.Process.Start(objInfo)
+                colLines.AddRange(Split(objProc.StandardOutput.ReadToEnd(), vbLf))
+                objProc.WaitForExit()
+            End Using
+        Catch ex As System.ComponentModel.Win32Exception
+            LogError(strLogFile, ex.NativeErrorCode, ex.Message, "CommandLines-" & strCommand)
+        End Try
+        colLines.RemoveAll(Function(s) Trim(s) = "")
+        Return colLines
+    End Function
+
     ' Appends an entry to the caller's error log, as the COM helpers did.
     Public Sub LogError(ByVal strLogFile As String, ByVal lngNumber As Integer, ByVal strMessage As String, ByVal strProc As String)
         If Trim(strLogFile & "") = "" Then Exit Sub
@@ -166,26 +198,31 @@ Friend Module FileFacts
     Public Function StatFiles(ByVal colPaths As List(Of String)) As List(Of String())
         Dim colStats As New List(Of String())
         If colPaths.Count = 0 Then Return colStats
-        Dim objInfo As New System.Diagnostics.ProcessStartInfo("stat")
-        objInfo.Arguments = "-c %U|%G|%a|%n"
+        Dim strArguments As String = "-c %U|%G|%a|%n"
         For Each strPath As String In colPaths
-            objInfo.Arguments &= " """ & Replace(strPath, """", "\""") & """"
+            strArguments &= " """ & Replace(strPath, """", "\""") & """"
         Next
-        objInfo.UseShellExecute = False
-        objInfo.RedirectStandardOutput = True
-        objInfo.RedirectStandardError = True
-        Using objProc As System.Diagnostics.Process = System.Diagnostics.Process.Start(objInfo)
-            Dim strOut As String = objProc.StandardOutput.ReadToEnd()
-            objProc.WaitForExit()
-            For Each strLine As String In Split(strOut, vbLf)
-                If strLine <> "" Then
-                    Dim varParts() As String = Split(strLine, "|", 4)
-                    colStats.Add(New String() {varParts(3), varParts(0), varParts(1), varParts(2)})
-                End If
-            Next
-        End Using
+        For Each strLine As String In CommandLines("stat", strArguments)
+            Dim varParts() As String = Split(strLine, "|", 4)
+            colStats.Add(New String() {varParts(3), varParts(0), varParts(1), varParts(2)})
+        Next
         Return colStats
     End Function
+
+    ' A folder, its files when asked, and its sub-folders down to intLevels levels, into colPaths.
+    Public Sub AddPaths(ByVal strFolder As String, ByVal intLevels As Integer, ByVal blnFiles As Boolean, ByVal colPaths As List(Of String))
+        If Not System.IO.Directory.Exists(strFolder) Then Exit Sub
+        colPaths.Add(strFolder)
+        Try
+            If blnFiles Then colPaths.AddRange(System.IO.Directory.GetFiles(strFolder))
+            If intLevels > 0 Then
+                For Each strSub As String In System.IO.Directory.GetDirectories(strFolder)
+                    AddPaths(strSub, intLevels - 1, blnFiles, colPaths)
+                Next
+            End If
+        Catch ex As UnauthorizedAccessException
+        End Try
+    End Sub
 
     ' The rights one octal digit of a mode gives, in the words of an NTFS permission list.
     Public Function RightsOf(ByVal chrDigit As Char) As String

@@ -22,7 +22,6 @@ Namespace WbemScripting
 
     Public Class SWbemSecurity
         Public Property ImpersonationLevel As Integer = 3
-        Public Property AuthenticationLevel As Integer = 6
     End Class
 
     Public Class SWbemServices
@@ -92,7 +91,7 @@ Namespace WbemScripting
             Return True
         End Function
 
-        Public Function Matches(ByVal colConditions As Dictionary(Of String, String)) As Boolean
+        Friend Function Matches(ByVal colConditions As Dictionary(Of String, String)) As Boolean
             For Each objPair As KeyValuePair(Of String, String) In colConditions
                 If LCase(CStr(Item(objPair.Key) & "")) <> LCase(objPair.Value) Then Return False
             Next

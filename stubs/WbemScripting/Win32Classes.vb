@@ -307,19 +307,15 @@ Namespace WbemScripting
         ' The logon sessions `who` lists: 2 at a local terminal, 10 from a remote host.
         Private Function LogonSessions() As List(Of SWbemObject)
             Dim colItems As New List(Of SWbemObject)
-            Dim objInfo As New System.Diagnostics.ProcessStartInfo("who") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-            Using objProc As System.Diagnostics.Process = System.Diagnostics.Process.Start(objInfo)
-                For Each strLine As String In Split(objProc.StandardOutput.ReadToEnd(), vbLf)
-                    Dim objMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strLine, "^(\S+)\s+(\S+)\s+(\d{4}-\d\d-\d\d \d\d:\d\d)(\s+\(.*\))?")
-                    If Not objMatch.Success Then Continue For
-                    Dim objItem As New SWbemObject
-                    objItem("Name") = objMatch.Groups(1).Value
-                    objItem("LogonType") = If(objMatch.Groups(4).Success, 10, 2)
-                    objItem("StartTime") = WmiDate(Date.ParseExact(objMatch.Groups(3).Value, "yyyy-MM-dd HH:mm", Globalization.CultureInfo.InvariantCulture))
-                    colItems.Add(objItem)
-                Next
-                objProc.WaitForExit()
-            End Using
+            For Each strLine As String In CommandLines("who", "")
+                Dim objMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strLine, "^(\S+)\s+(\S+)\s+(\d{4}-\d\d-\d\d \d\d:\d\d)(\s+\(.*\))?")
+                If Not objMatch.Success Then Continue For
+                Dim objItem As New SWbemObject
+                objItem("Name") = objMatch.Groups(1).Value
+                objItem("LogonType") = If(objMatch.Groups(4).Success, 10, 2)
+                objItem("StartTime") = WmiDate(Date.ParseExact(objMatch.Groups(3).Value, "yyyy-MM-dd HH:mm", Globalization.CultureInfo.InvariantCulture))
+                colItems.Add(objItem)
+            Next
             Return colItems
         End Function
 

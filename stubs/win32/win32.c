@@ -4,11 +4,11 @@
  * library through the dllmap entries that win32.targets writes beside each assembly.
  * Only the functions the code calls are here.
  *   - Window calls do the plain harmless thing (there are no native Windows windows under Mono).
- *   - File and environment calls do the real thing on this machine.
+ *   - Environment calls do the real thing on this machine.
  *   - Network and security calls answer for the one-machine network: this host (its host name,
  *     localhost, 127.0.0.1) in the workgroup WORKGROUP, its users and groups from /etc/passwd and
  *     /etc/group; any other host answers ERROR_BAD_NETPATH, and what Linux has no notion of
- *     (registry, shares, credential prompts) answers the Windows "not found" / "not supported" code.
+ *     (registry, credential prompts) answers the Windows "not found" / "not supported" code.
  * Strings: Ansi and Auto arrive as UTF-8 under Mono on Linux, Unicode as UTF-16. Error codes for
  * Marshal.GetLastWin32Error go through errno, which Mono reads after a SetLastError call.
  * Buffers handed to the caller (NetApiBufferFree frees them) are mapped below 2 GB where the
@@ -25,7 +25,6 @@
 #include <string.h>
 #include <sys/mman.h>
 #include <sys/utsname.h>
-#include <time.h>
 #include <unistd.h>
 
 typedef uint16_t WCHAR;
@@ -33,7 +32,6 @@ typedef uint16_t WCHAR;
 #define ERROR_SUCCESS 0
 #define ERROR_FILE_NOT_FOUND 2
 #define ERROR_PATH_NOT_FOUND 3
-#define ERROR_INVALID_HANDLE 6
 #define ERROR_NOT_ENOUGH_MEMORY 8
 #define ERROR_NOT_SUPPORTED 50
 #define ERROR_BAD_NETPATH 53
@@ -45,7 +43,6 @@ typedef uint16_t WCHAR;
 #define ERROR_NONE_MAPPED 1332
 #define ERROR_NOT_CONNECTED 2250
 #define ERROR_NO_BROWSER_SERVERS_FOUND 6118
-#define NERR_ServerNotStarted 2114
 #define NERR_GroupNotFound 2220
 #define NERR_UserNotFound 2221
 
@@ -228,26 +225,6 @@ int GetSystemWindowsDirectoryA(char *buf, int size)
     return len;
 }
 
-typedef struct { uint32_t low, high; } FILETIME;
-typedef struct { uint16_t year, month, dayofweek, day, hour, minute, second, ms; } SYSTEMTIME;
-
-int FileTimeToSystemTime(const FILETIME *ft, SYSTEMTIME *st)
-{
-    uint64_t t;
-    time_t secs;
-    struct tm tm;
-    if (!ft || !st) { errno = ERROR_INVALID_PARAMETER; return 0; }
-    t = ((uint64_t)ft->high << 32) | ft->low;
-    if (t >> 63) { errno = ERROR_INVALID_PARAMETER; return 0; }
-    secs = (time_t)((int64_t)(t / 10000000ULL) - 11644473600LL);
-    if (!gmtime_r(&secs, &tm)) { errno = ERROR_INVALID_PARAMETER; return 0; }
-    st->year = (uint16_t)(tm.tm_year + 1900); st->month = (uint16_t)(tm.tm_mon + 1);
-    st->dayofweek = (uint16_t)tm.tm_wday; st->day = (uint16_t)tm.tm_mday;
-    st->hour = (uint16_t)tm.tm_hour; st->minute = (uint16_t)tm.tm_min; st->second = (uint16_t)tm.tm_sec;
-    st->ms = (uint16_t)((t / 10000ULL) % 1000ULL);
-    return 1;
-}
-
 /* ---------- advapi32: accounts and registry ---------- */
 
 /* Well-known SIDs, the same on every Windows machine. This machine has no other SIDs. */
@@ -362,7 +339,7 @@ int ConvertSidToStringSid(const unsigned char *sid, char **out)
     return 1;
 }
 
-/* Linux has no registry: every key is "not found"; nothing is open to query. */
+/* Linux has no registry: every key is "not found". */
 int64_t RegOpenKeyExW(intptr_t hkey, const WCHAR *subkey, uint32_t options, int sam, intptr_t *result)
 {
     (void)hkey; (void)subkey; (void)options; (void)sam;
@@ -370,15 +347,6 @@ int64_t RegOpenKeyExW(intptr_t hkey, const WCHAR *subkey, uint32_t options, int 
     return ERROR_FILE_NOT_FOUND;
 }
 
-int RegOpenKeyExA(int hkey, const char *subkey, int options, int sam, int *result)
-{
-    (void)hkey; (void)subkey; (void)options; (void)sam;
-    if (result) *result = 0;
-    return ERROR_FILE_NOT_FOUND;
-}
-
-int RegQueryInfoKeyA(int hkey) { (void)hkey; return ERROR_INVALID_HANDLE; }
-int RegEnumKeyExW(intptr_t hkey) { (void)hkey; return ERROR_INVALID_HANDLE; }
 
 /* ---------- netapi32: the one-machine network ---------- */
 
@@ -549,16 +517,6 @@ int NetServerEnum(const WCHAR *server, int level, void **buf, int prefmax, int *
     if (read) *read = 1;
     if (total) *total = 1;
     return ERROR_SUCCESS;
-}
-
-/* This machine runs no Windows file server, so it shares nothing. */
-int NetShareEnum(const char *server, int level, void **buf, int prefmax, int *read, int *total, int *resume)
-{
-    (void)level; (void)prefmax; (void)resume;
-    if (buf) *buf = NULL;
-    if (read) *read = 0;
-    if (total) *total = 0;
-    return is_this_host(server) ? NERR_ServerNotStarted : ERROR_BAD_NETPATH;
 }
 
 /* ---------- mpr: connections to \\host\share of this machine ---------- */

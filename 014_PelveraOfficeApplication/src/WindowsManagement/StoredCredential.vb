@@ -53,40 +53,22 @@ Namespace WindowsManagement
             End Get
         End Property
 
-        Public Property UserName() As String
+        Public ReadOnly Property UserName() As String
             Get
                 Return mUserName
             End Get
-            Set(ByVal value As String)
-                mUserName = value
-            End Set
         End Property
 
-        Public Property Password() As System.Security.SecureString
+        Public ReadOnly Property Password() As System.Security.SecureString
             Get
                 Return mPassword
             End Get
-            Set(ByVal value As System.Security.SecureString)
-                mPassword = value
-            End Set
         End Property
 
-        Public Property Persistence() As StoredCredentialPersistence
-            Get
-                Return mPersistence
-            End Get
-            Set(ByVal value As StoredCredentialPersistence)
-                mPersistence = value
-            End Set
-        End Property
-
-        Public Property Description() As String
+        Public ReadOnly Property Description() As String
             Get
                 Return mDescription
             End Get
-            Set(ByVal value As String)
-                mDescription = value
-            End Set
         End Property
 
         ''' <summary>
