@@ -1,4 +1,3 @@
-Imports System.Diagnostics
 Imports System.IO
 Imports Pelvera.DirectoryServices
 

@@ -1,4 +1,3 @@
-Imports System.Collections
 Imports System.IO
 
 Namespace Logging
