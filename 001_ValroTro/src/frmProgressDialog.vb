@@ -13,8 +13,7 @@ Public Class frmProgressDialog
         RaiseEvent OnCancelClicked()
     End Sub
 
-    ' Shown starts the job too, for a dialog that is never activated (no window manager gives it focus).
-    Private Sub frmProgressDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
+    Private Sub frmProgressDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If blnFormActivated = False Then
             If Not gProcessingInfo Is Nothing Then
                 ' Set before the callback starts, because DoEvents during the long job can raise

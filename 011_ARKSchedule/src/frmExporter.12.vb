@@ -34,7 +34,7 @@ ErrTrap:
         Resume ExitHere
     End Sub
 
-    Private Sub frmExporter_Activated1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
+    Private Sub frmExporter_Activated1(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' With Resume Next, a failure in any step falls through to the end log entry and Close, so
         ' the process still exits.
         On Error Resume Next
@@ -42,8 +42,8 @@ ErrTrap:
         ' the process without running any export.
         If mblnContinue = False Then End
 
-        ' Activated fires each time the form gains focus, and Shown once (where no window manager
-        ' activates the form, Shown is the only one), so this flag makes the export run only once.
+        ' Activated fires each time the form gains focus, so this flag makes the export run only
+        ' once.
         If Me.IsActivated Then Exit Sub
         Me.IsActivated = True
 

@@ -37,11 +37,13 @@ Public Class ARKScheduleTests
     End Function
 
     ' A Standard task as the Power Export wizard stores it: one report for this machine in
-    ' WORKGROUP (restricted scan), exported as CSV, neither printed nor mailed.
+    ' WORKGROUP (restricted scan), exported as CSV, neither printed nor mailed. The data folder is
+    ' made by the program's own start steps (CheckMDAC creates, Initialize upgrades).
     Private Sub StoreStandardTask()
+        Desktop.Run("mMain", "CheckMDAC")
+        Desktop.Run("mMain", "Initialize")
         Dim handler As New DataHandler
         handler.GStr_Path = _data & "/"
-        Assert.True(handler.CheckDb("Schedule"))
         If Not File.Exists(handler.DbName("Archive")) Then handler.CheckDb("Archive")
         Dim cn As Object = CreateObject("ADODB.Connection")
         cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & handler.DbName("Schedule"))

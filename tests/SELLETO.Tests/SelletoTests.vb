@@ -1,32 +1,33 @@
-' The main program's jobs behind the licence check: the program's own Initialize (the startup step
-' after CheckEval) and then mdiARK's own handlers. SELLETO.exe is loaded beside the tests and its
-' Friend classes are reached by reflection, as in the other program tests.
+' The main program's jobs, started from mdiARK behind the licence check (Desktop.Start) and
+' driven through its own menus, trees and buttons on this machine.
 <Collection("ErrorLog")>
 Public Class SelletoTests
+    Implements IDisposable
 
-    Private Const Members As Reflection.BindingFlags = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
-    Private Shared ReadOnly Program As Reflection.Assembly = Reflection.Assembly.Load("SELLETO")
+    Public Sub Dispose() Implements IDisposable.Dispose
+        [Stop]()
+    End Sub
 
-    ' The main window as the program makes it: its default form instance (My.Forms.mdiARK).
-    Private Shared Function MainWindow() As Form
-        Dim forms As Object = Program.GetType("SELLETO.My.MyProject", True).GetProperty("Forms", Members).GetValue(Nothing)
-        Return CType(forms.GetType().GetProperty("mdiARK").GetValue(forms), Form)
+    ' Opens a report from its menu and clicks this machine in its tree; returns the report window.
+    Private Shared Function Report(ByVal menu As String, ByVal name As String) As Form
+        Click(Start(), menu)
+        Dim window As Form = Desktop.Window(name)
+        Dim tree As TreeView = CType(Item(window, "tvwEnterprise"), TreeView)
+        Expand(tree, "WORKGROUP")
+        NodeClick(tree, Host)
+        Return window
+    End Function
+
+    Private Shared Function Rows(ByVal window As Form) As DataGridView
+        Return CType(Item(window, "Grd1"), DataGridView)
     End Function
 
     <Fact>
-    Public Sub ReportsDomainsOpensTheDomainsWindowAsMdiChildWithItsTabs()
-        Program.GetType("SELLETO.mMain", True).GetMethod("Initialize").Invoke(Nothing, Nothing)
-        Dim main As Form = MainWindow()
-
-        main.GetType().GetMethod("MnuNewDomains_Click").Invoke(main, New Object() {main, EventArgs.Empty})
-
-        Dim window As Form = main.MdiChildren.Single(Function(f) f.Name = "frmDomains")
-        Try
-            Dim tabs As TabControl = CType(window.Controls.Find("tabMode", True).Single(), TabControl)
-            Assert.Equal(New String() {"Summary", "Trust", "Shares", "Applications"}, tabs.TabPages.Cast(Of TabPage).Select(Function(p) p.Text.Trim()).ToArray())
-        Finally
-            window.Dispose()
-        End Try
+    Public Sub UsersAndGroupsListsThisMachinesUsers()
+        Dim window As Form = Report("MnuNewUsers", "frmUser")
+        Dim grid As DataGridView = Rows(window)
+        WaitUntil(Function() grid.Rows.Count > 0)
+        Assert.Contains(grid.Rows.Cast(Of DataGridViewRow), Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) CStr(c.FormattedValue) = "root"))
     End Sub
 
 End Class

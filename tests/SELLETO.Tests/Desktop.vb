@@ -1,0 +1,146 @@
+Imports System.IO
+Imports System.Reflection
+Imports Pelvera.Office.Application.Logging
+
+' The program's start behind the licence check (JOBS.md): the test sets the state that a passed
+' check leaves (mMain.CheckEval's globals for a full licence), then runs the startup's own steps
+' after the check (MyApplication_Startup: CheckMDAC, Initialize, the error log writer,
+' ReadExistingConnection) and shows the main window, mdiARK's default instance. SELLETO.exe is
+' loaded beside the tests, and its Friend classes are reached by reflection. Modal dialogs that
+' the program opens are handed to the steps a test gives (Answer), as a user would answer them.
+Public Module Desktop
+
+    Public Const Members As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.IgnoreCase
+    Public ReadOnly Program As Assembly = Assembly.Load("SELLETO")
+    ' The program's data folder as it finds it without an installer state file.
+    Public ReadOnly Data As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "SELLETO 7.x")
+    ' This machine, as the domain tree names it.
+    Public ReadOnly Host As String = Net.Dns.GetHostName().ToUpper()
+
+    Private ReadOnly Answers As New Dictionary(Of String, Action(Of Form))
+    Private ReadOnly Answerer As New Timer With {.Interval = 100}
+
+    Public Function Run(ByVal [module] As String, ByVal method As String, ByVal ParamArray args() As Object) As Object
+        Return Program.GetType("SELLETO." & [module], True).GetMethod(method, Members).Invoke(Nothing, args)
+    End Function
+
+    Public Function DefaultForm(ByVal name As String) As Form
+        Dim forms As Object = Program.GetType("SELLETO.My.MyProject", True).GetProperty("Forms", Members).GetValue(Nothing)
+        Return CType(forms.GetType().GetProperty(name).GetValue(forms), Form)
+    End Function
+
+    ' The main window, opened as the program opens it after a passed licence check. The first
+    ' start's Tips and Configuration Settings dialogs are closed as a user closes them.
+    Public Function Start() As Form
+        Dim main As Type = Program.GetType("SELLETO.mMain", True)
+        Dim evalType As FieldInfo = main.GetField("gFennodexEvalType")
+        evalType.SetValue(Nothing, [Enum].Parse(evalType.FieldType, "FennodexEvalTypeFull"))
+        main.GetField("gblnEvalExpired").SetValue(Nothing, False)
+        main.GetField("gstrLicenseType").SetValue(Nothing, "Full")
+        main.GetField("GB_FullVersion").SetValue(Nothing, True)
+
+        Directory.CreateDirectory(Data)
+        Run("mMain", "CheckMDAC")
+        Run("mMain", "Initialize")
+        ErrorLog.ActiveErrorLogWriter = New ErrorLogWriter(CStr(Run("mGlob", "CurrentPath", "SELLETOErrorLog.Log", True)), "SELLETO", "SELLETO", "7.4.1")
+        Run("mMain", "ReadExistingConnection", Path.Combine(CStr(Run("mGlob", "CurrentPath", "ProfileSettings", True)), "ConnectionDetails.xml"))
+        Program.GetType("SELLETO.mGlob", True).GetField("TreeLastRefreshed").SetValue(Nothing, Now.AddDays(-1))
+
+        Answer("frmTips", Sub(f) Click(f, "cmdClose"))
+        Answer("frmConfigurationSettings", Sub(f) Click(f, "cmdOK"))
+        Dim window As Form = DefaultForm("mdiARK")
+        window.Show()
+        WaitUntil(Function() window.Visible AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal))
+        Return window
+    End Function
+
+    ' Closes the main window and every window the test left open, so the next start begins anew.
+    Public Sub [Stop]()
+        Answers.Clear()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
+            f.Dispose()
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ' A step for the next time a window of that name (or caption) opens; it runs once.
+    Public Sub Answer(ByVal name As String, ByVal [step] As Action(Of Form))
+        Answers(name) = [step]
+        If Answerer.Tag Is Nothing Then
+            Answerer.Tag = True
+            AddHandler Answerer.Tick, AddressOf Tick
+        End If
+        Answerer.Start()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList()
+            Dim key As String = Answers.Keys.FirstOrDefault(Function(k) k = f.Name OrElse f.Text.StartsWith(k))
+            If key Is Nothing Then Continue For
+            Dim [step] As Action(Of Form) = Answers(key)
+            Answers.Remove(key)
+            [step](f)
+        Next
+    End Sub
+
+    ' A control, menu item or tool item of a window by its name.
+    Public Function Item(ByVal window As Object, ByVal name As String) As Object
+        Dim found As Control() = CType(window, Control).Controls.Find(name, True)
+        If found.Length > 0 Then Return found(0)
+        Return window.GetType().GetField("_" & name, Members).GetValue(window)
+    End Function
+
+    ' Clicks it as a user would: a button, a menu item or a tool item.
+    Public Sub Click(ByVal window As Object, ByVal name As String)
+        CallByName(Item(window, name), "PerformClick", CallType.Method)
+    End Sub
+
+    ' Clicks a node of a tree as a user does: selects it and raises NodeMouseClick; then pumps
+    ' the messages until the work it starts is done.
+    Public Sub NodeClick(ByVal tree As TreeView, ByVal text As String)
+        Dim node As TreeNode = Find(tree, text)
+        tree.SelectedNode = node
+        GetType(TreeView).GetMethod("OnNodeMouseClick", Members).Invoke(tree, New Object() {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Expand(ByVal tree As TreeView, ByVal text As String)
+        Find(tree, text).Expand()
+        Application.DoEvents()
+    End Sub
+
+    ' The node of that text, once the tree holds it.
+    Public Function Find(ByVal tree As TreeView, ByVal text As String) As TreeNode
+        Dim node As TreeNode = Nothing
+        WaitUntil(Function()
+                      node = Nodes(tree.Nodes).FirstOrDefault(Function(n) n.Text = text)
+                      Return node IsNot Nothing
+                  End Function)
+        Return node
+    End Function
+
+    Public Function Nodes(ByVal list As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return list.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
+    End Function
+
+    ' Pumps the window messages until the condition holds (at most a minute).
+    Public Sub WaitUntil(ByVal condition As Func(Of Boolean))
+        Dim until As Date = Now.AddMinutes(1)
+        Do Until condition()
+            If Now > until Then Throw New TimeoutException()
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ' The open window of that name, once it is open.
+    Public Function Window(ByVal name As String) As Form
+        Dim found As Form = Nothing
+        WaitUntil(Function()
+                      found = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Name = name AndAlso f.Visible)
+                      Return found IsNot Nothing
+                  End Function)
+        Return found
+    End Function
+
+End Module
