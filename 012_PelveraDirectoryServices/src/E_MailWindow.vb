@@ -244,9 +244,9 @@ Friend Class E_MailWindow
 
             strReportSubject = txtEmailSubject.Text.Trim
             strAttachmentPath = txtEmailBodyText.Text.Trim
-            ' The format text, such as "PDF", is used both as the file extension and in the search
-            ' pattern for the exported file.
-            strAttachmentFormat = cboExportFormat.SelectedItem.ToString
+            ' The format text, lowercased as the report viewer writes the extension (such as "pdf"),
+            ' is used both as the file extension and in the search pattern for the exported file.
+            strAttachmentFormat = LCase(cboExportFormat.SelectedItem.ToString)
 
             blnIsZipNeeded = chkZip.Checked
 
@@ -303,8 +303,8 @@ Friend Class E_MailWindow
 
                                 strFilePathName = strSingleFilePath
                                 ' This derives the zip name from the file actually found by
-                                ' swapping its extension. For example, "...\Report.PDF" with
-                                ' format "PDF" becomes "...\Report.zip".
+                                ' swapping its extension. For example, "...\Report.pdf" with
+                                ' format "pdf" becomes "...\Report.zip".
                                 strZipFilePathName = strFilePathName.Remove(strFilePathName.LastIndexOf(".") + 1, strAttachmentFormat.Length) + "zip"
 
                                 Exit For
