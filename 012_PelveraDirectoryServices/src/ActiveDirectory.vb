@@ -124,10 +124,11 @@ Public Class ActiveDirectory
     End Function
 
     ''' <summary>
-    ''' The DNS domain of this machine, whose domain controllers answer LDAP requests for it.
+    ''' The DNS domain of the logged-on user (USERDNSDOMAIN, set at a domain logon), whose domain
+    ''' controllers answer LDAP requests for it.
     ''' </summary>
     Private Function DomainServerName() As String
-        Dim strDomain As String = System.Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().DomainName
+        Dim strDomain As String = Environment.GetEnvironmentVariable("USERDNSDOMAIN")
         If String.IsNullOrEmpty(strDomain) Then
             strDomain = Environment.UserDomainName
         End If

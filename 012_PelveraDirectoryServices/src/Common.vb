@@ -53,6 +53,9 @@ Module Common
                     ' the path or credentials are valid.
                     objDirectoryEntry = New System.DirectoryServices.DirectoryEntry(ADsPath, strUserName, strPassword, AuthenticationMode)
                 End If
+                ' Mono reads a rootDSE's attributes only once the entry has looked itself up on the
+                ' server, which reading its Name does.
+                If ADsPath.EndsWith("/rootDSE", StringComparison.OrdinalIgnoreCase) Then Call objDirectoryEntry.Name.ToString()
                 Return True
             End If
         Catch oExp As Exception
@@ -145,7 +148,7 @@ Module Common
             Else
                 ' This filter matches every recipient type listed above, and each one must also
                 ' have mailnickname.
-                strFilter = "(&(&(& (mailnickname=*) (|(&(objectCategory=person)(objectClass=user)(!(homeMDB=*))(!(msExchHomeServerName=*)))(&(objectCategory=person)(objectClass=user)(|(homeMDB=*)(msExchHomeServerName=*)))(&(objectCategory=person)(objectClass=contact))(objectCategory=group)(objectCategory=publicFolder)))))"
+                strFilter = "(&(&(&(mailnickname=*)(|(&(objectCategory=person)(objectClass=user)(!(homeMDB=*))(!(msExchHomeServerName=*)))(&(objectCategory=person)(objectClass=user)(|(homeMDB=*)(msExchHomeServerName=*)))(&(objectCategory=person)(objectClass=contact))(objectCategory=group)(objectCategory=publicFolder)))))"
             End If
             GetLDAPFilterString = strFilter
         Catch ex As Exception

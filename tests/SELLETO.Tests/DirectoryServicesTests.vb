@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports Pelvera.DirectoryServices
 
 ''' <summary>
@@ -61,6 +62,121 @@ Public Class DirectoryServicesTests
         Assert.Equal("Zipped report", Received(2, "subject.txt"))
         Assert.Contains("<td>host01</td>", Received(2, Path.Combine("Disk Usage.zip.unzipped", "Disk_Usage.html")))
         Assert.Empty(Directory.GetDirectories(Path.Combine(_folder, "export")))
+    End Sub
+
+    ' Runs the steps on the open windows, one per tick of a timer, while the mail window is shown
+    ' as Tools > E-mail shows it (Mailer.ShowEmailDialog). A step returns True when it is done; a
+    ' click that opens a modal window is posted, so that the next step runs inside it.
+    Private Function ShowMailWindow(ByVal ParamArray steps() As Func(Of Boolean)) As SendStatus
+        Dim done As Integer = 0
+        Dim failure As Exception = Nothing
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   Try
+                                       If done < steps.Length AndAlso steps(done)() Then done += 1
+                                       If clock.Elapsed.TotalSeconds > 60 Then Throw New TimeoutException("step " & done)
+                                   Catch ex As Exception
+                                       failure = ex
+                                       done = steps.Length
+                                       For Each window As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).Reverse().ToList()
+                                           window.Close()
+                                       Next
+                                   End Try
+                               End Sub
+        timer.Start()
+        Try
+            Dim status As SendStatus = NewMailer().ShowEmailDialog(Hosts())
+            If failure IsNot Nothing Then Throw New Exception("mail window", failure)
+            Assert.Equal(steps.Length, done)
+            Return status
+        Finally
+            timer.Dispose()
+        End Try
+    End Function
+
+    ' The open window of that name once it has been activated (its defaults are filled then).
+    Private Shared Function Window(ByVal name As String) As Form
+        Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = name AndAlso f.Visible AndAlso
+            CBool(f.GetType().GetField(If(name = "E_MailWindow", "blnfrmActivated", "blnFormActivated"), BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(ByVal window As Form, ByVal name As String) As T
+        Return CType(window.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ' Fills the mail window and posts a click on Send, which sends and closes it.
+    Private Shared Function Send(ByVal format As String, ByVal zip As Boolean, Optional ByVal toAddress As String = Nothing) As Func(Of Boolean)
+        Return Function()
+                   Dim mail As Form = Window("E_MailWindow")
+                   If mail Is Nothing Then Return False
+                   Ctl(Of ComboBox)(mail, "cboExportFormat").SelectedItem = format
+                   Ctl(Of CheckBox)(mail, "chkZip").Checked = zip
+                   If toAddress IsNot Nothing Then Ctl(Of RichTextBox)(mail, "txtToAddress").Text = toAddress
+                   mail.BeginInvoke(New Action(AddressOf Ctl(Of Button)(mail, "cmdSend").PerformClick))
+                   Return True
+               End Function
+    End Function
+
+    <Fact>
+    Public Sub MailWindowSendsTheReportZippedAndPlainToTwoAddresses()
+        Assert.Equal(SendStatus.EMAILSENT, ShowMailWindow(Send("CSV", True, "ops@example.com; audit@example.com")))
+        Assert.Equal(SendStatus.EMAILSENT, ShowMailWindow(Send("CSV", False, "ops@example.com; audit@example.com")))
+
+        Assert.Equal("ops@example.com;audit@example.com", Received(1, "to.txt"))
+        Assert.Contains("""host02""", Received(1, Path.Combine("Disk Usage.zip.unzipped", "Disk_Usage.csv")))
+        Assert.Equal("ops@example.com;audit@example.com", Received(2, "to.txt"))
+        Assert.Contains("""host02""", Received(2, "Disk Usage.csv"))
+    End Sub
+
+    ' The address book against the directory of this machine: stubs/samba/start-dc.sh starts a
+    ' Samba AD DC on 127.0.0.1 (as root), and the logged-on user's DNS domain points there.
+    <Fact>
+    Public Sub AddressBookListsTheDirectoryAndMailsThePickedRecipients()
+        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(root, "stubs", "samba", "start-dc.sh"))
+            root = Path.GetDirectoryName(root.TrimEnd("/"c))
+        Loop
+        Dim dc As Process = Process.Start("/bin/bash", """" & Path.Combine(root, "stubs", "samba", "start-dc.sh") & """")
+        dc.WaitForExit()
+        Assert.Equal(0, dc.ExitCode)
+        Environment.SetEnvironmentVariable("USERDNSDOMAIN", "127.0.0.1")
+        Dim picked As String = Nothing
+        Try
+            Assert.Equal(SendStatus.EMAILSENT, ShowMailWindow(
+                Function()
+                    Dim mail As Form = Window("E_MailWindow")
+                    If mail Is Nothing Then Return False
+                    mail.BeginInvoke(New Action(AddressOf Ctl(Of Button)(mail, "cmdAddressBook").PerformClick))
+                    Return True
+                End Function,
+                Function()
+                    Dim picker As Form = Window("RecipientPickerDialog")
+                    If picker Is Nothing OrElse Ctl(Of ToolStrip)(picker, "ToolStrip1").Items("ClearButton").Text <> "Clear" Then Return False
+                    Dim list As ListView = Ctl(Of ListView)(picker, "RecipientsListview")
+                    Assert.Equal(New String() {"Alice Archer | CN=Alice Archer,CN=Users,DC=selleto,DC=test",
+                                               "Bob Baker | CN=Bob Baker,CN=Users,DC=selleto,DC=test",
+                                               "Report Readers | CN=Report Readers,CN=Users,DC=selleto,DC=test"},
+                                 list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " | " & i.SubItems(1).Text).OrderBy(Function(i) i).ToArray())
+                    For Each item As ListViewItem In list.Items
+                        item.Selected = item.Text <> "Bob Baker"
+                    Next
+                    Ctl(Of Button)(picker, "OK_Button").PerformClick()
+                    Return True
+                End Function,
+                Function()
+                    picked = Ctl(Of RichTextBox)(Window("E_MailWindow"), "txtToAddress").Text
+                    Return True
+                End Function,
+                Send("HTML", False)))
+        Finally
+            Environment.SetEnvironmentVariable("USERDNSDOMAIN", Nothing)
+            Process.Start("/bin/bash", """" & Path.Combine(root, "stubs", "samba", "stop-dc.sh") & """").WaitForExit()
+        End Try
+
+        Assert.Equal(New String() {"Alice Archer", "Report Readers"}, picked.Split(";"c).Select(Function(n) n.Trim()).OrderBy(Function(n) n).ToArray())
+        Assert.Equal(New String() {"alice.archer@selleto.test", "report.readers@selleto.test"}, Received(1, "to.txt").Split(";"c).OrderBy(Function(a) a).ToArray())
+        Assert.Contains("<td>host01</td>", Received(1, "Disk Usage.html"))
     End Sub
 
     <Fact>
