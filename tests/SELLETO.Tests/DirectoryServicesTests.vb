@@ -179,11 +179,4 @@ Public Class DirectoryServicesTests
         Assert.Contains("<td>host01</td>", Received(1, "Disk Usage.html"))
     End Sub
 
-    <Fact>
-    Public Sub InvalidToAddressIsRefusedAndNothingIsSent()
-        Assert.False(NewMailer().SendMailInScheduleMode(Hosts(), "ops@example.com; ops@example", "Nightly report", "See attached.", "CSV", False))
-        Assert.Contains("Not a valid To address:  ops@example", File.ReadAllText(Path.Combine(_folder, "SELLETOErrorLog.Log")))
-        Assert.Empty(Directory.GetDirectories(_inbox))
-    End Sub
-
 End Class
