@@ -127,10 +127,7 @@ Done:
         If objScanProfile.Initialize(CurrentPath("", True), CurrentPath("SELLETOErrorLog.Log", True), "07.4.01") Then
             Call GetComputerListForScanProfile(strProfileName, strDomain, varComputerList, varServerList)
             If Not IsNothing(varComputerList) Then
-                ' TreeNodeCollection.Remove detaches the node from its own parent. This removes
-                ' the placeholder from DomainNode even though it is called on the tree's top-level
-                ' collection.
-                objTreeview.Nodes.Remove(DomainNode.FirstNode)
+                DomainNode.FirstNode.Remove()
                 For Count = 0 To UBound(varComputerList)
                     ' The key is "D" + domain + "\" + computer, so CORP and pc01 give key
                     ' "DCORP\pc01" and text "PC01".

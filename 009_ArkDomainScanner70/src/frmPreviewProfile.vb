@@ -182,7 +182,7 @@ ErrorHandler:
 		Else
 			If Not IsNothing(varNodes) Then
 				'Remove the 'searching for' node
-				tvwEnterprise.Nodes.Remove(rootNode.FirstNode)
+				rootNode.FirstNode.Remove()
 				
 				For intCount = 0 To UBound(varNodes)
 					strComputer = varNodes(intCount)

@@ -481,7 +481,7 @@ LogError:
                     If mobjUtil.OpenRecordSet(rstUsers, "SELECT [Host Name] FROM [tblServers] WHERE [Domain Name]=" & Quotes(strDomainName), cnn, mVariables.CursorTypeEnum.adOpenForwardOnly, mVariables.LockTypeEnum.adLockReadOnly, mVariables.CursorLocationEnum.adUseServer) Then
                         ' Both statements after Then run only when at least one row exists. With
                         ' no rows the placeholder stays and is relabelled as the error node below.
-                        If Not rstUsers.EOF Then blnUserFound = True : tvwEnterprise.Nodes.Remove(domainNode.FirstNode)
+                        If Not rstUsers.EOF Then blnUserFound = True : domainNode.FirstNode.Remove()
                         While Not rstUsers.EOF
                             strUserName = rstUsers("Host Name").Value
                             ' The key is the lowercased "domain\host" and the text is the
@@ -553,7 +553,7 @@ LogError:
                 If mobjUtil.OpenRecordSet(rstUsers, "SELECT [Host Name] FROM [tblServers] WHERE [Domain Name]=" & Quotes(strDomainName), cnn, mVariables.CursorTypeEnum.adOpenForwardOnly, mVariables.LockTypeEnum.adLockReadOnly, mVariables.CursorLocationEnum.adUseServer) Then
                     ' Whatever node is first is removed once rows exist, because there is no
                     ' placeholder check here.
-                    If Not rstUsers.EOF Then blnUserFound = True : tvwEnterprise.Nodes.Remove(domainNode.FirstNode)
+                    If Not rstUsers.EOF Then blnUserFound = True : domainNode.FirstNode.Remove()
                     While Not rstUsers.EOF
                         strUserName = rstUsers("Host Name").Value
                         domainNode.Nodes.Add((Microsoft.VisualBasic.LCase(strDomainName & "\" & strUserName)), Microsoft.VisualBasic.UCase(strUserName), domainNode.ImageKey, domainNode.ImageKey)
