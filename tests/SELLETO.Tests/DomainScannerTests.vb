@@ -148,4 +148,27 @@ Public Class DomainScannerTests
         Assert.Equal(New String() {"root"}, details.Keys.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub BrowseComputersShowsTheDomainsComputersInPlaceOfThePlaceholderOnce()
+        ' As frmScanProfile's Add From opens it.
+        Dim browse As New frmBrowseComputers
+        browse.AppPath = _folder
+        browse.SourceComputerListBox = New ListBox
+        browse.ErrorLogFileName = _folder & "\SELLETOErrorLog.Log"
+        browse.ProfileObject = _profiles
+        browse.Show()
+        Try
+            ' The tree is built on the first activation, which Mono raises only under a window manager.
+            GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(browse, New Object() {EventArgs.Empty})
+            Dim workgroup As TreeNode = browse.tvwEnterprise.Nodes(0).Nodes("workgroup")
+            workgroup.Expand()
+            Assert.Equal(New String() {_host}, workgroup.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+            workgroup.Collapse()
+            workgroup.Expand()
+            Assert.Equal(New String() {_host}, workgroup.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Finally
+            browse.Close()
+        End Try
+    End Sub
+
 End Class
