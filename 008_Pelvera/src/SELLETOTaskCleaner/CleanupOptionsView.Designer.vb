@@ -1,7 +1,7 @@
 Namespace SELLETOTaskCleaner
 	<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 	Partial Class CleanupOptionsView
-		Inherits Pelvera.Windows.Application.UI.FormView
+		Inherits Pelvera.Office.Application.UI.FormView
 
 		'Form overrides dispose to clean up the component list.
 		<System.Diagnostics.DebuggerNonUserCode()> _

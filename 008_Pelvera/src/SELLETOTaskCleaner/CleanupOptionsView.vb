@@ -1,5 +1,5 @@
-Imports Pelvera.Windows.Application.UI
-Imports Pelvera.Windows.Application.Logging
+Imports Pelvera.Office.Application.UI
+Imports Pelvera.Office.Application.Logging
 
 Namespace SELLETOTaskCleaner
 	Friend Class CleanupOptionsView
@@ -16,20 +16,20 @@ Namespace SELLETOTaskCleaner
 		End Sub
 
 
-		Public ReadOnly Property SupportsCancel() As Boolean Implements Pelvera.Windows.Application.UI.IWizardViewTransition.SupportsCancel
+		Public ReadOnly Property SupportsCancel() As Boolean Implements Pelvera.Office.Application.UI.IWizardViewTransition.SupportsCancel
 			Get
 				Return True
 			End Get
 		End Property
 
-		Public ReadOnly Property SupportsFinish() As Boolean Implements Pelvera.Windows.Application.UI.IWizardViewTransition.SupportsFinish
+		Public ReadOnly Property SupportsFinish() As Boolean Implements Pelvera.Office.Application.UI.IWizardViewTransition.SupportsFinish
 			Get
 				Return (Me.Navigator.NextViewName = String.Empty)
 			End Get
 
 		End Property
 
-		Public ReadOnly Property SupportsBack() As Boolean Implements Pelvera.Windows.Application.UI.IWizardViewTransition.SupportsBack
+		Public ReadOnly Property SupportsBack() As Boolean Implements Pelvera.Office.Application.UI.IWizardViewTransition.SupportsBack
 			Get
 
 				Return (Not (Me.Navigator.PreviousViewName = String.Empty))
@@ -37,7 +37,7 @@ Namespace SELLETOTaskCleaner
 
 		End Property
 
-		Public ReadOnly Property SupportsNext() As Boolean Implements Pelvera.Windows.Application.UI.IWizardViewTransition.SupportsNext
+		Public ReadOnly Property SupportsNext() As Boolean Implements Pelvera.Office.Application.UI.IWizardViewTransition.SupportsNext
 			Get
 
 				Return (Not (Me.Navigator.NextViewName = String.Empty))
@@ -45,7 +45,7 @@ Namespace SELLETOTaskCleaner
 
 		End Property
 
-		Public ReadOnly Property ValidateOnBack() As Boolean Implements Pelvera.Windows.Application.UI.IWizardViewTransition.ValidateOnBack
+		Public ReadOnly Property ValidateOnBack() As Boolean Implements Pelvera.Office.Application.UI.IWizardViewTransition.ValidateOnBack
 			Get
 
 				Return False

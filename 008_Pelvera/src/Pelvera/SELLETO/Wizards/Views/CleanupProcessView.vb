@@ -7,7 +7,7 @@ Imports Pelvera.Office.Application.Logging
 Imports Pelvera.Office.Application.Schedule
 Imports Pelvera.Office.Application.WindowsManagement
 Imports System.IO
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Imports System.Data
 
 Imports Pelvera.Office.EventProvider
