@@ -60,7 +60,7 @@ Namespace SELLETOTaskCleaner
             Me.UninstallNTFSAuditorOption.Name = "UninstallNTFSAuditorOption"
             Me.UninstallNTFSAuditorOption.Size = New System.Drawing.Size(264, 17)
             Me.UninstallNTFSAuditorOption.TabIndex = 8
-            Me.UninstallNTFSAuditorOption.TabStop = True
+            Me.UninstallNTFSAuditorOption.TabStop = False
             Me.UninstallNTFSAuditorOption.Text = "Uninstall SELLETO application"
             Me.UninstallNTFSAuditorOption.UseVisualStyleBackColor = True
             '
@@ -72,7 +72,7 @@ Namespace SELLETOTaskCleaner
             Me.CleanupWorkerFilesOption.Name = "CleanupWorkerFilesOption"
             Me.CleanupWorkerFilesOption.Size = New System.Drawing.Size(449, 17)
             Me.CleanupWorkerFilesOption.TabIndex = 9
-            Me.CleanupWorkerFilesOption.TabStop = True
+            Me.CleanupWorkerFilesOption.TabStop = False
             Me.CleanupWorkerFilesOption.Text = "Uninstall SELLETO application and cleanup application settings"
             Me.CleanupWorkerFilesOption.UseVisualStyleBackColor = True
             '
