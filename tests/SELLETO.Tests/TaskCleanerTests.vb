@@ -5,7 +5,7 @@ Imports Pelvera.Office.Application.Logging
 Imports SELLETOTaskCleaner
 
 ' The uninstall wizard (SELLETOTaskCleaner.exe) empties the program's data folder, so it runs apart
-' from the other tests.
+' from the other tests and puts the folder back afterwards.
 <CollectionDefinition("TaskCleaner", DisableParallelization:=True)>
 Public Class TaskCleanerCollection
 End Class
@@ -40,6 +40,23 @@ Public Class TaskCleanerTests
 
     <Fact>
     Public Sub FullCleanupDeletesTheSavedTasksAndTheDataFiles()
+        Dim backup As String = Path.Combine(Path.GetTempPath(), "data-" & Guid.NewGuid().ToString("N"))
+        FileIO.FileSystem.CopyDirectory(_data, backup)
+        Try
+            CleanUp()
+        Finally
+            For Each folder As String In Directory.GetDirectories(_data)
+                Directory.Delete(folder, True)
+            Next
+            Array.ForEach(Directory.GetFiles(_data), AddressOf File.Delete)
+            FileIO.FileSystem.CopyDirectory(backup, _data)
+            Directory.Delete(backup, True)
+        End Try
+    End Sub
+
+    Private Sub CleanUp()
+        ' The data folder as SELLETO's startup leaves it, with two saved tasks.
+        Assembly.Load("SELLETO").GetType("SELLETO.mMain", True).GetMethod("Initialize").Invoke(Nothing, Nothing)
         SaveTasks("CleanA", "CleanB")
         Assert.Equal(2, CType(CreateObject("VSSSCHEDULEMGR.JobScheduler").GetTasks(), Object()).Length)
         ' The clean-up ends in the desktop folder, which a desktop has.
