@@ -61,6 +61,11 @@ ErrTrap:
             .GStr_Interactive = "N"
             .GFrm = Me
             .GGrid = Grd1
+            ' Archive.src and its history table (MaintainHistoryInMDB) are made on the first run.
+            ' The path is cleared again, as each collect sets its own before it kills its *.ark.
+            .GStr_Path = CurrentPath("")
+            .CheckDb("Archive")
+            .GStr_Path = ""
         End With
 
         If mstr_SrcTaskType = "Standard" Then
