@@ -38,13 +38,14 @@ Public Class ARKScheduleTests
 
     ' A Standard task as the Power Export wizard stores it: one report for this machine in
     ' WORKGROUP (restricted scan), exported as CSV, neither printed nor mailed. The data folder is
-    ' made by the program's own start steps (CheckMDAC creates, Initialize upgrades).
+    ' made by the program's own start steps (CheckMDAC creates, Initialize upgrades), without the
+    ' Archive.src that other tests' History windows make: it is left to the task's first run.
     Private Sub StoreStandardTask()
         Desktop.Run("mMain", "CheckMDAC")
         Desktop.Run("mMain", "Initialize")
+        File.Delete(Path.Combine(_data, "Archive.src"))
         Dim handler As New DataHandler
         handler.GStr_Path = _data & "/"
-        If Not File.Exists(handler.DbName("Archive")) Then handler.CheckDb("Archive")
         Dim cn As Object = CreateObject("ADODB.Connection")
         cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & handler.DbName("Schedule"))
         Command(cn, "Insert into tblScheduleMain ([TaskName], [TaskType]) values (?, ?)", _task, "Standard").Execute()
