@@ -330,9 +330,6 @@ Partial Friend Class frmPowerExport
 
                 strTempDB = GObj_DataHandler.DBName("TempScheduleInfo")
                 lResultReqd = (HasData(strSQL, strTempDB))
-                ' The database name read before HasData is written back after it, so the entry
-                ' holds the same name afterwards whatever HasData does to it.
-                GObj_DataHandler.DBName("TempScheduleInfo") = strTempDB
                 ' When no criteria rows exist yet for this report, the defaults below are used and
                 ' the report is flagged as not applicable.
                 lNotApplicable = Not lResultReqd
