@@ -191,6 +191,8 @@ Partial Friend Class frmExporter
 
 						If objPelveraReportViewer.LoadReportViewer() = True Then
 							objPelveraReportViewer.Export(strTimeStampFolderPath, strReportTitle, strExportFormat, True, "")
+							' The export is recorded in the history, as ShowReportViewerEX does.
+							MaintainHistoryInMDB(strReportTitle, strTimeStampFolderPath, strReportTitle, mstr_SrcTaskType, GetArchive_FormatDetails(strTimeStampFolderPath), strDomainORServerName)
 						End If
 
 						' Only an exact, case-sensitive "Y" prints. Printing runs only when the
