@@ -172,9 +172,7 @@ Partial Friend Class frmArchiveExport
         objReportSettings.EmailReport = (Me.chkemail.CheckState = System.Windows.Forms.CheckState.Checked)
         objReportSettings.SentAddress = Me.txttoaddress.Text.Trim
         objReportSettings.DisplayName = Me.txttoaddress.Text.Trim
-        ' Needs an item selected in cbofileformat; with none, SelectedItem is Nothing and ToString
-        ' throws.
-        objReportSettings.EmailFormat = Me.cbofileformat.SelectedItem.ToString()
+        objReportSettings.EmailFormat = Me.cbofileformat.Text
         GetPreviousSettings(objReportSettings.SMTPServer, objReportSettings.FromAddress)
         objReportSettings.MailBody = strmailbody
         objReportSettings.MailSubject = strmailsubject

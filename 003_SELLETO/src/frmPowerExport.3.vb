@@ -351,8 +351,7 @@ Partial Friend Class frmPowerExport
         objReportSettings.SentAddress = txttoaddress.Text.Trim
         ' The display name is stored as the same text as the address.
         objReportSettings.DisplayName = txttoaddress.Text.Trim
-        ' A file format must be selected, since ToString is called on SelectedItem.
-        objReportSettings.EmailFormat = cbofileformat.SelectedItem.ToString
+        objReportSettings.EmailFormat = cbofileformat.Text
 
 
         ' SMTP server and sender come from the saved settings, not from this form.
