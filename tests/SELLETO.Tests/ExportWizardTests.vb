@@ -1,174 +1,198 @@
+Imports System.IO
 Imports System.Reflection
 
-' The Power Export and Archive Export wizards, opened with a Create-mode Standard task as the
-' toolbar's Standard Reports opens them, behind the licence check (the program's own
-' Initialize, then the wizard). SELLETO.exe is loaded here and its Friend classes are used late
-' bound.
+' The Power Export and Archive export wizards, opened from the main window's own items behind the
+' licence check (the startup's own CheckMDAC and Initialize first) and driven to Finish through their own
+' buttons and dialogs, as a user clicks them. SELLETO.exe is loaded here and its Friend classes are
+' reached through their controls.
 <Collection("ErrorLog")>
 Public Class ExportWizardTests
 
     Private Shared ReadOnly Program As Assembly = Assembly.Load("SELLETO")
+    Private Shared ReadOnly Data As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "SELLETO 7.x")
+    Private ReadOnly _task As String = "Task" & Guid.NewGuid().ToString("N").Substring(0, 8)
 
     Shared Sub New()
-        Run("mMain", "Initialize")
+        Directory.CreateDirectory(Data)
+        For Each startup As String In {"CheckMDAC", "Initialize"}
+            Program.GetType("SELLETO.mMain", True).GetMethod(startup).Invoke(Nothing, Nothing)
+        Next
     End Sub
 
-    Private Shared Function Run(ByVal [module] As String, ByVal method As String, ByVal ParamArray args() As Object) As Object
-        Return Program.GetType("SELLETO." & [module], True).GetMethod(method).Invoke(Nothing, args)
+    Private Shared Function MainItem(ByVal name As String) As ToolStripItem
+        Dim forms As Object = Program.GetType("SELLETO.My.MyProject", True).GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim main As Form = CType(forms.GetType().GetProperty("mdiARK").GetValue(forms), Form)
+        Return CType(main.GetType().GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), ToolStripItem)
     End Function
 
-    Private Shared Function NewOf(ByVal name As String) As Object
-        Return Activator.CreateInstance(Program.GetType("SELLETO." & name, True))
+    Private Shared Function Ctl(Of T As Control)(ByVal window As Form, ByVal name As String) As T
+        Return CType(window.Controls.Find(name, True).Single(), T)
     End Function
 
-    ' Hands each modal dialog the wizard opens to a step, then closes it if still open.
-    Private Class DialogDriver
-        Public ReadOnly Opened As New List(Of Form)
-        Private _failure As Exception
-        Private ReadOnly _timer As New Timer With {.Interval = 50}
-        Private ReadOnly _owner As Form
-        Private _step As Action(Of Form)
+    ' A mouse click on a tree node (its check box first when check is given).
+    Private Shared Sub ClickNode(ByVal tree As TreeView, ByVal node As TreeNode, Optional ByVal check As Boolean = False)
+        If check Then node.Checked = True
+        tree.SelectedNode = node
+        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, New Object() {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
+    End Sub
 
-        Public Sub New(ByVal owner As Form)
-            _owner = owner
-            AddHandler _timer.Tick, AddressOf Tick
+    Private Shared Sub Answer(ByVal box As Form, ByVal button As String)
+        box.Controls.OfType(Of Button).Single(Function(b) b.Text.Replace("&", "") = button).PerformClick()
+    End Sub
+
+    ' Plays the steps in turn: each waits until its window (Name or type name) is the topmost open
+    ' one and then acts on it, posted, so that the dialogs it opens run modally as in the program.
+    Private Class User
+        Private ReadOnly _steps As New Queue(Of Tuple(Of String, Action(Of Form)))
+        Private ReadOnly _timer As New Timer With {.Interval = 250}
+        Private _failure As String
+        Private _ticks As Integer
+
+        Public Sub [Then](ByVal window As String, ByVal act As Action(Of Form))
+            _steps.Enqueue(Tuple.Create(window, act))
         End Sub
 
-        Public Sub Run(ByVal click As Action, ByVal [step] As Action(Of Form))
-            Dim count As Integer = Opened.Count
-            _step = [step]
-            _failure = Nothing
+        Public Sub Run(ByVal start As ToolStripItem)
+            AddHandler _timer.Tick, AddressOf Tick
             _timer.Start()
-            click()
+            start.PerformClick()
             _timer.Stop()
-            If _failure IsNot Nothing Then Throw New Exception("dialog", _failure)
-            Assert.Equal(count + 1, Opened.Count)
+            Assert.True(_failure Is Nothing, _failure)
+            Assert.Empty(_steps)
         End Sub
 
         Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-            Dim dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f IsNot _owner AndAlso f.Visible AndAlso f.Modal)
-            If dialog Is Nothing Then Return
-            _timer.Stop()
-            Opened.Add(dialog)
-            Try
-                _step(dialog)
-            Catch ex As Exception
-                _failure = ex
-            End Try
-            If dialog.Visible Then dialog.Close()
+            Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+            If top Is Nothing Then Return
+            _ticks += 1
+            If _failure IsNot Nothing OrElse _ticks > 240 Then
+                ' Gives up: closes the windows, saying Yes to the wizard's "Are you sure" on the way.
+                If _failure Is Nothing Then _failure = "stuck on " & top.Text & ": " & String.Join(" | ", top.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                _ticks = 236
+                If top.GetType().Name = "MessageBoxForm" Then
+                    top.BeginInvoke(New MethodInvoker(AddressOf top.Controls.OfType(Of Button).OrderBy(Function(b) b.Text.Replace("&", "") <> "Yes").First().PerformClick))
+                Else
+                    top.BeginInvoke(New MethodInvoker(AddressOf top.Close))
+                End If
+            ElseIf _steps.Count > 0 AndAlso _ticks > 1 AndAlso (top.Name = _steps.Peek().Item1 OrElse top.GetType().Name = _steps.Peek().Item1) Then
+                Dim act As Action(Of Form) = _steps.Dequeue().Item2
+                _ticks = 0
+                top.BeginInvoke(New MethodInvoker(Sub()
+                                                      Try
+                                                          act(top)
+                                                      Catch ex As Exception
+                                                          _failure = ex.ToString()
+                                                      End Try
+                                                  End Sub))
+            End If
         End Sub
     End Class
 
-    Private Shared Function Ctl(Of T As Control)(ByVal wizard As Form, ByVal name As String) As T
-        Return CType(wizard.Controls.Find(name, True).Single(), T)
+    ' Report selection: Services - General; its server: this machine, picked in the domain tree.
+    Private Shared Function ReportsForThisMachine(ByVal wizard As String) As User
+        Dim user As New User
+        user.Then(wizard, Sub(w)
+                              Dim reports As TreeView = Ctl(Of TreeView)(w, "tvwReports")
+                              ClickNode(reports, reports.Nodes.Find("Services-General", True).Single(), True)
+                              Ctl(Of Button)(w, "cmdNext").PerformClick()
+                              Dim servers As TreeView = Ctl(Of TreeView)(w, "tvwServerReports")
+                              ClickNode(servers, servers.Nodes(0))
+                              Ctl(Of Button)(w, "cmdDomainList1").PerformClick()
+                          End Sub)
+        user.Then("frmEnterprise", Sub(d)
+                                       Dim tree As TreeView = Ctl(Of TreeView)(d, "tvwEnterprise")
+                                       tree.Nodes(0).Expand()
+                                       ClickNode(tree, tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) String.Equals(n.Text, Net.Dns.GetHostName(), StringComparison.OrdinalIgnoreCase)), True)
+                                       Ctl(Of Button)(d, "cmdOK").PerformClick()
+                                   End Sub)
+        Return user
     End Function
 
-    Private Shared Function Field(ByVal wizard As Form, ByVal name As String) As FieldInfo
-        Return wizard.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-    End Function
+    ' The schedule's run-as account needs its password; Finish saves and says so.
+    Private Shared Sub PasswordAndFinish(ByVal user As User, ByVal wizard As String)
+        user.Then("frmPassword", Sub(d)
+                                     Ctl(Of TextBox)(d, "txtPassword").Text = "s3cret"
+                                     Ctl(Of TextBox)(d, "txtConfirmPassword").Text = "s3cret"
+                                     Ctl(Of Button)(d, "cmdOK").PerformClick()
+                                 End Sub)
+        user.Then(wizard, Sub(w) Ctl(Of Button)(w, "cmdNext").PerformClick())
+        user.Then("MessageBoxForm", Sub(box) Answer(box, "OK"))
+    End Sub
 
-    ' A Create-mode Standard task, as the toolbar's Standard Reports hands it to the wizard.
-    Private Shared Sub RaiseEventsOf(ByVal wizardName As String, ByVal caption As String)
-        Dim task As Object = NewOf("ScheduledTask")
-        task.Mode = "Create"
-        task.TaskType = [Enum].Parse(Program.GetType("SELLETO.mGlob+TaskTypeEnum", True), "TaskTypeStandard")
-        Run("mGlob", "MoveDataForTaskEx", "Temp", task)
-        Dim wizard As Form = CType(NewOf(wizardName), Form)
-        CObj(wizard).gTaskSettings = task
-        Dim dialogs As New DialogDriver(wizard)
+    ' The task's rows for its one report in the schedule database.
+    Private Function SavedReport(ByVal column As String) As String
+        Dim cn As Object = CreateObject("ADODB.Connection")
+        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Data, "ARKInfo.src"))
         Try
-            ' Load: the first step with its report list filled, the caption, the saved profiles.
-            wizard.Show()
-            Application.DoEvents()
-            Assert.Equal(caption, wizard.Text)
-            Assert.True(Ctl(Of Control)(wizard, "fraReports").Visible)
-            Dim tree As TreeView = Ctl(Of TreeView)(wizard, "tvwReports")
-            Assert.NotEmpty(tree.Nodes)
-            Assert.Equal("&Next>", Ctl(Of Button)(wizard, "cmdNext").Text)
-            Assert.StartsWith("Step 1 of", Ctl(Of Label)(wizard, "lblInfo").Text)
-            Assert.Equal("--Select a Profile--", Ctl(Of ComboBox)(wizard, "cboSavedProfiles").Items(0).ToString())
-
-            ' Activated: the first activation is marked.
-            Assert.False(CBool(Field(wizard, "blnFormActivated").GetValue(wizard)))
-            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(wizard, New Object() {EventArgs.Empty})
-            Assert.True(CBool(Field(wizard, "blnFormActivated").GetValue(wizard)))
-
-            ' cmdDomainList0..3 open the domain/server selection, the TabIndex picking the mode;
-            ' 2 and 3 act for the selected report, as on the permissions steps.
-            tree.SelectedNode = tree.Nodes(0)
-            Dim infos As New List(Of Object)
-            For Each name As String In {"cmdDomainList0", "cmdDomainList1", "cmdDomainList2", "cmdDomainList3"}
-                Dim button As Button = Ctl(Of Button)(wizard, name)
-                Dim frame As Control = button.Parent
-                frame.Visible = True
-                frame.BringToFront()
-                button.Enabled = True
-                dialogs.Run(Sub() button.PerformClick(), Sub(d) infos.Add(CObj(d).gobjReportInfo))
-                frame.Visible = False
-            Next
-            Assert.True(infos(0).IsDomainReport)
-            Assert.False(infos(1).IsDomainReport)
-            Assert.Equal(-1, infos(1).MaximumServerSelection)
-            Assert.Equal("Reports-Enumeration-UserGroups", infos(2).EnumObjectType)
-            Assert.Equal(1, infos(2).MaximumServerSelection)
-            Assert.Equal("Reports-Enumeration-Shares", infos(3).EnumObjectType)
-            Assert.Equal(tree.Nodes(0).Name, infos(3).ReportID)
-
-            ' The schedule step as the wizard enters it: a new default schedule.
-            Dim schedule As Object = NewOf("ScheduleInfo")
-            Field(wizard, "objScheduleInfo").SetValue(wizard, schedule)
-            wizard.GetType().GetMethod("SetDefaultSchedule", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(wizard, New Object() {schedule})
-            Ctl(Of Control)(wizard, "fraScheduleSettings").Visible = True
-            Ctl(Of Control)(wizard, "fraScheduleSettings").BringToFront()
-            Dim label As Label = Ctl(Of Label)(wizard, "lblSelected")
-
-            ' DtpOnce: a once-only schedule names its date.
-            Ctl(Of ComboBox)(wizard, "cboScheduleTask").SelectedIndex = 3
-            Ctl(Of DateTimePicker)(wizard, "DtpOnce").Value = New Date(2031, 5, 17)
-            Assert.EndsWith(" on " & New Date(2031, 5, 17), label.Text)
-
-            ' cmdMonths: the months dialog edits this schedule, and the label follows it.
-            Ctl(Of ComboBox)(wizard, "cboScheduleTask").SelectedIndex = 2
-            dialogs.Run(Sub() Ctl(Of Button)(wizard, "cmdMonths").PerformClick(),
-                Sub(d)
-                    Dim dialog As Object = d
-                    Assert.Equal("frmMonths", d.Name)
-                    Assert.Same(schedule, dialog.m_TaskMonthsSel)
-                    Dim list As CheckedListBox = dialog.lstMonths
-                    For i As Integer = 0 To list.Items.Count - 1
-                        list.SetItemChecked(i, i = 2)
-                    Next
-                    dialog.cmdOK.PerformClick()
-                End Sub)
-            Assert.Equal("MARCH", CStr(schedule.m_varMonthsSel))
-            Assert.Contains(" of Mar, ", label.Text)
-
-            ' cmdSetpassword: the password dialog sets this schedule's password.
-            Ctl(Of TextBox)(wizard, "txtRunas").Text = "backup"
-            Assert.Equal(".", schedule.m_strPassword)
-            dialogs.Run(Sub() Ctl(Of Button)(wizard, "cmdSetpassword").PerformClick(),
-                Sub(d)
-                    Dim dialog As Object = d
-                    Assert.Equal("frmPassword", d.Name)
-                    Assert.Same(schedule, dialog.m_TaskPWD)
-                    dialog.txtPassword.Text = "s3cret"
-                    dialog.txtConfirmPassword.Text = "s3cret"
-                    dialog.cmdOK.PerformClick()
-                End Sub)
-            Assert.Equal("s3cret", schedule.m_strPassword)
+            Dim cmd As Object = CreateObject("ADODB.Command")
+            cmd.ActiveConnection = cn
+            cmd.CommandText = "Select r.* from tblScheduledReports r, tblScheduleMain m where m.[TaskName] = r.[TaskName] and r.[TaskName] = ? and r.[Report Name] = 'Services-General'"
+            cmd.Parameters.Append(cmd.CreateParameter("", 202, 1, _task.Length, _task))
+            Dim rs As Object = cmd.Execute()
+            Assert.False(rs.EOF)
+            Return CStr(rs(column).Value)
         Finally
-            Field(wizard, "blnFinishClicked").SetValue(wizard, True)
-            wizard.Close()
+            cn.Close()
         End Try
+    End Function
+
+    Private Function SavedSchedule() As String
+        Return File.ReadAllText(Path.Combine(Data, "Tasks", _task & ".job"))
+    End Function
+
+    <Fact>
+    Public Sub PowerExportSavesAMonthlyTaskThatExportsAndPrints()
+        Dim user As User = ReportsForThisMachine("frmPowerExport")
+        user.Then("frmPowerExport", Sub(w)
+                                        Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                        Ctl(Of CheckBox)(w, "ChkPrint").Checked = True
+                                        Ctl(Of RadioButton)(w, "OptExportType2").PerformClick()
+                                        Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                    End Sub)
+        user.Then("MessageBoxForm", Sub(box) Answer(box, "Yes"))
+        user.Then("frmPowerExport", Sub(w)
+                                        Ctl(Of TextBox)(w, "TxtTaskName").Text = _task
+                                        Ctl(Of ComboBox)(w, "cboScheduleTask").SelectedItem = "Monthly"
+                                        Ctl(Of Button)(w, "cmdMonths").PerformClick()
+                                    End Sub)
+        user.Then("frmMonths", Sub(d)
+                                   Dim months As CheckedListBox = Ctl(Of CheckedListBox)(d, "lstMonths")
+                                   For i As Integer = 2 To 11
+                                       months.SetItemChecked(i, False)
+                                   Next
+                                   Ctl(Of Button)(d, "cmdOK").PerformClick()
+                               End Sub)
+        user.Then("frmPowerExport", Sub(w) Ctl(Of Button)(w, "cmdNext").PerformClick())
+        PasswordAndFinish(user, "frmPowerExport")
+
+        user.Run(MainItem("standardreports"))
+
+        Assert.Equal("Y", SavedReport("Export"))
+        Assert.Equal("CSV", SavedReport("Export Format"))
+        Assert.Equal("Y", SavedReport("Print"))
+        Assert.Equal(Drawing.Printing.PrinterSettings.InstalledPrinters(0), SavedReport("Printer"))
+        Assert.Contains("Schedule1.Type=2", SavedSchedule())
+        Assert.Contains("Schedule1.Months=JANUARY | FEBRUARY" & vbLf, SavedSchedule())
     End Sub
 
     <Fact>
-    Public Sub PowerExportLoadsItsFirstStepAndHandlesItsButtonsAndDate()
-        RaiseEventsOf("frmPowerExport", "Power Export - Standard Reports")
-    End Sub
+    Public Sub ArchiveExportSavesAOnceTaskThatArchives()
+        Dim user As User = ReportsForThisMachine("frmArchiveExport")
+        user.Then("frmArchiveExport", Sub(w)
+                                          Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                          Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                          Ctl(Of TextBox)(w, "TxtTaskName").Text = _task
+                                          Ctl(Of ComboBox)(w, "cboScheduleTask").SelectedItem = "Once"
+                                          Ctl(Of DateTimePicker)(w, "DtpOnce").Value = New Date(2031, 5, 17)
+                                          Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                      End Sub)
+        PasswordAndFinish(user, "frmArchiveExport")
 
-    <Fact>
-    Public Sub ArchiveExportLoadsItsFirstStepAndHandlesItsButtonsAndDate()
-        RaiseEventsOf("frmArchiveExport", "Archive Export - Standard Reports")
+        user.Run(MainItem("ARKHiveStandardReportsMenuItem1"))
+
+        Assert.Equal("Y", SavedReport("Export"))
+        Assert.Equal("Archive", SavedReport("Export Format"))
+        Assert.Contains("Schedule1.Type=4", SavedSchedule())
+        Assert.Contains("Schedule1.StartDate=05/17/2031", SavedSchedule())
     End Sub
 End Class
