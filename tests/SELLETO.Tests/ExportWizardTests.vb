@@ -66,7 +66,8 @@ Public Class ExportWizardTests
             If top Is Nothing Then Return
             _ticks += 1
             If _failure IsNot Nothing OrElse _ticks > 240 Then
-                ' Gives up: closes the windows, saying Yes to the wizard's "Are you sure" on the way.
+                ' Gives up: closes the windows one about every second, saying Yes to the wizard's "Are
+                ' you sure" on the way.
                 If _failure Is Nothing Then _failure = "stuck on " & top.Text & ": " & String.Join(" | ", top.Controls.Cast(Of Control).Select(Function(c) c.Text))
                 _ticks = 236
                 If top.GetType().Name = "MessageBoxForm" Then
