@@ -169,6 +169,11 @@ Namespace ADODB
                             Else
                                 out.Append(word)
                             End If
+                        Case "NULL"
+                            ' Jet reads "x <> null" as "x is not null"; SQLite finds no row.
+                            Dim ne As Match = Regex.Match(out.ToString(), "<>\s*$")
+                            If ne.Success Then out.Length = ne.Index : out.Append("is not ")
+                            out.Append(word)
                         Case "DELETE"
                             out.Append(word)
                             Dim m As Match = Regex.Match(sql.Substring(j), "^\s*\*")

@@ -15,7 +15,8 @@ Namespace ARKRpt70
         Protected Const NOT_REACHABLE As String = "Error: " & MSG_BAD_NETPATH
 
         ' Calls objWrite(domain, server) for each computer the list stands for: a domain's computers
-        ' under its name, a plain server under the domain name " ". Any other goes to
+        ' under its name, a plain server under the domain name " " and its name without backslashes
+        ' (as the program keys server rows). Any other goes to
         ' objError(domain, server), with server "" for a domain.
         Protected Sub ForEachServer(ByVal varList As Object, ByVal blnDomains As Boolean, ByVal objWrite As Action(Of String, String), ByVal objError As Action(Of String, String))
             For Each varItem As Object In CType(varList, IEnumerable)
@@ -24,6 +25,7 @@ Namespace ARKRpt70
                 If blnDomains Then
                     If IsThisDomain(strItem) Then objWrite(strItem, HostName()) Else objError(strItem, "")
                 Else
+                    strItem = Replace(strItem, "\", "")
                     If IsThisMachine(strItem) Then objWrite(" ", strItem) Else objError(" ", strItem)
                 End If
             Next

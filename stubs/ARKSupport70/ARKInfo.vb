@@ -8,6 +8,9 @@ Namespace ARKSupport70
     <ProgId("ARKSupport70.ARKInfo")> _
     Public Class ARKInfo
 
+        Private Const ERROR_SERVICE_DOES_NOT_EXIST As Integer = 1060
+        Private Const MSG_SERVICE_DOES_NOT_EXIST As String = "The specified service does not exist as an installed service."
+
         Public Property ErrorLogFileName As String = ""
         Public Property bstrInteractive As String = "Y"
         Public Property WindowHWND As Integer
@@ -117,16 +120,18 @@ Namespace ARKSupport70
                         Next
                     Next
                 Case "Privileges"
-                    For Each varUser As String() In ColonRecords("/etc/passwd")
-                        If IsAdministrator(varUser) Then objDb.Add("tblPrivileges", "Host Name", strSrc, "Privilege", "Administer the computer (root or sudo)", "User Name", varUser(0))
-                    Next
+                    WritePrivileges(objDb, strSrc)
             End Select
             objDb.Status(strSrc, strKey, "D")
             objDb.Close()
         End Sub
 
         ' Policies of a host: "Password" from /etc/login.defs and the PAM password stack (history,
-        ' quality checks; Linux keeps only hashes), "Account Lockout" from faillock.conf.
+        ' quality checks; Linux keeps only hashes), "Account Lockout" from faillock.conf, "Audit"
+        ' from the audit daemon's rules, "User Rights Assignment" as the users' Privileges,
+        ' "Security Options" from the accounts, PAM and the logon banner, "IP Security" from the
+        ' IPsec connections. Without an audit daemon or IPsec the error is the real one for a
+        ' service that is not installed.
         Public Sub GetPolicyDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
             Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strHost, strKey, strHost)
             If objDb Is Nothing Then Exit Sub
@@ -143,12 +148,54 @@ Namespace ARKSupport70
                     Dim colLock As Dictionary(Of String, String) = Settings("/etc/security/faillock.conf", "=")
                     objDb.Add("tblLockoutPolicy", "Host Name", strHost, "Account lockout duration (minutes)", CStr(Val(Setting(colLock, "unlock_time")) \ 60), _
                               "Account lockout threshold (invalid logon attempts)", Val(Setting(colLock, "deny")), "Reset Account Lockout Counter After (minutes)", Val(Setting(colLock, "fail_interval")) \ 60)
+                Case "Audit"
+                    If Not System.IO.File.Exists("/etc/audit/audit.rules") Then
+                        objDb.ErrorRow(strHost, strKey, ERROR_SERVICE_DOES_NOT_EXIST, "auditd", MSG_SERVICE_DOES_NOT_EXIST)
+                        objDb.Close()
+                        Exit Sub
+                    End If
+                    For Each strRule As String In ReadLines("/etc/audit/audit.rules").Where(Function(l) l.StartsWith("-a") OrElse l.StartsWith("-w"))
+                        objDb.Add("tblAuditPolicy", "Host Name", strHost, "Policy Name", strRule, "Log Success", If(InStr(strRule, "success=0") > 0, "No", "Yes"), "Log Failure", If(InStr(strRule, "success=1") > 0, "No", "Yes"))
+                    Next
+                Case "User Rights Assignment"
+                    WritePrivileges(objDb, strHost)
+                Case "Security Options"
+                    Dim varRoot As String() = ColonRecords("/etc/passwd").First(Function(u) u(2) = "0")
+                    Dim varGuest As String() = ColonRecords("/etc/passwd").FirstOrDefault(Function(u) u(2) = "65534")
+                    objDb.Add("tblSecPolicy", "Host Name", strHost, "Policy Name", "Accounts: Administrator account status", "Value", If(IsDisabled(varRoot), "Disabled", "Enabled"))
+                    objDb.Add("tblSecPolicy", "Host Name", strHost, "Policy Name", "Accounts: Rename administrator account", "Value", varRoot(0))
+                    If varGuest IsNot Nothing Then objDb.Add("tblSecPolicy", "Host Name", strHost, "Policy Name", "Accounts: Guest account status", "Value", If(IsDisabled(varGuest), "Disabled", "Enabled"))
+                    objDb.Add("tblSecPolicy", "Host Name", strHost, "Policy Name", "Accounts: Limit local account use of blank passwords to console logon only", "Value", _
+                              If(ReadLines("/etc/pam.d/common-auth").Any(Function(l) Not l.TrimStart().StartsWith("#") AndAlso InStr(l, "nullok") > 0), "Disabled", "Enabled"))
+                    objDb.Add("tblSecPolicy", "Host Name", strHost, "Policy Name", "Interactive logon: Message text for users attempting to log on", "Value", Trim(String.Join(" ", ReadLines("/etc/issue"))))
+                Case "IP Security"
+                    If Not System.IO.File.Exists("/etc/ipsec.conf") Then
+                        objDb.ErrorRow(strHost, strKey, ERROR_SERVICE_DOES_NOT_EXIST, "ipsec", MSG_SERVICE_DOES_NOT_EXIST)
+                        objDb.Close()
+                        Exit Sub
+                    End If
+                    ' Each "conn NAME" section, described by its indented settings.
+                    Dim colConns As New Dictionary(Of String, String)
+                    Dim strConn As String = ""
+                    For Each strLine As String In ReadLines("/etc/ipsec.conf")
+                        If Trim(strLine) = "" OrElse Trim(strLine).StartsWith("#") Then Continue For
+                        If Not Char.IsWhiteSpace(strLine(0)) Then
+                            strConn = If(strLine.StartsWith("conn "), Trim(Mid(strLine, 6)), "")
+                            If strConn <> "" Then colConns(strConn) = ""
+                        ElseIf strConn <> "" Then
+                            colConns(strConn) = Trim(colConns(strConn) & " " & Trim(strLine))
+                        End If
+                    Next
+                    For Each objConn As KeyValuePair(Of String, String) In colConns
+                        objDb.Add("tblIpPolicy", "Host Name", strHost, "Policy Name", objConn.Key, "Description", objConn.Value)
+                    Next
             End Select
             objDb.Status(strHost, strKey, "D")
             objDb.Close()
         End Sub
 
-        ' The services of a host (its init scripts) into tblServices.
+        ' The services of a host (its init scripts) into tblServices, and what each needs started
+        ' first (its "# Required-Start:" line) into tblDependencies.
         Public Sub GetServiceDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
             Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strHost, strKey, strHost)
             If objDb Is Nothing Then Exit Sub
@@ -161,6 +208,11 @@ Namespace ARKSupport70
                               "StartUp", If(System.IO.Directory.GetFiles("/etc", "S??" & strName, System.IO.SearchOption.AllDirectories).Length > 0, "Automatic", "Manual"), _
                               "Service Type", "Own Process", "Error Control", "Normal", "Path", strScript, _
                               "Current State", If(colRunning.Contains(strName) OrElse colRunning.Contains(strName & "d"), "Running", "Stopped"), "Account", "root", "Group", "")
+                    For Each strLine As String In ReadLines(strScript).Where(Function(l) l.StartsWith("# Required-Start:"))
+                        For Each strDependency As String In Split(Trim(Mid(strLine, 18)), " ").Where(Function(d) d <> "")
+                            objDb.Add("tblDependencies", "Host Name", strHost, "Display Name", ScriptDescription(strScript, strName), "Dependencies", strDependency)
+                        Next
+                    Next
                 Next
             End If
             objDb.Status(strHost, strKey, "D")
@@ -179,13 +231,19 @@ Namespace ARKSupport70
             End Select
             For Each strLine As String In ReadLines(strFile)
                 Dim dtmWhen As Date
-                Dim strText As String = strLine
-                If Len(strLine) > 19 AndAlso Date.TryParse(Left(strLine, 19), dtmWhen) Then
-                    strText = Mid(strLine, 21)
-                ElseIf Len(strLine) > 15 AndAlso Date.TryParse(Left(strLine, 15), dtmWhen) Then
-                    strText = Mid(strLine, 17)
+                Dim strText As String
+                ' "2024-12-14 09:00:01 text" (dpkg), or syslog's "Dec 14 09:00:01 host text" or
+                ' "2024-12-14T09:00:01.123+01:00 host text" (the year of a syslog date is the
+                ' latest one not ahead of now).
+                Dim objLine As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strLine, _
+                    "^(?:(\d{4}-\d\d-\d\d \d\d:\d\d:\d\d)|(\d{4}-\d\d-\d\dT\d\d:\d\d:\d\d)\S* \S+|([A-Z][a-z]{2} [ \d]\d \d\d:\d\d:\d\d) \S+)\s+(.*)$")
+                If Not objLine.Success Then Continue For
+                strText = objLine.Groups(4).Value
+                If Not objLine.Groups(3).Success Then
+                    dtmWhen = Date.Parse(Replace(objLine.Groups(1).Value & objLine.Groups(2).Value, "T", " "), System.Globalization.CultureInfo.InvariantCulture)
                 Else
-                    Continue For
+                    dtmWhen = Date.ParseExact(objLine.Groups(3).Value, "MMM d HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AllowWhiteSpaces)
+                    If dtmWhen > Now Then dtmWhen = dtmWhen.AddYears(-1)
                 End If
                 Dim strSource As String = Split(Split(strText, ":")(0), " ")(0)
                 objDb.Add("tbl" & strKey, "Host Name", strHost, "Source Name", strSource, "Computer Name", HostName(), "User Name", "N/A", _
@@ -234,7 +292,8 @@ Namespace ARKSupport70
             WriteTree(strHost, strKey, strShares, blnEnumerate, intLevel, strDbName, True)
         End Sub
 
-        ' The domain tabs: "Summary" (its computers) and "Shares" into ArkDom.ark.
+        ' The domain tabs: "Summary" (its computers), "Shares" and "Applications" (the packages
+        ' installed on this machine) into ArkDom.ark.
         Public Sub GetDomainDetails(ByVal strDomain As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal intScanOption As Integer = 0, Optional ByVal strProfileName As String = "")
             Dim objDb As JetRows = OpenFor(strDbName, IsThisDomain(strDomain), strDomain, strKey, strDomain)
             If objDb Is Nothing Then Exit Sub
@@ -250,12 +309,21 @@ Namespace ARKSupport70
                             Next
                         Next
                     Next
+                Case "Applications"
+                    For Each colPackage As Dictionary(Of String, String) In InstalledPackages()
+                        Dim objDate As Object = PackageDate(colPackage)
+                        objDb.Add("tblApplicationSummary", "Domain Name", strDomain, "Host Name", HostName(), "Application Name", colPackage("Package"), "Version", PackageField(colPackage, "Version"), _
+                                  "Path", "/usr", "Installed Date", If(IsDBNull(objDate), "", Format(objDate, "MM/dd/yyyy")), "Publisher", PackageField(colPackage, "Maintainer"), _
+                                  "Readme", PackageField(colPackage, "Homepage"), "Size (KB)", PackageField(colPackage, "Installed-Size"))
+                    Next
             End Select
             objDb.Status(strDomain, strKey, "D")
             objDb.Close()
         End Sub
 
-        ' The values of a registry key of a host (Mono's registry of this machine) into tblRegistry.
+        ' The values of a registry key of a host (Mono's registry of this machine) into tblRegistry,
+        ' or its permissions, allowed ("A") and denied ("D"), into tblRegistrySecurity: those the
+        ' owner, group and everyone have on the folder Mono keeps the key in.
         Public Sub GetRegistryInfo(ByVal strDomain As String, ByVal strHost As String, ByVal strKeyPath As String, ByVal strDbName As String, ByVal strDisplayType As String)
             Dim strSrc As String = If(strDisplayType = "Value", "V", "P") & strDomain & If(strHost <> "", "\" & strHost, "")
             Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKeyPath, strHost)
@@ -268,6 +336,17 @@ Namespace ARKSupport70
                     For Each strValue As String In objKey.GetValueNames()
                         objDb.Add("tblRegistry", "Host Name", strHost, "Domain Name", strDomain, "Key Path", strKeyPath, "Value Name", strValue, "Value Data", CStr(objKey.GetValue(strValue) & ""))
                     Next
+                Else
+                    For Each varStat As String() In StatFiles(New List(Of String)(New String() {KeyFolder(strKeyPath)}))
+                        Dim strMode As String = Right("000" & varStat(3), 3)
+                        Dim varNames() As String = {varStat(1), varStat(2), "Everyone"}
+                        For intWho As Integer = 0 To 2
+                            For Each strState As String In New String() {"A", "D"}
+                                Dim strRights As String = KeyRights(strMode.Chars(intWho), strState)
+                                If strRights <> "" Then objDb.Add("tblRegistrySecurity", "Host Name", strHost, "Domain Name", strDomain, "SecKey Name", strKeyPath, "User Name", varNames(intWho), "Permission", strRights, "State", strState)
+                            Next
+                        Next
+                    Next
                 End If
                 objKey.Close()
                 objDb.Status(strSrc, strKeyPath, "D")
@@ -275,7 +354,8 @@ Namespace ARKSupport70
             objDb.Close()
         End Sub
 
-        ' The sub keys of a registry root key of a host into tblRegistryEnum.
+        ' The sub keys of a registry key of a host into tblRegistryEnum: "branch" for one that has
+        ' sub keys of its own (the browser opens it), else "key".
         Public Sub EnumRegistryKey(ByVal strHost As String, ByVal strKeyPath As String, ByVal strDbName As String, ByVal strDisplayType As String)
             Dim strSrc As String = "\\" & strHost
             Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKeyPath, strHost)
@@ -283,7 +363,9 @@ Namespace ARKSupport70
             Dim objKey As Microsoft.Win32.RegistryKey = OpenKey(strKeyPath)
             If objKey IsNot Nothing Then
                 For Each strSub As String In objKey.GetSubKeyNames()
-                    objDb.Add("tblRegistryEnum", "Host Name", strSrc, "Root Key", strKeyPath, "Sub Key", strSub, "Key Type", "Key")
+                    Dim objSub As Microsoft.Win32.RegistryKey = objKey.OpenSubKey(strSub)
+                    objDb.Add("tblRegistryEnum", "Host Name", strSrc, "Root Key", strKeyPath, "Sub Key", strSub, "Key Type", If(objSub IsNot Nothing AndAlso objSub.SubKeyCount > 0, "branch", "key"))
+                    If objSub IsNot Nothing Then objSub.Close()
                 Next
                 objKey.Close()
             End If
@@ -359,6 +441,43 @@ Namespace ARKSupport70
                 If LCase(varShare(0)) = LCase(strName) Then Return varShare(1)
             Next
             Return strPath
+        End Function
+
+        ' The users that may administer the computer (root or sudo) into tblPrivileges.
+        Private Sub WritePrivileges(ByVal objDb As JetRows, ByVal strHostName As String)
+            For Each varUser As String() In ColonRecords("/etc/passwd")
+                If IsAdministrator(varUser) Then objDb.Add("tblPrivileges", "Host Name", strHostName, "Privilege", "Administer the computer (root or sudo)", "User Name", varUser(0))
+            Next
+        End Sub
+
+        ' The folder Mono keeps a registry key in: its user store for HKEY_CURRENT_USER, its machine
+        ' store (MONO_REGISTRY_PATH, else "registry" beside the machine.config folder) for the
+        ' others; a folder a key, named in lower case.
+        Private Function KeyFolder(ByVal strKeyPath As String) As String
+            Dim strStore As String = Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH")
+            If strStore Is Nothing Then strStore = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.IO.Path.GetDirectoryName(RuntimeEnvironment.SystemConfigurationFile)), "registry")
+            Dim strFolder As String
+            Select Case OpenKey(Split(strKeyPath, "\")(0)).Name
+                Case "HKEY_CURRENT_USER" : strFolder = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".mono/registry/CurrentUser")
+                Case "HKEY_LOCAL_MACHINE" : strFolder = strStore & "/LocalMachine"
+                Case "HKEY_USERS" : strFolder = strStore & "/Users"
+                Case Else : strFolder = strStore & "/ClassesRoot"
+            End Select
+            If InStr(strKeyPath, "\") = 0 Then Return strFolder
+            Return strFolder & "/" & LCase(Replace(Mid(strKeyPath, InStr(strKeyPath, "\") + 1), "\", "/"))
+        End Function
+
+        ' The registry permission one octal digit of a key folder's mode allows ("A") or denies
+        ' ("D"): reading the key needs the read bit, changing it the write bit; "" for none.
+        Private Function KeyRights(ByVal chrDigit As Char, ByVal strState As String) As String
+            Dim intBits As Integer = CInt(Val(chrDigit))
+            If strState = "D" Then intBits = Not intBits
+            Select Case intBits And 6
+                Case 6 : Return "Full Control"
+                Case 4 : Return "Read"
+                Case 2 : Return "Write"
+            End Select
+            Return ""
         End Function
 
         Private Function GroupNames(ByVal colGroups As List(Of String())) As String()

@@ -161,6 +161,33 @@ Friend Module ThisMachine
         Return colShares
     End Function
 
+    ' The packages installed on this machine: the paragraphs of the package database
+    ' (/var/lib/dpkg/status) whose status is "installed", each as its fields.
+    Public Function InstalledPackages() As List(Of Dictionary(Of String, String))
+        Dim colPackages As New List(Of Dictionary(Of String, String))
+        Dim colFields As New Dictionary(Of String, String)
+        For Each strLine As String In ReadLines("/var/lib/dpkg/status").Concat(New String() {""})
+            If strLine = "" Then
+                If colFields.ContainsKey("Package") AndAlso PackageField(colFields, "Status").EndsWith(" installed") Then colPackages.Add(colFields)
+                colFields = New Dictionary(Of String, String)
+            ElseIf Not strLine.StartsWith(" ") AndAlso InStr(strLine, ":") > 0 Then
+                colFields(Left(strLine, InStr(strLine, ":") - 1)) = Trim(Mid(strLine, InStr(strLine, ":") + 1))
+            End If
+        Next
+        Return colPackages
+    End Function
+
+    Public Function PackageField(ByVal colFields As Dictionary(Of String, String), ByVal strName As String) As String
+        Return If(colFields.ContainsKey(strName), colFields(strName), "")
+    End Function
+
+    ' When a package was installed: the time of its file list (DBNull when it has none).
+    Public Function PackageDate(ByVal colPackage As Dictionary(Of String, String)) As Object
+        Dim strList As String = "/var/lib/dpkg/info/" & colPackage("Package") & ".list"
+        If Not System.IO.File.Exists(strList) Then strList = "/var/lib/dpkg/info/" & colPackage("Package") & ":" & PackageField(colPackage, "Architecture") & ".list"
+        Return If(System.IO.File.Exists(strList), CObj(System.IO.File.GetLastWriteTime(strList)), DBNull.Value)
+    End Function
+
     ' Runs a command of this machine and gives its output lines that hold text; a command this
     ' machine lacks gives none and is logged to strLogFile when one is given.
     Public Function CommandLines(ByVal strCommand As String, ByVal strArguments As String, Optional ByVal strLogFile As String = "") As List(Of String)

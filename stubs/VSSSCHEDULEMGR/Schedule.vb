@@ -1,7 +1,8 @@
 ' Stand-in for the schedule (trigger) of a VSSSCHEDULEMGR task (see JobScheduler.vb): the values
 ' the callers set are kept in the task's file, read back in the order they were given, described
 ' in words for the task list and used to work out the next run. ScheduleType: 0 daily, 1 weekly,
-' 2 monthly on a date, 3 monthly on a weekday, 4 once, 5-7 at startup, logon or idle.
+' 2 monthly on a date, 3 monthly on a weekday (each also set by its Set...Info call), 4 once,
+' 5-7 at startup, logon or idle.
 Namespace VSSSCHEDULEMGR
 
     Public Class Schedule
@@ -49,6 +50,7 @@ Namespace VSSSCHEDULEMGR
         End Property
 
         Public Sub SetDaysInterval(ByVal varDays As Object)
+            ScheduleType = 0
             Item("Days") = CStr(varDays)
         End Sub
 
@@ -57,6 +59,7 @@ Namespace VSSSCHEDULEMGR
         End Sub
 
         Public Sub SetWeekInfo(ByVal varWeeks As Object, ByVal varDays As Object)
+            ScheduleType = 1
             Item("Weeks") = CStr(varWeeks)
             Item("WeekDays") = CStr(varDays)
         End Sub
@@ -67,6 +70,7 @@ Namespace VSSSCHEDULEMGR
         End Sub
 
         Public Sub SetMonthlyDateInfo(ByVal varDay As Object, ByVal varMonths As Object)
+            ScheduleType = 2
             Item("MonthDay") = CStr(varDay)
             Item("Months") = CStr(varMonths)
         End Sub
@@ -77,6 +81,7 @@ Namespace VSSSCHEDULEMGR
         End Sub
 
         Public Sub SetMonthlyDOWInfo(ByVal varFirst As Object, ByVal varSecond As Object, ByVal varMonths As Object)
+            ScheduleType = 3
             Item("DOW1") = CStr(varFirst)
             Item("DOW2") = CStr(varSecond)
             Item("Months") = CStr(varMonths)
