@@ -236,7 +236,7 @@ Namespace ARKSupport70
                 ' "2024-12-14T09:00:01.123+01:00 host text" (the year of a syslog date is the
                 ' latest one not ahead of now).
                 Dim objLine As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(strLine, _
-                    "^(?:(\d{4}-\d\d-\d\d \d\d:\d\d:\d\d)|(\d{4}-\d\d-\d\dT\d\d:\d\d:\d\d)\S* \S+|([A-Z][a-z]{2} [ \d]\d \d\d:\d\d:\d\d) \S+)\s+(.*)$")
+                    "^(?:(\d{4}-\d\d-\d\d \d\d:\d\d:\d\d)|(\d{4}-\d\d-\d\dT\d\d:\d\d:\d\d)\S* \S+|([A-Z][a-z]{2} +\d{1,2} \d\d:\d\d:\d\d) \S+)\s+(.*)$")
                 If Not objLine.Success Then Continue For
                 strText = objLine.Groups(4).Value
                 If Not objLine.Groups(3).Success Then
