@@ -28,7 +28,8 @@ Public Class SystemReportTests
     ' program: text") opened through the file dialog lists its event at its date and time.
     <Fact>
     Public Sub EventsReadsASavedSystemLog()
-        Dim dtmWhen As Date = Now.AddDays(-1).AddTicks(-(Now.Ticks Mod TimeSpan.TicksPerSecond))
+        Dim dtmWhen As Date = Now.AddDays(-1)
+        dtmWhen = dtmWhen.AddTicks(-(dtmWhen.Ticks Mod TimeSpan.TicksPerSecond))
         Dim strLog As String = IO.Path.Combine(Data, "saved-syslog")
         IO.File.WriteAllText(strLog, String.Format(Globalization.CultureInfo.InvariantCulture, "{0:MMM} {1,2} {0:HH:mm:ss} {2} cron[412]: (root) CMD (run-parts /etc/cron.hourly)", dtmWhen, dtmWhen.Day, Host) & vbLf)
         Click(Start(), "MnuNewEvents")
@@ -41,7 +42,7 @@ Public Class SystemReportTests
                            Controls(f).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
                        End Sub)
         NodeClick(tree, Host)
-        WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, "cron[412]") AndAlso r.Cells.Cast(Of DataGridViewCell).Any(Function(c) Equals(c.Value, dtmWhen))))
+        WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, "cron[412]") AndAlso r.Cells.Cast(Of DataGridViewCell).Any(Function(c) IsDate(c.Value) AndAlso CDate(c.Value) = dtmWhen)))
     End Sub
 
     ' Registry > Browse: the browser opens this user's keys down to a sub key; its permissions,
@@ -80,11 +81,12 @@ Public Class SystemReportTests
         Dim reports As TreeView = CType(Item(main, "TvwActionStandard"), TreeView)
         Expand(reports, "Users and Groups")
         NodeClick(reports, "List of User accounts")
+        Answer("frmBRWizard", Sub(wizard)
+                                  Click(wizard, "optDomServers2")
+                                  CType(Item(wizard, "txtServerName"), TextBox).Text = Host
+                                  Click(wizard, "cmdOK")
+                              End Sub)
         Click(main, "cmdOpen")
-        Dim wizard As Form = Desktop.Window("frmBRWizard")
-        Click(wizard, "optDomServers2")
-        CType(Item(wizard, "txtServerName"), TextBox).Text = Host
-        Click(wizard, "cmdOK")
         Dim window As Form = Desktop.Window("frmBuiltinReport")
         WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, Host, "root", "Built-in User")))
     End Sub
