@@ -57,11 +57,15 @@ Public Class SystemReportTests
         NodeClick(tree, Host)
         Answer("frmBrowseRegistry", Sub(f)
                                         Dim keys As TreeView = CType(Item(f, "tvwEnterprise"), TreeView)
-                                        For Each strKey As String In {"HKEY_CURRENT_USER", "software", "selletosystemreporttests"}
-                                            Expand(keys, strKey)
-                                        Next
-                                        keys.SelectedNode = Find(keys, "sub")
-                                        Click(f, "cbnOK")
+                                        Try
+                                            For Each strKey As String In {"HKEY_CURRENT_USER", "software", "selletosystemreporttests"}
+                                                Expand(keys, strKey)
+                                            Next
+                                            keys.SelectedNode = Find(keys, "sub")
+                                            Click(f, "cbnOK")
+                                        Catch ex As TimeoutException
+                                            Click(f, "cbnCancel")
+                                        End Try
                                     End Sub)
         Click(window, "cmdBrowse")
         Assert.Equal("software\selletosystemreporttests\sub", CType(Item(window, "cmbkey"), ComboBox).Text)
