@@ -219,7 +219,8 @@ Namespace ARKSupport70
             objDb.Close()
         End Sub
 
-        ' The event log of a host ("System", "Security", "Application") from its system logs.
+        ' The event log of a host ("System", "Security", "Application") from its system logs, or a
+        ' saved log; a log this machine doesn't keep gives the "file not found" error.
         Public Sub GetEventDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal strEventLogFile As String = "")
             Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strHost, strKey, strHost)
             If objDb Is Nothing Then Exit Sub
@@ -229,6 +230,11 @@ Namespace ARKSupport70
                 Case "Security" : strFile = "/var/log/auth.log"
                 Case "Application" : strFile = "/var/log/dpkg.log"
             End Select
+            If Not System.IO.File.Exists(strFile) Then
+                objDb.ErrorRow(strHost, strKey, 2, strFile, "The system cannot find the file specified.")
+                objDb.Close()
+                Exit Sub
+            End If
             For Each strLine As String In ReadLines(strFile)
                 Dim dtmWhen As Date
                 Dim strText As String
