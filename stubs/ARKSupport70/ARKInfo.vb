@@ -248,7 +248,7 @@ Namespace ARKSupport70
                 If Not objLine.Groups(3).Success Then
                     dtmWhen = Date.Parse(Replace(objLine.Groups(1).Value & objLine.Groups(2).Value, "T", " "), System.Globalization.CultureInfo.InvariantCulture)
                 Else
-                    dtmWhen = Date.ParseExact(objLine.Groups(3).Value, "MMM d HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AllowWhiteSpaces)
+                    If Not Date.TryParseExact(objLine.Groups(3).Value, "MMM d HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AllowWhiteSpaces, dtmWhen) Then Continue For
                     If dtmWhen > Now Then dtmWhen = dtmWhen.AddYears(-1)
                 End If
                 Dim strSource As String = Split(Split(strText, ":")(0), " ")(0)
