@@ -1,8 +1,8 @@
 ' Stand-in for the schedule (trigger) of a VSSSCHEDULEMGR task (see JobScheduler.vb): the values
 ' the callers set are kept in the task's file, read back in the order they were given, described
-' in words for the task list and used to work out the next run. ScheduleType (set by the Set*Info
-' call for 0-3, as a trigger of that kind): 0 daily, 1 weekly,
-' 2 monthly on a date, 3 monthly on a weekday, 4 once, 5-7 at startup, logon or idle.
+' in words for the task list and used to work out the next run. ScheduleType: 0 daily, 1 weekly,
+' 2 monthly on a date, 3 monthly on a weekday (each also set by its Set...Info call), 4 once,
+' 5-7 at startup, logon or idle.
 Namespace VSSSCHEDULEMGR
 
     Public Class Schedule
