@@ -34,7 +34,8 @@ Friend Class JetRows
     Private Function Table(ByVal strTable As String) As Object
         If Not mcolTables.ContainsKey(strTable) Then
             mcolTables(strTable) = CreateObject("ADODB.Recordset")
-            mcolTables(strTable).Open("Select * from [" & strTable & "] where 1=0", mobjConn, 1, 3)
+            ' Callers name a table with or without Jet's brackets.
+            mcolTables(strTable).Open("Select * from [" & strTable.Trim("["c, "]"c) & "] where 1=0", mobjConn, 1, 3)
         End If
         Return mcolTables(strTable)
     End Function
@@ -48,7 +49,7 @@ Friend Class JetRows
             strWhere &= If(strWhere = "", " where ", " and ") & "[" & varPairs(intPair) & "] = ?"
             objCmd.Parameters.Append(objCmd.CreateParameter("p" & intPair, 202, 1, 255, varPairs(intPair + 1)))
         Next
-        objCmd.CommandText = "Delete from [" & strTable & "]" & strWhere
+        objCmd.CommandText = "Delete from [" & strTable.Trim("["c, "]"c) & "]" & strWhere
         objCmd.Execute()
     End Sub
 
