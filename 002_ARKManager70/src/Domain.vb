@@ -367,7 +367,6 @@ Public Class Domain
 
 
         LObj_Info = Nothing
-        MObj_DataHandler = Nothing
 
         Exit Function
 

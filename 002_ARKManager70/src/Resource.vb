@@ -170,7 +170,7 @@ Imports Microsoft.VisualBasic.Compatibility
 				Case "Scheduled Tasks"
 					Tables = New String() {"tblScheduledTasks"}
 				Case "Current Sessions"
-					Tables = New String() {"tblCurent"}
+					Tables = New String() {"tblCurrent"}
 				Case "Replication"
 					Tables = New String() {"tblReplications"}
 				Case "Open Files"
@@ -287,7 +287,7 @@ Imports Microsoft.VisualBasic.Compatibility
 		Dim mInt_MsgBoxResult As MsgBoxResult
 		Dim mOBJ_DataHandler As DataHandler
 		
-		mOBJ_DataHandler = MObj_DataHandler
+		mOBJ_DataHandler = Me.MObj_DataHandler
 		' Clearing the grid columns lets the grid be rebuilt from the new result.
 		mOBJ_DataHandler.GGrid.ColumnCount = 0
 		
@@ -357,7 +357,7 @@ CollectData:
         Dim mInt_MsgBoxResult As MsgBoxResult
         Dim mOBJ_DataHandler As DataHandler
 
-        mOBJ_DataHandler = MObj_DataHandler
+        mOBJ_DataHandler = Me.MObj_DataHandler
         mOBJ_DataHandler.GGrid.ColumnCount = 0
 
         CollectFolders = True
@@ -405,7 +405,7 @@ CollectData:
         Dim mInt_MsgBoxResult As MsgBoxResult
         Dim mOBJ_DataHandler As DataHandler
 
-        mOBJ_DataHandler = MObj_DataHandler
+        mOBJ_DataHandler = Me.MObj_DataHandler
         mOBJ_DataHandler.GGrid.ColumnCount = 0
 
         CollectFiles = True

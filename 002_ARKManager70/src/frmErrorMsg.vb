@@ -22,11 +22,11 @@ Friend Class frmErrorMsg
         If OpenConnection(objConn, mstr_DbName) Then
             If OpenRecordSet(objRs, "Select * from tblError order by Src", objConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
                 Do While Not objRs.EOF
-                    LItem = lvwErrors.Items.Add(Nvl(objRs("Src").Value, ""))
-                    LItem.SubItems.Add(Nvl(objRs("ReportName").Value, ""))
-                    LItem.SubItems.Add(Nvl(objRs("ErrorNumber").Value, ""))
-                    LItem.SubItems.Add(Nvl(objRs("ErrorItemName").Value, ""))
-                    LItem.SubItems.Add(Nvl(objRs("ErrorMessage").Value, ""))
+                    LItem = lvwErrors.Items.Add(Nvl((objRs("Src").Value), ""))
+                    LItem.SubItems.Add(Nvl((objRs("ReportName").Value), ""))
+                    LItem.SubItems.Add(Nvl((objRs("ErrorNumber").Value), ""))
+                    LItem.SubItems.Add(Nvl((objRs("ErrorItemName").Value), ""))
+                    LItem.SubItems.Add(Nvl((objRs("ErrorMessage").Value), ""))
                     objRs.MoveNext()
                 Loop
             End If
