@@ -154,7 +154,7 @@ Friend Module ThisMachine
             Dim strTrim As String = Trim(strLine)
             If strTrim.StartsWith("[") AndAlso strTrim.EndsWith("]") Then
                 strSection = Mid(strTrim, 2, Len(strTrim) - 2)
-            ElseIf strSection <> "" AndAlso LCase(Replace(strTrim, " ", "")).StartsWith("path=") Then
+            ElseIf strSection <> "" AndAlso LCase(strTrim.Replace(" ", "")).StartsWith("path=") Then
                 colShares.Add(New String() {strSection, Trim(Mid(strTrim, InStr(strTrim, "=") + 1))})
             End If
         Next
