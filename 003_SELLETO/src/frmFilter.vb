@@ -465,7 +465,7 @@ L0:
             Toolbar1.Items("delopen").Enabled = False
             Exit Sub
         End If
-        LStr_CurSelection = IIf(lbConditions.SelectedIndex = -1, VB6.GetItemString(lbConditions, 0), VB6.GetItemString(lbConditions, lbConditions.SelectedIndex))
+        LStr_CurSelection = If(lbConditions.SelectedIndex = -1, VB6.GetItemString(lbConditions, 0), VB6.GetItemString(lbConditions, lbConditions.SelectedIndex))
         ' Row 0 has no prefix, so its bracket is the first character; other rows have it at
         ' position 5.
         If lbConditions.SelectedIndex <= 0 Then

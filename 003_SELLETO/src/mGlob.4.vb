@@ -363,6 +363,10 @@ ErrHandler:
                                          Or GObj_DataHandler.gstr_resource = "IEConfigurations" Or GObj_DataHandler.gstr_resource = "DisplayConfigurations" Or GObj_DataHandler.gstr_resource = "ComputerStatusInfos" _
                                          Or GObj_DataHandler.gstr_resource = "EnvironmentInfos")
                 Dim lstrProfileName As String = Nothing
+                ' The texts from the root down to the node shown, to find it again in the new tree.
+                Dim lstrShown As New List(Of String)
+                Dim lNode As TreeNode = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode
+                Do Until lNode Is Nothing : lstrShown.Insert(0, lNode.Text) : lNode = lNode.Parent : Loop
                 ' Report categories skip the scan profile. Other categories use the child's
                 ' profile if one is set, and all domains when it is empty.
                 If Not lblnIsReportCategory Then
@@ -374,6 +378,14 @@ ErrHandler:
                     LoadDomainsForProfile(lstrProfileName, CObj(mdiARK.ActiveMdiChild).tvwEnterprise, lblnIsReportCategory, True, "computers")
                 End If
                 CObj(mdiARK.ActiveMdiChild).tvwEnterprise.Nodes(0).Expand()
+                Dim lNodes As TreeNodeCollection = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.Nodes
+                For Each lstrText As String In lstrShown
+                    lNode = lNodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = lstrText)
+                    If lNode Is Nothing Then Exit For
+                    CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode = lNode
+                    If lNode.Nodes.Count > 0 Then lNode.Expand()
+                    lNodes = lNode.Nodes
+                Next
                 ' The module-level refresh time is copied into the child after the tree reload.
                 CObj(mdiARK.ActiveMdiChild).GDt_TreeLastRefresh = TreeLastRefreshed
                 SetTabSel(mdiARK.ActiveMdiChild, GObj_DataHandler.gstr_resource, True)

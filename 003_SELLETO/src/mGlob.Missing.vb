@@ -206,14 +206,20 @@ Err_Renamed:
     End Function
 
     ''' <summary>
-    ''' Titles a report window after its report tab and the selected domain or host, for example
-    ''' "Users-General (PC1)". ABForced is taken from SetTabSel's callers; the title is always set.
+    ''' Gives a report window its report heading, the report tab, which the viewer, export and
+    ''' mail name the report by, and titles it after the heading and what the selected node holds
+    ''' the rows of: the host, or else the domain, for example "Users-General (PC1)". ABForced is
+    ''' taken from SetTabSel's callers; the title is always set.
     ''' </summary>
     Public Sub SetCaption(ByRef AFrm As Object, Optional ByVal ABForced As Boolean = False)
-        Dim strSource As String
+        Dim strSource As String = "", strHost As String = ""
+        Dim lTree As TreeView
         If AFrm Is Nothing Then Exit Sub
-        strSource = IIf(Len(GObj_DataHandler.GStr_Domain) = 0, GObj_DataHandler.gstr_host, GObj_DataHandler.GStr_Domain)
-        AFrm.Text = GetDisplayTabNameFromInternalTabName(GObj_DataHandler.GStr_Tab) & IIf(Len(strSource) = 0, "", " (" & strSource & ")")
+        lTree = AFrm.tvwEnterprise
+        If lTree.SelectedNode IsNot Nothing AndAlso lTree.SelectedNode.Parent IsNot Nothing Then GetDomain_Host(lTree, GObj_DataHandler.gstr_resource, strSource, strHost)
+        If Len(strHost) > 0 Then strSource = strHost
+        AFrm.ReportHeaderName = GetDisplayTabNameFromInternalTabName(GObj_DataHandler.GStr_Tab)
+        AFrm.Text = AFrm.ReportHeaderName & IIf(Len(strSource) = 0, "", " (" & strSource & ")")
     End Sub
 
 End Module
