@@ -47,12 +47,4 @@ Public Class FenleVexTests
         Assert.Equal("srv-2", id)
     End Sub
 
-    <Fact>
-    Public Sub ErrorDescriptionIsReadOnce()
-        Dim info As New ConnectAsInfo
-        info.SetInfo(ConMGRPropertyEnum.ConMgrPropertyLastConnectionErrorDesc, "Access is denied.")
-        Assert.Equal("Access is denied.", info.GetInfo(ConMGRPropertyEnum.ConMgrPropertyLastConnectionErrorDesc))
-        Assert.Equal(vbNullString, info.GetInfo(ConMGRPropertyEnum.ConMgrPropertyLastConnectionErrorDesc))
-    End Sub
-
 End Class

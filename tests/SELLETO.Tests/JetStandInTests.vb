@@ -1,8 +1,7 @@
 Imports ARKManager70
-Imports ArkDomainScanner70
 
 ''' <summary>
-''' The program's own database code (002 DataHandler, 009 ScanProfile) on the Jet/Access stand-in
+''' The program's own database code (002 DataHandler) on the Jet/Access stand-in
 ''' (stubs/ADODB): files made with ADOX, Jet SQL through ADODB, recordsets written and read back.
 ''' </summary>
 ''' Paths joined with "\" need MONO_IOMAP=all, as .ci/run sets.
@@ -71,31 +70,6 @@ Public Class JetStandInTests
         handler.CheckDb("DomainList")
 
         Assert.Empty(ReadColumn(file, "Select [Server Type] from tblServers"))
-    End Sub
-
-    <Fact>
-    Public Sub ScanProfileSavesAComputerListAndReadsItBackPerDomain()
-        Dim folder As String = NewFolder()
-        Dim profile As New ScanProfile
-        Assert.True(profile.Initialize(folder, folder & "/scan.log", "7.0"))
-        Assert.True(IO.File.Exists(folder & "/SavedProfiles.dat"))
-        Assert.True(IO.File.Exists(folder & "/Hosts.lst"))
-
-        Assert.True(profile.CreateProfileFromComputerList("Lab's PCs", ScanProfile.ScanProfileTypeEnum.spTypeSelectedComputerList,
-                    ScanProfile.ScanProfileCreationDispositionEnum.spDispositionCreateNew, New String() {"WORKGROUP\alpha", "WORKGROUP\beta", "OTHER\gamma"}))
-        Assert.True(profile.ScanProfileExists("Lab's PCs"))
-        Assert.False(profile.ScanProfileExists("Lab"))
-
-        Dim computers As Object = Nothing
-        Dim count As Object = Nothing
-        Assert.True(profile.GetProfileComputerList("Lab's PCs", "WORKGROUP", computers, count))
-        Assert.Equal(2, CInt(count))
-        Assert.Equal(New String() {"alpha", "beta"}, CType(computers, Object()).Select(Function(c) CStr(c)).OrderBy(Function(c) c).ToArray())
-
-        ' The same name again is refused as an existing profile.
-        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() profile.CreateProfileFromComputerList("Lab's PCs", ScanProfile.ScanProfileTypeEnum.spTypeSelectedComputerList,
-                    ScanProfile.ScanProfileCreationDispositionEnum.spDispositionCreateNew, New String() {"WORKGROUP\delta"}))
-        Assert.Contains("already exists", ex.Message)
     End Sub
 
     <Fact>

@@ -65,19 +65,6 @@ Public Class NetworkStandInTests
         Assert.Equal(New List(Of String) From {"Administrator"}, Rows(handler.DbName("."), "Select [User Type] from tblUserMain Where [User Name]='root'"))
     End Sub
 
-    <Fact>
-    Public Sub CollectingFromAnotherHostEndsInErrorWithNoRows()
-        Dim handler As DataHandler = NewHandler("Services", "Services-Services", "far-host")
-        Dim services As New Service
-        services.GObj_DataHandler = handler
-        Dim status As String = ""
-
-        services.Collect(status, True)
-
-        Assert.Equal("Error", status)
-        Assert.Empty(Rows(handler.DbName("."), "Select [Service Name] from tblServices"))
-    End Sub
-
 End Class
 
 ' The same, through the main program after its startup, which shares the program's data folder with

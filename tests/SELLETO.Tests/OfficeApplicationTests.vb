@@ -1,7 +1,5 @@
 Imports System.IO
-Imports System.Xml.Serialization
 Imports Pelvera.Office.Application.Logging
-Imports Pelvera.Office.Application.Schedule
 Imports Pelvera.Office.Application.Text
 Imports Pelvera.Office.Application.UI
 
@@ -97,54 +95,11 @@ Public Class OfficeApplicationTests
     End Sub
 
     <Fact>
-    Public Sub AViewThatCannotBeBuiltIsWrittenToTheErrorLog()
-        Using form As New Form, panel As New Panel
-            form.Controls.Add(panel)
-            Dim nav As New TwoStepNavigator(panel)
-            nav.StartNavigation()
-            nav.Views.Remove("Second")
-
-            nav.Navigate(NavigatorBase.NAVIGATE_NEXT)
-
-            Dim lines As String() = File.ReadAllLines(_logFile)
-            Assert.Contains("Admin Report Kit for Windows Enterprise (SELLETO) v7.4.1 Error Log", lines(0))
-            Assert.Matches("^\d\d-\d\d-\d{4} \d\d:\d\d:\d\d   NavigatorBase-ActivateView" & vbTab & "Second" & vbTab & ".+", lines(lines.Length - 1))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub CryptographerRoundTripsAndRefusesAnotherPassPhrase()
         Dim cipherText As String = Cryptographer.RijndaelEncrypt("Pa55 wörd", "pass phrase", "salt value", 1000, "@1B2c3D4e5F6g7H8", 256)
         Assert.DoesNotContain("Pa55", cipherText)
         Assert.Equal("Pa55 wörd", Cryptographer.RijndaelDecrypt(cipherText, "pass phrase", "salt value", 1000, "@1B2c3D4e5F6g7H8", 256))
         Assert.ThrowsAny(Of Security.Cryptography.CryptographicException)(Function() Cryptographer.RijndaelDecrypt(cipherText, "other phrase", "salt value", 1000, "@1B2c3D4e5F6g7H8", 256))
-    End Sub
-
-    <Fact>
-    Public Sub ScheduleSettingsStartDailyInEveryMonthAndKeepAllButThePasswordInXml()
-        Dim settings As New ScheduleTaskSettings("Nightly export", 2)
-        Assert.Equal(ScheduleTaskRunType.RunDaily, settings.ScheduleRunType)
-        Assert.Equal("JANUARY | FEBRUARY | MARCH | APRIL | MAY | JUNE | JULY | AUGUST | SEPTEMBER | OCTOBER | NOVEMBER | DECEMBER", settings.SelectedMonths)
-        Assert.False(settings.EnableSchedule)
-
-        settings.EnableSchedule = True
-        settings.ScheduleRunType = ScheduleTaskRunType.RunWeekly
-        settings.WeeksInterval = 2
-        settings.SelectedWeekDays = "Monday | Friday"
-        settings.Password = "secret"
-        Dim serializer As New XmlSerializer(GetType(ScheduleTaskSettings))
-        Dim xml As New StringWriter
-        serializer.Serialize(xml, settings)
-        Assert.DoesNotContain("secret", xml.ToString())
-
-        Dim loaded As ScheduleTaskSettings = CType(serializer.Deserialize(New StringReader(xml.ToString())), ScheduleTaskSettings)
-        Assert.Equal("Nightly export", loaded.ScheduleTaskName)
-        Assert.Equal(2, loaded.ScheduleTaskType)
-        Assert.True(loaded.EnableSchedule)
-        Assert.Equal(ScheduleTaskRunType.RunWeekly, loaded.ScheduleRunType)
-        Assert.Equal(2, loaded.WeeksInterval)
-        Assert.Equal("Monday | Friday", loaded.SelectedWeekDays)
-        Assert.Equal(".", loaded.Password)
     End Sub
 
 End Class

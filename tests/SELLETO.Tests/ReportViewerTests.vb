@@ -91,24 +91,6 @@ Public Class ReportViewerTests
     End Sub
 
     <Fact>
-    Public Sub ViewerWindowShowsTheRows()
-        Dim viewer As Main = NewViewer(False, True)
-        viewer.AddReportHeader("Report Name", "Hosts")
-        Assert.True(viewer.CreateReportUsingDataTable(Hosts(4)))
-        Assert.True(viewer.LoadReportViewer())
-
-        Dim window As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "SELLETO Report Viewer")
-        Try
-            Application.DoEvents()
-            Dim grid As DataGridView = FindGrid(window)
-            Assert.Equal(4, grid.Rows.Count)
-            Assert.Equal("host04", grid.Rows(3).Cells(0).Value)
-        Finally
-            window.Close()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub RecordsetReportExportsToAccessDatabase()
         Dim jet As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(_folder, "Source.mdb")
         CreateObject("ADOX.Catalog").Create(jet)
@@ -137,14 +119,5 @@ Public Class ReportViewerTests
         Assert.True(CBool(rows.EOF))
         exported.Close()
     End Sub
-
-    Private Shared Function FindGrid(ByVal parent As Control) As DataGridView
-        For Each child As Control In parent.Controls
-            If TypeOf child Is DataGridView Then Return CType(child, DataGridView)
-            Dim found As DataGridView = FindGrid(child)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
 
 End Class

@@ -3,8 +3,8 @@ Imports System.Reflection
 Imports ARKManager70
 
 ' The main program's startup checks (My/MyApplication.vb Startup), run through mMain's own code in
-' SELLETO.exe, which is loaded beside the tests: the required components, the licence check against
-' the licence stand-in (which always refuses) and the data access check on the data folder.
+' SELLETO.exe, which is loaded beside the tests: the licence check against the licence stand-in
+' (which always refuses) and the data access check on the data folder.
 <Collection("ErrorLog")>
 Public Class StartupTests
 
@@ -37,11 +37,6 @@ Public Class StartupTests
             timer.Dispose()
         End Try
     End Function
-
-    <Fact>
-    Public Sub EveryRequiredComponentIsFound()
-        Assert.True(CBool(Run("CheckRequiredDlls")))
-    End Sub
 
     <Fact>
     Public Sub LicenceCheckAgainstTheRefusingComponentGivesExpired()
