@@ -72,4 +72,69 @@ Public Class WorkspaceTests
         Assert.Contains("Full Name", headers())
     End Sub
 
+    ' Tools > Configuration Settings: "show at startup" turned off is kept for the next start.
+    <Fact>
+    Public Sub ConfigurationSettingsAreKeptForTheNextStart()
+        Dim main As Form = Start()
+        Answer("frmConfigurationSettings", Sub(f)
+                                               CType(Item(f, "chkShowTip"), CheckBox).Checked = False
+                                               Click(f, "cmdOK")
+                                           End Sub)
+        Click(main, "ConfigurationSettingsToolStripMenuItem")
+        [Stop]()
+
+        main = Start()
+        Dim shown As Boolean = True
+        Answer("frmConfigurationSettings", Sub(f)
+                                               shown = CType(Item(f, "chkShowTip"), CheckBox).Checked
+                                               Click(f, "cmdCancel")
+                                           End Sub)
+        Click(main, "ConfigurationSettingsToolStripMenuItem")
+        Assert.False(shown)
+    End Sub
+
+    ' Help > Tips and About, View > Reports Pane, Window > Tile Vertically.
+    <Fact>
+    Public Sub HelpViewAndWindowMenus()
+        Dim main As Form = Start()
+        Dim tips As String = ""
+        Answer("frmTips", Sub(f)
+                              tips = CType(Item(f, "txtTips"), RichTextBox).Text
+                              CType(Item(f, "chkShowTip"), CheckBox).Checked = False
+                              Click(f, "cmdClose")
+                          End Sub)
+        Click(main, "MnuHelpTips")
+        Assert.Contains("Power Export", tips)
+        Dim showTips As Boolean = True
+        Answer("frmTips", Sub(f)
+                              showTips = CType(Item(f, "chkShowTip"), CheckBox).Checked
+                              Click(f, "cmdClose")
+                          End Sub)
+        Click(main, "MnuHelpTips")
+        Assert.False(showTips)
+
+        Dim folder As String = ""
+        Answer("frmAbout", Sub(f)
+                               folder = CType(Item(f, "txtApplicationFolder"), TextBox).Text
+                               Click(f, "cmdClose")
+                           End Sub)
+        Click(main, "MnuHelpAbout")
+        Assert.Equal(Data, folder.TrimEnd("\"c, "/"c))
+        Assert.True(main.Visible)
+
+        Dim pane As Control = CType(Item(main, "fraActionPane"), Control)
+        Click(main, "mnuActionPane")
+        Assert.False(pane.Visible)
+        Click(main, "mnuActionPane")
+        Assert.True(pane.Visible)
+
+        Click(main, "MnuNewUsers")
+        Click(main, "MnuNewUsers")
+        Dim reports As Form() = main.MdiChildren
+        Click(main, "MnuWindowTileVert")
+        Assert.Equal(2, reports.Length)
+        Assert.Equal(reports(0).Top, reports(1).Top)
+        Assert.NotEqual(reports(0).Left, reports(1).Left)
+    End Sub
+
 End Class
