@@ -7,8 +7,55 @@ Imports System.IO
 Public Class WorkspaceTests
     Implements IDisposable
 
+    Private ReadOnly _task As String = "Archive" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly _export As String = Path.Combine(Path.GetTempPath(), "archive-" & Guid.NewGuid().ToString("N"))
+
     Public Sub Dispose() Implements IDisposable.Dispose
         [Stop]()
+        If Directory.Exists(_export) Then Directory.Delete(_export, True)
+    End Sub
+
+    Private Shared Sub Execute(ByVal cn As Object, ByVal sql As String, ByVal ParamArray values() As String)
+        Dim cmd As Object = CreateObject("ADODB.Command")
+        cmd.ActiveConnection = cn
+        cmd.CommandText = sql
+        For Each value As String In values
+            cmd.Parameters.Append(cmd.CreateParameter("", 202, 1, Math.Max(1, Len(value)), value))
+        Next
+        cmd.Execute()
+    End Sub
+
+    ' An archive task as the Archive export wizard stores it (this machine's operating system
+    ' report, format Archive), run by ARKSchedule.exe as the task scheduler runs it, once for each
+    ' given /etc/os-release: each run sees its own copy in place of the file, which the system
+    ' stand-in reads, bound in a mount namespace of its own.
+    Private Sub RunArchiveTask(ByVal ParamArray osReleases() As String)
+        Const REPORT As String = "OSInfos-Operating System Configuration"
+        ' The archive history database, as History and Compare make it (issue 21: ARKSchedule's
+        ' first run does not yet).
+        Program.GetType("SELLETO.mMain").GetField("GObj_DataHandler").GetValue(Nothing).CheckDb("Archive")
+        Dim cn As Object = CreateObject("ADODB.Connection")
+        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Data, "ARKInfo.src"))
+        Execute(cn, "Insert into tblScheduleMain ([TaskName], [TaskType]) values (?, ?)", _task, "Standard")
+        Execute(cn, "Insert into tblScheduledReports ([TaskName], [Report Name], [Export], [Export Path], [Export Format], [Print], [Printer], [Email], [Email Format], [To Address], [From Address], [Mail Subject], [Mail Body], [SMTP Server], [Is Zip], [Display Name]) values (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                _task, REPORT, "Y", _export, "Archive", "N", "", "N", "HTML", "", "", "", "", "", "N", "")
+        Execute(cn, "Insert into tblSchedules ([TaskName], [Src Name], [RLevel], [STab]) values (?, ?, ?, ?)", _task, "WORKGROUP", "Domain", REPORT)
+        Execute(cn, "Insert into tblDomainScanOption ([TaskName], [Report Name], [Domain Name], [Scan Option]) values (?, ?, ?, ?)", _task, REPORT, "WORKGROUP", "1")
+        Execute(cn, "Insert into tblDomainSummaryHostsList ([TaskName], [Report Name], [Domain Name], [Host Name]) values (?, ?, ?, ?)", _task, REPORT, "WORKGROUP", Net.Dns.GetHostName())
+        cn.Close()
+        Directory.CreateDirectory(_export)
+        For Each release As String In osReleases
+            Dim copy As String = Path.Combine(_export, "os-release")
+            File.WriteAllText(copy, release)
+            Dim start As New ProcessStartInfo("unshare", "-m --propagation private sh -c ""mount --bind '" & copy & "' /etc/os-release && exec mono ARKSchedule.exe " & _task & """")
+            start.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+            start.UseShellExecute = False
+            start.EnvironmentVariables("MONO_IOMAP") = "all"
+            Using run As Process = Process.Start(start)
+                Assert.True(run.WaitForExit(180000))
+                Assert.Equal(0, run.ExitCode)
+            End Using
+        Next
     End Sub
 
     Private Shared Function Cells(ByVal window As Form) As IEnumerable(Of String)
@@ -135,6 +182,18 @@ Public Class WorkspaceTests
         Assert.Equal(2, reports.Length)
         Assert.Equal(reports(0).Top, reports(1).Top)
         Assert.NotEqual(reports(0).Left, reports(1).Left)
+    End Sub
+
+    ' Archive Manager > History lists each run of an archive task with its export folder.
+    <Fact>
+    Public Sub HistoryListsTheArchiveRuns()
+        Dim main As Form = Start()
+        RunArchiveTask(File.ReadAllText("/etc/os-release"))
+        Click(main, "HistoryToolStripMenuItem")
+        Dim window As Form = Desktop.Window("frmHistoryWindow")
+        Dim folder As String = Directory.GetDirectories(Path.Combine(_export, _task)).Single()
+        WaitUntil(Function() Cells(window).Contains(_task))
+        Assert.Contains(Cells(window), Function(c) Replace(c, "\", "/") = folder)
     End Sub
 
 End Class
