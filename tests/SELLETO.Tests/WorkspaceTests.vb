@@ -69,6 +69,17 @@ Public Class WorkspaceTests
         list.SelectedIndex = list.FindStringExact(text)
     End Sub
 
+    ' The system's name in an os-release file.
+    Private Shared Function PrettyName(ByVal release As String) As String
+        Return release.Split(CChar(vbLf)).First(Function(l) l.StartsWith("PRETTY_NAME=")).Split("="c)(1).Trim(""""c)
+    End Function
+
+    ' Ticks the entry of an archive list that stands for that run's folder.
+    Private Shared Sub Check(ByVal window As Form, ByVal name As String, ByVal folder As String)
+        Dim list As ListView = CType(Item(window, name), ListView)
+        list.Items.Cast(Of ListViewItem).Single(Function(i) Replace(i.ImageKey, "\", "/") = folder).Checked = True
+    End Sub
+
     ' The OS & Hot Fixes report of System Info names this machine's system, as /etc/os-release does.
     <Fact>
     Public Sub SystemInfoGivesThisMachinesOperatingSystem()
@@ -79,8 +90,7 @@ Public Class WorkspaceTests
         Click(Start(), "mnuSysInfoOSHotFixes")
         Dim window As Form = Desktop.Window("frmSystemInfo")
         NodeClick(CType(Item(window, "tvwEnterprise"), TreeView), "WORKGROUP")
-        Dim name As String = File.ReadAllLines("/etc/os-release").First(Function(l) l.StartsWith("PRETTY_NAME=")).Split("="c)(1).Trim(""""c)
-        WaitUntil(Function() Cells(window).Contains(name))
+        WaitUntil(Function() Cells(window).Contains(PrettyName(File.ReadAllText("/etc/os-release"))))
     End Sub
 
     <Fact>
@@ -194,6 +204,38 @@ Public Class WorkspaceTests
         Dim folder As String = Directory.GetDirectories(Path.Combine(_export, _task)).Single()
         WaitUntil(Function() Cells(window).Contains(_task))
         Assert.Contains(Cells(window), Function(c) Replace(c, "\", "/") = folder)
+    End Sub
+
+    ' Archive Manager > Compare, by date: two runs of one task, between which this machine's
+    ' operating system changed, show that change in the comparison window.
+    <Fact>
+    Public Sub ComparisonShowsWhatChangedBetweenTwoRuns()
+        Dim main As Form = Start()
+        Dim release As String = File.ReadAllText("/etc/os-release")
+        Dim upgrade As String = "PRETTY_NAME=""Upgraded " & _task & """" & vbLf & release
+        RunArchiveTask(release, upgrade)
+        Dim runs() As String = Directory.GetDirectories(Path.Combine(_export, _task)).OrderBy(Function(d) d).ToArray()
+
+        Answer("frmArchiveComparisonwizard", Sub(f)
+                                                 Dim reference As TreeView = CType(Item(f, "trvRefNameSelByArchives"), TreeView)
+                                                 Find(reference, _task)
+                                                 Click(f, "cmdNext")
+                                                 NodeClick(reference, _task)
+                                                 Check(f, "lstRefArchiveNameSelectionByArchives", runs(0))
+                                                 Click(f, "cmdNext")
+                                                 NodeClick(CType(Item(f, "trvArchiveNameCompSelByArchives"), TreeView), _task)
+                                                 Check(f, "lstvArchiveNameCompSelByArchives", runs(1))
+                                                 Click(f, "cmdNext")
+                                                 Click(f, "cmdNext")
+                                                 Click(f, "cmdFinish")
+                                             End Sub)
+        Click(main, "CompareToolStripMenuItem")
+        Dim grid As DataGridView = CType(Item(Desktop.Window("frmComparison"), "Grd1"), DataGridView)
+        ' The report's key holds the system's name: the old one is gone, the new one came.
+        Dim rows As Func(Of IEnumerable(Of String())) = Function() grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.FormattedValue)).ToArray())
+        WaitUntil(Function() rows().Any(Function(r) r(0) = "Added" AndAlso r.Contains("Upgraded " & _task)))
+        Assert.Contains(rows(), Function(r) r(0) = "Removed" AndAlso r.Contains(PrettyName(release)))
+        Assert.Equal(2, rows().Count())
     End Sub
 
 End Class
