@@ -31,9 +31,6 @@ Public Class WorkspaceTests
     ' stand-in reads, bound in a mount namespace of its own.
     Private Sub RunArchiveTask(ByVal ParamArray osReleases() As String)
         Const REPORT As String = "OSInfos-Operating System Configuration"
-        ' The archive history database, as History and Compare make it (issue 21: ARKSchedule's
-        ' first run does not yet).
-        Program.GetType("SELLETO.mMain").GetField("GObj_DataHandler").GetValue(Nothing).CheckDb("Archive")
         Dim cn As Object = CreateObject("ADODB.Connection")
         cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Data, "ARKInfo.src"))
         Execute(cn, "Insert into tblScheduleMain ([TaskName], [TaskType]) values (?, ?)", _task, "Standard")
