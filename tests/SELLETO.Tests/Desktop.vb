@@ -63,7 +63,7 @@ Public Module Desktop
         Application.DoEvents()
     End Sub
 
-    ' A step for the next time a window of that name (or caption) opens; it runs once.
+    ' A step for the next time a window of that name (caption, or type: MessageBoxForm) opens; it runs once.
     Public Sub Answer(ByVal name As String, ByVal [step] As Action(Of Form))
         Answers(name) = [step]
         If Answerer.Tag Is Nothing Then
@@ -75,7 +75,7 @@ Public Module Desktop
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList()
-            Dim key As String = Answers.Keys.FirstOrDefault(Function(k) k = f.Name OrElse f.Text.StartsWith(k))
+            Dim key As String = Answers.Keys.FirstOrDefault(Function(k) k = f.Name OrElse k = f.GetType().Name OrElse f.Text.StartsWith(k))
             If key Is Nothing Then Continue For
             Dim [step] As Action(Of Form) = Answers(key)
             Answers.Remove(key)

@@ -141,8 +141,9 @@ Public Class ExportWizardTests
         Return File.ReadAllText(Path.Combine(Data, "Tasks", _task & ".job"))
     End Function
 
-    <Fact>
-    Public Sub PowerExportSavesAMonthlyTaskThatExportsAndPrints()
+    ' Power Export: Services - General for this machine, exported as CSV and printed, monthly in
+    ' January and February; Finish saves it as that task.
+    Friend Shared Sub SavePowerExportTask(ByVal task As String)
         Dim user As User = ReportsForThisMachine("frmPowerExport")
         user.Then("frmPowerExport", Sub(w)
                                         Ctl(Of Button)(w, "cmdNext").PerformClick()
@@ -152,7 +153,7 @@ Public Class ExportWizardTests
                                     End Sub)
         user.Then("MessageBoxForm", Sub(box) Answer(box, "Yes"))
         user.Then("frmPowerExport", Sub(w)
-                                        Ctl(Of TextBox)(w, "TxtTaskName").Text = _task
+                                        Ctl(Of TextBox)(w, "TxtTaskName").Text = task
                                         Ctl(Of ComboBox)(w, "cboScheduleTask").SelectedItem = "Monthly"
                                         Ctl(Of Button)(w, "cmdMonths").PerformClick()
                                     End Sub)
@@ -167,7 +168,11 @@ Public Class ExportWizardTests
         PasswordAndFinish(user, "frmPowerExport")
 
         user.Run(MainItem("standardreports"))
+    End Sub
 
+    <Fact>
+    Public Sub PowerExportSavesAMonthlyTaskThatExportsAndPrints()
+        SavePowerExportTask(_task)
         Assert.Equal("Y", SavedReport("Export"))
         Assert.Equal("CSV", SavedReport("Export Format"))
         Assert.Equal("Y", SavedReport("Print"))
