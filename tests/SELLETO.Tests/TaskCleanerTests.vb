@@ -43,20 +43,26 @@ Public Class TaskCleanerTests
         Dim backup As String = Path.Combine(Path.GetTempPath(), "data-" & Guid.NewGuid().ToString("N"))
         FileIO.FileSystem.CopyDirectory(_data, backup)
         Try
+            Empty()
             CleanUp()
         Finally
-            For Each folder As String In Directory.GetDirectories(_data)
-                Directory.Delete(folder, True)
-            Next
-            Array.ForEach(Directory.GetFiles(_data), AddressOf File.Delete)
+            Empty()
             FileIO.FileSystem.CopyDirectory(backup, _data)
             Directory.Delete(backup, True)
         End Try
     End Sub
 
+    Private Sub Empty()
+        For Each folder As String In Directory.GetDirectories(_data)
+            Directory.Delete(folder, True)
+        Next
+        Array.ForEach(Directory.GetFiles(_data), AddressOf File.Delete)
+    End Sub
+
     Private Sub CleanUp()
-        ' The data folder as SELLETO's startup leaves it, with two saved tasks.
-        Assembly.Load("SELLETO").GetType("SELLETO.mMain", True).GetMethod("Initialize").Invoke(Nothing, Nothing)
+        ' A new data folder as SELLETO's startup makes it, with two saved tasks.
+        Desktop.Run("mMain", "CheckMDAC")
+        Desktop.Run("mMain", "Initialize")
         SaveTasks("CleanA", "CleanB")
         Assert.Equal(2, CType(CreateObject("VSSSCHEDULEMGR.JobScheduler").GetTasks(), Object()).Length)
         ' The clean-up ends in the desktop folder, which a desktop has.
