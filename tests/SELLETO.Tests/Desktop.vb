@@ -54,6 +54,15 @@ Public Module Desktop
         Return window
     End Function
 
+    ' Empties the data folder, as on a machine where the program has not run yet.
+    Public Sub Fresh()
+        Directory.CreateDirectory(Data)
+        For Each folder As String In Directory.GetDirectories(Data)
+            Directory.Delete(folder, True)
+        Next
+        Array.ForEach(Directory.GetFiles(Data), AddressOf File.Delete)
+    End Sub
+
     ' Closes the main window and every window the test left open, so the next start begins anew.
     Public Sub [Stop]()
         Answers.Clear()

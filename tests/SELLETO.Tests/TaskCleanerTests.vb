@@ -43,20 +43,13 @@ Public Class TaskCleanerTests
         Dim backup As String = Path.Combine(Path.GetTempPath(), "data-" & Guid.NewGuid().ToString("N"))
         FileIO.FileSystem.CopyDirectory(_data, backup)
         Try
-            Empty()
+            Fresh()
             CleanUp()
         Finally
-            Empty()
+            Fresh()
             FileIO.FileSystem.CopyDirectory(backup, _data)
             Directory.Delete(backup, True)
         End Try
-    End Sub
-
-    Private Sub Empty()
-        For Each folder As String In Directory.GetDirectories(_data)
-            Directory.Delete(folder, True)
-        Next
-        Array.ForEach(Directory.GetFiles(_data), AddressOf File.Delete)
     End Sub
 
     Private Sub CleanUp()

@@ -10,6 +10,11 @@ Public Class WorkspaceTests
     Private ReadOnly _task As String = "Archive" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly _export As String = Path.Combine(Path.GetTempPath(), "archive-" & Guid.NewGuid().ToString("N"))
 
+    ' Each test begins on a machine where the program has not run yet (no saved filters or settings).
+    Public Sub New()
+        Fresh()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         [Stop]()
         If Directory.Exists(_export) Then Directory.Delete(_export, True)
