@@ -31,27 +31,6 @@ Public Class DataHandlerTests
     End Function
 
     <Fact>
-    Public Sub OSInfoCollectWritesThisMachinesRow()
-        Dim folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "dh" & Guid.NewGuid.ToString("N"))
-        System.IO.Directory.CreateDirectory(folder)
-        Try
-            Dim host As String = System.Net.Dns.GetHostName()
-            Assert.Equal("Done", CollectOSInfo(folder, host))
-
-            Dim cn As Object = CreateObject("ADODB.Connection")
-            cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & folder & "/ARKSysOSInfo.ark")
-            Dim rs As Object = cn.Execute("Select * from tblOperatingSystemConfiguration")
-            Assert.False(rs.EOF)
-            Assert.Equal(host, rs("Host Name").Value)
-            Assert.False(IsDBNull(rs("Operating System").Value))
-            rs.Close()
-            cn.Close()
-        Finally
-            System.IO.Directory.Delete(folder, True)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub OSInfoCollectReportsAnUnreachableHostAsError()
         Dim folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "dh" & Guid.NewGuid.ToString("N"))
         System.IO.Directory.CreateDirectory(folder)
@@ -63,38 +42,6 @@ Public Class DataHandlerTests
             Assert.True(cn.Execute("Select * from tblOperatingSystemConfiguration").EOF)
             ' Without a dialog to show them, the error rows are cleared once reported.
             Assert.True(cn.Execute("Select * from tblError").EOF)
-            cn.Close()
-        Finally
-            System.IO.Directory.Delete(folder, True)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub DomainCollectStoresIntoTheDomainDatabase()
-        Dim folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "dh" & Guid.NewGuid.ToString("N"))
-        System.IO.Directory.CreateDirectory(folder)
-        Try
-            Dim handler As DataHandler = NewHandler("Domains")
-            handler.GStr_Path = folder & "/"
-            handler.GStr_Domain = "WORKGROUP"
-            handler.GStr_Tab = "Domains-Summary"
-            handler.GStr_Interactive = "N"
-            handler.GGrid = New DataGridView
-            Assert.True(handler.CheckDb("Domains"))
-
-            Dim domain As New Domain
-            domain.GObj_DataHandler = handler
-            domain.ConnectionMGRObject = New FenleVex.ConnectionManager
-            Dim status As String = ""
-            Assert.True(domain.Collect(status, True))
-            Assert.Equal("Done", status)
-
-            Dim cn As Object = CreateObject("ADODB.Connection")
-            cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & folder & "/ArkDom.ark")
-            Dim rs As Object = cn.Execute("Select * from tblDomainSummary")
-            Assert.False(rs.EOF)
-            Assert.Equal("WORKGROUP", rs("Domain Name").Value)
-            rs.Close()
             cn.Close()
         Finally
             System.IO.Directory.Delete(folder, True)

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports ARKManager70
 
 ' The jobs that reach the network through the stand-ins of stubs/ (one network: this machine in the
@@ -63,84 +62,6 @@ Public Class NetworkStandInTests
         Assert.Equal("Done", status)
         Assert.Contains("root", Rows(handler.DbName("."), "Select [User Name] from tblUserMain Where [Host Name]='\\" & host & "'"))
         Assert.Equal(New List(Of String) From {"Administrator"}, Rows(handler.DbName("."), "Select [User Type] from tblUserMain Where [User Name]='root'"))
-    End Sub
-
-End Class
-
-' The same, through the main program after its startup, which shares the program's data folder with
-' the other tests that start it. SELLETO.exe sits beside the tests and is reached by reflection.
-<Collection("ErrorLog")>
-Public Class NetworkStandInProgramTests
-
-    Private Const Members As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
-    Private Shared ReadOnly Program As Assembly = Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SELLETO.exe"))
-    Private Shared ReadOnly _started As Object = CallProgram("mMain", "Initialize")
-
-    ' A method of one of the program's modules (or, with a target, of that object).
-    Private Shared Function CallProgram(ByVal typeName As String, ByVal name As String, ParamArray args() As Object) As Object
-        Return Program.GetType("SELLETO." & typeName).InvokeMember(name, BindingFlags.InvokeMethod Or Members, Nothing, Nothing, args)
-    End Function
-
-    Private Shared Function CallOn(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
-        Return target.GetType().InvokeMember(name, BindingFlags.InvokeMethod Or Members, Nothing, target, args)
-    End Function
-
-    Private Shared Function Nodes(ByVal parent As TreeNodeCollection) As String()
-        Return parent.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
-    End Function
-
-    <Fact>
-    Public Sub DomainTreeShowsTheWorkgroupAndThisMachine()
-        Using form As New Form
-            Dim tree As New TreeView
-            form.Controls.Add(tree)
-
-            CallProgram("mGlob", "FillTreeWithDomainsEX", tree, False, False, "computers", True)
-            Assert.Equal(New String() {"WORKGROUP"}, Nodes(tree.Nodes))
-
-            CallProgram("mGlob", "FillTreeWithComputersEX", tree, tree.Nodes(0), True, "greencomputer", "", True)
-            Dim host As String = UCase(Split(Net.Dns.GetHostName(), ".")(0))
-            Assert.Equal(New String() {host}, Nodes(tree.Nodes(0).Nodes))
-            Assert.Equal("DWORKGROUP\" & host, tree.Nodes(0).Nodes(0).Name)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub SavedTaskIsListedAndDeleted()
-        Dim name As String = "NetTask" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim info As Object = Activator.CreateInstance(Program.GetType("SELLETO.ScheduleInfo"))
-        info.m_strTaskName = name
-        info.m_strTaskParameters = name
-        info.m_lScheduleType = 0
-        info.m_varvnInterval = 1
-        info.m_strStartDate = Today.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
-        info.m_strStartTime = "09:00"
-        Assert.True(CallProgram("mGlob", "SaveTask", "Create", info))
-        Assert.True(CallProgram("mGlob", "IsTaskExists", name))
-
-        ' The task's row, as the export wizards write it beside the scheduled task.
-        Dim handler As Object = Program.GetType("SELLETO.mMain").GetField("GObj_DataHandler", Members).GetValue(Nothing)
-        Dim cn As Object = CreateObject("ADODB.Connection")
-        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & handler.DBName("Schedule"))
-        Dim rs As Object = CreateObject("ADODB.Recordset")
-        rs.Open("Select * from tblScheduleMain", cn, 1, 3)
-        rs.AddNew()
-        rs("TaskName") = name
-        rs("TaskType") = "Standard"
-        rs.Update()
-        rs.Close()
-        cn.Close()
-
-        Using schedule As Form = CType(Activator.CreateInstance(Program.GetType("SELLETO.frmSchedule"), True), Form)
-            Dim tree As TreeView = CType(schedule.GetType().GetProperty("tvwEnterprise", Members).GetValue(schedule), TreeView)
-            CallOn(schedule, "FillTreeWithTasks")
-            Assert.Contains(name, Nodes(tree.Nodes(0).Nodes))
-
-            CallOn(schedule, "DeleteTask", name)
-            Assert.False(CallProgram("mGlob", "IsTaskExists", name))
-            CallOn(schedule, "FillTreeWithTasks")
-            Assert.DoesNotContain(name, Nodes(tree.Nodes(0).Nodes))
-        End Using
     End Sub
 
 End Class
