@@ -99,6 +99,11 @@ Public Module Desktop
         Return window.GetType().GetField("_" & name, Members).GetValue(window)
     End Function
 
+    ' A control of a window by its name, as its type.
+    Public Function Ctl(Of T As Control)(ByVal window As Form, ByVal name As String) As T
+        Return CType(window.Controls.Find(name, True).Single(), T)
+    End Function
+
     ' Clicks it as a user would: a button, a menu item or a tool item.
     Public Sub Click(ByVal window As Object, ByVal name As String)
         CallByName(Item(window, name), "PerformClick", CallType.Method)

@@ -101,10 +101,6 @@ Public Class DirectoryServicesTests
             CBool(f.GetType().GetField(If(name = "E_MailWindow", "blnfrmActivated", "blnFormActivated"), BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(ByVal window As Form, ByVal name As String) As T
-        Return CType(window.Controls.Find(name, True).Single(), T)
-    End Function
-
     ' Fills the mail window and posts a click on Send, which sends and closes it.
     Private Shared Function Send(ByVal format As String, ByVal zip As Boolean, Optional ByVal toAddress As String = Nothing) As Func(Of Boolean)
         Return Function()

@@ -25,10 +25,6 @@ Public Class ExportWizardTests
         Return CType(main.GetType().GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), ToolStripItem)
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(ByVal window As Form, ByVal name As String) As T
-        Return CType(window.Controls.Find(name, True).Single(), T)
-    End Function
-
     ' A mouse click on a tree node (its check box first when check is given).
     Private Shared Sub ClickNode(ByVal tree As TreeView, ByVal node As TreeNode, Optional ByVal check As Boolean = False)
         If check Then node.Checked = True
