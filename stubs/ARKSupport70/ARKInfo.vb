@@ -209,7 +209,7 @@ Namespace ARKSupport70
                               "Service Type", "Own Process", "Error Control", "Normal", "Path", strScript, _
                               "Current State", If(colRunning.Contains(strName) OrElse colRunning.Contains(strName & "d"), "Running", "Stopped"), "Account", "root", "Group", "")
                     For Each strLine As String In ReadLines(strScript).Where(Function(l) l.StartsWith("# Required-Start:"))
-                        For Each strDependency As String In Split(Trim(Mid(strLine, 18)), " ").Where(Function(d) d <> "")
+                        For Each strDependency As String In Mid(strLine, 18).Split().Where(Function(d) d <> "")
                             objDb.Add("tblDependencies", "Host Name", strHost, "Display Name", ScriptDescription(strScript, strName), "Dependencies", strDependency)
                         Next
                     Next

@@ -122,7 +122,7 @@ Friend Module ThisMachine
         Dim colNames As New List(Of String)
         For Each strDir As String In System.IO.Directory.GetDirectories("/proc")
             Try
-                If IsNumeric(System.IO.Path.GetFileName(strDir)) Then colNames.Add(Trim(System.IO.File.ReadAllText(strDir & "/comm")))
+                If IsNumeric(System.IO.Path.GetFileName(strDir)) Then colNames.Add(System.IO.File.ReadAllText(strDir & "/comm").Trim())
             Catch
             End Try
         Next
