@@ -67,8 +67,8 @@ Namespace ARKRpt70
                 End Sub)
         End Sub
 
-        ' Folder reports: each "\\host\share\path" folder (and its sub-folders to the given depth)
-        ' into strTable, its owner, group and everyone rights into strSecurityTable.
+        ' Folder reports: each "\\host\share\path" folder (and its sub-folders to the given depth, all
+        ' at 0) into strTable, its owner, group and everyone rights into strSecurityTable.
         Public Sub GetFolderPermissions(ByVal varFolders As Object, ByVal varSubFolders As Object, ByVal varLevels As Object, ByVal strTable As String, ByVal strSecurityTable As String, ByVal varOptions As Object)
             WriteTree(varFolders, varSubFolders, varLevels, strTable, strSecurityTable, False)
         End Sub
@@ -98,7 +98,7 @@ Namespace ARKRpt70
                     Continue For
                 End If
                 Dim strRoot As String = System.IO.Path.Combine(varShare(1), String.Join("/", varParts, 2, varParts.Length - 2))
-                Dim intLevels As Integer = If(CStr(varSubFolders(intFolder) & "") Like "[TtYy1]*", CInt(Val(varLevels(intFolder))), 0)
+                Dim intLevels As Integer = If(CStr(varSubFolders(intFolder) & "") Like "[TtYy1]*", If(Val(varLevels(intFolder)) > 0, CInt(Val(varLevels(intFolder))), Integer.MaxValue), 0)
                 Dim colPaths As New List(Of String)
                 AddPaths(strRoot, intLevels, blnFiles, colPaths)
                 For Each varStat As String() In StatFiles(colPaths)

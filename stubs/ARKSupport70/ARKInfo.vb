@@ -287,7 +287,8 @@ Namespace ARKSupport70
             objDb.Close()
         End Sub
 
-        ' The folders under the chosen shares ("Name|Path|Name|Path...") into tblFolders and
+        ' The folders under the chosen shares ("Name|Path|Name|Path...", with sub-folders to
+        ' intLevel levels, all levels at 0, when blnEnumerate) into tblFolders and
         ' their permissions (owner, group, everyone from the mode) into tblFolderSecurity.
         Public Sub GetFolderDetails(ByVal strHost As String, ByVal strKey As String, ByVal strShares As String, ByVal strListOption As String, ByVal intListWhat As Integer, ByVal blnEnumerate As Boolean, ByVal intLevel As Integer, ByVal strHide As String, ByVal strDbName As String)
             WriteTree(strHost, strKey, strShares, blnEnumerate, intLevel, strDbName, False)
@@ -419,7 +420,7 @@ Namespace ARKSupport70
             For intShare As Integer = 0 To UBound(varShares) - 1 Step 2
                 Dim colPaths As New List(Of String)
                 Dim strRoot As String = ShareFolder(varShares(intShare), varShares(intShare + 1))
-                AddPaths(strRoot, If(blnEnumerate, intLevel, 0), blnFiles, colPaths)
+                AddPaths(strRoot, If(blnEnumerate, If(intLevel > 0, intLevel, Integer.MaxValue), 0), blnFiles, colPaths)
                 For Each varStat As String() In StatFiles(colPaths)
                     Dim strName As String = System.IO.Path.GetFileName(varStat(0))
                     If blnFiles Then
