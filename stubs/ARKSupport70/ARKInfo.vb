@@ -251,7 +251,7 @@ Namespace ARKSupport70
                     If Not Date.TryParseExact(objLine.Groups(3).Value, "MMM d HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AllowWhiteSpaces, dtmWhen) Then Continue For
                     If dtmWhen > Now Then dtmWhen = dtmWhen.AddYears(-1)
                 End If
-                Dim strSource As String = Split(Split(strText, ":")(0), " ")(0)
+                Dim strSource As String = Split(Split(Split(strText, ":")(0), " ")(0), "[")(0)
                 objDb.Add("tbl" & strKey, "Host Name", strHost, "Source Name", strSource, "Computer Name", HostName(), "User Name", "N/A", _
                           "Event Date", dtmWhen.Date, "Event Time", dtmWhen, "Event ID", "0", "Event Type", "Information", "Category", "None", "Description", strText)
             Next
