@@ -74,15 +74,16 @@ Namespace ARKSupport70
             objDb.Close()
         End Sub
 
-        ' The accounts ("Enumeration-UserGroups") or shares ("Enumeration-Shares") of a server
-        ' into tblAllAccounts / tblShares of Enumeration.ark.
+        ' The accounts ("Enumeration-UserGroups") or shares ("Enumeration-Shares", each as the
+        ' \\server\share path the folder permission reports take) of a server into tblAllAccounts /
+        ' tblShares of Enumeration.ark.
         Public Sub EnumerateObjects(ByVal strServer As String, ByVal strKey As String, ByVal strDbName As String)
             Dim strSrc As String = "\\" & strServer
             Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strServer), strSrc, strKey, strServer)
             If objDb Is Nothing Then Exit Sub
             If strKey = "Enumeration-Shares" Then
                 For Each varShare As String() In Shares()
-                    objDb.Add("tblShares", "DomainName", WORKGROUP, "ServerName", strSrc, "Share Name", varShare(0), "Share Path", varShare(1))
+                    objDb.Add("tblShares", "DomainName", WORKGROUP, "ServerName", strSrc, "Share Name", varShare(0), "Share Path", strSrc & "\" & varShare(0))
                 Next
             Else
                 For Each varUser As String() In ColonRecords("/etc/passwd")
