@@ -96,7 +96,9 @@ Namespace ARKSupport70
             objDb.Close()
         End Sub
 
-        ' Users and groups of a host: "General" into tblUserMain, "Groups" into tblUsers,
+        ' Users and groups of a host: "General" into tblUserMain (the accounts of /etc/passwd, their
+        ' status from /etc/shadow, their logons from wtmp and lastlog; this machine checks their
+        ' logons, and a local account names no workstations), "Groups" into tblUsers,
         ' tblAllGroups and tblGroups, "Privileges" into tblPrivileges.
         Public Sub GetUserDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String, ByVal strDomain As String)
             Dim strSrc As String = "\\" & strHost
@@ -104,10 +106,17 @@ Namespace ARKSupport70
             If objDb Is Nothing Then Exit Sub
             Select Case strKey
                 Case "General"
+                    Dim colLogons As Dictionary(Of String, List(Of Date)) = WtmpLogons()
                     For Each varUser As String() In ColonRecords("/etc/passwd")
+                        Dim varShadow As String() = ShadowOf(varUser)
+                        If Not colLogons.ContainsKey(varUser(0)) Then colLogons(varUser(0)) = New List(Of Date)
                         objDb.Add("tblUserMain", "Host Name", strSrc, "User Name", varUser(0), "Full Name", Split(varUser(4), ",")(0), "Description", varUser(4), _
                                   "User Type", If(IsAdministrator(varUser), "Administrator", "User"), "Home Path", varUser(5), "Logon Script", varUser(6), _
-                                  "Account Disabled", If(IsDisabled(varUser), "Yes", "No"), "Groups", String.Join(",", GroupNames(GroupsOfUser(varUser))))
+                                  "Account Disabled", If(IsDisabled(varUser), "Yes", "No"), "Groups", String.Join(",", GroupNames(GroupsOfUser(varUser))), _
+                                  "Account Expiry", If(varShadow(7) = "", "Never expires", Format(ShadowDay(varShadow(7)), "MM/dd/yyyy")), _
+                                  "Password Editable", If(varShadow(1).StartsWith("!") OrElse varShadow(1).StartsWith("*"), "No", "Yes"), _
+                                  "Password Age", If(Val(varShadow(2)) > 0, (Date.UtcNow.Date - ShadowDay(varShadow(2))).Days & " Day(s)", ""), "Account Locked", If(varShadow(1).StartsWith("!"), "Yes", "No"), _
+                                  "Logon Machines", "Any Workstation", "Last Logon", LastLogon(varUser, colLogons(varUser(0))), "Logon Server", "\\" & HostName(), "Number of Logons", CStr(colLogons(varUser(0)).Count))
                     Next
                 Case "Groups"
                     For Each varUser As String() In ColonRecords("/etc/passwd")
@@ -125,6 +134,49 @@ Namespace ARKSupport70
             objDb.Status(strSrc, strKey, "D")
             objDb.Close()
         End Sub
+
+        ' A user's record of /etc/shadow: name, password ("!..." locked, "*" none; the user can
+        ' change neither), last change, ..., expiry (those two in days since 1/1/1970, "" for
+        ' none). A user without one keeps the password field of /etc/passwd and no dates.
+        Private Function ShadowOf(ByVal varUser As String()) As String()
+            Dim varShadow As String() = ColonRecords("/etc/shadow").FirstOrDefault(Function(s) s(0) = varUser(0) AndAlso s.Length > 7)
+            Return If(varShadow, New String() {varUser(0), varUser(1), "", "", "", "", "", "", ""})
+        End Function
+
+        Private Function ShadowDay(ByVal strDays As String) As Date
+            Return #1/1/1970#.AddDays(Val(strDays))
+        End Function
+
+        ' The logons of each user name in /var/log/wtmp: its 384-byte records of type 7
+        ' (USER_PROCESS), the user at byte 44 (32 bytes), the time in seconds at byte 340.
+        Private Function WtmpLogons() As Dictionary(Of String, List(Of Date))
+            Dim colLogons As New Dictionary(Of String, List(Of Date))
+            If Not System.IO.File.Exists("/var/log/wtmp") Then Return colLogons
+            Dim bytWtmp() As Byte = System.IO.File.ReadAllBytes("/var/log/wtmp")
+            For intAt As Integer = 0 To bytWtmp.Length - 384 Step 384
+                If BitConverter.ToInt16(bytWtmp, intAt) <> 7 Then Continue For
+                Dim strUser As String = Split(System.Text.Encoding.UTF8.GetString(bytWtmp, intAt + 44, 32), vbNullChar)(0)
+                If Not colLogons.ContainsKey(strUser) Then colLogons(strUser) = New List(Of Date)
+                colLogons(strUser).Add(#1/1/1970#.AddSeconds(BitConverter.ToUInt32(bytWtmp, intAt + 340)).ToLocalTime())
+            Next
+            Return colLogons
+        End Function
+
+        ' A user's last logon: the later of its /var/log/lastlog record (292 bytes at uid * 292,
+        ' the time in seconds first; 0 for none) and its last wtmp logon; "" when neither has one.
+        Private Function LastLogon(ByVal varUser As String(), ByVal colLogons As List(Of Date)) As String
+            Dim colTimes As New List(Of Date)(colLogons)
+            Dim lngAt As Long = CLng(varUser(2)) * 292
+            If System.IO.File.Exists("/var/log/lastlog") AndAlso New System.IO.FileInfo("/var/log/lastlog").Length >= lngAt + 4 Then
+                Using objFile As New System.IO.FileStream("/var/log/lastlog", System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                    Dim bytTime(3) As Byte
+                    objFile.Seek(lngAt, System.IO.SeekOrigin.Begin)
+                    objFile.Read(bytTime, 0, 4)
+                    If BitConverter.ToUInt32(bytTime, 0) > 0 Then colTimes.Add(#1/1/1970#.AddSeconds(BitConverter.ToUInt32(bytTime, 0)).ToLocalTime())
+                End Using
+            End If
+            Return If(colTimes.Count = 0, "", Format(colTimes.Max(), "MM/dd/yyyy HH:mm:ss"))
+        End Function
 
         ' Policies of a host: "Password" from /etc/login.defs and the PAM password stack (history,
         ' quality checks; Linux keeps only hashes), "Account Lockout" from faillock.conf, "Audit"
