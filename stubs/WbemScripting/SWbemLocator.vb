@@ -1,7 +1,7 @@
 ' Stand-in for WMI scripting (COM WbemScripting.SWbemLocator and the services, object sets and
 ' objects it hands out), which Mono doesn't have. It connects to one host, this machine; any other
 ' host fails as an unreachable RPC server does. ExecQuery answers "SELECT * FROM <class> [WHERE
-' a = b AND ... OR ...]" for the Win32_ classes the collectors query, from this machine's real facts
+' a = b AND ... OR ...]" for the Win32_ and RSOP classes the collectors query, from this machine's real facts
 ' (Win32Classes.vb). A property a class doesn't know here reads as Null, as WMI gives an unset one.
 Namespace WbemScripting
 

@@ -1,7 +1,9 @@
 ' Stand-in for the Win32_ classes of WMI (root\cimv2) that the collectors query, each built from
 ' this machine's real facts: /etc/os-release, /proc (cpuinfo, meminfo, swaps, uptime, loadavg),
 ' /sys/class/dmi and /sys/block, DriveInfo, NetworkInterface, /etc/resolv.conf, /etc/passwd, `who`,
-' and the printers and screens Mono sees. A class with nothing to show on this machine returns no instances.
+' and the printers and screens Mono sees; and RSOP_SecuritySettingBoolean (root\RSOP\Computer) for the
+' password complexity (/etc/pam.d) and reversible encryption (/etc/shadow) settings. A class with
+' nothing to show on this machine returns no instances.
 Namespace WbemScripting
 
     Friend Module Win32Classes
@@ -24,6 +26,7 @@ Namespace WbemScripting
                 Case "win32_logonsession" : Return LogonSessions()
                 Case "win32_desktopmonitor", "win32_videocontroller" : Return Screens()
                 Case "win32_pingstatus" : Return One(PingStatus(If(colConditions.ContainsKey("Address"), colConditions("Address"), "")))
+                Case "rsop_securitysettingboolean" : Return PasswordSettings()
                 Case Else : Return New List(Of SWbemObject)
             End Select
         End Function
@@ -345,6 +348,25 @@ Namespace WbemScripting
             objItem("StatusCode") = If(IsThisMachine(strAddress), 0, 11010)
             objItem("PrimaryAddressResolutionStatus") = 0
             Return objItem
+        End Function
+
+        ' The two password settings of the policy in effect (root\RSOP\Computer, precedence 1):
+        ' complexity is enabled when a password stack in /etc/pam.d checks a new password's quality
+        ' (pam_pwquality or pam_cracklib); reversible encryption when /etc/shadow keeps a password
+        ' in no one-way hash scheme ("$id$...", "_" and 19 characters, or 13 of DES crypt).
+        Private Function PasswordSettings() As List(Of SWbemObject)
+            Dim blnComplexity As Boolean = System.IO.Directory.GetFiles("/etc/pam.d").Any(Function(f) ReadLines(f).Any(Function(l) System.Text.RegularExpressions.Regex.IsMatch(l, "^\s*-?password\s.*\bpam_(pwquality|cracklib)\b")))
+            Dim blnClearText As Boolean = ColonRecords("/etc/shadow").Where(Function(s) s.Length > 1).Select(Function(s) s(1).TrimStart("!"c)).Any( _
+                Function(p) p <> "" AndAlso Not p.StartsWith("*") AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(p, "^(\$.+|_.{19}|[./0-9A-Za-z]{13})$"))
+            Dim colItems As New List(Of SWbemObject)
+            For Each objSetting As KeyValuePair(Of String, Boolean) In New Dictionary(Of String, Boolean) From {{"PasswordComplexity", blnComplexity}, {"ClearTextPassword", blnClearText}}
+                Dim objItem As New SWbemObject
+                objItem("KeyName") = objSetting.Key
+                objItem("Setting") = objSetting.Value
+                objItem("Precedence") = 1
+                colItems.Add(objItem)
+            Next
+            Return colItems
         End Function
 
     End Module

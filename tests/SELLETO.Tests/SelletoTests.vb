@@ -93,6 +93,7 @@ Public Class SelletoTests
         Dim window As Form = Report("MnuNewPolicy", "frmPolicies")
         WaitUntil(Function() Rows(window).Rows.Count = 1)
         Assert.Contains("Minimum password length (characters)", Rows(window).Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+        Assert.DoesNotContain("Not defined", Rows(window).Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.FormattedValue)))
     End Sub
 
     <Fact>
