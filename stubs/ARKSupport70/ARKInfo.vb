@@ -303,10 +303,15 @@ Namespace ARKSupport70
         Public Sub GetDomainDetails(ByVal strDomain As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal intScanOption As Integer = 0, Optional ByVal strProfileName As String = "")
             Dim objDb As JetRows = OpenFor(strDbName, IsThisDomain(strDomain), strDomain, strKey, strDomain)
             If objDb Is Nothing Then Exit Sub
+            ' Each call replaces the domain's rows of its key and its status row (a forced collect
+            ' leaves them to this call).
             Select Case strKey
                 Case "Summary"
+                    objDb.Remove("tblDomainSummary", "Domain Name", strDomain)
                     objDb.Add("tblDomainSummary", "Domain Name", strDomain, "Host Name", HostName(), "Attribute", "Server")
                 Case "Shares"
+                    objDb.Remove("tblDisk", "Domain Name", strDomain)
+                    objDb.Remove("tblDiskSecurity", "Domain Name", strDomain)
                     For Each varShare As String() In Shares()
                         objDb.Add("tblDisk", "Domain Name", strDomain, "Host Name", "\\" & HostName(), "Share Name", varShare(0), "Share Type", "Disk", "Comment", "", "Provider", "Samba", "Path", varShare(1), "Current Uses", "0", "Maximum Uses", "Unlimited")
                         For Each varStat As String() In StatFiles(New List(Of String)(New String() {varShare(1)}))
@@ -316,6 +321,7 @@ Namespace ARKSupport70
                         Next
                     Next
                 Case "Applications"
+                    objDb.Remove("tblApplicationSummary", "Domain Name", strDomain)
                     For Each colPackage As Dictionary(Of String, String) In InstalledPackages()
                         Dim objDate As Object = PackageDate(colPackage)
                         objDb.Add("tblApplicationSummary", "Domain Name", strDomain, "Host Name", HostName(), "Application Name", colPackage("Package"), "Version", PackageField(colPackage, "Version"), _
@@ -323,6 +329,7 @@ Namespace ARKSupport70
                                   "Readme", PackageField(colPackage, "Homepage"), "Size (KB)", PackageField(colPackage, "Installed-Size"))
                     Next
             End Select
+            objDb.Remove("tblStatus", "Src", strDomain, "ReportName", strKey)
             objDb.Status(strDomain, strKey, "D")
             objDb.Close()
         End Sub
