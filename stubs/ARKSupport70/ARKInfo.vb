@@ -1,6 +1,7 @@
 ' Stand-in for the maker's COM helper ARKSupport70.ARKInfo (not in the tree): the domain and
-' computer lists, accounts, shares, services, policies, event logs, folders, files and registry of
-' one network, this machine in the workgroup WORKGROUP. Each member writes the rows its callers
+' computer lists, accounts, shares, services, policies, event logs, folders, files, scheduled
+' tasks, Samba sessions and open files, ODBC data sources and registry of one network, this
+' machine in the workgroup WORKGROUP. Each member writes the rows its callers
 ' read into the Jet database they name, computed from this machine. For any other host it writes
 ' the "network path not found" error row (or log entry) the callers already handle.
 Namespace ARKSupport70
@@ -259,7 +260,8 @@ Namespace ARKSupport70
             objDb.Close()
         End Sub
 
-        ' Shares and disks of a host ("Resources"), its printers ("Printers").
+        ' Shares, disks and other Samba resources of a host ("Resources"), its printers ("Printers"),
+        ' scheduled tasks, Samba sessions and open files, and ODBC data sources.
         Public Sub GetResourceDetails(ByVal strHost As String, ByVal strKey As String, ByVal strDbName As String)
             Dim strSrc As String = "\\" & strHost
             Dim objDb As JetRows = OpenFor(strDbName, IsThisMachine(strHost), strSrc, strKey, strHost)
@@ -278,14 +280,161 @@ Namespace ARKSupport70
                         objDb.Add("tblDrive", "Host Name", strSrc, "Drive", objDrive.Name, "Capacity", CSng(objDrive.TotalSize / 1048576), _
                                   "Space Used (MB)", CStr((objDrive.TotalSize - objDrive.TotalFreeSpace) \ 1048576), "Space Free (MB)", CStr(objDrive.TotalFreeSpace \ 1048576), "File System", objDrive.DriveFormat)
                     Next
+                    For Each varOther As String() In OtherResources()
+                        objDb.Add("tblOther", "Host Name", strSrc, "Resource Name", varOther(0), "Maximum Uses", varOther(1), "Path", varOther(2))
+                    Next
                 Case "Printers"
                     For Each strPrinter As String In System.Drawing.Printing.PrinterSettings.InstalledPrinters
                         objDb.Add("tblPrinter", "Host Name", strSrc, "Printer Name", strPrinter, "Port Name", "", "Driver Name", "", "Comment", "", "Share Name", strPrinter, "Location", "")
                     Next
+                Case "Scheduled Tasks"
+                    WriteScheduledTasks(objDb, strSrc)
+                Case "Current Sessions", "Open Files"
+                    WriteSambaStatus(objDb, strSrc, strKey)
+                Case "Data Sources"
+                    WriteDataSources(objDb, strSrc)
+                Case "Replication"
+                    ' None on Linux: it has no directory replicator service, so tblReplications
+                    ' stays empty.
             End Select
             objDb.Status(strSrc, strKey, "D")
             objDb.Close()
         End Sub
+
+        ' Samba's resources besides its disk shares: the printable shares of smb.conf and IPC$,
+        ' each as name, maximum uses ("max connections", of the share or else of [global]) and path.
+        Private Function OtherResources() As List(Of String())
+            Dim colOthers As New List(Of String())
+            Dim colSections As Dictionary(Of String, Dictionary(Of String, String)) = IniSections("/etc/samba/smb.conf")
+            If colSections.Count = 0 Then Return colOthers
+            If Not colSections.ContainsKey("global") Then colSections("global") = New Dictionary(Of String, String)
+            For Each objSection As KeyValuePair(Of String, Dictionary(Of String, String)) In colSections
+                If LCase(objSection.Key) <> "global" AndAlso (IsYes(IniValue(objSection.Value, "printable")) OrElse IsYes(IniValue(objSection.Value, "printok"))) Then
+                    colOthers.Add(New String() {objSection.Key, MaximumUses(objSection.Value, colSections("global")), IniValue(objSection.Value, "path")})
+                End If
+            Next
+            colOthers.Add(New String() {"IPC$", MaximumUses(colSections("global"), colSections("global")), ""})
+            Return colOthers
+        End Function
+
+        Private Function MaximumUses(ByVal colShare As Dictionary(Of String, String), ByVal colGlobal As Dictionary(Of String, String)) As String
+            Dim intMax As Integer = CInt(Val(If(colShare.ContainsKey("maxconnections"), colShare("maxconnections"), IniValue(colGlobal, "maxconnections"))))
+            Return If(intMax = 0, "Unlimited", CStr(intMax))
+        End Function
+
+        Private Function IsYes(ByVal strValue As String) As Boolean
+            Return Array.IndexOf(New String() {"yes", "true", "1"}, LCase(strValue)) >= 0
+        End Function
+
+        ' The [sections] of an ini file (smb.conf, odbc.ini), each with its "name = value" settings,
+        ' names in lower case without blanks (as Samba and unixODBC compare them).
+        Private Function IniSections(ByVal strFile As String) As Dictionary(Of String, Dictionary(Of String, String))
+            Dim colSections As New Dictionary(Of String, Dictionary(Of String, String))(StringComparer.OrdinalIgnoreCase)
+            Dim colSettings As Dictionary(Of String, String) = Nothing
+            For Each strLine As String In ReadLines(strFile)
+                Dim strTrim As String = Trim(Replace(strLine, vbTab, " "))
+                If strTrim.StartsWith("[") AndAlso strTrim.EndsWith("]") Then
+                    colSettings = New Dictionary(Of String, String)
+                    colSections(Mid(strTrim, 2, Len(strTrim) - 2)) = colSettings
+                ElseIf colSettings IsNot Nothing AndAlso InStr(strTrim, "=") > 0 AndAlso Not strTrim.StartsWith("#") AndAlso Not strTrim.StartsWith(";") Then
+                    colSettings(LCase(Replace(Left(strTrim, InStr(strTrim, "=") - 1), " ", ""))) = Trim(Mid(strTrim, InStr(strTrim, "=") + 1))
+                End If
+            Next
+            Return colSections
+        End Function
+
+        Private Function IniValue(ByVal colSettings As Dictionary(Of String, String), ByVal strName As String) As String
+            Return If(colSettings.ContainsKey(strName), colSettings(strName), "")
+        End Function
+
+        ' The tasks of the task scheduler (the VSSSCHEDULEMGR stand-in, its Tasks/*.job files), as it
+        ' gives them; it keeps no working folder or creator. The other flags are read from the
+        ' task's flag list as the Task Scheduler names them.
+        Private Sub WriteScheduledTasks(ByVal objDb As JetRows, ByVal strSrc As String)
+            Dim objScheduler As Object = CreateObject("VSSSCHEDULEMGR.JobScheduler")
+            For Each strTask As String In objScheduler.GetTasks()
+                Dim objJob As Object = objScheduler.Job(strTask)
+                Dim strFlags As Object = Nothing
+                Dim strTitle As Object = Nothing
+                Dim strResult As Object = Nothing
+                objJob.GetFlags(strFlags, Nothing)
+                objJob.GetLastRunStatus(strTitle, strResult)
+                objDb.Add("tblScheduledTasks", "Host Name", strSrc, "Task Name", objJob.Name, "Application", objJob.ApplicationName, "Comments", objJob.Parameters, "Run As", objJob.Account, _
+                          "Enabled", If(InStr(CStr(strFlags), "DISABLE_JOB") > 0, "No", "Yes"), "Schedule Description", objJob.GetSchedules()(0), "Next Run Time", RunTime(objJob.NextRuntime), _
+                          "Last Run Time", RunTime(objJob.LastRuntime), "Status", Replace(objJob.status, "SCHED_S_TASK_", ""), "Last Result", strResult, _
+                          "Delete if not scheduled again", HasFlag(strFlags, "DELETE_WHEN_DONE"), "Start if idle", HasFlag(strFlags, "START_ONLY_IF_IDLE"), "Stop if ceases to idle", HasFlag(strFlags, "KILL_ON_IDLE_END"), _
+                          "Dont start if on batteries", HasFlag(strFlags, "DONT_START_IF_ON_BATTERIES"), "Stop if going on batteries", HasFlag(strFlags, "KILL_IF_GOING_ON_BATTERIES"), "Wake computer to run task", HasFlag(strFlags, "SYSTEM_REQUIRED"))
+            Next
+        End Sub
+
+        Private Function HasFlag(ByVal strFlags As Object, ByVal strFlag As String) As String
+            Return If(InStr(CStr(strFlags), strFlag) > 0, "Yes", "No")
+        End Function
+
+        ' A run time as the scheduler gives it ("M/d/yyyy H:mm"); Null for "0/0/0 0:00" (none).
+        Private Function RunTime(ByVal strTime As String) As Object
+            Dim dtmTime As Date
+            If Date.TryParseExact(strTime, "M/d/yyyy H:mm", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, dtmTime) Then Return dtmTime
+            Return DBNull.Value
+        End Function
+
+        ' Samba's sessions ("Current Sessions") or open files ("Open Files"), from `smbstatus`
+        ' (none when smbd doesn't run). A session's time runs from its first share connection, its
+        ' idle time from its last share connection or file open (Samba keeps no other).
+        Private Sub WriteSambaStatus(ByVal objDb As JetRows, ByVal strSrc As String, ByVal strKey As String)
+            Dim colLines As List(Of String) = CommandLines("smbstatus", "-j -B", ErrorLogFileName)
+            If colLines.Count = 0 Then Exit Sub
+            Dim objStatus As Object = New System.Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(String.Join(vbLf, colLines))
+            Dim colOpens As New List(Of Object)
+            For Each objFile As KeyValuePair(Of String, Object) In objStatus("open_files")
+                For Each objOpen As Object In objFile.Value("opens").Values
+                    colOpens.Add(objOpen)
+                    If strKey <> "Open Files" Then Continue For
+                    Dim strPid As String = objOpen("server_id")("pid")
+                    Dim intLocks As Integer = 0
+                    If objStatus("byte_range_locks").ContainsKey(objFile.Key) Then intLocks = CType(objStatus("byte_range_locks")(objFile.Key)("locks"), Object()).Count(Function(l) l("server_id")("pid") = strPid)
+                    Dim objUser As Object = CType(objStatus("sessions"), Dictionary(Of String, Object)).Values.FirstOrDefault(Function(s) s("server_id")("pid") = strPid)
+                    objDb.Add("tblOpenFiles", "Host Name", strSrc, "Open File", objFile.Key, "Accessed By", If(objUser Is Nothing, CStr(objOpen("uid")), objUser("username")), "Locks", intLocks, _
+                              "Read", If(objOpen("access_mask")("READ_DATA"), "Yes", "No"), "Write", If(objOpen("access_mask")("WRITE_DATA"), "Yes", "No"), "Create", If(objOpen("access_mask")("APPEND_DATA"), "Yes", "No"))
+                Next
+            Next
+            If strKey <> "Current Sessions" Then Exit Sub
+            For Each objSession As Object In objStatus("sessions").Values
+                Dim strPid As String = objSession("server_id")("pid")
+                Dim colTimes As New List(Of Date)
+                For Each objTcon As Object In objStatus("tcons").Values
+                    If objTcon("session_id") = objSession("session_id") Then colTimes.Add(Date.Parse(objTcon("connected_at"), System.Globalization.CultureInfo.InvariantCulture))
+                Next
+                For Each objOpen As Object In colOpens.Where(Function(o) o("server_id")("pid") = strPid)
+                    colTimes.Add(Date.Parse(objOpen("opened_at"), System.Globalization.CultureInfo.InvariantCulture))
+                Next
+                objDb.Add("tblCurrent", "Host Name", strSrc, "Client", objSession("remote_machine"), "User", objSession("username"), "Opens", colOpens.Where(Function(o) o("server_id")("pid") = strPid).Count(), _
+                          "Time", CLng((Now - colTimes.DefaultIfEmpty(Now).Min()).TotalSeconds), "Idle Time", CLng((Now - colTimes.DefaultIfEmpty(Now).Max()).TotalSeconds))
+            Next
+        End Sub
+
+        ' The system data sources of unixODBC (/etc/odbc.ini; "ODBC Data Sources" and "ODBC" are
+        ' its lists, not sources), each with its driver, as /etc/odbcinst.ini names it, and the
+        ' version of the package that installed the driver's library.
+        Private Sub WriteDataSources(ByVal objDb As JetRows, ByVal strSrc As String)
+            Dim colDrivers As Dictionary(Of String, Dictionary(Of String, String)) = IniSections("/etc/odbcinst.ini")
+            For Each objSource As KeyValuePair(Of String, Dictionary(Of String, String)) In IniSections("/etc/odbc.ini")
+                If objSource.Key = "ODBC Data Sources" OrElse objSource.Key = "ODBC" Then Continue For
+                Dim strDriver As String = IniValue(objSource.Value, "driver")
+                objDb.Add("tblDSN", "Host Name", strSrc, "DSN Type", "System", "DSN Name", objSource.Key, "Description", IniValue(objSource.Value, "description"), "Driver Name", strDriver, _
+                          "Driver Version", PackageVersionOf(If(colDrivers.ContainsKey(strDriver), IniValue(colDrivers(strDriver), "driver"), strDriver)))
+            Next
+        End Sub
+
+        ' The version of the installed package whose file list holds a file ("" when none does).
+        Private Function PackageVersionOf(ByVal strFile As String) As String
+            For Each colPackage As Dictionary(Of String, String) In InstalledPackages()
+                For Each strList As String In New String() {colPackage("Package"), colPackage("Package") & ":" & PackageField(colPackage, "Architecture")}
+                    If ReadLines("/var/lib/dpkg/info/" & strList & ".list").Contains(strFile) Then Return PackageField(colPackage, "Version")
+                Next
+            Next
+            Return ""
+        End Function
 
         ' The folders under the chosen shares ("Name|Path|Name|Path...") into tblFolders and
         ' their permissions (owner, group, everyone from the mode) into tblFolderSecurity.
