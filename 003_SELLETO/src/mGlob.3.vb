@@ -28,6 +28,10 @@ Partial Module mGlob
         With GObj_DataHandler
             If .gfrm Is Nothing Then Exit Sub
             If mdiARK.ActiveMdiChild Is Nothing Then Exit Sub
+            ' Back to the first cell before the grid is emptied: Mono's DataGridView, once scrolled
+            ' by FillDGrid's CurrentCell (Folders, Files), paints the rows and columns it scrolled
+            ' to after they are gone, throws and hides the grid for good.
+            .gfrm.Grd1.CurrentCell = .gfrm.Grd1.Item(0, 0)
             .gfrm.Grd1.ColumnCount = 0
             .gfrm.Grd1.Refresh()
             ' The window handle is kept as an integer and passed to Collect in the WMI and
