@@ -242,8 +242,8 @@ Friend Class CleanupProcessView
                     Try
                         OnProcessStatusUpdate(String.Format("Deleting stored user profile {0}'", profile))
                         ' Delete the stored credential of the profile
-                        If StoredCredential.Exists(profile, StoredCredentialType.Generic) Then
-                            StoredCredential.Delete(profile, StoredCredentialType.Generic)
+                        If StoredCredential.Exists(profile, StoredCredentialType.WindowsPassword) Then
+                            StoredCredential.Delete(profile, StoredCredentialType.WindowsPassword)
                         End If
                     Catch ex As Exception
                         ' One failing profile marks the result False, and the loop goes on with
