@@ -107,8 +107,9 @@ Err_Renamed:
             End If
         End If
         SetDataHandler(AFrm, AStr_Resource)
-        ' The built-in report window has no tree or splitter for SetStatus to read.
-        If AStr_Resource <> "Reports" Then SetStatus()
+        ' The built-in report window has no tree or splitter for SetStatus to read, so only its
+        ' grid sets the data commands.
+        If AStr_Resource <> "Reports" Then SetStatus() Else mdiARK.SetDataAvailable(AFrm.Grd1.ColumnCount > 0)
     End Sub
 
     ''' <summary>
