@@ -83,9 +83,19 @@ Public Class SelletoTests
         Shows(window, "print$")
         SelectTab(window, "disks")
         Shows(window, "/")
-        AnswerWhenReady("frmFolder", Function(f) CType(Item(f, "tvwShares"), TreeView).Nodes.Count > 0, Sub(f) Click(f, "cmdOK"))
+        ' With a level of sub-folders the Folders list scrolls; the Files tab then still shows its rows.
+        AnswerWhenReady("frmFolder", Function(f) CType(Item(f, "tvwShares"), TreeView).Nodes.Count > 0,
+                        Sub(f)
+                            CType(Item(f, "chkinclude"), CheckBox).Checked = True
+                            CType(Item(f, "chkTraverse"), CheckBox).Checked = True
+                            Click(f, "cmdOK")
+                        End Sub)
         SelectTab(window, "folders")
-        Shows(window, "/var/lib/samba/printers")
+        Shows(window, "/var/lib/samba/printers/COLOR")
+        AnswerWhenReady("frmFolder", Function(f) CType(Item(f, "tvwShares"), TreeView).Nodes.Count > 0, Sub(f) Click(f, "cmdOK"))
+        SelectTab(window, "files")
+        Shows(window, "This object only")
+        Assert.True(Rows(window).Visible)
     End Sub
 
     <Fact>

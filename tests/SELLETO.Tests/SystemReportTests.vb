@@ -93,6 +93,8 @@ Public Class SystemReportTests
         Click(main, "cmdOpen")
         Dim window As Form = Desktop.Window("frmBuiltinReport")
         WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, Host, "root", "Built-in User")))
+        ' Open alone, it is printed, exported and mailed through mdiARK's commands.
+        Assert.True({"MnuReportPrint", "MnuToolExport", "EmailToolStripMenuItem"}.All(Function(m) CType(Item(main, m), ToolStripItem).Enabled))
     End Sub
 
 End Class

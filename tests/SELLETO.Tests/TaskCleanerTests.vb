@@ -57,6 +57,8 @@ Public Class TaskCleanerTests
         Desktop.Run("mMain", "CheckMDAC")
         Desktop.Run("mMain", "Initialize")
         SaveTasks("CleanA", "CleanB")
+        ' A profile as Tools > Scan Profiles Manager stores it.
+        Assert.True(CBool(Desktop.Run("ProfileManagment", "AddProfile", "CleanProfile", "secret")))
         Assert.Equal(2, CType(CreateObject("VSSSCHEDULEMGR.JobScheduler").GetTasks(), Object()).Length)
         ' The clean-up ends in the desktop folder, which a desktop has.
         Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
@@ -106,6 +108,7 @@ Public Class TaskCleanerTests
         ' The tasks are gone from the scheduler before the files go.
         Assert.Contains("Deleting Report settings information... / tasks: 0", messages)
         Assert.Empty(Directory.GetFileSystemEntries(_data))
+        Assert.Empty(CType(Desktop.Run("ProfileManagment", "GetProfiles"), List(Of String)))
         Assert.Equal(0L, New FileInfo(logFile).Length)
         File.Delete(logFile)
     End Sub
