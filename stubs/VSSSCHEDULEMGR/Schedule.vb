@@ -1,8 +1,8 @@
 ' Stand-in for the schedule (trigger) of a VSSSCHEDULEMGR task (see JobScheduler.vb): the values
-' the callers set are kept in the task's file, read back in the order they were given, described
-' in words for the task list and used to work out the next run. ScheduleType: 0 daily, 1 weekly,
-' 2 monthly on a date, 3 monthly on a weekday (each also set by its Set...Info call), 4 once,
-' 5-7 at startup, logon or idle.
+' the callers set are kept in the task's file, read back in the order they were given (the start
+' and end dates as dates), described in words for the task list and used to work out the next
+' run. ScheduleType: 0 daily, 1 weekly, 2 monthly on a date, 3 monthly on a weekday (each also set
+' by its Set...Info call), 4 once, 5-7 at startup, logon or idle.
 Namespace VSSSCHEDULEMGR
 
     Public Class Schedule
@@ -22,11 +22,12 @@ Namespace VSSSCHEDULEMGR
             End Set
         End Property
 
-        Public Property StartDate As String
+        ' A date where one is set, as the callers format it; else what is kept ("").
+        Public Property StartDate As Object
             Get
-                Return Item("StartDate")
+                Return AsDate(Item("StartDate"))
             End Get
-            Set(ByVal value As String)
+            Set(ByVal value As Object)
                 Item("StartDate") = value
             End Set
         End Property
@@ -40,11 +41,12 @@ Namespace VSSSCHEDULEMGR
             End Set
         End Property
 
-        Public Property EndDate As String
+        ' As StartDate: "" when the task has no end date.
+        Public Property EndDate As Object
             Get
-                Return Item("EndDate")
+                Return AsDate(Item("EndDate"))
             End Get
-            Set(ByVal value As String)
+            Set(ByVal value As Object)
                 Item("EndDate") = value
             End Set
         End Property
@@ -104,6 +106,13 @@ Namespace VSSSCHEDULEMGR
             varFlag = CInt(Val(varParts(2)))
         End Sub
 
+        ' The kept "MM/dd/yyyy" text as a Date; the text itself when it is none.
+        Private Function AsDate(ByVal strValue As String) As Object
+            Dim dtmValue As Date
+            If Date.TryParse(strValue, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtmValue) Then Return dtmValue
+            Return strValue
+        End Function
+
         Private Property Item(ByVal strKey As String) As String
             Get
                 Return mobjJob.Value("Schedule1." & strKey)
@@ -122,13 +131,13 @@ Namespace VSSSCHEDULEMGR
                 Case 1 : strText = strAt & " every " & Item("WeekDays") & " of every " & Item("Weeks") & " week(s)"
                 Case 2 : strText = strAt & " on day " & Item("MonthDay") & " of " & Item("Months")
                 Case 3 : strText = strAt & " on week " & Item("DOW1") & ", day " & Item("DOW2") & " of " & Item("Months")
-                Case 4 : Return strAt & " on " & StartDate
+                Case 4 : Return strAt & " on " & Item("StartDate")
                 Case 5 : Return "At system startup"
                 Case 6 : Return "At logon"
                 Case Else : Return "When idle"
             End Select
-            strText &= ", starting " & StartDate
-            If EndDate <> "" Then strText &= ", ending " & EndDate
+            strText &= ", starting " & Item("StartDate")
+            If Item("EndDate") <> "" Then strText &= ", ending " & Item("EndDate")
             Return strText
         End Function
 
@@ -136,9 +145,9 @@ Namespace VSSSCHEDULEMGR
         ' on an event rather than a time).
         Friend Function NextRun() As Date
             Dim dtmStart, dtmTime, dtmEnd As Date
-            If Not Date.TryParse(StartDate, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtmStart) Then Return Date.MinValue
+            If Not Date.TryParse(Item("StartDate"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtmStart) Then Return Date.MinValue
             If Not Date.TryParse(StartTime, dtmTime) Then dtmTime = Date.MinValue
-            If EndDate = "" OrElse Not Date.TryParse(EndDate, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtmEnd) Then dtmEnd = Date.MaxValue.Date
+            If Item("EndDate") = "" OrElse Not Date.TryParse(Item("EndDate"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtmEnd) Then dtmEnd = Date.MaxValue.Date
             Dim dtmDay As Date = If(dtmStart > Today, dtmStart, Today)
             Do While dtmDay <= dtmEnd AndAlso dtmDay < Today.AddYears(5)
                 Dim dtmRun As Date = dtmDay.Date + dtmTime.TimeOfDay
