@@ -82,27 +82,45 @@ Public Class ProfileAndTaskTests
     End Sub
 
     ' Toolbar Power Export > Scheduled Tasks lists a task that the Power Export wizard saved, with
-    ' its schedule described; Delete removes it from the list, the schedule database and the
-    ' task scheduler.
+    ' its schedule described; Edit opens it in the wizard, whose Finish saves it again as it was;
+    ' Delete removes it from the list, the schedule database and the task scheduler.
     <Fact>
     Public Sub ScheduledTasksListsASavedTaskAndDeletesIt()
         Dim main As Form = Start()
         ExportWizardTests.SavePowerExportTask(_name)
+        Dim saved As String = File.ReadAllText(Path.Combine(Data, "Tasks", _name & ".job"))
         Boxes()
+        Answer("frmPowerExport", Sub(w) w.BeginInvoke(Sub()
+                                                          Array.ForEach({1, 2, 3, 4, 5}, Sub(i) Click(w, "cmdNext"))
+                                                          If w.Visible Then w.Close()
+                                                      End Sub))
+        Answer("frmPassword", Sub(d)
+                                  CType(Item(d, "txtPassword"), TextBox).Text = "s3cret"
+                                  CType(Item(d, "txtConfirmPassword"), TextBox).Text = "s3cret"
+                                  Click(d, "cmdOK")
+                              End Sub)
         Dim schedule As String = Nothing
+        Dim edited As String = Nothing
         Dim remaining As String() = Nothing
         Dialog(main, "scheduledtasks", "frmSchedule", "cmdExit", Sub(s)
                                                                      Dim grid As DataGridView = CType(Item(s, "flxSchDetails"), DataGridView)
                                                                      Dim row As Func(Of DataGridViewRow) = Function() grid.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = _name)
                                                                      WaitUntil(Function() row() IsNot Nothing)
+                                                                     grid.ClearSelection()
+                                                                     row().Selected = True
+                                                                     Click(s, "cmdEditServ")
+                                                                     WaitUntil(Function() row() IsNot Nothing)
+                                                                     edited = File.ReadAllText(Path.Combine(Data, "Tasks", _name & ".job"))
                                                                      schedule = CStr(row().Cells(2).Value)
                                                                      grid.ClearSelection()
                                                                      row().Selected = True
                                                                      Click(s, "cmdDelServ")
                                                                      remaining = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
                                                                  End Sub)
-        Assert.Matches("^At \d\d:\d\d on day \d+ of JANUARY \| FEBRUARY, starting ", schedule)
-        Assert.Equal("Are you sure you want to delete the task '" & _name & "'?", _messages.Single())
+        Assert.Matches("^At \d\d:\d\d on day \d+ of JANUARY \| FEBRUARY, starting \d\d/\d\d/\d{4}$", schedule)
+        Assert.Equal(saved, edited)
+        Assert.Contains("'" & _name & "' has been updated.", _messages)
+        Assert.Equal("Are you sure you want to delete the task '" & _name & "'?", _messages.Last())
         Assert.DoesNotContain(_name, remaining)
         Assert.False(CBool(Run("mGlob", "HasData", "Select * from tblScheduleMain where [TaskName] = '" & _name & "'", Path.Combine(Data, "ARKInfo.src"))))
         Assert.False(File.Exists(Path.Combine(Data, "Tasks", _name & ".job")))
