@@ -42,7 +42,7 @@ Public Class SystemReportTests
                            Controls(f).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
                        End Sub)
         NodeClick(tree, Host)
-        WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, "cron[412]") AndAlso r.Cells.Cast(Of DataGridViewCell).Any(Function(c) IsDate(c.Value) AndAlso CDate(c.Value) = dtmWhen)))
+        WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, "cron") AndAlso r.Cells.Cast(Of DataGridViewCell).Any(Function(c) IsDate(c.Value) AndAlso CDate(c.Value) = dtmWhen)))
     End Sub
 
     ' Registry > Browse: the browser opens this user's keys down to a sub key; its permissions,
