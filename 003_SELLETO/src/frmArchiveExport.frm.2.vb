@@ -103,7 +103,7 @@ Partial Friend Class frmArchiveExport
                 ATaskInfo.m_strStartTime = objTaskSched.StartTime
                 ' The end date is treated as set only when the scheduler returns a non-empty end
                 ' date.
-                ATaskInfo.m_blnEndDate = (objTaskSched.EndDate <> "")
+                ATaskInfo.m_blnEndDate = (objTaskSched.EndDate <> vbNullString)
 
                 objTaskSched.GetRepeatTask(pvRepeatCount, pvRepeatDur, pblnEndDate)
                 ATaskInfo.m_varRepeatCnt = CInt(pvRepeatCount)
