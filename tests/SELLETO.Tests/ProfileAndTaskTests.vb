@@ -90,9 +90,13 @@ Public Class ProfileAndTaskTests
         ExportWizardTests.SavePowerExportTask(_name)
         Dim saved As String = File.ReadAllText(Path.Combine(Data, "Tasks", _name & ".job"))
         Boxes()
+        ' A Next that throws ends the steps; the wizard is closed all the same, unsaved.
         Answer("frmPowerExport", Sub(w) w.BeginInvoke(Sub()
-                                                          Array.ForEach({1, 2, 3, 4, 5}, Sub(i) Click(w, "cmdNext"))
-                                                          If w.Visible Then w.Close()
+                                                          Try
+                                                              Array.ForEach({1, 2, 3, 4, 5}, Sub(i) Click(w, "cmdNext"))
+                                                          Finally
+                                                              If w.Visible Then w.Close()
+                                                          End Try
                                                       End Sub))
         Answer("frmPassword", Sub(d)
                                   CType(Item(d, "txtPassword"), TextBox).Text = "s3cret"
