@@ -362,8 +362,8 @@ Namespace ARKSupport70
             If colSections.Count = 0 Then Return colOthers
             If Not colSections.ContainsKey("global") Then colSections("global") = New Dictionary(Of String, String)
             For Each objSection As KeyValuePair(Of String, Dictionary(Of String, String)) In colSections
-                If LCase(objSection.Key) <> "global" AndAlso (IsYes(IniValue(objSection.Value, "printable")) OrElse IsYes(IniValue(objSection.Value, "printok"))) Then
-                    colOthers.Add(New String() {objSection.Key, MaximumUses(objSection.Value, colSections("global")), IniValue(objSection.Value, "path")})
+                If LCase(objSection.Key) <> "global" AndAlso (IsYes(PackageField(objSection.Value, "printable")) OrElse IsYes(PackageField(objSection.Value, "printok"))) Then
+                    colOthers.Add(New String() {objSection.Key, MaximumUses(objSection.Value, colSections("global")), PackageField(objSection.Value, "path")})
                 End If
             Next
             colOthers.Add(New String() {"IPC$", MaximumUses(colSections("global"), colSections("global")), ""})
@@ -371,7 +371,7 @@ Namespace ARKSupport70
         End Function
 
         Private Function MaximumUses(ByVal colShare As Dictionary(Of String, String), ByVal colGlobal As Dictionary(Of String, String)) As String
-            Dim intMax As Integer = CInt(Val(If(colShare.ContainsKey("maxconnections"), colShare("maxconnections"), IniValue(colGlobal, "maxconnections"))))
+            Dim intMax As Integer = CInt(Val(If(colShare.ContainsKey("maxconnections"), colShare("maxconnections"), PackageField(colGlobal, "maxconnections"))))
             Return If(intMax = 0, "Unlimited", CStr(intMax))
         End Function
 
@@ -394,10 +394,6 @@ Namespace ARKSupport70
                 End If
             Next
             Return colSections
-        End Function
-
-        Private Function IniValue(ByVal colSettings As Dictionary(Of String, String), ByVal strName As String) As String
-            Return If(colSettings.ContainsKey(strName), colSettings(strName), "")
         End Function
 
         ' The tasks of the task scheduler (the VSSSCHEDULEMGR stand-in, its Tasks/*.job files), as it
@@ -473,9 +469,9 @@ Namespace ARKSupport70
             Dim colDrivers As Dictionary(Of String, Dictionary(Of String, String)) = IniSections("/etc/odbcinst.ini")
             For Each objSource As KeyValuePair(Of String, Dictionary(Of String, String)) In IniSections("/etc/odbc.ini")
                 If objSource.Key = "ODBC Data Sources" OrElse objSource.Key = "ODBC" Then Continue For
-                Dim strDriver As String = IniValue(objSource.Value, "driver")
-                objDb.Add("tblDSN", "Host Name", strSrc, "DSN Type", "System", "DSN Name", objSource.Key, "Description", IniValue(objSource.Value, "description"), "Driver Name", strDriver, _
-                          "Driver Version", PackageVersionOf(If(colDrivers.ContainsKey(strDriver), IniValue(colDrivers(strDriver), "driver"), strDriver)))
+                Dim strDriver As String = PackageField(objSource.Value, "driver")
+                objDb.Add("tblDSN", "Host Name", strSrc, "DSN Type", "System", "DSN Name", objSource.Key, "Description", PackageField(objSource.Value, "description"), "Driver Name", strDriver, _
+                          "Driver Version", PackageVersionOf(If(colDrivers.ContainsKey(strDriver), PackageField(colDrivers(strDriver), "driver"), strDriver)))
             Next
         End Sub
 

@@ -177,6 +177,7 @@ Friend Module ThisMachine
         Return colPackages
     End Function
 
+    ' A field of a package (or a setting of an ini section); "" when it has none.
     Public Function PackageField(ByVal colFields As Dictionary(Of String, String), ByVal strName As String) As String
         Return If(colFields.ContainsKey(strName), colFields(strName), "")
     End Function
