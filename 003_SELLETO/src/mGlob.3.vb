@@ -97,9 +97,9 @@ Partial Module mGlob
                 If .GStr_Tab = "Resources-Folders" Or .GStr_Tab = "Resources-Files" Then
                     Dim Frm_Folder As New frmFolder
                     If .GStr_Tab = "Resources-Folders" Then
-                        frmFolder.objectType = ObjectTypeEnum.ObjectTypeFolders
+                        Frm_Folder.objectType = ObjectTypeEnum.ObjectTypeFolders
                     ElseIf .GStr_Tab = "Resources-Files" Then
-                        frmFolder.objectType = ObjectTypeEnum.ObjectTypeFiles
+                        Frm_Folder.objectType = ObjectTypeEnum.ObjectTypeFiles
                     End If
                     ' Redrawing of the report form is suspended while the modal dialog is open and
                     ' resumed right after.

@@ -84,18 +84,26 @@ Public Class SelletoTests
         SelectTab(window, "disks")
         Shows(window, "/")
         ' With a level of sub-folders the Folders list scrolls; the Files tab then still shows its rows.
+        ' Each tab's dialog is titled for its own kind.
+        Dim titles As New List(Of String)
         AnswerWhenReady("frmFolder", Function(f) CType(Item(f, "tvwShares"), TreeView).Nodes.Count > 0,
                         Sub(f)
+                            titles.Add(f.Text)
                             CType(Item(f, "chkinclude"), CheckBox).Checked = True
                             CType(Item(f, "chkTraverse"), CheckBox).Checked = True
                             Click(f, "cmdOK")
                         End Sub)
         SelectTab(window, "folders")
         Shows(window, "/var/lib/samba/printers/COLOR")
-        AnswerWhenReady("frmFolder", Function(f) CType(Item(f, "tvwShares"), TreeView).Nodes.Count > 0, Sub(f) Click(f, "cmdOK"))
+        AnswerWhenReady("frmFolder", Function(f) CType(Item(f, "tvwShares"), TreeView).Nodes.Count > 0,
+                        Sub(f)
+                            titles.Add(f.Text)
+                            Click(f, "cmdOK")
+                        End Sub)
         SelectTab(window, "files")
         Shows(window, "This object only")
         Assert.True(Rows(window).Visible)
+        Assert.Equal({"Folders and Permissions", "Files and Permissions"}, titles)
     End Sub
 
     <Fact>
