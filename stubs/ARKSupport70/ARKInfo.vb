@@ -321,8 +321,8 @@ Namespace ARKSupport70
             If objDb Is Nothing Then Exit Sub
             Select Case strKey
                 Case "Resources"
-                    For Each varShare As String() In Shares()
-                        objDb.Add("tblDisk", "Host Name", strSrc, "Share Name", varShare(0), "Share Type", "Disk", "Comment", "", "Provider", "Samba", "Path", varShare(1), "Current Uses", "0", "Maximum Uses", "Unlimited")
+                    For Each varShare As String() In DiskShares()
+                        objDb.Add("tblDisk", "Host Name", strSrc, "Share Name", varShare(0), "Share Type", "Disk", "Comment", varShare(2), "Provider", "Samba", "Path", varShare(1), "Current Uses", varShare(3), "Maximum Uses", varShare(4))
                         For Each varStat As String() In StatFiles(New List(Of String)(New String() {varShare(1)}))
                             For Each varEntry As String() In Permissions(varStat)
                                 objDb.Add("tblDiskSecurity", "Host Name", strSrc, "SecShareName", varShare(0), "User Name", varEntry(0), "Security", varEntry(1))
@@ -368,6 +368,20 @@ Namespace ARKSupport70
             Next
             colOthers.Add(New String() {"IPC$", MaximumUses(colSections("global"), colSections("global")), ""})
             Return colOthers
+        End Function
+
+        ' Samba's disk shares as tblDisk takes them: name, path, comment, current uses (the share's
+        ' connections in Samba's status) and maximum uses (its "max connections" or else [global]'s).
+        Private Function DiskShares() As List(Of String())
+            Dim colDisks As New List(Of String())
+            Dim colSections As Dictionary(Of String, Dictionary(Of String, String)) = IniSections("/etc/samba/smb.conf")
+            If Not colSections.ContainsKey("global") Then colSections("global") = New Dictionary(Of String, String)
+            Dim colTcons As Dictionary(Of String, Object) = SambaStatus()("tcons")
+            For Each varShare As String() In Shares()
+                Dim strShare As String = varShare(0)
+                colDisks.Add(New String() {strShare, varShare(1), PackageField(colSections(strShare), "comment"), CStr(colTcons.Values.Where(Function(t) LCase(t("service")) = LCase(strShare)).Count()), MaximumUses(colSections(strShare), colSections("global"))})
+            Next
+            Return colDisks
         End Function
 
         Private Function MaximumUses(ByVal colShare As Dictionary(Of String, String), ByVal colGlobal As Dictionary(Of String, String)) As String
@@ -431,9 +445,7 @@ Namespace ARKSupport70
         ' (none when smbd doesn't run). A session's time runs from its first share connection, its
         ' idle time from its last share connection or file open (Samba keeps no other).
         Private Sub WriteSambaStatus(ByVal objDb As JetRows, ByVal strSrc As String, ByVal strKey As String)
-            Dim colLines As List(Of String) = CommandLines("smbstatus", "-j -B", ErrorLogFileName)
-            If colLines.Count = 0 Then Exit Sub
-            Dim objStatus As Object = New System.Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(String.Join(vbLf, colLines))
+            Dim objStatus As Object = SambaStatus()
             Dim colOpens As New List(Of Object)
             For Each objFile As KeyValuePair(Of String, Object) In objStatus("open_files")
                 For Each objOpen As Object In objFile.Value("opens").Values
@@ -461,6 +473,19 @@ Namespace ARKSupport70
                           "Time", CLng((Now - colTimes.DefaultIfEmpty(Now).Min()).TotalSeconds), "Idle Time", CLng((Now - colTimes.DefaultIfEmpty(Now).Max()).TotalSeconds))
             Next
         End Sub
+
+        ' Samba's status as `smbstatus -j -B` gives it: its lists "sessions", "tcons" (share
+        ' connections), "open_files" and "byte_range_locks". A list it leaves out (as it does while
+        ' smbd has never run), or all of them where this machine has no smbstatus, is empty.
+        Private Function SambaStatus() As Dictionary(Of String, Object)
+            Dim colStatus As New Dictionary(Of String, Object)
+            Dim colLines As List(Of String) = CommandLines("smbstatus", "-j -B", ErrorLogFileName)
+            If colLines.Count > 0 Then colStatus = New System.Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(String.Join(vbLf, colLines))
+            For Each strList As String In New String() {"sessions", "tcons", "open_files", "byte_range_locks"}
+                If Not colStatus.ContainsKey(strList) Then colStatus(strList) = New Dictionary(Of String, Object)
+            Next
+            Return colStatus
+        End Function
 
         ' The system data sources of unixODBC (/etc/odbc.ini; "ODBC Data Sources" and "ODBC" are
         ' its lists, not sources), each with its driver, as /etc/odbcinst.ini names it, and the
@@ -511,8 +536,8 @@ Namespace ARKSupport70
                 Case "Shares"
                     objDb.Remove("tblDisk", "Domain Name", strDomain)
                     objDb.Remove("tblDiskSecurity", "Domain Name", strDomain)
-                    For Each varShare As String() In Shares()
-                        objDb.Add("tblDisk", "Domain Name", strDomain, "Host Name", "\\" & HostName(), "Share Name", varShare(0), "Share Type", "Disk", "Comment", "", "Provider", "Samba", "Path", varShare(1), "Current Uses", "0", "Maximum Uses", "Unlimited")
+                    For Each varShare As String() In DiskShares()
+                        objDb.Add("tblDisk", "Domain Name", strDomain, "Host Name", "\\" & HostName(), "Share Name", varShare(0), "Share Type", "Disk", "Comment", varShare(2), "Provider", "Samba", "Path", varShare(1), "Current Uses", varShare(3), "Maximum Uses", varShare(4))
                         For Each varStat As String() In StatFiles(New List(Of String)(New String() {varShare(1)}))
                             For Each varEntry As String() In Permissions(varStat)
                                 objDb.Add("tblDiskSecurity", "Domain Name", strDomain, "Server Name", "\\" & HostName(), "SecShareName", varShare(0), "User Name", varEntry(0), "Security", varEntry(1))

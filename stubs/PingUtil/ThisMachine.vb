@@ -146,9 +146,11 @@ Friend Module ThisMachine
         Return colDrives
     End Function
 
-    ' The shares this machine offers: the sections of the Samba configuration that name a path.
+    ' The disk shares this machine offers: the sections of the Samba configuration that name a path,
+    ' but for the printable ones (print queues, not folders).
     Public Function Shares() As List(Of String())
         Dim colShares As New List(Of String())
+        Dim colPrintable As New List(Of String)
         Dim strSection As String = ""
         For Each strLine As String In ReadLines("/etc/samba/smb.conf")
             Dim strTrim As String = Trim(strLine)
@@ -156,8 +158,11 @@ Friend Module ThisMachine
                 strSection = Mid(strTrim, 2, Len(strTrim) - 2)
             ElseIf strSection <> "" AndAlso LCase(strTrim.Replace(" ", "")).StartsWith("path=") Then
                 colShares.Add(New String() {strSection, Trim(Mid(strTrim, InStr(strTrim, "=") + 1))})
+            ElseIf strSection <> "" AndAlso Array.IndexOf(New String() {"printable=yes", "printable=true", "printable=1", "printok=yes", "printok=true", "printok=1"}, LCase(strTrim.Replace(" ", ""))) >= 0 Then
+                colPrintable.Add(strSection)
             End If
         Next
+        colShares.RemoveAll(Function(v) colPrintable.Contains(v(0)))
         Return colShares
     End Function
 
