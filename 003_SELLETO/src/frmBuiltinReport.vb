@@ -118,7 +118,7 @@ Friend Class frmBuiltinReport
             FieldDisplayName = objReports.GetGridHeader
         End If
         ReportDBName = strDBName
-        mdiARK.SetDataAvailable(Grd1.ColumnCount > 0)
+        SetBuiltinReportDataAvailable(Me)
         objReports = Nothing
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub

@@ -109,7 +109,19 @@ Err_Renamed:
         SetDataHandler(AFrm, AStr_Resource)
         ' The built-in report window has no tree or splitter for SetStatus to read, so only its
         ' grid sets the data commands.
-        If AStr_Resource <> "Reports" Then SetStatus() Else mdiARK.SetDataAvailable(AFrm.Grd1.ColumnCount > 0)
+        If AStr_Resource <> "Reports" Then SetStatus() Else SetBuiltinReportDataAvailable(AFrm)
+    End Sub
+
+    ''' <summary>
+    ''' mdiARK's data commands follow the built-in report window's grid, but Filter and Customize
+    ''' stay off: they read a report window's tree, which this window doesn't have.
+    ''' </summary>
+    Public Sub SetBuiltinReportDataAvailable(ByVal AFrm As Object)
+        mdiARK.SetDataAvailable(AFrm.Grd1.ColumnCount > 0)
+        mdiARK.filter.Enabled = False
+        mdiARK.MnuToolFilter.Enabled = False
+        mdiARK.customize.Enabled = False
+        mdiARK.MnuToolCustomize.Enabled = False
     End Sub
 
     ''' <summary>

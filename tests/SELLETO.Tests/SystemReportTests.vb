@@ -93,8 +93,16 @@ Public Class SystemReportTests
         Click(main, "cmdOpen")
         Dim window As Form = Desktop.Window("frmBuiltinReport")
         WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, Host, "root", "Built-in User")))
-        ' Open alone, it is printed, exported and mailed through mdiARK's commands.
+        ' Open alone, it is printed, exported and mailed through mdiARK's commands; Filter and
+        ' Customize serve the standard report windows only, and come back on one.
         Assert.True({"MnuReportPrint", "MnuToolExport", "EmailToolStripMenuItem"}.All(Function(m) CType(Item(main, m), ToolStripItem).Enabled))
+        Dim filterCustomize As String() = {"MnuToolFilter", "filter", "MnuToolCustomize", "customize"}
+        Assert.False(filterCustomize.Any(Function(m) CType(Item(main, m), ToolStripItem).Enabled))
+        Click(main, "MnuNewUsers")
+        Dim tree As TreeView = CType(Item(Desktop.Window("frmUser"), "tvwEnterprise"), TreeView)
+        Expand(tree, "WORKGROUP")
+        NodeClick(tree, Host)
+        Assert.True(filterCustomize.All(Function(m) CType(Item(main, m), ToolStripItem).Enabled))
     End Sub
 
 End Class
