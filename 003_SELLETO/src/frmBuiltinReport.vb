@@ -66,6 +66,10 @@ Friend Class frmBuiltinReport
         GI_ActiveWindows = GI_ActiveWindows + 1
     End Sub
 
+    Private Sub frmBuiltinReport_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
+        FormActivate(Me, "Reports")
+    End Sub
+
     ''' <summary>
     ''' Collects the report and fills the grid. With blnRefresh the stored results of the targets
     ''' are collected again.

@@ -103,6 +103,8 @@ Public Class SystemReportTests
         Expand(tree, "WORKGROUP")
         NodeClick(tree, Host)
         Assert.True(filterCustomize.All(Function(m) CType(Item(main, m), ToolStripItem).Enabled))
+        window.Activate()
+        WaitUntil(Function() Not filterCustomize.Any(Function(m) CType(Item(main, m), ToolStripItem).Enabled))
     End Sub
 
 End Class
