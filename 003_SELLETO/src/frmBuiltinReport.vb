@@ -66,6 +66,10 @@ Friend Class frmBuiltinReport
         GI_ActiveWindows = GI_ActiveWindows + 1
     End Sub
 
+    Private Sub frmBuiltinReport_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
+        FormActivate(Me, "Reports")
+    End Sub
+
     ''' <summary>
     ''' Collects the report and fills the grid. With blnRefresh the stored results of the targets
     ''' are collected again.
@@ -118,7 +122,7 @@ Friend Class frmBuiltinReport
             FieldDisplayName = objReports.GetGridHeader
         End If
         ReportDBName = strDBName
-        mdiARK.SetDataAvailable(Grd1.ColumnCount > 0)
+        SetBuiltinReportDataAvailable(Me)
         objReports = Nothing
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
