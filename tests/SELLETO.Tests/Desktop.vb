@@ -79,6 +79,9 @@ Public Module Desktop
             Answerer.Tag = True
             AddHandler Answerer.Tick, AddressOf Tick
         End If
+        ' Mono ticks a timer on the thread that started it, and xunit may run the next test on
+        ' another thread: started again here, it ticks on the test's own thread.
+        Answerer.Stop()
         Answerer.Start()
     End Sub
 
