@@ -497,20 +497,32 @@ Namespace ARKSupport70
             WriteTree(strHost, strKey, strShares, blnEnumerate, intLevel, strDbName, True)
         End Sub
 
-        ' The domain tabs: "Summary" (its computers), "Shares" and "Applications" (the packages
-        ' installed on this machine) into ArkDom.ark.
+        ' The domain tabs of the hosts the scan option names (ScanHosts): "Summary" (this machine
+        ' as a server), "Shares" and "Applications" (the packages installed on this machine) into
+        ' ArkDom.ark, when they name this machine; each other host gets the "network path not
+        ' found" error row.
         Public Sub GetDomainDetails(ByVal strDomain As String, ByVal strKey As String, ByVal strDbName As String, Optional ByVal intScanOption As Integer = 0, Optional ByVal strProfileName As String = "")
             Dim objDb As JetRows = OpenFor(strDbName, IsThisDomain(strDomain), strDomain, strKey, strDomain)
             If objDb Is Nothing Then Exit Sub
+            Dim blnThisMachine As Boolean = False
+            For Each strHost As String In ScanHosts(strDomain, strDbName, intScanOption, strProfileName)
+                If IsThisMachine(strHost) Then
+                    blnThisMachine = True
+                Else
+                    objDb.ErrorRow(strHost, strKey, ERROR_BAD_NETPATH, strHost, MSG_BAD_NETPATH)
+                End If
+            Next
             ' Each call replaces the domain's rows of its key and its status row (a forced collect
             ' leaves them to this call).
             Select Case strKey
                 Case "Summary"
                     objDb.Remove("tblDomainSummary", "Domain Name", strDomain)
+                    If Not blnThisMachine Then Exit Select
                     objDb.Add("tblDomainSummary", "Domain Name", strDomain, "Host Name", HostName(), "Attribute", "Server")
                 Case "Shares"
                     objDb.Remove("tblDisk", "Domain Name", strDomain)
                     objDb.Remove("tblDiskSecurity", "Domain Name", strDomain)
+                    If Not blnThisMachine Then Exit Select
                     For Each varShare As String() In Shares()
                         objDb.Add("tblDisk", "Domain Name", strDomain, "Host Name", "\\" & HostName(), "Share Name", varShare(0), "Share Type", "Disk", "Comment", "", "Provider", "Samba", "Path", varShare(1), "Current Uses", "0", "Maximum Uses", "Unlimited")
                         For Each varStat As String() In StatFiles(New List(Of String)(New String() {varShare(1)}))
@@ -521,6 +533,7 @@ Namespace ARKSupport70
                     Next
                 Case "Applications"
                     objDb.Remove("tblApplicationSummary", "Domain Name", strDomain)
+                    If Not blnThisMachine Then Exit Select
                     For Each colPackage As Dictionary(Of String, String) In InstalledPackages()
                         Dim objDate As Object = PackageDate(colPackage)
                         objDb.Add("tblApplicationSummary", "Domain Name", strDomain, "Host Name", HostName(), "Application Name", colPackage("Package"), "Version", PackageField(colPackage, "Version"), _
@@ -532,6 +545,40 @@ Namespace ARKSupport70
             objDb.Status(strDomain, strKey, "D")
             objDb.Close()
         End Sub
+
+        ' The hosts of a domain a scan option names, as 001's collectors read them from the
+        ' report's database: 1 the selected hosts (tblDomainSummaryHostsList), 2 those of the scan
+        ' profile (tblProfileComputerList), else the whole domain (tblServers, which the domain's
+        ' computers fill first when it holds none of them, as GetComputersInDomain does there).
+        Private Function ScanHosts(ByVal strDomain As String, ByVal strDbName As String, ByVal intScanOption As Integer, ByVal strProfileName As String) As List(Of String)
+            Dim colHosts As New List(Of String)
+            Dim objConn As Object = CreateObject("ADODB.Connection")
+            Dim objCmd As Object = CreateObject("ADODB.Command")
+            Dim objRs As Object
+            objConn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDbName)
+            objCmd.ActiveConnection = objConn
+            objCmd.Parameters.Append(objCmd.CreateParameter("p0", 202, 1, 255, strDomain))
+            Select Case intScanOption
+                Case 1
+                    objCmd.CommandText = "Select [Host Name] from tblDomainSummaryHostsList where [Domain Name] = ?"
+                Case 2
+                    objCmd.CommandText = "Select [Host Name] from tblProfileComputerList where [Domain Name] = ? and [Profile Name] = ?"
+                    objCmd.Parameters.Append(objCmd.CreateParameter("p1", 202, 1, 150, strProfileName))
+                Case Else
+                    objCmd.CommandText = "Select [Host Name] from tblServers where [Domain Name] = ?"
+                    objRs = objCmd.Execute()
+                    If objRs.EOF Then WriteComputers(strDomain, strDbName, "tblServers")
+                    objRs.Close()
+            End Select
+            objRs = objCmd.Execute()
+            Do While Not objRs.EOF
+                colHosts.Add(objRs("Host Name").Value & "")
+                objRs.MoveNext()
+            Loop
+            objRs.Close()
+            objConn.Close()
+            Return colHosts
+        End Function
 
         ' The values of a registry key of a host (Mono's registry of this machine) into tblRegistry,
         ' or its permissions, allowed ("A") and denied ("D"), into tblRegistrySecurity: those the
