@@ -362,7 +362,7 @@ Namespace ARKSupport70
             If colSections.Count = 0 Then Return colOthers
             If Not colSections.ContainsKey("global") Then colSections("global") = New Dictionary(Of String, String)
             For Each objSection As KeyValuePair(Of String, Dictionary(Of String, String)) In colSections
-                If LCase(objSection.Key) <> "global" AndAlso (IsYes(PackageField(objSection.Value, "printable")) OrElse IsYes(PackageField(objSection.Value, "printok"))) Then
+                If LCase(objSection.Key) <> "global" AndAlso IsPrintable(objSection.Value) Then
                     colOthers.Add(New String() {objSection.Key, MaximumUses(objSection.Value, colSections("global")), PackageField(objSection.Value, "path")})
                 End If
             Next
@@ -387,27 +387,6 @@ Namespace ARKSupport70
         Private Function MaximumUses(ByVal colShare As Dictionary(Of String, String), ByVal colGlobal As Dictionary(Of String, String)) As String
             Dim intMax As Integer = CInt(Val(If(colShare.ContainsKey("maxconnections"), colShare("maxconnections"), PackageField(colGlobal, "maxconnections"))))
             Return If(intMax = 0, "Unlimited", CStr(intMax))
-        End Function
-
-        Private Function IsYes(ByVal strValue As String) As Boolean
-            Return Array.IndexOf(New String() {"yes", "true", "1"}, LCase(strValue)) >= 0
-        End Function
-
-        ' The [sections] of an ini file (smb.conf, odbc.ini), each with its "name = value" settings,
-        ' names in lower case without blanks (as Samba and unixODBC compare them).
-        Private Function IniSections(ByVal strFile As String) As Dictionary(Of String, Dictionary(Of String, String))
-            Dim colSections As New Dictionary(Of String, Dictionary(Of String, String))(StringComparer.OrdinalIgnoreCase)
-            Dim colSettings As Dictionary(Of String, String) = Nothing
-            For Each strLine As String In ReadLines(strFile)
-                Dim strTrim As String = Trim(Replace(strLine, vbTab, " "))
-                If strTrim.StartsWith("[") AndAlso strTrim.EndsWith("]") Then
-                    colSettings = New Dictionary(Of String, String)
-                    colSections(Mid(strTrim, 2, Len(strTrim) - 2)) = colSettings
-                ElseIf colSettings IsNot Nothing AndAlso InStr(strTrim, "=") > 0 AndAlso Not strTrim.StartsWith("#") AndAlso Not strTrim.StartsWith(";") Then
-                    colSettings(LCase(Replace(Left(strTrim, InStr(strTrim, "=") - 1), " ", ""))) = Trim(Mid(strTrim, InStr(strTrim, "=") + 1))
-                End If
-            Next
-            Return colSections
         End Function
 
         ' The tasks of the task scheduler (the VSSSCHEDULEMGR stand-in, its Tasks/*.job files), as it

@@ -150,20 +150,36 @@ Friend Module ThisMachine
     ' but for the printable ones (print queues, not folders).
     Public Function Shares() As List(Of String())
         Dim colShares As New List(Of String())
-        Dim colPrintable As New List(Of String)
-        Dim strSection As String = ""
-        For Each strLine As String In ReadLines("/etc/samba/smb.conf")
-            Dim strTrim As String = Trim(strLine)
+        For Each objSection As KeyValuePair(Of String, Dictionary(Of String, String)) In IniSections("/etc/samba/smb.conf")
+            If objSection.Value.ContainsKey("path") AndAlso Not IsPrintable(objSection.Value) Then colShares.Add(New String() {objSection.Key, objSection.Value("path")})
+        Next
+        Return colShares
+    End Function
+
+    ' A share of smb.conf that is a print queue ("printable" or "print ok" set).
+    Public Function IsPrintable(ByVal colShare As Dictionary(Of String, String)) As Boolean
+        Return IsYes(PackageField(colShare, "printable")) OrElse IsYes(PackageField(colShare, "printok"))
+    End Function
+
+    Public Function IsYes(ByVal strValue As String) As Boolean
+        Return Array.IndexOf(New String() {"yes", "true", "1"}, LCase(strValue)) >= 0
+    End Function
+
+    ' The [sections] of an ini file (smb.conf, odbc.ini), each with its "name = value" settings,
+    ' names in lower case without blanks (as Samba and unixODBC compare them).
+    Public Function IniSections(ByVal strFile As String) As Dictionary(Of String, Dictionary(Of String, String))
+        Dim colSections As New Dictionary(Of String, Dictionary(Of String, String))(StringComparer.OrdinalIgnoreCase)
+        Dim colSettings As Dictionary(Of String, String) = Nothing
+        For Each strLine As String In ReadLines(strFile)
+            Dim strTrim As String = Trim(Replace(strLine, vbTab, " "))
             If strTrim.StartsWith("[") AndAlso strTrim.EndsWith("]") Then
-                strSection = Mid(strTrim, 2, Len(strTrim) - 2)
-            ElseIf strSection <> "" AndAlso LCase(strTrim.Replace(" ", "")).StartsWith("path=") Then
-                colShares.Add(New String() {strSection, Trim(Mid(strTrim, InStr(strTrim, "=") + 1))})
-            ElseIf strSection <> "" AndAlso Array.IndexOf(New String() {"printable=yes", "printable=true", "printable=1", "printok=yes", "printok=true", "printok=1"}, LCase(strTrim.Replace(" ", ""))) >= 0 Then
-                colPrintable.Add(strSection)
+                colSettings = New Dictionary(Of String, String)
+                colSections(Mid(strTrim, 2, Len(strTrim) - 2)) = colSettings
+            ElseIf colSettings IsNot Nothing AndAlso InStr(strTrim, "=") > 0 AndAlso Not strTrim.StartsWith("#") AndAlso Not strTrim.StartsWith(";") Then
+                colSettings(LCase(Replace(Left(strTrim, InStr(strTrim, "=") - 1), " ", ""))) = Trim(Mid(strTrim, InStr(strTrim, "=") + 1))
             End If
         Next
-        colShares.RemoveAll(Function(v) colPrintable.Contains(v(0)))
-        Return colShares
+        Return colSections
     End Function
 
     ' The packages installed on this machine: the paragraphs of the package database
