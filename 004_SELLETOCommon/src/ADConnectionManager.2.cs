@@ -347,7 +347,7 @@ namespace SELLETOCommon
                 options.Impersonation = ImpersonationLevel.Impersonate;
                 if (Operators.CompareString(strHostName, System.Environment.MachineName, false) == 0)
                 {
-                    scope = new ManagementScope("\\\\root\\cimv2");
+                    scope = new ManagementScope("\\\\.\\root\\cimv2");
                 }
                 else
                 {
@@ -362,7 +362,7 @@ namespace SELLETOCommon
                 {
                     foreach (var m in queryCollection)
                     {
-                        if ((Operators.ConditionalCompareObjectEqual(m["DomainRole"], 0, false) || Operators.ConditionalCompareObjectEqual(m["DomainRole"], 1, false)))
+                        if ((Operators.ConditionalCompareObjectEqual(m["DomainRole"], 0, false) || Operators.ConditionalCompareObjectEqual(m["DomainRole"], 2, false)))
                         {
                             strForestName = Conversions.ToString(m["Workgroup"]);
 
