@@ -146,7 +146,7 @@ namespace SELLETOCommon
                     foreach (DataColumn column in InputTable.Columns)
                     {
                         Cell cell = new Cell();
-                        cell.DataType = CellValues.InlineString;
+                        cell.DataType = CellValues.String;
                         CellValue t = new CellValue();
                         t.Text = column.ColumnName;
                         cell.Append(t);
@@ -161,7 +161,7 @@ namespace SELLETOCommon
                         {
 
                         Cell cell = new Cell();
-                        cell.DataType = CellValues.InlineString;
+                        cell.DataType = CellValues.String;
                         CellValue t = new CellValue();
                         t.Text = row[column].ToString();
                         cell.Append(t);
@@ -345,7 +345,7 @@ namespace SELLETOCommon
                     var x = new Row();
                     Writer.WriteStartElement(x);
                     Cell cell = new Cell();
-                    cell.DataType = CellValues.InlineString;
+                    cell.DataType = CellValues.String;
                     CellValue t = new CellValue();
                     t.Text = ProductHeader;
                     cell.Append(t);
@@ -355,7 +355,7 @@ namespace SELLETOCommon
                     x = new Row();
                     Writer.WriteStartElement(x);
                     cell = new Cell();
-                    cell.DataType = CellValues.InlineString;
+                    cell.DataType = CellValues.String;
                     t = new CellValue();
                     t.Text = "-----------------------------------------------------------";
                     cell.Append(t);
@@ -366,7 +366,7 @@ namespace SELLETOCommon
                     x = new Row();
                     Writer.WriteStartElement(x);
                     cell = new Cell();
-                    cell.DataType = CellValues.InlineString;
+                    cell.DataType = CellValues.String;
                     t = new CellValue();
                     t.Text = "Report Name: " + ReportName;
                     cell.Append(t);
