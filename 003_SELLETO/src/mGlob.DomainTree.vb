@@ -196,7 +196,6 @@ Partial Module mGlob
 tryErr1:
         WriteToLog(Err.Number, Err.Description, "mGlob", "SetDomain_Host")
     End Sub
-    '<<Fix for D-03910
     '^^MainChanges for Environment Monitoring
     Public Sub FillTreeWithDomainsEX(ByRef ATTreeView As TreeView, ByRef ABOnlyDomains As Boolean, Optional ByRef ABWithRoot As Boolean = True, Optional ByRef AStr_SelPict As String = "computers", Optional ByRef AB_Forced As Boolean = False)
         Dim objRootNode As TreeNode = Nothing
@@ -205,7 +204,7 @@ tryErr1:
         ATTreeView.Refresh()
         ' Painting of the whole form stays frozen until LockWindowUpdate(0) below, so every exit
         ' path has to reach that call.
-        LockWindowUpdate(ATTreeView.FindForm().Handle.ToInt32)  'Fix#:=BugID:= D-03003
+        LockWindowUpdate(ATTreeView.FindForm().Handle.ToInt32)
         ' Processing stays True while nodes are rebuilt and is cleared together with the window
         ' lock.
         Processing = True
@@ -236,7 +235,6 @@ tryErr1:
         LockWindowUpdate(0)
         Cursor.Current = Cursors.Default
     End Sub
-    '>>Fix for D-03910
     Public Sub FillTreeWithComputersEX(ByRef ATTreeView As TreeView, ByRef ANodeDomain As TreeNode, Optional ByRef ABWithSelectedPicture As Boolean = True, Optional ByRef AStr_SelPict As String = "greencomputer", Optional ByRef AStr_DomainName As String = "", Optional ByRef ABWithRoot As Boolean = True)
         Dim blnBindingType As Boolean
         'Print updates are done on the NodeText, so this code gets the local var of 'ANodeDomain'
@@ -244,7 +242,7 @@ tryErr1:
 
         Cursor.Current = Cursors.WaitCursor
         ATTreeView.Refresh()
-        LockWindowUpdate(ATTreeView.FindForm().Handle.ToInt32)  'Fix#:=BugID:= D-03003
+        LockWindowUpdate(ATTreeView.FindForm().Handle.ToInt32)
         Processing = True
         If EnumerationMode = EnumMode.NetBrowser Then
             GetComputersInDomainEX(ATTreeView, ANodeDomain, ABWithSelectedPicture, AStr_SelPict, AStr_DomainName, ABWithRoot)
