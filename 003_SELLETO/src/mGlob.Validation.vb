@@ -233,7 +233,7 @@ Err_Renamed:
         Dim intListIndex As Short
 
         ' An empty list runs no iterations. The Short index limits this to 32767 items.
-        For intListIndex = CShort(0) To CShort(ListBox.Items.Count() - 1)
+        For intListIndex = 0 To CShort(ListBox.Items.Count() - 1)
             ListBox.SetItemChecked(intListIndex, blnSelect)
         Next intListIndex
     End Sub
@@ -244,7 +244,7 @@ Err_Renamed:
         Dim shtIndex As Short
 
         blnFlag = True
-        For shtIndex = CShort(0) To CShort(SourceControl.Items.Count() - 1)
+        For shtIndex = 0 To CShort(SourceControl.Items.Count() - 1)
             ' The comparison ignores case, and the first match wins.
             If UCase(SourceControl.Items(shtIndex).ToString()) = UCase(strItem) Then
                 ' The index is only written back when the caller passes a non-Nothing varIndex.

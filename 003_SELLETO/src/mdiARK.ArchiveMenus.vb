@@ -183,7 +183,7 @@ Partial Friend Class mdiARK
         ' Requires an active MDI child. The calls below are late bound, so they only work if the
         ' child exposes these members. Drawing of the child is frozen while the report data is
         ' prepared.
-        LockWindowUpdate(CInt(CObj(ActiveMdiChild).Handle.ToInt32))
+        LockWindowUpdate(ActiveMdiChild.Handle.ToInt32)
         If ActiveMdiChild.Name = "frmBuiltinReport" Then
             ' Permission reports are first saved from the grid into a temporary database, then
             ' e-mailed from tblPermissions in TempPermissionForPrint.ark.
@@ -204,7 +204,7 @@ Partial Friend Class mdiARK
         End If
 
         ' Zero releases the window lock taken above.
-        LockWindowUpdate(CInt(0))
+        LockWindowUpdate(0)
     End Sub
 
     Private Sub ARKHiveBuiltinreportsMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ARKHiveBuiltinreportsMenuItem1.Click
