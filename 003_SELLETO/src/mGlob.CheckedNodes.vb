@@ -50,9 +50,8 @@ ERR_Renamed:
         nRecSet = CreateObject("ADODB.Recordset")
 
         If OpenConnection(nADOCon, GObj_DataHandler.DBName("Filter")) = True Then
-            ' The UPDATE has no WHERE clause, so every row in tblTipSetting is set. The 128 is
-            ' ADO's adExecuteNoRecords, so no recordset is built for the result.
-            nADOCon.Execute("Update tblTipSetting set ShowTips = '" & IIf(blnTipSetting, "Y", "N") & "'", , 128S)
+            ' The UPDATE has no WHERE clause, so every row in tblTipSetting is set.
+            nADOCon.Execute("Update tblTipSetting set ShowTips = '" & IIf(blnTipSetting, "Y", "N") & "'", , adExecuteNoRecords)
             CloseConnection(nADOCon)
         End If
 EXIT_Renamed:
@@ -102,7 +101,7 @@ ERR_Renamed:
 
         conTemp = CreateObject("ADODB.Connection")
         If OpenConnection(conTemp, strDBPath) = True Then
-            conTemp.Execute(strSQL, , 128S)
+            conTemp.Execute(strSQL, , adExecuteNoRecords)
 
             rsTemp = CreateObject("ADODB.Recordset")
             ' "where 1=2" opens an empty recordset, which is used only to append a row without

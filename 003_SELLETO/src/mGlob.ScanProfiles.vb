@@ -263,7 +263,7 @@ ErrorHandler:
 			mobjRecordset = CreateObject("ADODB.Recordset")
 			' A client-side cursor is needed so RecordCount gives the real row count used to size
 			' strHostnames below.
-			mobjRecordset.CursorLocation = 3 ' adUseClient
+			mobjRecordset.CursorLocation = CursorLocationEnum.adUseClient
 			If (OpenRecordSet(mobjRecordset, "SELECT [Host Name] from [tblFavorites]", mobjConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)) Then
 				If Not mobjRecordset.EOF Then
 					' The array is sized once from RecordCount, so it holds exactly one slot per

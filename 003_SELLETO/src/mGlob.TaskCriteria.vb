@@ -40,9 +40,8 @@ Partial Friend Module mGlob
                     strEmptyCriteria1 = "Select * from " & strTblCriteria1 & " Where [TaskName] = " & Quotes(strTaskName)
                     strEmptyCriteria2 = "Select * from " & strTblCriteria2 & " Where [TaskName] = " & Quotes(strTaskName)
 
-                    ' 128 is adExecuteNoRecords, so the delete returns no recordset.
-                    oDestConn.Execute("Delete from " & strTblCriteria1_1, , 128S)
-                    oDestConn.Execute("Delete from " & strTblCriteria2_1, , 128S)
+                    oDestConn.Execute("Delete from " & strTblCriteria1_1, , adExecuteNoRecords)
+                    oDestConn.Execute("Delete from " & strTblCriteria2_1, , adExecuteNoRecords)
                 Else
                     strTblCriteria1 = "tblCriteria1"
                     strTblCriteria1_1 = strTblCriteria1
@@ -52,8 +51,8 @@ Partial Friend Module mGlob
                     strEmptyCriteria1 = "Select * from " & strTblCriteria1
                     strEmptyCriteria2 = "Select * from " & strTblCriteria2
 
-                    oDestConn.Execute("Delete from " & strTblCriteria1_1 & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
-                    oDestConn.Execute("Delete from " & strTblCriteria2_1 & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
+                    oDestConn.Execute("Delete from " & strTblCriteria1_1 & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
+                    oDestConn.Execute("Delete from " & strTblCriteria2_1 & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
                 End If
 
                 If OpenRecordSet(oRs, strEmptyCriteria1, oSourceConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
@@ -141,13 +140,13 @@ Error_Handler:
                     strTbltCustomList_1 = strTbltCustomList
 
                     strEmptyRecordset = "Select * from " & strTbltCustomList & " Where [TaskName] = " & Quotes("Task")
-                    oDestConn.Execute("Delete from " & strTbltCustomList_1, , 128S)
+                    oDestConn.Execute("Delete from " & strTbltCustomList_1, , adExecuteNoRecords)
                 Else
                     strTbltCustomList = "tbltCustomList"
                     strTbltCustomList_1 = strTbltCustomList
 
                     strEmptyRecordset = "Select * from " & strTbltCustomList
-                    oDestConn.Execute("Delete from " & strTbltCustomList_1 & " Where [TaskName] =" & Quotes("Task"), , 128S)
+                    oDestConn.Execute("Delete from " & strTbltCustomList_1 & " Where [TaskName] =" & Quotes("Task"), , adExecuteNoRecords)
                 End If
 
                 If OpenRecordSet(oRs, strEmptyRecordset, oSourceConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
@@ -204,7 +203,7 @@ Error_Handler:
                 oRs = CreateObject("ADODB.Recordset")
                 ' A client-side cursor makes RecordCount return the real row count, which the
                 ' ReDim below depends on.
-                oRs.CursorLocation = 3   'adUseClient
+                oRs.CursorLocation = CursorLocationEnum.adUseClient
 
                 'Get Criteria1 info
                 If Not MissingParametersDetails.Contains("1") Then

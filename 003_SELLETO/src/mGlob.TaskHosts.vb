@@ -57,8 +57,7 @@ Partial Module mGlob
                     strHostScanoptionsTable = "tblSchedules"
                     strHostScanoptionsTable_temp = strHostScanoptionsTable
                     strSelectQuery = "Select * from " & strHostScanoptionsTable & " Where [TaskName] = " & Quotes(strTaskName)
-                    ' 128 is ADO's adExecuteNoRecords, so no recordset is built for the delete.
-                    adoConnection_Target.Execute("Delete from " & strHostScanoptionsTable_temp, , 128S)
+                    adoConnection_Target.Execute("Delete from " & strHostScanoptionsTable_temp, , adExecuteNoRecords)
                 Else
                     ' When restoring, the whole temp table is read, but only this task's rows are
                     ' deleted in the target, so other tasks' schedules stay untouched.
@@ -66,7 +65,7 @@ Partial Module mGlob
                     strHostScanoptionsTable_temp = strHostScanoptionsTable
                     strSelectQuery = "Select * from " & strHostScanoptionsTable
 
-                    adoConnection_Target.Execute("Delete from " & strHostScanoptionsTable_temp & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
+                    adoConnection_Target.Execute("Delete from " & strHostScanoptionsTable_temp & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
                 End If
 
                 ' A single forward pass is all the copy needs, so a forward-only, read-only cursor
@@ -105,8 +104,8 @@ Partial Module mGlob
                         strDomainSummaryHostsListTable_temp = strDomainSummaryHostsListTable
                         strSelectDomainScanOptionListHostQuery = "Select * from " & strDomainScanOptionsTable & " Where [TaskName] = " & Quotes(strTaskName)
                         strSelectDomainSummaryHostsListHostQuery = "Select * from " & strDomainSummaryHostsListTable & " Where [TaskName] = " & Quotes(strTaskName)
-                        adoConnection_Target.Execute("Delete from " & strDomainScanOptionsTable_temp, , 128S)
-                        adoConnection_Target.Execute("Delete from " & strDomainSummaryHostsListTable_temp, , 128S)
+                        adoConnection_Target.Execute("Delete from " & strDomainScanOptionsTable_temp, , adExecuteNoRecords)
+                        adoConnection_Target.Execute("Delete from " & strDomainSummaryHostsListTable_temp, , adExecuteNoRecords)
                     Else
                         strDomainScanOptionsTable = "tblDomainScanOption"
                         strDomainScanOptionsTable_temp = strDomainScanOptionsTable
@@ -114,8 +113,8 @@ Partial Module mGlob
                         strDomainSummaryHostsListTable_temp = strDomainSummaryHostsListTable
                         strSelectDomainScanOptionListHostQuery = "Select * from " & strDomainScanOptionsTable
                         strSelectDomainSummaryHostsListHostQuery = "Select * from " & strDomainSummaryHostsListTable
-                        adoConnection_Target.Execute("Delete from " & strDomainScanOptionsTable_temp & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
-                        adoConnection_Target.Execute("Delete from " & strDomainSummaryHostsListTable_temp & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
+                        adoConnection_Target.Execute("Delete from " & strDomainScanOptionsTable_temp & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
+                        adoConnection_Target.Execute("Delete from " & strDomainSummaryHostsListTable_temp & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
                     End If
 
                     ' The same recordset object is reused for each table, so it is closed after
@@ -150,14 +149,14 @@ Partial Module mGlob
                         strSelectQueryForTable = "SELECT * FROM " & strHostSettingsTable & " WHERE [TaskName] = " & Quotes(strTaskName)
                         ' As with the schedules, the temp copy is cleared completely because it
                         ' holds only the task being moved.
-                        adoConnection_Target.Execute("DELETE FROM " & strHostSettingsTable_temp, , 128S)
+                        adoConnection_Target.Execute("DELETE FROM " & strHostSettingsTable_temp, , adExecuteNoRecords)
 
 
                     Else
                         strHostSettingsTable = "tblReportHostInputSettings"
                         strHostSettingsTable_temp = "tblReportHostInputSettings"
                         strSelectQueryForTable = "SELECT * FROM " & strHostSettingsTable
-                        adoConnection_Target.Execute("DELETE FROM " & strHostSettingsTable_temp & " WHERE [TaskName] =" & Quotes(strTaskName), , 128S)
+                        adoConnection_Target.Execute("DELETE FROM " & strHostSettingsTable_temp & " WHERE [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
                     End If
                     If OpenRecordSet(adoRecordset, strSelectQueryForTable, adoConnection_Source, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
                         Do While Not adoRecordset.EOF

@@ -49,11 +49,10 @@ Partial Module mGlob
           
           ' In "Temp" mode every row of each working table is deleted, for all tasks, before the
           ' task's rows are copied in.
-          cnDest.Execute("Delete from " & strDestTable_UsersList, , 128S)
-          cnDest.Execute("Delete from " & strDestTable_SharesList, , 128S)
-          cnDest.Execute("Delete from " & strDestTable_HostsList, , 128S)
-          ' 128 is adExecuteNoRecords, so no recordset is built for the delete.
-          cnDest.Execute("DELETE FROM " & strDestTable_Level, , 128S)
+          cnDest.Execute("Delete from " & strDestTable_UsersList, , adExecuteNoRecords)
+          cnDest.Execute("Delete from " & strDestTable_SharesList, , adExecuteNoRecords)
+          cnDest.Execute("Delete from " & strDestTable_HostsList, , adExecuteNoRecords)
+          cnDest.Execute("DELETE FROM " & strDestTable_Level, , adExecuteNoRecords)
         Else
           strSQL_UsersList = "Select * from " & strDestTable_UsersList
           strSQL_SharesList = "Select * from " & strDestTable_SharesList
@@ -62,10 +61,10 @@ Partial Module mGlob
           
           ' Otherwise only the rows of this task are deleted and every source row is re-saved
           ' under strTaskName.
-          cnDest.Execute("Delete from " & strDestTable_UsersList & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
-          cnDest.Execute("Delete from " & strDestTable_SharesList & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
-          cnDest.Execute("Delete from " & strDestTable_HostsList & " Where [TaskName] =" & Quotes(strTaskName), , 128S)
-          cnDest.Execute("DELETE FROM " & strDestTable_Level & " WHERE [TaskName] = " & Quotes(strTaskName), , 128S)
+          cnDest.Execute("Delete from " & strDestTable_UsersList & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
+          cnDest.Execute("Delete from " & strDestTable_SharesList & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
+          cnDest.Execute("Delete from " & strDestTable_HostsList & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
+          cnDest.Execute("DELETE FROM " & strDestTable_Level & " WHERE [TaskName] = " & Quotes(strTaskName), , adExecuteNoRecords)
         End If
 
         ' Level options and host lists are always copied. Accounts and shared folders are copied
