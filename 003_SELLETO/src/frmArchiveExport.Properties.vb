@@ -75,7 +75,6 @@ Partial Friend Class frmArchiveExport
         ' the placeholder tree and disables Next.
         iCategoryID = GetItemData(cboReportCategory, cboReportCategory.SelectedIndex)
 
-        ' Requirement 7240
         If iCategoryID = 1 Then
 
             lblInfo.Text = "Step " & iCurrentStep & " of " & iMaxSteps
@@ -123,7 +122,7 @@ Partial Friend Class frmArchiveExport
     End Sub
 
     Private Sub ChkExport_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkExport.CheckStateChanged
-        Dim bEnabled As Boolean 'requirement 15019
+        Dim bEnabled As Boolean
 
         If ToolTip1.Active Then
             ToolTip1.Hide(txttoaddress)

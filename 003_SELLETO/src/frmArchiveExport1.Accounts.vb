@@ -216,7 +216,6 @@ Partial Friend Class frmArchiveExport1
 					' Each host's accounts go into dgAccountList, filtered by the account type
 					' list built above.
 					With Me
-						'07/28/04 - Bug No. 153
 						'Step 6...Load all the account information at of the host into account listview control
 						Call LoadAllAccountsListToListView(dgAccountList, strHostList, strAcntType, strDBName)
 					End With

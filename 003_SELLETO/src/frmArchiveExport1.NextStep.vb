@@ -62,7 +62,6 @@ Partial Friend Class frmArchiveExport1
             End If
         End If
 
-        ' Code added for record 7802 | Start
         If iCurrentStep = 3 Then
             ' When both kinds are selected, step 2 checks only the domain tree. Server host
             ' assignments are therefore checked here, on leaving step 3.
@@ -82,10 +81,9 @@ Partial Friend Class frmArchiveExport1
                 End If
             End If
         End If
-        ' End | Record 7802
 
         '    Now for Permission reports ... folders list
-        If blnCheckSharedFolderSelection Then ' Code added for WEB-Arch-35 on 18-dec-2012
+        If blnCheckSharedFolderSelection Then
             Dim blnIfSelect As Boolean = True
             If Not Me.ActiveControl Is Nothing Then
                 ' When Next is pressed while the folder path box has focus and holds text, that
@@ -93,7 +91,7 @@ Partial Friend Class frmArchiveExport1
                 ' the list.
                 If LCase(Me.ActiveControl.Name) = "txtfolderpath" Then
                     If Len(Trim(txtFolderPath.Text)) <> 0 Then
-                        cmdAddFolder_Click(cmdAddFolder, New System.EventArgs()) ' Code modified for WEB-Arch-35 on 18-dec-2012
+                        cmdAddFolder_Click(cmdAddFolder, New System.EventArgs())
                         blnIfSelect = False
                         Exit Sub
                     End If
@@ -120,7 +118,7 @@ Partial Friend Class frmArchiveExport1
             ' iCurrentStep has not been advanced yet, so 3 to 6 covers leaving the export step,
             ' which is step 4 with one host kind and step 5 with both. The print warning shows
             ' once per form instance, whatever the answer.
-            If (iCurrentStep >= 3) And (iCurrentStep <= 6) Then ' Issue ID 8019, 8126
+            If (iCurrentStep >= 3) And (iCurrentStep <= 6) Then
                 If Not blnPrintOptionAlertShown Then
                     blnPrintOptionAlertShown = True
 
@@ -431,7 +429,7 @@ Partial Friend Class frmArchiveExport1
                         ChkExport.Focus()
                     ElseIf blnPermisionsReportSelected Then
                         If blnUsersListSelectionReportSelected Then
-                            fraServerSelForShareList.Visible = True ' Changed on 2nd June-2011 for issueID-3906
+                            fraServerSelForShareList.Visible = True
                         ElseIf blnShareListSelectionReportSelected Then
                             fraExportSettings.Visible = True
                         End If

@@ -424,7 +424,7 @@ ErrHandler:
 
                     ' The first character of Src Name is dropped before display, e.g. "XSRV01"
                     ' shows as "SRV01".
-                    strServerName = Mid(strServerName, 2) ' Fix for Defect# 1435
+                    strServerName = Mid(strServerName, 2)
 
                     Grid.RowCount = Grid.RowCount + 1
 

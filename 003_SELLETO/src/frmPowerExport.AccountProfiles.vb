@@ -207,7 +207,7 @@ Partial Friend Class frmPowerExport
     Private Sub txtUsersListServerName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtUsersListServerName.TextChanged
         ' Next follows this box only while the server option is selected. A name made only of
         ' spaces counts as blank.
-        If optSelectServer.Checked Then 'CTR-4398
+        If optSelectServer.Checked Then
             If Not String.IsNullOrEmpty(txtUsersListServerName.Text.Trim) Then
                 cmdNext.Enabled = True
             Else
@@ -270,7 +270,6 @@ Partial Friend Class frmPowerExport
         End If
         EnableAddRemoveAccountButtons()
 
-        'Set the cmdNext.Enabled property True 'CTR-7083
         cmdNext.Enabled = (lvwSelectedAccounts.Items.Count > 0)
     End Sub
 
@@ -329,7 +328,7 @@ Partial Friend Class frmPowerExport
         SaveAccountsListForScanProfilePowerExport(lvwSelectedAccounts, strTaskName, strReportID, strDBName)
 
 
-        'CTR-7310 to check if reuse enumeration checkbox is to be checked or not
+        'to check if reuse enumeration checkbox is to be checked or not
         My.Settings.ReuseEnumeration = chkUsethisEnum.Checked
         ' Saving keeps the reuse choice for later runs, not only for this session.
         My.Settings.Save()

@@ -324,7 +324,6 @@ Partial Friend Class frmPowerExport
             If intColor < 300 Then
 
 
-                '----------------VA-381 Previous Report Null check---------------20-07-2015
                 GObj_DataHandler.GStr_Tab = "Reports-" & strReportName
                 strSQL = "Select * from tblCriteria1 where [ReportID] = " & Quotes(strReportName)
 
