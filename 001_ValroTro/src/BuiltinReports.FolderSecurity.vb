@@ -73,7 +73,7 @@ Partial Public Class BuiltinReports
         ADOConn = CreateObject("ADODB.Connection")
         ADORS = CreateObject("ADODB.Recordset")
         If OpenConnection(ADOConn, CurrentPath("ARKBR.ark")) Then
-            ADORS.CursorLocation = 3
+            ADORS.CursorLocation = CursorLocationEnum.adUseClient
             If OpenRecordSet(ADORS, "Select * from tblServers1 where [Domain Name]='" & Replace(strDomainName, "'", "''") & "' and [Server Type] = 'DC'", ADOConn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic, CursorLocationEnum.adUseServer) Then
                 If Not (ADORS.EOF) Then
                     ' If several DC rows exist for the domain, the first one the recordset returns

@@ -72,9 +72,8 @@ Partial Friend Class frmExporter
             LoadCriteria1()
             LoadCriteria2()
             rsReportSettings = CreateObject("ADODB.RecordSet")
-            ' 3 is a client-side cursor. The 2, 3 arguments to Open are a dynamic cursor and
-            ' optimistic locking.
-            rsReportSettings.CursorLocation = 3
+            ' The 2, 3 arguments to Open are a dynamic cursor and optimistic locking.
+            rsReportSettings.CursorLocation = CursorLocationEnum.adUseClient
             ' TaskName is lower-cased on both sides, so the match ignores case.
             rsReportSettings.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & _
                                   " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, _
@@ -100,7 +99,7 @@ Partial Friend Class frmExporter
                     System.Windows.Forms.Application.DoEvents()
 
                     rsDomains = CreateObject("ADODB.Recordset")
-                    rsDomains.CursorLocation = 3
+                    rsDomains.CursorLocation = CursorLocationEnum.adUseClient
                     rsDomains.Open("Select * from tblDomains", Cn, 2, 3)
                     rsDomains.Requery()
 

@@ -65,7 +65,7 @@ Partial Friend Class frmExporter
 
             objRsCriterion2 = CreateObject("ADODB.RecordSet")
 
-            objRsCriterion2.CursorLocation = 3
+            objRsCriterion2.CursorLocation = CursorLocationEnum.adUseClient
             objRsCriterion2.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
 
             mobj_ReportExp = New ARKManager70.Reports

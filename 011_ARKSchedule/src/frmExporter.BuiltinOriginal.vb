@@ -72,9 +72,8 @@ Partial Friend Class frmExporter
 
 
             lrs_TaskInfo = CreateObject("ADODB.RecordSet")
-            ' 3 is adUseClient. The Open calls below use 2 (adOpenDynamic) and 3
-            ' (adLockOptimistic).
-            lrs_TaskInfo.CursorLocation = 3
+            ' The Open calls below use 2 (adOpenDynamic) and 3 (adLockOptimistic).
+            lrs_TaskInfo.CursorLocation = CursorLocationEnum.adUseClient
 
             ' LCase on both sides makes the task name match case-insensitive.
             lrs_TaskInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
@@ -104,7 +103,7 @@ Partial Friend Class frmExporter
 
                     Application.DoEvents()
                     lrs_temp = CreateObject("ADODB.Recordset")
-                    lrs_temp.CursorLocation = 3
+                    lrs_temp.CursorLocation = CursorLocationEnum.adUseClient
                     lrs_temp.Open("Select * from tblDomains", lcon_temp, 2, 3)
                     lrs_temp.Requery()
                     Do While Not lrs_temp.EOF

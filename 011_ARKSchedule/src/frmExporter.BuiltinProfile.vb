@@ -97,7 +97,7 @@ Partial Friend Class frmExporter
             'Insertion To Temporary Table 'ReportCollect Data
             '******************************************************
             mObjADORs = CreateObject("ADODB.RecordSet")
-            mObjADORs.CursorLocation = 3
+            mObjADORs.CursorLocation = CursorLocationEnum.adUseClient
             ' Both sides are lower-cased, so the task name matches regardless of case.
             ' CursorLocation 3 is adUseClient; cursor type 2 and lock type 3 are adOpenDynamic and
             ' adLockOptimistic.

@@ -424,7 +424,7 @@ ErrHandler:
         objConn = CreateObject("ADODB.Connection")
         If OpenConnection(objConn, CurrentPath("ARKevn.dat", True)) Then
             objRS = CreateObject("ADODB.Recordset")
-            objRS.CursorLocation = 3
+            objRS.CursorLocation = CursorLocationEnum.adUseClient
             If OpenRecordSet(objRS, "SELECT * FROM [tblEvalInfo]", objConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, CursorLocationEnum.adUseServer) Then
                 intCount = 0
                 Do While Not objRS.EOF

@@ -17,8 +17,8 @@ Partial Friend Class frmExporter
 		mobjRecordset = CreateObject("ADODB.Recordset") 
 		Grd.Parent.Refresh()
 		mobjConnection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AStr_DbFullPath)
-		' 3 is adUseClient; a client-side cursor gives a usable RecordCount.
-		mobjRecordset.CursorLocation = 3
+		' A client-side cursor gives a usable RecordCount.
+		mobjRecordset.CursorLocation = CursorLocationEnum.adUseClient
 		mobjRecordset.Open(AStr_Query, mobjConnection, 2, 3)
 		mobjRecordset.Requery()
 		If mobjRecordset.recordcount > 0 Then

@@ -192,9 +192,9 @@ Partial Friend Class frmExporter
         blnDataExists = False
         If objADOConnection.State Then
             objADORecordset = CreateObject("ADODB.Recordset")
-            ' A client-side cursor (3) is needed so RecordCount holds the real row count instead
+            ' A client-side cursor is needed so RecordCount holds the real row count instead
             ' of -1.
-            objADORecordset.CursorLocation = 3
+            objADORecordset.CursorLocation = CursorLocationEnum.adUseClient
             ' The bind order here is report ID, then task name, matching this SQL rather than the
             ' other queries.
             objADORecordset.Open(CreateTextCommand(objADOConnection, _

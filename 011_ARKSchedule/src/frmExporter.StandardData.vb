@@ -42,7 +42,7 @@ Partial Friend Class frmExporter
         With gobj_DataHandler
             .GFrm.Grd1.ColumnCount = 0
             objRSet = CreateObject("ADODB.RecordSet")
-            objRSet.CursorLocation = 3 ' adUseClient
+            objRSet.CursorLocation = CursorLocationEnum.adUseClient
             ' The task name is matched case-insensitively; the tab name must match exactly.
             objRSet.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(VB.LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, 0, 1)
             Do While Not objRSet.EOF

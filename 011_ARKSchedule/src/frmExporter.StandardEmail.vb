@@ -52,7 +52,7 @@ Partial Friend Class frmExporter
             lrsDomainInfo = CreateObject("ADODB.RecordSet")
             ' The recordset uses a client cursor and is opened forward-only and read-only, since
             ' rows are only read in order.
-            lrsDomainInfo.CursorLocation = 3 'adUseClient
+            lrsDomainInfo.CursorLocation = CursorLocationEnum.adUseClient
             ' Task names are matched without regard to case. The tab name is compared as stored.
             lrsDomainInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, 0, 1)
             Do Until lrsDomainInfo.EOF
