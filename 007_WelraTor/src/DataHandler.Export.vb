@@ -12,7 +12,7 @@ Imports System.Security.AccessControl
 
 Partial Public Class DataHandler
 
-    Dim x As Boolean
+    Dim MblnDataCollected As Boolean
     Dim y As String
 
 #Region "Export Code"
@@ -51,7 +51,7 @@ Partial Public Class DataHandler
             Case "HTML"
                 intFileNo = FreeFile()
                 FileOpen(intFileNo, strFilePath, OpenMode.Append)
-                If x Then
+                If MblnDataCollected Then
                     PrintLine(intFileNo, "   <br><br><font <font style='width:98%;background-color:#ffeee0;text-align:center'>End of report</font>")
                 Else
                     PrintLine(intFileNo, "   <br/><br/><Font Color='Red'>Error in collecting data for all selected items.</Font>")
@@ -62,7 +62,7 @@ Partial Public Class DataHandler
             Case "XML"
                 intFileNo = FreeFile()
                 FileOpen(intFileNo, strFilePath, OpenMode.Append)
-                If x = False Then
+                If MblnDataCollected = False Then
                     PrintLine(intFileNo, "Error in collecting data for all selected items.")
                 End If
                 PrintLine(intFileNo, "</SELLETO>")
@@ -70,15 +70,15 @@ Partial Public Class DataHandler
             Case "CSV"
                 intFileNo = FreeFile()
                 FileOpen(intFileNo, strFilePath, OpenMode.Append)
-                If x = False Then
+                If MblnDataCollected = False Then
                     PrintLine(intFileNo, "Error in collecting data for all selected items.")
                 End If
                 FileClose(intFileNo)
         End Select
         CloseExport = True
-        ' Resetting x means the next export starts out assuming no data was collected until Export
-        ' proves otherwise.
-        x = False
+        ' Resetting MblnDataCollected means the next export starts out assuming no data was
+        ' collected until Export proves otherwise.
+        MblnDataCollected = False
         Exit Function
 ErrHandler:
         CloseExport = False
@@ -275,19 +275,19 @@ ErrHandler:
     End Function
 
     Public Function Export(ByVal ABlnFullVersion As Boolean) As Boolean
-        ' Row 0 holds the column headers, so x is True only when the grid has at least one data
-        ' row. CloseExport reads x to choose the footer.
-        If GFrm.grd1.Rows > 1 Then x = True
+        ' Row 0 holds the column headers, so MblnDataCollected is True only when the grid has at
+        ' least one data row. CloseExport reads MblnDataCollected to choose the footer.
+        If GFrm.grd1.Rows > 1 Then MblnDataCollected = True
         Select Case Gstr_ExportFormat
             Case "CSV"
-                Export = am(ABlnFullVersion)
+                Export = ExportAsCSV(ABlnFullVersion)
             Case "MDB"
-                Export = ak(ABlnFullVersion)
+                Export = ExportAsMDB(ABlnFullVersion)
             Case "XML"
-                Export = al(ABlnFullVersion)
+                Export = ExportAsXML(ABlnFullVersion)
             Case Else
                 ' Every format other than CSV, MDB and XML, including HTML, takes this branch.
-                Export = XfPReZ(ABlnFullVersion)
+                Export = ExportAsHTML(ABlnFullVersion)
         End Select
     End Function
 

@@ -13,7 +13,7 @@ Partial Public Class DataHandler
     ''' Migrates the schedules in sDbPath to the per-domain and per-host layout. "All" rows are
     ''' expanded first, so their new rows go through the second pass.
     ''' </summary>
-    Private Sub ac(ByRef sDbPath As String)
+    Private Sub StandardizeHostsInfoStorage(ByRef sDbPath As String)
         On Error GoTo ErrHandler
 
         Dim bIsDomainReport As Boolean
@@ -61,7 +61,7 @@ Partial Public Class DataHandler
                     ' The domain list is only checked when at least one "All" task exists and
                     ' tblDomains is empty.
                     If Not (b.j.HasData(sSQL, DbName("DomainList"))) Then
-                        Me.ae(True)
+                        Me.GetDomains(True)
                     End If
                 End If
                 Do While Not (rsSchedules.EOF)
@@ -122,7 +122,7 @@ Partial Public Class DataHandler
                             ' domain triggers a refresh.
                             sSQL = "Select * from tblServers where [Domain name]=" & b.j.Quotes(sRLevel)
                             If Not (b.j.HasData(sSQL, DbName("ServerList"))) Then
-                                Call Me.ad(sRLevel)
+                                Call Me.GetComputersInDomain(sRLevel)
                             End If
                             cnServers = CreateObject("ADODB.Connection")
                             cnServers.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source = " & DbName("ServerList"))
@@ -175,7 +175,7 @@ ErrHandler:
     ''' <summary>
     ''' Refreshes the computer list for sDomain in the ServerList database.
     ''' </summary>
-    Private Sub ad(ByRef sDomain As String)
+    Private Sub GetComputersInDomain(ByRef sDomain As String)
         Dim oInfo As Object
         Dim cnSQL As Object = Nothing
         Dim rsSQL As Object = Nothing
