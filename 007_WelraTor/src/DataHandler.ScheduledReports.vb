@@ -18,7 +18,7 @@ Partial Public Class DataHandler
     ''' Copies every task with a file name and report title into the per-report table, then adds
     ''' default rows for schedules whose Option is null.
     ''' </summary>
-    Private Sub ConvertFromExcel(ByRef strMDBName As String, ByRef strTargetTaskTable As String, ByRef strTargetColumnTable As String)
+    Private Sub MoveScheduledReportsToNewTable(ByRef strMDBName As String, ByRef strExistingTableName As String, ByRef strNewTableName As String)
         Dim rs As Object = Nothing
         Dim cs As Object = Nothing
         Dim cnx As Object = Nothing
@@ -28,12 +28,12 @@ Partial Public Class DataHandler
         cnx.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strMDBName)
         If cnx.State Then
             rs = CreateObject("ADODB.Recordset")
-            rs.Open("Select * from " & strTargetTaskTable & " where [File Name] is not null and [Report Title] is not null", cnx, 0, 1)
+            rs.Open("Select * from " & strExistingTableName & " where [File Name] is not null and [Report Title] is not null", cnx, 0, 1)
             If rs.State Then
                 cs = CreateObject("ADODB.Recordset")
                 ' The 1=2 filter returns no rows, giving an empty updatable recordset used only to
                 ' add records.
-                cs.Open("Select * from " & strTargetColumnTable & " where 1=2", cnx, 0, 2)
+                cs.Open("Select * from " & strNewTableName & " where 1=2", cnx, 0, 2)
                 If cs.State Then
                     Do While Not rs.EOF
                         ' save the record
@@ -75,7 +75,7 @@ Partial Public Class DataHandler
             If rs.State Then
                 ' The recordset closed above is reopened here, so a second empty updatable
                 ' recordset is not needed.
-                cs.Open("Select * from " & strTargetColumnTable & " where 1=2", cnx, 0, 2)
+                cs.Open("Select * from " & strNewTableName & " where 1=2", cnx, 0, 2)
                 If cs.State Then
                     Do While Not rs.EOF
                         ' save the record
