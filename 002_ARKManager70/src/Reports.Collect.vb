@@ -9,7 +9,7 @@ Partial Public Class Reports
     ''' shared-folder collector. When ABForced is True, stored rows and status for the listed
     ''' targets are deleted first, so they are collected again.
     ''' </summary>
-    Sub Collect(ByVal strReportID As String, ByRef WndHandle As Integer, ByVal ABForced As Boolean, Optional ByRef varDomains As Object = Nothing, Optional ByRef varServers As Object = Nothing, Optional ByRef varGroups As Object = Nothing, Optional ByRef varSharedFolders As Object = Nothing, Optional ByRef collectionstatus As String = Nothing) 'TFS62244
+    Sub Collect(ByVal strReportID As String, ByRef WndHandle As Integer, ByVal ABForced As Boolean, Optional ByRef varDomains As Object = Nothing, Optional ByRef varServers As Object = Nothing, Optional ByRef varGroups As Object = Nothing, Optional ByRef varSharedFolders As Object = Nothing, Optional ByRef collectionstatus As String = Nothing)
         ' After any runtime error, execution continues at the next statement. A failed COM
         ' creation or call therefore does not stop the later SetStatus loops.
         On Error Resume Next
@@ -23,11 +23,9 @@ Partial Public Class Reports
 
         Dim index As Long
 
-        'TFS62244
         Dim Domain As String
         Dim Server As String
         Dim FullServer As String
-        'End TFS62244
 
         Dim DataHandler As DataHandler
         DataHandler = MObj_DataHandler
@@ -132,9 +130,9 @@ Partial Public Class Reports
             If strReportID = "Report2" Or strReportID = "Report3" Or strReportID = "Report5" Or strReportID = "Report6" Or strReportID = "Report7" Then
                 index = 0
                 For cnt = 0 To UBound(varServers)
-                    Domain = String.Empty 'TFS62244
-                    Server = String.Empty 'TFS62244
-                    FullServer = String.Empty 'TFS62244
+                    Domain = String.Empty
+                    Server = String.Empty
+                    FullServer = String.Empty
                     If Trim(varServers(cnt)) <> "" Then
                         FullServer = varServers(cnt)
                         ' "HOST1\CORP" gives Server = "HOST1" and Domain = "\\CORP". An entry
@@ -215,7 +213,7 @@ Partial Public Class Reports
                     If Not IsNothing(varServers) And IsArray(varServers) Then
                         ' Passes the paired domain and server arrays built above; they share
                         ' indexes.
-                        ComSrvr12.GetADHostInfo(SystemToCollect, ChildSystemToCollect, False) 'TFS62244
+                        ComSrvr12.GetADHostInfo(SystemToCollect, ChildSystemToCollect, False)
                     End If
                 End If
 
@@ -235,7 +233,7 @@ Partial Public Class Reports
 
                 If EnumMode = 1 Then
                     If Not IsNothing(varServers) And IsArray(varServers) Then
-                        ComSrvr.GetADOSType(SystemToCollect, ChildSystemToCollect, False) 'TFS62244
+                        ComSrvr.GetADOSType(SystemToCollect, ChildSystemToCollect, False)
                     End If
                 End If
 
@@ -263,7 +261,7 @@ Partial Public Class Reports
 
                 If EnumMode = 1 Then
                     If Not IsNothing(varServers) And IsArray(varServers) Then
-                        ComSrvr.GetADApplicationServers(SystemToCollect, ChildSystemToCollect, False) 'TFS62244
+                        ComSrvr.GetADApplicationServers(SystemToCollect, ChildSystemToCollect, False)
                     End If
                 End If
 
@@ -280,7 +278,7 @@ Partial Public Class Reports
 
                 If EnumMode = 1 Then
                     If Not IsNothing(varServers) And IsArray(varServers) Then
-                        ComSrvr.GetADServiceInfo(SystemToCollect, ChildSystemToCollect, False) 'TFS62244
+                        ComSrvr.GetADServiceInfo(SystemToCollect, ChildSystemToCollect, False)
                     End If
                 End If
 
@@ -297,7 +295,7 @@ Partial Public Class Reports
 
                 If EnumMode = 1 Then
                     If Not IsNothing(varServers) And IsArray(varServers) Then
-                        ComSrvr.GetADAuditStatus(SystemToCollect, ChildSystemToCollect, False) 'TFS62244
+                        ComSrvr.GetADAuditStatus(SystemToCollect, ChildSystemToCollect, False)
                     End If
                 End If
 
