@@ -562,7 +562,7 @@ Friend Class E_MailWindow
         Dim ErrorMessage As String = ""
 
         Dim ConvertedBinaryData As Byte()
-        Dim B64EncodedBodyText As String
+        Dim HtmlBodyText As String
         Dim objAlternateView As AlternateView
         Dim strInputStream As IO.Stream
         Dim objMemoryStream As IO.MemoryStream
@@ -572,8 +572,8 @@ Friend Class E_MailWindow
         Dim objSmtpMail As SmtpClient
         Dim attachement As Attachment
 
-        Dim etcchtml As String = "<br /><br /><br /><hr color=""#0000ff"" style=""font-size: 12pt; font-family: Times New Roman"" /><span style=""font-size: 10pt; font-family: Tahoma"">This is automatically generated mail from " + mstrProductLongName + " v" + mstrProductShortVersion + " (" + mstrProductShortName + "). Please visit </span><a href=""http://www.productsite.example/""><span style=""font-size: 10pt; font-family: Tahoma"">www.productsite.example</span></a><span style=""font-size: 10pt; font-family: Tahoma"">" + " for updates and more products.</span>"
-        Dim etcctext As String = vbCrLf + vbCrLf + vbCrLf + "This is automatically generated mail from " & mstrProductLongName & " " + mstrProductShortVersion + " (" & mstrProductShortName & "). Please visit www.productsite.example for updates and more products."
+        Dim FooterHtml As String = "<br /><br /><br /><hr color=""#0000ff"" style=""font-size: 12pt; font-family: Times New Roman"" /><span style=""font-size: 10pt; font-family: Tahoma"">This is automatically generated mail from " + mstrProductLongName + " v" + mstrProductShortVersion + " (" + mstrProductShortName + "). Please visit </span><a href=""http://www.productsite.example/""><span style=""font-size: 10pt; font-family: Tahoma"">www.productsite.example</span></a><span style=""font-size: 10pt; font-family: Tahoma"">" + " for updates and more products.</span>"
+        Dim FooterText As String = vbCrLf + vbCrLf + vbCrLf + "This is automatically generated mail from " & mstrProductLongName & " " + mstrProductShortVersion + " (" & mstrProductShortName & "). Please visit www.productsite.example for updates and more products."
         Try
 
             Dim result As Boolean = False
@@ -609,12 +609,12 @@ Friend Class E_MailWindow
 
                 m.Subject = subject
 
-                objPlainTextAlternateView = AlternateView.CreateAlternateViewFromString(body + etcctext, Nothing, "text/plain")
+                objPlainTextAlternateView = AlternateView.CreateAlternateViewFromString(body + FooterText, Nothing, "text/plain")
 
                 ' HTML ignores raw line breaks, so each line feed in the body becomes a <br /> in
                 ' the HTML view. The plain-text view keeps the body as typed.
-                B64EncodedBodyText = body.Replace(vbLf, "<br />")
-                objAlternateView = AlternateView.CreateAlternateViewFromString(B64EncodedBodyText + etcchtml, Nothing, "text/html")
+                HtmlBodyText = body.Replace(vbLf, "<br />")
+                objAlternateView = AlternateView.CreateAlternateViewFromString(HtmlBodyText + FooterHtml, Nothing, "text/html")
 
                 objMemoryStream = New MemoryStream
 
