@@ -557,7 +557,6 @@ Friend Class E_MailWindow
 
         Dim FailedEmailStatus As String = ""
         Dim SuccessReport As Boolean = False
-        Dim resultg As String = ""
         Dim delimeter As Char = ";"c
         Dim ErrorMessage As String = ""
 
@@ -582,9 +581,7 @@ Friend Class E_MailWindow
                 smtpServerName = "Default"
             End If
 
-            resultg = smtpServerName
-
-            If Not String.IsNullOrEmpty(resultg) Then
+            If Not String.IsNullOrEmpty(smtpServerName) Then
 
                 Dim m As System.Net.Mail.MailMessage
                 m = New System.Net.Mail.MailMessage
@@ -651,7 +648,7 @@ Friend Class E_MailWindow
 
                 Try
 
-                    objSmtpMail = New SmtpClient(resultg)
+                    objSmtpMail = New SmtpClient(smtpServerName)
 
                     objSmtpMail.Send(m)
 
