@@ -1954,11 +1954,11 @@ ErrHandler:
 
         If OpenConnection(objCn, strDatabaseName, mstrErrorLogFileName) Then
 
-            ' 128 is adExecuteNoRecords, so ADO builds no recordset for either delete. The profile
+            ' With adExecuteNoRecords, ADO builds no recordset for either delete. The profile
             ' row is removed first. If the second delete fails, the detail rows remain and False
             ' is returned.
-            objCn.Execute("DELETE * FROM [tblSavedProfiles] WHERE [Profile Name]=" & SqlLiteral(strProfileName), , 128)
-            objCn.Execute("DELETE * FROM [tblSavedProfileDetails] WHERE [Profile Name]=" & SqlLiteral(strProfileName), , 128)
+            objCn.Execute("DELETE * FROM [tblSavedProfiles] WHERE [Profile Name]=" & SqlLiteral(strProfileName), , adExecuteNoRecords)
+            objCn.Execute("DELETE * FROM [tblSavedProfileDetails] WHERE [Profile Name]=" & SqlLiteral(strProfileName), , adExecuteNoRecords)
 
             retVal = True
 
@@ -3816,8 +3816,8 @@ ErrHandler:
 
                 ' The profile's old detail rows are removed on this same connection before the new
                 ' ones are appended, so saving an edit replaces the list instead of adding to it.
-                ' 128 is adExecuteNoRecords, so no recordset is built for the delete.
-                objCn.Execute("DELETE FROM [tblSavedProfileDetails] WHERE [Profile Name] = " & SqlLiteral(strProfileName), , 128S)
+                ' With adExecuteNoRecords, no recordset is built for the delete.
+                objCn.Execute("DELETE FROM [tblSavedProfileDetails] WHERE [Profile Name] = " & SqlLiteral(strProfileName), , adExecuteNoRecords)
 
                 If OpenRecordSet(objRs, _
                                 "SELECT * FROM [tblSavedProfileDetails] WHERE 1=2", _

@@ -434,9 +434,9 @@ ErrorHandler:
 
         If OpenConnection(objConnection, strDatabaseName) Then
 
-            ' Option 128 is ADO's adExecuteNoRecords, so the DELETE returns no recordset. An empty
+            ' With adExecuteNoRecords, the DELETE returns no recordset. An empty
             ' strCondition drops the WHERE clause and every row of the table is deleted.
-            objConnection.Execute("Delete from " & strTableName & IIf(Len(strCondition) > 0, " WHERE " & strCondition, ""),  , CShort(128))
+            objConnection.Execute("Delete from " & strTableName & IIf(Len(strCondition) > 0, " WHERE " & strCondition, ""),  , adExecuteNoRecords)
 
             blnSuccess = True
 

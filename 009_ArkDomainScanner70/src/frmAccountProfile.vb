@@ -102,9 +102,9 @@ ErrHandle:
         Dim objConnection As Object = Nothing
         If OpenConnection(objConnection, DbPath, strErrorLogFileName) Then
             'Delete details from the tblUserSavedProfileDetails
-            objConnection.Execute("DELETE FROM [tblUserSavedProfileDetails] WHERE [Profile Name] = " & Quotes(strProfileName), , 128S)
+            objConnection.Execute("DELETE FROM [tblUserSavedProfileDetails] WHERE [Profile Name] = " & Quotes(strProfileName), , adExecuteNoRecords)
             'Delete the record from the tblUserSavedProfiles
-            objConnection.execute("DELETE FROM [tblUserSavedProfiles] WHERE [Profile Name] = " & Quotes(UserProfInfoObject.ProfileName), , 128S)
+            objConnection.execute("DELETE FROM [tblUserSavedProfiles] WHERE [Profile Name] = " & Quotes(UserProfInfoObject.ProfileName), , adExecuteNoRecords)
         End If
         Call CloseConnection(objConnection, objUserProfInfoObject.ErrorLogFileName)
     End Function
@@ -112,7 +112,7 @@ ErrHandle:
     Private Function DeleteTable(ByVal DbPath As String, ByVal strErrorLogFileName As String, ByVal strQuery As String) As Boolean
         Dim objConnection As Object = Nothing
         If OpenConnection(objConnection, DbPath, strErrorLogFileName) Then
-            objConnection.Execute(strQuery, , 128S)
+            objConnection.Execute(strQuery, , adExecuteNoRecords)
         End If
         Call CloseConnection(objConnection, objUserProfInfoObject.ErrorLogFileName)
     End Function

@@ -781,25 +781,25 @@ ErrHandler:
         ' Each Windows version's item data is a distinct power of two, so a set of versions can be
         ' stored as one bitmask. Item indexes follow the Add order, which works because this list
         ' is not sorted; reordering the Adds means renumbering the SetItemData indexes.
-        VB6.SetItemData(lstOSVersions, 0, 128)
+        VB6.SetItemData(lstOSVersions, 0, OS_TYPE_WINDOWS_2008_SERVER)
         lstOSVersions.Items.Add("Windows Vista")
-        VB6.SetItemData(lstOSVersions, 1, 64)
+        VB6.SetItemData(lstOSVersions, 1, OS_TYPE_WINDOWS_VISTA)
         lstOSVersions.Items.Add("Windows 2003 Server")
-        VB6.SetItemData(lstOSVersions, 2, 32)
+        VB6.SetItemData(lstOSVersions, 2, OS_TYPE_WINDOWS_2003_SERVER)
         lstOSVersions.Items.Add("Windows XP Professional")
-        VB6.SetItemData(lstOSVersions, 3, 16)
+        VB6.SetItemData(lstOSVersions, 3, OS_TYPE_WINDOWS_XP_PROFESSIONAL)
         lstOSVersions.Items.Add("Windows 2000 Professional")
-        VB6.SetItemData(lstOSVersions, 4, 8)
+        VB6.SetItemData(lstOSVersions, 4, OS_TYPE_WINDOWS_2000_PROFESSIONAL)
         lstOSVersions.Items.Add("Windows 2000 Server")
-        VB6.SetItemData(lstOSVersions, 5, 4)
+        VB6.SetItemData(lstOSVersions, 5, OS_TYPE_WINDOWS_2000_SERVER)
         lstOSVersions.Items.Add("Windows NT Workstation")
-        VB6.SetItemData(lstOSVersions, 6, 2)
+        VB6.SetItemData(lstOSVersions, 6, OS_TYPE_WINDOWS_NT_WORKSTATION)
         lstOSVersions.Items.Add("Windows NT Server")
-        VB6.SetItemData(lstOSVersions, 7, 1)
+        VB6.SetItemData(lstOSVersions, 7, OS_TYPE_WINDOWS_NT_SERVER)
         lstOSVersions.Items.Add("Windows 7 Enterprise")
-        VB6.SetItemData(lstOSVersions, 8, 256)
+        VB6.SetItemData(lstOSVersions, 8, OS_TYPE_WINDOWS_7_ENTERPRISE)
         lstOSVersions.Items.Add("Windows Server 2008 R2 Enterprise")
-        VB6.SetItemData(lstOSVersions, 9, 512)
+        VB6.SetItemData(lstOSVersions, 9, OS_TYPE_WINDOWS_2008_R2)
 
     End Sub
 

@@ -330,8 +330,8 @@ L1:
         ' therefore needs no escaping. Its size is at least 1 because ADO rejects a zero-length
         ' variable-size parameter.
         objCommand.Parameters.Append(objCommand.CreateParameter("ProfileName", 202, 1, Math.Max(1, Len(strProfileName)), strProfileName))
-        ' Option 128 (adExecuteNoRecords) runs the DELETE without building a recordset.
-        objCommand.Execute(, , 128)
+        ' adExecuteNoRecords runs the DELETE without building a recordset.
+        objCommand.Execute(, , adExecuteNoRecords)
     End Sub
 
     Private Sub cmdPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPreview.Click
