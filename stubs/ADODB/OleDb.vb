@@ -76,7 +76,7 @@ Namespace ADODB.OleDb
     End Class
 
     ''' <summary>OleDbParameter and OleDbDataReader: only named, by the Imports lines of 003's
-    ''' mGlob.24.vb; nothing uses a member of them.</summary>
+    ''' mGlob.CompareSelection.vb; nothing uses a member of them.</summary>
     Public Class OleDbParameter
     End Class
 

@@ -13,7 +13,7 @@ Public Class DomainScannerTests
 
     Public Sub New()
         Directory.CreateDirectory(_folder)
-        ' As 003 calls it (mGlob.17): the data folder and the error log in it.
+        ' As 003 calls it (mGlob.ScanProfiles): the data folder and the error log in it.
         Assert.True(_profiles.Initialize(_folder, _folder & "\SELLETOErrorLog.Log", "07.4.01"))
     End Sub
 
@@ -102,7 +102,7 @@ Public Class DomainScannerTests
     <Fact>
     Public Sub AccountProfileWizardTakesServersFromAScanProfileThenAccountsAndSavesTheProfile()
         Assert.True(_profiles.CreateProfileFromComputerList("This machine", ScanProfileTypeEnum.spTypeSelectedComputerList, ScanProfileCreationDispositionEnum.spDispositionCreateNew, New String() {"WORKGROUP\" & _host}))
-        ' As 003 mGlob.26 calls it.
+        ' As 003 mGlob.AccountProfiles calls it.
         Dim accounts As New UserProfile
         accounts.AppPath = _folder
         accounts.ErrorLogFileName = _folder & "\SELLETOErrorLog.Log"
