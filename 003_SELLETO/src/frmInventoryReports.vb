@@ -247,7 +247,7 @@ Public Class frmInventoryReports
                 ' Me.Parent must be set, which means this form is shown as an MDI child. Example:
                 ' a parent 1200 wide gives 1200 - 200 = 1000. The action-pane widths are then
                 ' added and subtracted, and a fractional result is rounded when assigned to Width.
-                Me.Width = Me.Parent.DisplayRectangle.Width - (Me.Parent.DisplayRectangle.Width / 6) + mdiARK.fraActionPane.Width - mdiARK.dyy.Width - 3
+                Me.Width = Me.Parent.DisplayRectangle.Width - (Me.Parent.DisplayRectangle.Width / 6) + mdiARK.fraActionPane.Width - mdiARK.tbAction.Width - 3
             Else
                 Me.Width = Me.Parent.DisplayRectangle.Width - (Me.Parent.DisplayRectangle.Width / 6)
             End If

@@ -9,7 +9,7 @@ Partial Friend Class MainForm
     ''' Builds a builtin report task from the clicked item's Tag and opens the export dialog
     ''' modally.
     ''' </summary>
-    Private Sub CreateBuiltinReport(ByVal sender As Object, ByVal e As System.EventArgs) Handles BuiltinPermissionReports.Click, BuiltinResourceReports.Click, Bhy31.Click, dzm.Click
+    Private Sub CreateBuiltinReport(ByVal sender As Object, ByVal e As System.EventArgs) Handles BuiltinPermissionReports.Click, BuiltinResourceReports.Click, BuiltinUserReports.Click, BuiltinDomainReports.Click
         Dim tagValue As Object
         Me.Refresh()
         Dim objTask As New ReportTask()
@@ -194,7 +194,7 @@ Partial Friend Class MainForm
     End Sub
 
 
-    Private Sub CreateStandardReport(ByVal sender As Object, ByVal e As System.EventArgs) Handles Zl8QmZ.Click
+    Private Sub CreateStandardReport(ByVal sender As Object, ByVal e As System.EventArgs) Handles ARKHiveStandardReportsMenuItem1.Click
         Try
 
             Dim Task As New ReportTask
@@ -218,7 +218,7 @@ Partial Friend Class MainForm
     End Sub
 
 
-    Private Sub OpenHistoryWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles dzs.Click
+    Private Sub OpenHistoryWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles HistoryToolStripMenuItem.Click
         Dim frmHistoryWindow As New SELLETO.frmHistoryWindow
         frmHistoryWindow.MdiParent = Me
         frmHistoryWindow.Show()
@@ -404,7 +404,7 @@ Err_Handler:
     End Sub
 
     Private Sub OpenDomainsFromTag(ByVal sender As Object, ByVal e As System.EventArgs) _
-Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Click, eao.Click, eap.Click
+Handles domSummary.Click, domTrust.Click, domShares.Click, domApplications.Click, mnuDomSummary.Click, mnuDomTrust.Click, mnuDomShares.Click, mnuDomApps.Click
 
         Dim ix As ToolStripItem = CType(sender, ToolStripMenuItem)
         ' An empty Tag makes the click do nothing. The Tag is passed to the opened window as the
@@ -420,7 +420,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
     End Sub
 
     Private Sub OpenUsersFromTag(ByVal sender As Object, ByVal e As System.EventArgs) _
-        Handles dzy.Click, TKvLU.Click, iQXoPZ.Click, dzz.Click, eaa.Click, eab.Click, JwEUFZ.Click, eaq.Click, ear.Click, eas.Click, gy7aO.Click, eat.Click
+        Handles userGeneral.Click, userStatus.Click, userLogon.Click, userPriv.Click, userGroups.Click, userGroupMemb.Click, mnuUsersGen.Click, mnuUsersStatus.Click, mnuUsersLogon.Click, mnuUsersPriv.Click, mnuUsersGrps.Click, mnuUsersGrpMembs.Click
 
         Dim ix As ToolStripItem = CType(sender, ToolStripMenuItem)
         If Not String.IsNullOrEmpty(ix.Tag) Then
@@ -430,7 +430,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
         End If
     End Sub
     Private Sub OpenResourcesFromTag(ByVal sender As Object, ByVal e As System.EventArgs) _
-        Handles eac.Click, zrf19Z.Click, ead.Click, eau.Click, eav.Click, eaw.Click
+        Handles resShares.Click, resFolders.Click, resFiles.Click, mnuResShares.Click, mnuResFolders.Click, mnuResFiles.Click
 
         Dim ix As ToolStripItem = CType(sender, ToolStripMenuItem)
         If Not String.IsNullOrEmpty(ix.Tag) Then
@@ -440,7 +440,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
         End If
     End Sub
     Private Sub OpenPolicyFromTag(ByVal sender As Object, ByVal e As System.EventArgs) _
-        Handles eae.Click, eaf.Click, eag.Click, eah.Click, eai.Click, DOZ9i.Click, wRiHI.Click, eax.Click, j9fG1.Click, eay.Click, eaz.Click, dNRct.Click
+        Handles polPassword.Click, polAccLock.Click, polAudit.Click, polUserRights.Click, polSecurity.Click, polIP.Click, mnuPolicyPass.Click, mnuPolicyAcc.Click, mnuPolicyAudit.Click, mnuPolicyUsers.Click, mnuPolicySecurity.Click, mnuPolicyIP.Click
 
         Dim ix As ToolStripItem = CType(sender, ToolStripMenuItem)
         If Not String.IsNullOrEmpty(ix.Tag) Then
@@ -450,7 +450,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
         End If
     End Sub
     Private Sub OpenEventsFromTag(ByVal sender As Object, ByVal e As System.EventArgs) _
-        Handles K0WqC.Click, E4LGrZ.Click, eaj.Click, eak.Click, qeng8Z.Click, eba.Click, L9z6t.Click, ebb.Click
+        Handles eventsApplication.Click, eventsSecurity.Click, eventsSystem.Click, eventsSaved.Click, mnuEventsApp.Click, mnuEventsSecurity.Click, mnuEventsSystem.Click, mnuEventsSaved.Click
         Dim ix As ToolStripItem = CType(sender, ToolStripMenuItem)
         If Not String.IsNullOrEmpty(ix.Tag) Then
             _pendingFilterText = ix.Tag
@@ -459,7 +459,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
         End If
     End Sub
     Private Sub OpenServicesFromTag(ByVal sender As Object, ByVal e As System.EventArgs) _
-        Handles eal.Click, eam.Click, ean.Click, ebc.Click, ebd.Click, ebe.Click
+        Handles serviceGen.Click, serviceControl.Click, serviceDepend.Click, mnuServiceGeneral.Click, mnuServiceControl.Click, mnuServiceDepend.Click
 
         Dim ix As ToolStripItem = CType(sender, ToolStripMenuItem)
         If Not String.IsNullOrEmpty(ix.Tag) Then
@@ -468,7 +468,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
             _pendingFilterText = ""
         End If
     End Sub
-    Public Sub MnuNewInventoryReports_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ebh.Click
+    Public Sub MnuNewInventoryReports_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles inventorysummary.Click
 
         Try
             Dim objfrmNewInventoryReports As New SELLETO.frmInventoryReports
@@ -511,7 +511,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
         ' check the pane and resource node flags
         _isAutoHidden = True
         _isActivated = False
-        x7ySu.Visible = False
+        mnuContextMenu.Visible = False
         Me.HelpProvider1.HelpNamespace = SELLETOCommon.mGlob.CurrentPath("SELLETO.chm", True)
 
         ' Both setup evaluation types add the evaluation suffix to the title.
@@ -534,8 +534,8 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
         Call LoadReportTree()
 
 
-        ToolTip1.SetToolTip(Me.dyw, "Close")
-        ToolTip1.SetToolTip(Me.Aw8nmZ, "Auto Hide")
+        ToolTip1.SetToolTip(Me.pbClose, "Close")
+        ToolTip1.SetToolTip(Me.pbAutoHide, "Auto Hide")
 
 
         Me.mnuActionPane.Checked = False
@@ -566,11 +566,11 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
             ' off, the pane frame is hidden.
             If mnuActionPane.Checked Then
                 If IIf(strResourceNode = "Y", True, False) Then
-                    Call ATTT7Z(Aw8nmZ, New System.EventArgs())
-                    dyy.Visible = True
+                    Call pbAutoHide_Click(pbAutoHide, New System.EventArgs())
+                    tbAction.Visible = True
 
                 Else
-                    dyy.Visible = False
+                    tbAction.Visible = False
                 End If
             Else
                 fraActionPane.Visible = False
@@ -582,13 +582,13 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
         If IsFirstTimeLoad = False Then
             If GetStartupWizardSetting(strPbarSetting, "") = True Then
                 If IIf(strPbarSetting = "Y", True, False) Then
-                    u9lpD.Checked = True
+                    tsmnuShowWizard.Checked = True
                     'show the startup wizard
                     Dim objfrmStartupWizard = New SELLETO.frmStartupWizard(True)
                     objfrmStartupWizard.ShowDialog()
                     objfrmStartupWizard = Nothing
                 Else
-                    u9lpD.Checked = False
+                    tsmnuShowWizard.Checked = False
                 End If
             End If
 
@@ -597,7 +597,7 @@ Handles dzw.Click, Pb4XpZ.Click, dzx.Click, U1HN8Z.Click, LxKpGZ.Click, MMW2C.Cl
             Dim objfrmStartupWizard = New SELLETO.frmStartupWizard(True)
             objfrmStartupWizard.ShowDialog()
             objfrmStartupWizard = Nothing
-            u9lpD.Checked = True
+            tsmnuShowWizard.Checked = True
         End If
 
         Me.Refresh()
@@ -632,7 +632,7 @@ Err_Handler:
         End If
     End Sub
 
-    Private Sub OpenInventorySummary(ByVal sender As Object, ByVal e As System.EventArgs) Handles ebi.Click
+    Private Sub OpenInventorySummary(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSysInfoInventorySummary.Click
 
         Try
             Dim objfrmNewInventoryReports As New SELLETO.frmInventoryReports

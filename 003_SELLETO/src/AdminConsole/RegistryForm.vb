@@ -275,8 +275,8 @@ Partial Friend Class RegistryForm
         ReportController.GI_ActiveWindows = ReportController.GI_ActiveWindows + 1
         If My.Forms.mdiARK.tmrAction.Enabled = True Then
             ' The form takes five sixths of the MDI client width, plus the action pane width less
-            ' dyy and 3 when the action timer runs. For example, a width of 1200 gives 1000.
-            Me.Width = Me.Parent.DisplayRectangle.Width - (Me.Parent.DisplayRectangle.Width / 6) + My.Forms.mdiARK.fraActionPane.Width - My.Forms.mdiARK.dyy.Width - 3
+            ' tbAction and 3 when the action timer runs. For example, a width of 1200 gives 1000.
+            Me.Width = Me.Parent.DisplayRectangle.Width - (Me.Parent.DisplayRectangle.Width / 6) + My.Forms.mdiARK.fraActionPane.Width - My.Forms.mdiARK.tbAction.Width - 3
         Else
             Me.Width = Me.Parent.DisplayRectangle.Width - (Me.Parent.DisplayRectangle.Width / 6)
         End If
@@ -452,7 +452,7 @@ Partial Friend Class RegistryForm
 		If eventArgs.Button = System.Windows.Forms.MouseButtons.Right Then
 			tvwEnterprise.Focus()
 			ReportController.SetMenuFor("Tv", 0, 0)
-			tvwEnterprise.ContextMenuStrip = My.Forms.mdiARK.x7ySu
+			tvwEnterprise.ContextMenuStrip = My.Forms.mdiARK.mnuContextMenu
 			tvwEnterprise.ContextMenuStrip.Show(tvwEnterprise, New System.Drawing.Point(eventArgs.X, eventArgs.Y))
 		End If
 	End Sub
@@ -543,7 +543,7 @@ ErrorHandler:
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             ResultsGrid.Focus()
             ReportController.SetMenuFor("Grid", 0, 0)
-            ResultsGrid.ContextMenuStrip = My.Forms.mdiARK.x7ySu
+            ResultsGrid.ContextMenuStrip = My.Forms.mdiARK.mnuContextMenu
             ResultsGrid.ContextMenuStrip.Show(ResultsGrid, New System.Drawing.Point(e.X, e.Y))
             ResultsGrid.ContextMenuStrip.Close()
         End If
