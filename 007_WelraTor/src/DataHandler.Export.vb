@@ -98,7 +98,7 @@ ErrHandler:
             ExportMDB = False
             Exit Function
         End If
-        BlnRetVal = b.j.CreateMDB(strFilename)
+        BlnRetVal = SELLETOCommon.mGlob.CreateMDB(strFilename)
         If BlnRetVal = False Then
             ExportMDB = False
             Exit Function
@@ -139,7 +139,7 @@ ErrHandler:
             End If
             ' Column 0 of the grid is skipped, and a column with a blank header gets no field.
             For Col = 1 To GFrm.grd1.Cols - 1
-                If b.j.ISEmpty(Trim(GFrm.grd1.get_TextMatrix(0, Col))) = False Then
+                If SELLETOCommon.mGlob.ISEmpty(Trim(GFrm.grd1.get_TextMatrix(0, Col))) = False Then
                     strSQL = strSQL & "[" & Replace(GFrm.grd1.get_TextMatrix(0, Col), "]", "") & "]"
                     strSQL = strSQL & " TEXT(255), "
                 End If
@@ -189,7 +189,7 @@ ErrHandler:
         End If
         ' Print writes no line break, so the title, product name and timestamp all end up on a
         ' single line.
-        Print(intFileNo, b.j.DoubleQuotes(DisplayTab) & ",")
+        Print(intFileNo, SELLETOCommon.mGlob.DoubleQuotes(DisplayTab) & ",")
         Print(intFileNo, "Admin Report Kit for Windows Enterprise" & Space(1) & "v8.4" & ",")
         PrintLine(intFileNo, Now & ",")
         PrintLine(intFileNo, "")
@@ -265,7 +265,7 @@ ErrHandler:
         srtDispName = Replace(srtDispName, "&", "&amp;")
         PrintLine(intFileNo, "<?xml version='1.0'?>")
         'Create summary Node......
-        PrintLine(intFileNo, "<SELLETO Version=" & b.j.Quotes("8.4") & " ReportDate=" & b.j.Quotes(Now) & " ReportName=" & b.j.Quotes(srtDispName) & ">")
+        PrintLine(intFileNo, "<SELLETO Version=" & SELLETOCommon.mGlob.Quotes("8.4") & " ReportDate=" & SELLETOCommon.mGlob.Quotes(Now) & " ReportName=" & SELLETOCommon.mGlob.Quotes(srtDispName) & ">")
 
         FileClose(intFileNo)
 

@@ -39,13 +39,13 @@ Partial Public Class DataHandler
 
         ' Both lists are emptied, so each domain's server list is rebuilt by the refresh call
         ' further down.
-        Call b.j.Zap("tblServers", DbName("ServerList"), "")
-        Call b.j.Zap("tblDomains", DbName("ServerList"), "")
+        Call SELLETOCommon.mGlob.Zap("tblServers", DbName("ServerList"), "")
+        Call SELLETOCommon.mGlob.Zap("tblDomains", DbName("ServerList"), "")
 
         If cnSchedules.State Then
 
             'Delete Single entry
-            cnSchedules.execute("Delete from [tblSchedules] where [Option] = " & b.j.Quotes("Single"))
+            cnSchedules.execute("Delete from [tblSchedules] where [Option] = " & SELLETOCommon.mGlob.Quotes("Single"))
 
             'Copy all records
             rsSchedules = CreateObject("ADODB.Recordset")
@@ -54,13 +54,13 @@ Partial Public Class DataHandler
             rsSchedules.CursorLocation = 3
             rsDomains = CreateObject("ADODB.Recordset")
             rsDomains.CursorLocation = 3
-            rsSchedules.Open("Select * from tblSchedules where [Option] = " & b.j.Quotes("All"), cnSchedules, 0, 1)
+            rsSchedules.Open("Select * from tblSchedules where [Option] = " & SELLETOCommon.mGlob.Quotes("All"), cnSchedules, 0, 1)
             If rsSchedules.State Then
                 If (Not (rsSchedules.EOF)) Then
                     sSQL = "Select * from tblDomains"
                     ' The domain list is only checked when at least one "All" task exists and
                     ' tblDomains is empty.
-                    If Not (b.j.HasData(sSQL, DbName("DomainList"))) Then
+                    If Not (SELLETOCommon.mGlob.HasData(sSQL, DbName("DomainList"))) Then
                         Me.GetDomains(True)
                     End If
                 End If
@@ -74,14 +74,14 @@ Partial Public Class DataHandler
                     If rsDomains.State Then
                         Do While Not (rsDomains.EOF)
                             ' Rows are added as "Selected" so the second pass picks them up.
-                            cnSchedules.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[Option]) Values (" & b.j.Quotes(sTaskName) & "," & b.j.Quotes(sSrcName) & "," & b.j.Quotes(rsDomains("Domain Name").Value) & "," & b.j.Quotes("Selected") & ")")
+                            cnSchedules.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[Option]) Values (" & SELLETOCommon.mGlob.Quotes(sTaskName) & "," & SELLETOCommon.mGlob.Quotes(sSrcName) & "," & SELLETOCommon.mGlob.Quotes(rsDomains("Domain Name").Value) & "," & SELLETOCommon.mGlob.Quotes("Selected") & ")")
                             rsDomains.MoveNext()
                         Loop
                         rsDomains.Close()
                     End If
                     ' The "All" row is deleted even when no domain was found, which leaves the
                     ' task with no rows.
-                    cnSchedules.execute("Delete from tblSchedules where [TaskName] = " & b.j.Quotes(sTaskName) & " And [Src Name] = " & b.j.Quotes(sSrcName) & " And [Option] = " & b.j.Quotes("All"))
+                    cnSchedules.execute("Delete from tblSchedules where [TaskName] = " & SELLETOCommon.mGlob.Quotes(sTaskName) & " And [Src Name] = " & SELLETOCommon.mGlob.Quotes(sSrcName) & " And [Option] = " & SELLETOCommon.mGlob.Quotes("All"))
                     rsSchedules.MoveNext()
                 Loop
                 rsSchedules.Close()
@@ -90,7 +90,7 @@ Partial Public Class DataHandler
 
             'Copy recordset for selected tasks only and reset the STab 
             'field and RLevel field
-            rsSchedules.Open("Select * from tblSchedules where [Option] <> " & b.j.Quotes("All"), cnSchedules, 0, 1)
+            rsSchedules.Open("Select * from tblSchedules where [Option] <> " & SELLETOCommon.mGlob.Quotes("All"), cnSchedules, 0, 1)
             If rsSchedules.State Then
                 Do While Not (rsSchedules.EOF)
                     sRLevel = Nothing
@@ -98,16 +98,16 @@ Partial Public Class DataHandler
                     sSrcName = rsSchedules("Src Name").Value
                     sTaskName = rsSchedules("TaskName").Value
                     vSTab = rsSchedules("STab").Value
-                    sSTab = b.j.Nvl(vSTab, "")
+                    sSTab = SELLETOCommon.mGlob.Nvl(vSTab, "")
                     ' RLevel is only needed when STab is empty.
-                    If b.j.ISEmpty(sSTab) Then
+                    If SELLETOCommon.mGlob.ISEmpty(sSTab) Then
                         sRLevel = rsSchedules("RLevel").Value
                     End If
 
-                    If Not (b.j.ISEmpty(sSTab)) Then
+                    If Not (SELLETOCommon.mGlob.ISEmpty(sSTab)) Then
                         ' Src Name and STab swap their values. 128 runs the update without
                         ' returning records.
-                        cnSchedules.execute("Update tblSchedules Set [Src Name] = " & b.j.Quotes(sSTab) & ", [STab] = " & b.j.Quotes(sSrcName) & " Where [TaskName] = " & b.j.Quotes(sTaskName) & " And [Src Name] = " & b.j.Quotes(sSrcName) & "And [STab] = " & b.j.Quotes(sSTab), , 128S)
+                        cnSchedules.execute("Update tblSchedules Set [Src Name] = " & SELLETOCommon.mGlob.Quotes(sSTab) & ", [STab] = " & SELLETOCommon.mGlob.Quotes(sSrcName) & " Where [TaskName] = " & SELLETOCommon.mGlob.Quotes(sTaskName) & " And [Src Name] = " & SELLETOCommon.mGlob.Quotes(sSrcName) & "And [STab] = " & SELLETOCommon.mGlob.Quotes(sSTab), , 128S)
                     Else
                         bIsDomainReport = False
                         oReports = New Reports
@@ -116,12 +116,12 @@ Partial Public Class DataHandler
                         If bIsDomainReport Then
                             ' For domain-only reports, the domain becomes the source and the
                             ' report name moves to STab.
-                            cnSchedules.execute("Update tblSchedules Set [Src Name] = " & b.j.Quotes(sRLevel) & ", [STab] = " & b.j.Quotes(sSrcName) & " Where [TaskName] = " & b.j.Quotes(sTaskName) & " And [Src Name] = " & b.j.Quotes(sSrcName) & " And [RLevel] = " & b.j.Quotes(sRLevel), , 128S)
+                            cnSchedules.execute("Update tblSchedules Set [Src Name] = " & SELLETOCommon.mGlob.Quotes(sRLevel) & ", [STab] = " & SELLETOCommon.mGlob.Quotes(sSrcName) & " Where [TaskName] = " & SELLETOCommon.mGlob.Quotes(sTaskName) & " And [Src Name] = " & SELLETOCommon.mGlob.Quotes(sSrcName) & " And [RLevel] = " & SELLETOCommon.mGlob.Quotes(sRLevel), , 128S)
                         Else
                             ' Because the server table was emptied, the first lookup for each
                             ' domain triggers a refresh.
-                            sSQL = "Select * from tblServers where [Domain name]=" & b.j.Quotes(sRLevel)
-                            If Not (b.j.HasData(sSQL, DbName("ServerList"))) Then
+                            sSQL = "Select * from tblServers where [Domain name]=" & SELLETOCommon.mGlob.Quotes(sRLevel)
+                            If Not (SELLETOCommon.mGlob.HasData(sSQL, DbName("ServerList"))) Then
                                 Call Me.GetComputersInDomain(sRLevel)
                             End If
                             cnServers = CreateObject("ADODB.Connection")
@@ -129,20 +129,20 @@ Partial Public Class DataHandler
 
                             If cnServers.State Then
                                 rsServers = CreateObject("ADODB.Recordset")
-                                rsServers.Open("Select * from tblServers where [Domain Name]= " & b.j.Quotes(sRLevel), cnServers, 0, 1)
+                                rsServers.Open("Select * from tblServers where [Domain Name]= " & SELLETOCommon.mGlob.Quotes(sRLevel), cnServers, 0, 1)
                                 If rsServers.State Then
                                     Do While Not (rsServers.EOF)
                                         ' The source is "D", the domain, a backslash, then the
                                         ' host. For example, domain CORP and host FS1 give
                                         ' "DCORP\FS1".
-                                        cnSchedules.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[STab],[Option]) Values (" & b.j.Quotes(sTaskName) & "," & b.j.Quotes("D" & rsServers("Domain Name").Value & "\" & rsServers("Host Name").Value) & "," & b.j.Quotes("Reports") & "," & b.j.Quotes(sSrcName) & "," & b.j.Quotes("Selected") & ")")
+                                        cnSchedules.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[STab],[Option]) Values (" & SELLETOCommon.mGlob.Quotes(sTaskName) & "," & SELLETOCommon.mGlob.Quotes("D" & rsServers("Domain Name").Value & "\" & rsServers("Host Name").Value) & "," & SELLETOCommon.mGlob.Quotes("Reports") & "," & SELLETOCommon.mGlob.Quotes(sSrcName) & "," & SELLETOCommon.mGlob.Quotes("Selected") & ")")
                                         rsServers.MoveNext()
                                     Loop
                                     rsServers.Close()
                                 End If
                                 ' The original row is removed only after its host rows have been
                                 ' added.
-                                cnSchedules.execute("Delete from tblSchedules where [TaskName] = " & b.j.Quotes(sTaskName) & " And [Src Name] = " & b.j.Quotes(sSrcName) & " And [RLevel] = " & b.j.Quotes(sRLevel))
+                                cnSchedules.execute("Delete from tblSchedules where [TaskName] = " & SELLETOCommon.mGlob.Quotes(sTaskName) & " And [Src Name] = " & SELLETOCommon.mGlob.Quotes(sSrcName) & " And [RLevel] = " & SELLETOCommon.mGlob.Quotes(sRLevel))
                                 cnServers.Close()
                             End If
                         End If
@@ -152,8 +152,8 @@ Partial Public Class DataHandler
                 rsSchedules.Close()
             End If
             ' By this point every row with an Option is a selected report task.
-            cnSchedules.execute("Update tblSchedules set [Option] = " & b.j.Quotes("Selected") & " where [Option] is not null", , 128S)
-            cnSchedules.execute("Update tblSchedules Set [Rlevel] = " & b.j.Quotes("Reports") & " Where [Option] is not null", , 128S)
+            cnSchedules.execute("Update tblSchedules set [Option] = " & SELLETOCommon.mGlob.Quotes("Selected") & " where [Option] is not null", , 128S)
+            cnSchedules.execute("Update tblSchedules Set [Rlevel] = " & SELLETOCommon.mGlob.Quotes("Reports") & " Where [Option] is not null", , 128S)
             ' Rows without an Option get the "D" prefix, except domain rows.
             cnSchedules.execute("Update tblSchedules Set [Src Name] = 'D' & [Src Name] Where [Option] is null and [RLevel] <> 'Domains'", , 128S)
 

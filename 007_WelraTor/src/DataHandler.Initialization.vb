@@ -17,14 +17,14 @@ Partial Public Class DataHandler
 
         If Reset Then
             If SELLETOCommon.ADConnectionManager.BackEndDatabase = 0 Then
-                b.j.Zap("tblDomains", DbName("DomainList"), "")
-                b.j.Zap("tblServers", DbName("DomainList"), "")
+                SELLETOCommon.mGlob.Zap("tblDomains", DbName("DomainList"), "")
+                SELLETOCommon.mGlob.Zap("tblServers", DbName("DomainList"), "")
             Else
                 LStr_DB = "MAIN_DB"
                 ' The SQL Server table name is prefix, then "MAIN_DB", then the table name. For
                 ' example, prefix "X_" gives [X_MAIN_DBtblDomains].
-                b.j.ZapSQLTable("[" & SELLETOCommon.ADConnectionManager.GetSQLTablesName() & LStr_DB & "tblDomains" & "]", SingleSQLDbName("DomainList"), "")
-                b.j.ZapSQLTable("[" & SELLETOCommon.ADConnectionManager.GetSQLTablesName() & LStr_DB & "tblServers" & "]", SingleSQLDbName("DomainList"), "")
+                SELLETOCommon.mGlob.ZapSQLTable("[" & SELLETOCommon.ADConnectionManager.GetSQLTablesName() & LStr_DB & "tblDomains" & "]", SingleSQLDbName("DomainList"), "")
+                SELLETOCommon.mGlob.ZapSQLTable("[" & SELLETOCommon.ADConnectionManager.GetSQLTablesName() & LStr_DB & "tblServers" & "]", SingleSQLDbName("DomainList"), "")
             End If
         End If
 
@@ -34,7 +34,7 @@ Partial Public Class DataHandler
         Dim LstrDBName As String = IIf(SELLETOCommon.ADConnectionManager.BackEndDatabase = 0, DbName("DomainList"), SQLDbName("DomainList"))
         ' Domains are gathered only when tblDomains is empty, so a Reset forces a fresh
         ' enumeration.
-        If Not b.j.HasData(LstrSQL, LstrDBName) Then
+        If Not SELLETOCommon.mGlob.HasData(LstrSQL, LstrDBName) Then
             LArkSystemComp = CreateObject("NTFSSecurityAuditorSupport.ARKInfo")
             LArkSystemComp.ErrorLogFileName = SELLETOCommon.mGlob.CurrentPath("SELLETOErrorLog.Log", True)
 
