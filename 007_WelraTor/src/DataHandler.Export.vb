@@ -13,7 +13,7 @@ Imports System.Security.AccessControl
 Partial Public Class DataHandler
 
     Dim MblnDataCollected As Boolean
-    Dim y As String
+    Dim LStr_Menu As String
 
 #Region "Export Code"
     ''' <summary>
@@ -24,7 +24,7 @@ Partial Public Class DataHandler
         Dim BlnRetVal As Boolean
         Dim strFilePath As String
         strFilePath = Gstr_ExportPath & "\" & GStr_FileName & "." & Gstr_ExportFormat
-        y = ""
+        LStr_Menu = ""
         Select Case Gstr_ExportFormat
             Case "CSV"
                 BlnRetVal = ExportCSV()

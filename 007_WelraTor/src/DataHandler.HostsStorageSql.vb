@@ -18,7 +18,7 @@ Partial Public Class DataHandler
 
         Dim cn As Object
         Dim pcn As Object
-        Dim k As Object
+        Dim rsDomains As Object
         Dim MyparamType As String
 
         Dim sql As String
@@ -47,8 +47,8 @@ Partial Public Class DataHandler
 
                 cn.execute("Delete from [" & GetSQLTablesName & Mydomain & "tblSchedules] where [Option] = " & Gen.Quotes("Single"))
 
-                k = CreateObject("ADODB.Recordset")
-                k.CursorLocation = 3 'adUseClient
+                rsDomains = CreateObject("ADODB.Recordset")
+                rsDomains.CursorLocation = 3 'adUseClient
 
                 Call OpenRecordsetExWithLocation(cn, rs, "Select * from [" & GetSQLTablesName & Mydomain & "tblSchedules] where [Option] = " & Gen.Quotes("All"), CursorLocationEnum.adUseClient)
 
@@ -59,7 +59,7 @@ Partial Public Class DataHandler
                         ' Checked only when at least one All row exists; backend 0 uses DbName,
                         ' other backends SingleSQLDbName.
                         If Not (Gen.HasData("Select * from [" & GetSQLTablesName & Mydomain & "tblDomains]", IIf(ADConnectionManager.BackEndDatabase = 0, DbName("DomainList"), SingleSQLDbName("DomainList")))) Then
-                            UpdateSchedulePrincipalTable2008OK(True)
+                            GetDomains(True)
                         End If
 
                     End If
@@ -71,17 +71,17 @@ Partial Public Class DataHandler
                         Newdomain = Nothing
                         domain = rs("Src Name").Value
                         TaskName = rs("TaskName").Value
-                        Call OpenRecordsetEx(pcn, k, "Select * from [" & GetSQLTablesName & Mydomain & "tblDomains]")
-                        If k.State Then
+                        Call OpenRecordsetEx(pcn, rsDomains, "Select * from [" & GetSQLTablesName & Mydomain & "tblDomains]")
+                        If rsDomains.State Then
 
-                            Do While Not (k.EOF)
+                            Do While Not (rsDomains.EOF)
                                 ' One Selected row per domain, with the domain name in RLevel,
                                 ' e.g. 3 rows in tblDomains give 3 rows for this task.
-                                cn.execute("Insert into [" & GetSQLTablesName & Mydomain & "tblSchedules] ([TaskName],[Src Name],[RLevel],[Option]) Values (" & Gen.Quotes(TaskName) & "," & Gen.Quotes(domain) & "," & Gen.Quotes(k("Domain Name").Value) & "," & Gen.Quotes("Selected") & ")")
-                                k.MoveNext()
+                                cn.execute("Insert into [" & GetSQLTablesName & Mydomain & "tblSchedules] ([TaskName],[Src Name],[RLevel],[Option]) Values (" & Gen.Quotes(TaskName) & "," & Gen.Quotes(domain) & "," & Gen.Quotes(rsDomains("Domain Name").Value) & "," & Gen.Quotes("Selected") & ")")
+                                rsDomains.MoveNext()
                             Loop
 
-                            k.Close()
+                            rsDomains.Close()
 
                         End If
 

@@ -20,7 +20,7 @@ Partial Public Class DataHandler
     ''' </summary>
     Private Sub MoveScheduledReportsToNewTable(ByRef strMDBName As String, ByRef strExistingTableName As String, ByRef strNewTableName As String)
         Dim rs As Object = Nothing
-        Dim cs As Object = Nothing
+        Dim rsNew As Object = Nothing
         Dim cnx As Object = Nothing
         Dim strNewPrinter As String = ""
 
@@ -30,33 +30,33 @@ Partial Public Class DataHandler
             rs = CreateObject("ADODB.Recordset")
             rs.Open("Select * from " & strExistingTableName & " where [File Name] is not null and [Report Title] is not null", cnx, 0, 1)
             If rs.State Then
-                cs = CreateObject("ADODB.Recordset")
+                rsNew = CreateObject("ADODB.Recordset")
                 ' The 1=2 filter returns no rows, giving an empty updatable recordset used only to
                 ' add records.
-                cs.Open("Select * from " & strNewTableName & " where 1=2", cnx, 0, 2)
-                If cs.State Then
+                rsNew.Open("Select * from " & strNewTableName & " where 1=2", cnx, 0, 2)
+                If rsNew.State Then
                     Do While Not rs.EOF
                         ' save the record
-                        cs.AddNew()
-                        cs("TaskName") = rs("TaskName").value
-                        cs("Report Name") = rs("Src Name").value
-                        cs("Export") = rs("Export").value
-                        cs("Export Path") = rs("Export Path").value
-                        cs("Export Format") = rs("Export Format").value
-                        cs("Print") = rs("Print").value
-                        cs("Printer") = rs("Printer").value
-                        cs("File Name") = rs("File Name").value
-                        cs("Report Title") = rs("Report Title").value
-                        cs("Email") = rs("Email").value
-                        cs("Email Format") = rs("Email Format").value
-                        cs("To Address") = rs("To Address").value
-                        cs("From Address") = rs("From Address").value
-                        cs("Mail Subject") = rs("Mail Subject").value
-                        cs("Mail Body") = rs("Mail Body").value
-                        cs("SMTP Server") = rs("SMTP Server").value
-                        cs("Is Zip") = rs("Is Zip").value
-                        cs("Display Name") = rs("Display Name").value
-                        cs.Update()
+                        rsNew.AddNew()
+                        rsNew("TaskName") = rs("TaskName").value
+                        rsNew("Report Name") = rs("Src Name").value
+                        rsNew("Export") = rs("Export").value
+                        rsNew("Export Path") = rs("Export Path").value
+                        rsNew("Export Format") = rs("Export Format").value
+                        rsNew("Print") = rs("Print").value
+                        rsNew("Printer") = rs("Printer").value
+                        rsNew("File Name") = rs("File Name").value
+                        rsNew("Report Title") = rs("Report Title").value
+                        rsNew("Email") = rs("Email").value
+                        rsNew("Email Format") = rs("Email Format").value
+                        rsNew("To Address") = rs("To Address").value
+                        rsNew("From Address") = rs("From Address").value
+                        rsNew("Mail Subject") = rs("Mail Subject").value
+                        rsNew("Mail Body") = rs("Mail Body").value
+                        rsNew("SMTP Server") = rs("SMTP Server").value
+                        rsNew("Is Zip") = rs("Is Zip").value
+                        rsNew("Display Name") = rs("Display Name").value
+                        rsNew.Update()
 
                         ' The first copied task's printer becomes the default printer for the
                         ' schedule rows below; if no task is copied it stays empty.
@@ -64,7 +64,7 @@ Partial Public Class DataHandler
 
                         rs.MoveNext()
                     Loop
-                    cs.Close()
+                    rsNew.Close()
                 End If
                 rs.Close()
             End If
@@ -75,25 +75,25 @@ Partial Public Class DataHandler
             If rs.State Then
                 ' The recordset closed above is reopened here, so a second empty updatable
                 ' recordset is not needed.
-                cs.Open("Select * from " & strNewTableName & " where 1=2", cnx, 0, 2)
-                If cs.State Then
+                rsNew.Open("Select * from " & strNewTableName & " where 1=2", cnx, 0, 2)
+                If rsNew.State Then
                     Do While Not rs.EOF
                         ' save the record
-                        cs.AddNew()
-                        cs("TaskName") = rs("TaskName").Value
-                        cs("Report Name") = rs("STab").Value
+                        rsNew.AddNew()
+                        rsNew("TaskName") = rs("TaskName").Value
+                        rsNew("Report Name") = rs("STab").Value
                         ' Only these fields are set; the email, zip and title fields are left at
                         ' the table defaults.
-                        cs("Export") = "Y"
-                        cs("Export Path") = CurrentPath("Export", True)
-                        cs("Export Format") = "HTML"
-                        cs("Print") = "N"
-                        cs("Printer") = strNewPrinter
-                        cs.Update()
+                        rsNew("Export") = "Y"
+                        rsNew("Export Path") = CurrentPath("Export", True)
+                        rsNew("Export Format") = "HTML"
+                        rsNew("Print") = "N"
+                        rsNew("Printer") = strNewPrinter
+                        rsNew.Update()
                         rs.MoveNext()
                     Loop
 
-                    cs.Close()
+                    rsNew.Close()
                 End If
                 rs.Close()
             End If
@@ -101,7 +101,7 @@ Partial Public Class DataHandler
         End If
 
         rs = Nothing
-        cs = Nothing
+        rsNew = Nothing
         cnx = Nothing
     End Sub
 

@@ -129,14 +129,14 @@ Partial Public Class DataHandler
     Public ReadOnly Property DisplayTab() As Object
         Get
             On Error GoTo ErrHandler
-            Dim x As String, y As String
+            Dim lstrSystemPart As String, lstrSettingPart As String
             ' Only the part before the first hyphen is checked. For example, "SystemInfos-Disk"
             ' becomes "System Info-Disk", while "Users-Disk" and "Users" are returned unchanged.
             If InStr(GStr_Tab, "-") > 0 Then 'System Info Tabs
-                x = VB.Left(GStr_Tab, InStr(GStr_Tab, "-") - 1) 'System Info
-                y = VB.Mid(GStr_Tab, InStr(GStr_Tab, "-") + 1)
-                If x = "SystemInfos" Then
-                    DisplayTab = "System Info" & "-" & y
+                lstrSystemPart = VB.Left(GStr_Tab, InStr(GStr_Tab, "-") - 1) 'System Info
+                lstrSettingPart = VB.Mid(GStr_Tab, InStr(GStr_Tab, "-") + 1)
+                If lstrSystemPart = "SystemInfos" Then
+                    DisplayTab = "System Info" & "-" & lstrSettingPart
                 Else
                     DisplayTab = GStr_Tab
                 End If
