@@ -15,7 +15,7 @@ Imports WelraTor.Enumerations
 #Region "-- Variables Declarations --"
     Private Const cClassName As String = "DisplayConfiguration"
 
-    Private pGstr_DnsGp As DataHandler
+    Private MObj_DataHandler As DataHandler
     Private pGobj_ConnectionMGR As Object
     Private pUname As String
     Private pUname_Pw As String
@@ -30,7 +30,7 @@ Imports WelraTor.Enumerations
 
     Public WriteOnly Property GObj_DataHandler() As Object
         Set(ByVal value As Object)
-            pGstr_DnsGp = value
+            MObj_DataHandler = value
         End Set
     End Property
 
@@ -134,25 +134,25 @@ Imports WelraTor.Enumerations
 
             ' The title is the text after the first "-", so "X-Monitor Info" gives "Monitor Info".
             ' With no "-", InStr returns 0 and the whole tab name is compared.
-            strFrom = Mid(pGstr_DnsGp.GStr_Tab, InStr(pGstr_DnsGp.GStr_Tab, "-") + 1)
+            strFrom = Mid(MObj_DataHandler.GStr_Tab, InStr(MObj_DataHandler.GStr_Tab, "-") + 1)
 
             Select Case strFrom
                 Case "Monitor Info"
                     If ADConnectionManager.BackEndDatabase = DBType.Jet Then
                         ' Rows are limited to the current domain. Because this clause already has
                         ' a Where, Query joins any filter with " And ".
-                        Return " From [tblMonitorInfo] Where [Domain Name]=" & Quotes(pGstr_DnsGp.GStr_Domain)
+                        Return " From [tblMonitorInfo] Where [Domain Name]=" & Quotes(MObj_DataHandler.GStr_Domain)
                     Else
                         ' SQL Server table names carry a prefix built from the table time stamp
                         ' and are qualified by database and dbo schema; Jet uses the bare table
                         ' name.
-                        Return " From [" & ADConnectionManager.GetSQLDBName & "]" & ".dbo." & "[" & GetSQLTablesPrefixName("DisplayConfigurations", pGstr_DnsGp.Gstr_TableTimeStamp) & "tblMonitorInfo] Where [Domain Name]=" & Quotes(pGstr_DnsGp.GStr_Domain)
+                        Return " From [" & ADConnectionManager.GetSQLDBName & "]" & ".dbo." & "[" & GetSQLTablesPrefixName("DisplayConfigurations", MObj_DataHandler.Gstr_TableTimeStamp) & "tblMonitorInfo] Where [Domain Name]=" & Quotes(MObj_DataHandler.GStr_Domain)
                     End If
                 Case "Video Adapter Info"
                     If ADConnectionManager.BackEndDatabase = DBType.Jet Then
-                        Return " From [tblVideoAdapterInfo] Where [Domain Name]=" & Quotes(pGstr_DnsGp.GStr_Domain)
+                        Return " From [tblVideoAdapterInfo] Where [Domain Name]=" & Quotes(MObj_DataHandler.GStr_Domain)
                     Else
-                        Return " From [" & ADConnectionManager.GetSQLDBName & "]" & ".dbo." & "[" & GetSQLTablesPrefixName("DisplayConfigurations", pGstr_DnsGp.Gstr_TableTimeStamp) & "tblVideoAdapterInfo] Where [Domain Name]=" & Quotes(pGstr_DnsGp.GStr_Domain)
+                        Return " From [" & ADConnectionManager.GetSQLDBName & "]" & ".dbo." & "[" & GetSQLTablesPrefixName("DisplayConfigurations", MObj_DataHandler.Gstr_TableTimeStamp) & "tblVideoAdapterInfo] Where [Domain Name]=" & Quotes(MObj_DataHandler.GStr_Domain)
                     End If
             End Select
 
@@ -176,7 +176,7 @@ rError:
             Dim strTitle As String
             Dim strTableList() As String
 
-            strTitle = Mid(pGstr_DnsGp.GStr_Tab, InStr(pGstr_DnsGp.GStr_Tab, "-") + 1)
+            strTitle = Mid(MObj_DataHandler.GStr_Tab, InStr(MObj_DataHandler.GStr_Tab, "-") + 1)
 
             Select Case strTitle
                 Case "Monitor Info"
@@ -199,18 +199,18 @@ rError:
             Dim strTitle As String
             Dim arrTables() As String = Nothing
 
-            strTitle = Mid(pGstr_DnsGp.GStr_Tab, InStr(pGstr_DnsGp.GStr_Tab, "-") + 1)
+            strTitle = Mid(MObj_DataHandler.GStr_Tab, InStr(MObj_DataHandler.GStr_Tab, "-") + 1)
 
             Select Case strTitle
                 Case "Monitor Info"
                     ReDim arrTables(0)
                     ' Only the bracketed table name is returned; callers such as Collect pass the
                     ' database separately.
-                    arrTables(0) = "[" & GetSQLTablesPrefixName("DisplayConfigurations", pGstr_DnsGp.Gstr_TableTimeStamp) & "tblMonitorInfo]"
+                    arrTables(0) = "[" & GetSQLTablesPrefixName("DisplayConfigurations", MObj_DataHandler.Gstr_TableTimeStamp) & "tblMonitorInfo]"
 
                 Case "Video Adapter Info"
                     ReDim arrTables(0)
-                    arrTables(0) = "[" & GetSQLTablesPrefixName("DisplayConfigurations", pGstr_DnsGp.Gstr_TableTimeStamp) & "tblVideoAdapterInfo]"
+                    arrTables(0) = "[" & GetSQLTablesPrefixName("DisplayConfigurations", MObj_DataHandler.Gstr_TableTimeStamp) & "tblVideoAdapterInfo]"
             End Select
 
             Return CType(arrTables.Clone, String())
@@ -222,13 +222,13 @@ rError:
 
     Private ReadOnly Property Custom() As String
         Get
-            Return GetCustom(pGstr_DnsGp)
+            Return GetCustom(MObj_DataHandler)
         End Get
     End Property
 
     Private ReadOnly Property Filter() As String
         Get
-            Return GetFilter(pGstr_DnsGp)
+            Return GetFilter(MObj_DataHandler)
         End Get
     End Property
 
@@ -260,7 +260,7 @@ rError:
 
     Public ReadOnly Property IsFiltered() As Boolean
         Get
-            Dim strFilter As String = GetFilter(pGstr_DnsGp)
+            Dim strFilter As String = GetFilter(MObj_DataHandler)
             ' A filter made only of whitespace does not count as filtered.
             If Len(Trim(strFilter)) Then
                 Return True
@@ -272,7 +272,7 @@ rError:
 
     Public ReadOnly Property IsCustomized() As Boolean
         Get
-            Dim strCustom As String = GetCustom(pGstr_DnsGp)
+            Dim strCustom As String = GetCustom(MObj_DataHandler)
             If Len(Trim(strCustom)) Then
                 Return True
             Else
@@ -310,15 +310,15 @@ rError:
             blnEnableProgress = False
         End If
 
-        With pGstr_DnsGp
+        With MObj_DataHandler
             .GGrid.ColumnCount = 0
-            strResource = pGstr_DnsGp.GStr_Resource
-            strKey = pGstr_DnsGp.CollectionKey
+            strResource = MObj_DataHandler.GStr_Resource
+            strKey = MObj_DataHandler.CollectionKey
 
             ' Resolved before any jump so that the status read at CloseObject uses the same
             ' destination. IIf evaluates both arguments, so DbName and SingleSQLDbName both run
             ' whatever the back end.
-            strDestinationName = CType(IIf(ADConnectionManager.BackEndDatabase = DBType.Jet, pGstr_DnsGp.DbName(strResource), pGstr_DnsGp.SingleSQLDbName(strResource)), String)
+            strDestinationName = CType(IIf(ADConnectionManager.BackEndDatabase = DBType.Jet, MObj_DataHandler.DbName(strResource), MObj_DataHandler.SingleSQLDbName(strResource)), String)
 
             Collect = True
 
@@ -330,7 +330,7 @@ rError:
 
             ' "Error" and "Done" return here and keep the existing data. Any status other than
             ' "Cancelled" collects without clearing rows first.
-            strStatus = GetReportStatus(.GStr_Domain, strKey, strDestinationName, blnEnableProgress, pGstr_DnsGp.GetTableResName(strResource), GeneratedDate, pGstr_DnsGp.Gstr_TableTimeStamp)
+            strStatus = GetReportStatus(.GStr_Domain, strKey, strDestinationName, blnEnableProgress, MObj_DataHandler.GetTableResName(strResource), GeneratedDate, MObj_DataHandler.Gstr_TableTimeStamp)
 
             If strStatus = "Error" Then
                 Exit Function
@@ -373,24 +373,24 @@ rError:
             If ADConnectionManager.BackEndDatabase = DBType.Jet Then
                 Zap("tblStatus", .DbName("."), "Src=" & Quotes(.GStr_Domain) & " And ReportName=" & Quotes(.CollectionKey))
             Else
-                ZapSQLTable(GetSQLTablesPrefixName("DisplayConfigurations", pGstr_DnsGp.Gstr_TableTimeStamp) & "tblStatus", .SingleSQLDbName("."), "Src=" & Quotes(.GStr_Domain) & " And ReportName=" & Quotes(.CollectionKey))
+                ZapSQLTable(GetSQLTablesPrefixName("DisplayConfigurations", MObj_DataHandler.Gstr_TableTimeStamp) & "tblStatus", .SingleSQLDbName("."), "Src=" & Quotes(.GStr_Domain) & " And ReportName=" & Quotes(.CollectionKey))
             End If
 
 CollectData:
             objDC = New IxtaVik.DisplayConfiguration
 
-            objDC.Apppath = pGstr_DnsGp.GStr_Path
-            objDC.DomainName = pGstr_DnsGp.GStr_Domain
+            objDC.Apppath = MObj_DataHandler.GStr_Path
+            objDC.DomainName = MObj_DataHandler.GStr_Domain
             objDC.ConnectAsUser = ConnectAsUserName
             objDC.ConnectAsPassword = ConnectAsUserPassword
             objDC.ConnectionMGRObject = pGobj_ConnectionMGR
-            objDC.ErrorLogFileName = pGstr_DnsGp.GStr_Path & "SELLETOErrorLog.Log"
+            objDC.ErrorLogFileName = MObj_DataHandler.GStr_Path & "SELLETOErrorLog.Log"
             objDC.EnumMode = EnumMode
             objDC.DC = DC
             objDC.Servers = Servers
             objDC.Computers = Computers
             ' Passes the same time stamp that is used here for the SQL table prefix.
-            objDC.TimeStamp = pGstr_DnsGp.Gstr_TableTimeStamp
+            objDC.TimeStamp = MObj_DataHandler.Gstr_TableTimeStamp
 
             objDC.CollectData(strKey, strResource, strKey, strDestinationName, iScanOption, blnRefreshData, lngWndHandle, strScanProfileName)
 
@@ -402,7 +402,7 @@ CloseObject:
         ' again before returning.
         objDC = Nothing
 
-        strStatus = GetReportStatus((pGstr_DnsGp.GStr_Domain), strKey, strDestinationName, blnEnableProgress, pGstr_DnsGp.GetTableResName(strResource), GeneratedDate, pGstr_DnsGp.Gstr_TableTimeStamp)
+        strStatus = GetReportStatus((MObj_DataHandler.GStr_Domain), strKey, strDestinationName, blnEnableProgress, MObj_DataHandler.GetTableResName(strResource), GeneratedDate, MObj_DataHandler.Gstr_TableTimeStamp)
 
         Exit Function
 Err_Collect:
