@@ -49,7 +49,7 @@ Imports System.Collections.Generic
         End Get
     End Property
 
-    Private ReadOnly Property Zfrom() As String
+    Private ReadOnly Property From() As String
         Get
             Dim istr_TableNamePrefix As String = String.Empty
 
@@ -65,23 +65,23 @@ Imports System.Collections.Generic
                         ' Host names are stored with a leading "\\". For example, host PC01
                         ' matches [Host Name]='\\PC01'. Access uses plain table names, while SQL
                         ' Server adds the database name and the resource and timestamp prefix.
-                        Zfrom = " From tblUserMain Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
+                        From = " From tblUserMain Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
                     Else
-                        Zfrom = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUserMain] Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
+                        From = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUserMain] Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
                     End If
                 Case "Privileges"
                     If SELLETOCommon.ADConnectionManager.BackEndDatabase = 0 Then ' MS Access
-                        Zfrom = " From tblPrivileges Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
+                        From = " From tblPrivileges Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
                     Else
-                        Zfrom = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblPrivileges] Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
+                        From = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblPrivileges] Where [Host Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
                     End If
                 Case "User-Groups"
 
                     If SELLETOCommon.ADConnectionManager.BackEndDatabase = 0 Then ' MS Access
-                        Zfrom = " From tblUsers left join tblUserGroups on tblUsers.[User Name] = tblUserGroups.[Display Name] " & _
+                        From = " From tblUsers left join tblUserGroups on tblUsers.[User Name] = tblUserGroups.[Display Name] " & _
                                           "Where [Server Name] = [Host Name] And [Server Name] = " & Quotes("\\" & iObj_Handler.GStr_Host)
                     Else
-                        Zfrom = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUsers] left join [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUserGroups] " & _
+                        From = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUsers] left join [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUserGroups] " & _
                                           "on [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUsers].[User Name] = [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUserGroups].[Display Name] " & _
                                           "Where [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUsers].[Server Name] = [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUserGroups].[Host Name] And [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblUsers].[Server Name] = " & Quotes("\\" & iObj_Handler.GStr_Host)
                     End If
@@ -89,9 +89,9 @@ Imports System.Collections.Generic
                     If SELLETOCommon.ADConnectionManager.BackEndDatabase = 0 Then ' MS Access
                         ' The host test on tblGroups sits in the join, not the Where clause, so a
                         ' group with no members still gives one row with an empty [Account Name].
-                        Zfrom = " From tblAllGroups left join tblGroups on tblAllGroups.[Group Name] = tblGroups.[Member of] And tblGroups.[Host Name] = tblAllGroups.[Server Name] Where [Server Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
+                        From = " From tblAllGroups left join tblGroups on tblAllGroups.[Group Name] = tblGroups.[Member of] And tblGroups.[Host Name] = tblAllGroups.[Server Name] Where [Server Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
                     Else
-                        Zfrom = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblAllGroups] left join [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblGroups] " & _
+                        From = " From [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblAllGroups] left join [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblGroups] " & _
                                           "on [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblAllGroups].[Group Name] = [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblGroups].[Member of] And [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblGroups].[Host Name] = [" & SELLETOCommon.ADConnectionManager.GetSQLDBName & "].dbo.[" & istr_TableNamePrefix & "tblAllGroups].[Server Name] " & _
                                           "Where [Server Name]=" & Quotes("\\" & iObj_Handler.GStr_Host)
                     End If
@@ -173,7 +173,7 @@ Imports System.Collections.Generic
     Public ReadOnly Property DefaultQuery() As String
         Get
             ' Uses the default fields and ignores any custom columns and the user filter.
-            DefaultQuery = "Select " & " " & Fields & Zfrom
+            DefaultQuery = "Select " & " " & Fields & From
         End Get
     End Property
 
@@ -187,11 +187,11 @@ Imports System.Collections.Generic
             Dim istr_Where As String
 
             istr_Where = Filter()
-            ' Zfrom always ends in a Where clause, so the user filter has to be joined with And. A
+            ' From always ends in a Where clause, so the user filter has to be joined with And. A
             ' non-zero length counts as True here.
             If Len(istr_Where) Then istr_Where = " And " & istr_Where
 
-            Query = "Select " & " " & istr_Select & Zfrom & istr_Where
+            Query = "Select " & " " & istr_Select & From & istr_Where
 
         End Get
     End Property
