@@ -276,7 +276,6 @@ Partial Public Class Reports
 	'
 	'Created : 2002/03/09
 	'Modified: 2002/09/03
-	'2003/02/09 - PR1514
 	'*********************************************************************************************
     Public ReadOnly Property GetCriteria1Caption() As String
         Get
@@ -366,7 +365,6 @@ Partial Public Class Reports
 	'
 	'Created : 2002/03/09
 	'Modified: 2002/09/03
-	'2003/02/09 - PR1514
 	'*********************************************************************************************
     Public ReadOnly Property GetCriteria2Caption() As String
         Get

@@ -15,10 +15,10 @@ Friend Class frmSelectHosts
     Public GStrDomain As String
 
     Const MODULE_NAME As String = "SELLETO-" & "frmSelectHosts"
-    Dim mHostInputOption As ReportHostInputOptionEnum ' CAS-28481
-    Dim mstrProfileName As String ' CAS-28481
-    Dim mProfileType As ScanProfileTypeEnum ' CAS-28481
-    Dim mstrReportName As String ' CAS-28545
+    Dim mHostInputOption As ReportHostInputOptionEnum
+    Dim mstrProfileName As String
+    Dim mProfileType As ScanProfileTypeEnum
+    Dim mstrReportName As String
     Dim mstrReportRootName As String = String.Empty ' bug fix skip report-filter dlg when task is edited.
 
 	Private Sub cmdEditProfile_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEditProfile.Click
@@ -277,11 +277,10 @@ L0:
         'Returns: None
         '********************************************************************************
 
-        Dim strScanProfile As String ' CAS-28481
-        Dim scanProfileType As ScanProfileTypeEnum ' CAS-28545
+        Dim strScanProfile As String
+        Dim scanProfileType As ScanProfileTypeEnum
         Dim dontExitForm As Boolean
 
-        ' Bug fix 9582
         On Error GoTo Err_Renamed
         strScanProfile = ""
 
@@ -300,27 +299,24 @@ L0:
         End If
         'UPGRADE_WARNING: Screen property Screen.MousePointer has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="25F2BCF2-95AD-4D75-AC46-92D50FBC1652"'
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        'CAS-30245
         mdiARK.msg.Text = "Preparing server-list ..."
 
 
-        If mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromNetwork Then ' CAS-28481
+        If mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromNetwork Then
             If miScanOption = 1 Then
                 If lstFavourites.Items.Count <= 0 Then
                     System.Windows.Forms.MessageBox.Show("Select atleast one server.", "SELLETO", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     Exit Sub
                 End If
             End If
-            Call SetDomainScanOption(GStrDomain, miScanOption, mstrReportName, "", False) ' CAS-28545
+            Call SetDomainScanOption(GStrDomain, miScanOption, mstrReportName, "", False)
         ElseIf mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromScanProfile Then
-            ' CAS-28481
             If cboScanProfiles.Items.Count > 0 Then
                 If cboScanProfiles.SelectedIndex > -1 Then
                     If VB6.GetItemData(cboScanProfiles, cboScanProfiles.SelectedIndex) <> -1 Then
                         strScanProfile = VB6.GetItemString(cboScanProfiles, cboScanProfiles.SelectedIndex)
 
                         If Not GetScanProfileType(strScanProfile, scanProfileType) Then
-                            ' CAS-30245
                             mdiARK.msg.Text = vbNullString
                             'UPGRADE_WARNING: Screen property Screen.MousePointer has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="25F2BCF2-95AD-4D75-AC46-92D50FBC1652"'
                             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -328,8 +324,6 @@ L0:
                             Exit Sub
                         End If
 
-                        ' CAS-26355
-                        ' CAS-29865
                         If Not SaveComputerListForScanProfile(GObj_DataHandler.DBName("."), strScanProfile, GStrDomain) Then
                             mdiARK.msg.Text = vbNullString
                             'UPGRADE_WARNING: Screen property Screen.MousePointer has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="25F2BCF2-95AD-4D75-AC46-92D50FBC1652"'
@@ -343,14 +337,14 @@ L0:
                     End If
                 End If
             End If
-        End If ' CAS-28481
-        SaveReportHostInputOption(mstrReportName, Nothing, False, mHostInputOption, strScanProfile, scanProfileType) ' CAS-28481 CAS-28545 CAS-28628
+        End If
+        SaveReportHostInputOption(mstrReportName, Nothing, False, mHostInputOption, strScanProfile, scanProfileType)
         Call SaveComputerListForDomain(GStrDomain)
 
         If GStrSrcTaskName = "" Then
             CObj(mdiARK.ActiveMdiChild).ScanOption = miScanOption
             CObj(mdiARK.ActiveMdiChild).IsCancelled = False
-            CObj(mdiARK.ActiveMdiChild).ScanProfileName = strScanProfile ' CAS-28628 ' v7.4 patch 2
+            CObj(mdiARK.ActiveMdiChild).ScanProfileName = strScanProfile ' v7.4 patch 2
         End If
 
         Me.Close()
@@ -358,7 +352,6 @@ L0:
 L0:
         'UPGRADE_WARNING: Screen property Screen.MousePointer has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="25F2BCF2-95AD-4D75-AC46-92D50FBC1652"'
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-        'CAS-30245
         mdiARK.msg.Text = vbNullString
         Exit Sub
 Err_Renamed:
@@ -407,7 +400,6 @@ Err_Renamed:
         Dim lintComputerCount As Integer
         Dim lobjADO1 As Object
 
-        ' bug fix 9582
 
         On Error GoTo Err_Renamed
 
@@ -419,11 +411,11 @@ Err_Renamed:
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             LoadSelectedHosts()
 
-            ' bug fix 9582 (change the order of code)
-            'Bug #23094: App crashes after canceling the domain scan and reopening the report.
+            ' the order of this code matters
+            ' Reloaded here so that canceling the domain scan and reopening the report does not crash.
             Call LoadSavedProfiles(Me.cboScanProfiles)
 
-            EnableOKButton() ' bug fix 7137
+            EnableOKButton()
             EnableScanOptionControls()
 
             mdiARK.msg.Text = "Collecting server-list for '" & GStrDomain & "' Domain...     "
@@ -513,7 +505,6 @@ Err_Renamed:
     Private Sub frmSelectHosts_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim soapImg As Bitmap
 
-        ' bug 9659
         If GStrSrcTaskName = "" Then
             CObj(mdiARK.ActiveMdiChild).IsCancelled = True
         End If
@@ -526,7 +517,6 @@ Err_Renamed:
         soapImg = mdiARK.ImgToolBar.Images.Item("domains")
         Me.Icon = System.Drawing.Icon.FromHandle(soapImg.GetHicon())
 
-        'CAS-30245
         mdiARK.msg.Text = ""
 
         Select Case GStrSrcTaskName
@@ -536,28 +526,26 @@ Err_Renamed:
                 mb_IsSchedule = True
         End Select
 
-        'bug 9659
         If GStrSrcTaskName = "" Then
             GStrDomain = CObj(mdiARK.ActiveMdiChild).tvwEnterprise.SelectedNode.Text
         End If
 
         Me.Text = "Scan option for '" & GStrDomain & "'"
 
-        ' bug fix 9930
         If ISEmpty(GStrSrcTaskName) Then
-            mstrReportName = Trim(CObj(mdiARK.ActiveMdiChild).tabMode.SelectedTab.Text) ' CAS-28481
-            ' bug fix 9840 init unconditionally
+            mstrReportName = Trim(CObj(mdiARK.ActiveMdiChild).tabMode.SelectedTab.Text)
+            ' initialized unconditionally
             mstrReportRootName = Trim(mdiARK.ActiveMdiChild.Text)
-        Else ' CAS-28545
-            mstrReportName = GStrSrcTaskName ' CAS-28545
+        Else
+            mstrReportName = GStrSrcTaskName
         End If
 
-        mHostInputOption = GetReportHostInputOption(mstrReportName, Nothing, False, mstrProfileName, mProfileType) ' CAS-28481
-        If mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromNetwork Then ' CAS-28628
+        mHostInputOption = GetReportHostInputOption(mstrReportName, Nothing, False, mstrProfileName, mProfileType)
+        If mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromNetwork Then
             miScanOption = GetDomainScanOption(GStrDomain, mstrReportName, "", False)
-        Else ' bug fix 7044
+        Else
             miScanOption = 2
-        End If ' CAS-28628
+        End If
         cmdOK.Enabled = False
 
         EnableScanOptionControls()
@@ -599,7 +587,7 @@ Err_Renamed:
         cmdNewProfile.Enabled = blnEnableFlag And optScanOption2.Checked
         cmdEditProfile.Enabled = blnEnableFlag And optScanOption2.Checked
 
-        If mb_FormActivated Then ' bug fix 6583
+        If mb_FormActivated Then
             If optScanOption1.Checked Then
                 If txtComputer.Enabled Then
                     txtComputer.Focus()
@@ -616,7 +604,6 @@ Err_Renamed:
         Dim Cancel As Boolean = eventArgs.Cancel
         Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
 
-        'CAS-33833
         'UPGRADE_WARNING: Event frmSelectHosts.Unload may fire when Me is canceled. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="28BC613D-35DD-4811-89DA-A78E0BDFCA55"'
         If UnloadMode = System.Windows.Forms.CloseReason.None Then
             If GStrSrcTaskName = "" Then
@@ -640,9 +627,9 @@ Err_Renamed:
                 miScanOption = 2
             End If
 
-            If intIndex = 10 Then ' CAS-28481
-                mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromScanProfile ' CAS-28481
-            Else ' CAS-28481
+            If intIndex = 10 Then
+                mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromScanProfile
+            Else
                 mHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromNetwork
             End If
             EnableScanOptionControls()

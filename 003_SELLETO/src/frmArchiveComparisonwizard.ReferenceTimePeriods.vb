@@ -12,7 +12,7 @@ Partial Public Class frmArchiveComparisonwizard
     Public Sub ApplyServers(ByVal itemlist As List(Of String))
         commondictionary.Clear()
         Try
-            '-----> BUG 61 - the server name to be applied is actually the domain name passed by the user.
+            '-----> The server name to be applied is actually the domain name passed by the user.
             '-----> For item in list, used to iterate thru the server names selected. One item at a time.
             '-----> Thus, each iteration of the list item actually means 1 more domain (for "Domain reports")
 

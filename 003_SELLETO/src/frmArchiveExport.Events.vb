@@ -102,7 +102,6 @@ Partial Friend Class frmArchiveExport
         cmdBack.Visible = False
         cmdBack.Enabled = False 'disable back button unless next is clicked
 
-        'Fix Bug 1860
         If gTaskSettings.Mode <> "Create" Then
             'disable task name, report type and sheduled report category
             TxtTaskName.ReadOnly = True

@@ -133,7 +133,7 @@ Partial Friend Class MainForm
                 End Select
 
             Else
-                Dim objBRSelectionDialogForm As Object 'Bug 261 To show Wizard
+                Dim objBRSelectionDialogForm As Object 'To show Wizard
                 objBRSelectionDialogForm = Nothing
                 Dim frmChildBR As frmBuiltinReport
                 Dim BRSelectionInfoObject As BuiltinReportSelectionInfo
@@ -158,7 +158,7 @@ Partial Friend Class MainForm
                 BRSelectionInfoObject.IsDialogCancelled = True
 
                 If TvwActionStandard.SelectedNode.Parent.Name = "permissions" Then
-                    'Bug 261 To show Wizard Starts
+                    'To show Wizard Starts
                     BRSelectionInfoObject.IspermissionReport = True
                     ' Permission reports use their own wizard. It fills in the same
                     ' BRSelectionInfoObject, which is read again after ShowDialog returns.
@@ -177,7 +177,7 @@ Partial Friend Class MainForm
                         frmChildBR.BringToFront()
                         frmChildBR.CollectReport(False)
                     End If
-                    'Bug 261 To show Wizard Ends
+                    'To show Wizard Ends
                 Else
                     BRSelectionInfoObject.IspermissionReport = False
                     objBRSelectionDialogForm = New frmBRWizard()
@@ -324,7 +324,7 @@ Partial Friend Class MainForm
         Dim BRSelectionInfoObject As BuiltinReportSelectionInfo
         Dim objBRSelectionDialogForm As Object = Nothing
         Dim frmChildBR As frmBuiltinReport = Nothing
-        BRSelectionInfoObject = Nothing 'Bug 261 To show Wizard
+        BRSelectionInfoObject = Nothing 'To show Wizard
         ' Only domain and user reports switch from ADSI to the database.
         If ADConnectionManager.BackEndDatabase = Pelvera.Management.DBType.ADSI And (sender.tag = "domain" Or sender.tag = "user") Then
             ADConnectionManager.BackEndDatabaseBackUp = ADConnectionManager.BackEndDatabase
@@ -334,7 +334,7 @@ Partial Friend Class MainForm
         Select Case sender.Tag
             Case "permission"
                 BRSelectionInfoObject.ReportCategory = "Permissions"
-                BRSelectionInfoObject.IspermissionReport = True 'Bug 261 To show Wizard Starts
+                BRSelectionInfoObject.IspermissionReport = True 'To show Wizard Starts
                 objBRSelectionDialogForm = New frmBRWizardForPermission
             Case "resource"
                 BRSelectionInfoObject.ReportCategory = "Shares and Resources"
@@ -364,7 +364,7 @@ Partial Friend Class MainForm
             frmChildBR.BRSelectionInfoObject = BRSelectionInfoObject
             frmChildBR.MdiParent = Me
             frmChildBR.Show()
-            frmChildBR.Refresh() 'Bug 261 To show Wizard Ends
+            frmChildBR.Refresh() 'To show Wizard Ends
             frmChildBR.BringToFront()
             ' Same Collect or CollectReport split as in OpenSelectedReport, with Report18 again
             ' using CollectReport.
