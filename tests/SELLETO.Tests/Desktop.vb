@@ -7,7 +7,8 @@ Imports Pelvera.Office.Application.Logging
 ' after the check (MyApplication_Startup: CheckMDAC, Initialize, the error log writer,
 ' ReadExistingConnection) and shows the main window, mdiARK's default instance. SELLETO.exe is
 ' loaded beside the tests, and its Friend classes are reached by reflection. Modal dialogs that
-' the program opens are handed to the steps a test gives (Answer), as a user would answer them.
+' the program opens are handed to the steps a test gives (Answer), as a user would answer them:
+' only once a user could act on them (Ready).
 Public Module Desktop
 
     Public Const Members As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.IgnoreCase
@@ -19,6 +20,8 @@ Public Module Desktop
 
     Private ReadOnly Answers As New Dictionary(Of String, Action(Of Form))
     Private ReadOnly Answerer As New Timer With {.Interval = 100}
+    ' The failure of a step, not yet handed to the test (Fail).
+    Private Failure As Exception
 
     Public Function Run(ByVal [module] As String, ByVal method As String, ByVal ParamArray args() As Object) As Object
         Return Program.GetType("SELLETO." & [module], True).GetMethod(method, Members).Invoke(Nothing, args)
@@ -64,12 +67,15 @@ Public Module Desktop
     End Sub
 
     ' Closes the main window and every window the test left open, so the next start begins anew.
+    ' A step's failure that the test has not met yet fails it here.
     Public Sub [Stop]()
         Answers.Clear()
+        Answerer.Stop()
         For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
             f.Dispose()
         Next
         Application.DoEvents()
+        Fail()
     End Sub
 
     ' A step for the next time a window of that name (caption, or type: MessageBoxForm) opens; it runs once.
@@ -85,14 +91,41 @@ Public Module Desktop
         Answerer.Start()
     End Sub
 
+    ' No exception leaves a tick: Mono would keep the timer busy, and it would not tick again. A
+    ' step that fails is handed to the test (Fail), and from then on each dialog that comes up is
+    ' closed, so that the test gets back from the program and ends.
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not Ready(f) Then Continue For
+            If Failure IsNot Nothing Then
+                If f.Modal Then f.Dispose()
+                Continue For
+            End If
             Dim key As String = Answers.Keys.FirstOrDefault(Function(k) k = f.Name OrElse k = f.GetType().Name OrElse f.Text.StartsWith(k))
             If key Is Nothing Then Continue For
             Dim [step] As Action(Of Form) = Answers(key)
             Answers.Remove(key)
-            [step](f)
+            Try
+                [step](f)
+            Catch ex As Exception
+                Failure = ex
+            End Try
         Next
+    End Sub
+
+    ' A window a user can act on: shown, its Load returned, and no other window of the program
+    ' open over it (Mono disables every other window while a modal one is up). Mono keeps both
+    ' facts internal: Form.IsLoaded and XplatUI.IsEnabled.
+    Private Function Ready(ByVal f As Form) As Boolean
+        Return f.Visible AndAlso f.IsHandleCreated AndAlso CBool(GetType(Form).GetProperty("IsLoaded", Members).GetValue(f)) AndAlso
+            CBool(GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI", True).GetMethod("IsEnabled", Members).Invoke(Nothing, New Object() {f.Handle}))
+    End Function
+
+    ' Fails the test with the failure of a step, once.
+    Private Sub Fail()
+        Dim failed As Exception = Failure
+        Failure = Nothing
+        If failed IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failed).Throw()
     End Sub
 
     ' A control, menu item or tool item of a window by its name.
@@ -109,7 +142,11 @@ Public Module Desktop
 
     ' Clicks it as a user would: a button, a menu item or a tool item.
     Public Sub Click(ByVal window As Object, ByVal name As String)
-        CallByName(Item(window, name), "PerformClick", CallType.Method)
+        Try
+            CallByName(Item(window, name), "PerformClick", CallType.Method)
+        Finally
+            Fail()
+        End Try
     End Sub
 
     ' Clicks a node of a tree as a user does: selects it and raises NodeMouseClick; then pumps
@@ -144,6 +181,7 @@ Public Module Desktop
     Public Sub WaitUntil(ByVal condition As Func(Of Boolean))
         Dim until As Date = Now.AddMinutes(1)
         Do Until condition()
+            Fail()
             If Now > until Then Throw New TimeoutException()
             Application.DoEvents()
             Threading.Thread.Sleep(20)
