@@ -57,6 +57,8 @@ Public Class WorkspaceTests
                 Assert.True(run.WaitForExit(180000))
                 Assert.Equal(0, run.ExitCode)
             End Using
+            ' A run's folder is named by the second it starts in: the next run starts a second later.
+            Threading.Thread.Sleep(1000)
         Next
     End Sub
 
