@@ -128,6 +128,7 @@ Partial Public Class BuiltinReports
                             bindedpath = bindedpath.Replace("/", "\")
                             Username = Username.Replace("/", "\")
                             returnvalue = GetUserMembershipFromDCgroups(bindedpath, Username, strtraversedgrouppath)
+                            If returnvalue Then Exit For
 
                         End If
 
@@ -361,6 +362,7 @@ Partial Public Class BuiltinReports
         Dim dirEntry As DirectoryEntry
         Dim dirsearch As DirectorySearcher
         Dim resEnt As SearchResult
+        Dim results As SearchResultCollection = Nothing
         Dim mypath As String = String.Empty
         Dim tempGroupTraversed As String = String.Empty
         Dim nestedgrptype As Integer
@@ -395,7 +397,8 @@ Partial Public Class BuiltinReports
                 ' With the attribute-scoped query on "member", the search returns the objects
                 ' listed in this group's member attribute, and the filter keeps only groups.
                 dirsearch.AttributeScopeQuery = "member"
-                For Each resEnt In dirsearch.FindAll()
+                results = dirsearch.FindAll()
+                For Each resEnt In results
                     tempGroupTraversed = ""
                     GetGroupTypeFromPath(resEnt.Path, nestedgrptype)
                     If nestedgrptype <> 2 Then
@@ -417,7 +420,7 @@ Partial Public Class BuiltinReports
                                 Exit For
                             Else
                                 'remove the group name from traversed group list if user not found
-                                grouptraversedsofar = grouptraversedsofar.Replace("->" & tempGroupTraversed, "")
+                                If tempGroupTraversed <> "" Then grouptraversedsofar = grouptraversedsofar.Replace("->" & tempGroupTraversed, "")
                             End If
                         End If
 
@@ -427,6 +430,9 @@ Partial Public Class BuiltinReports
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "FilterOnlyGroupsFromGivenGroup")
         Finally
+            If results IsNot Nothing Then results.Dispose()
+            If dirsearch IsNot Nothing Then dirsearch.Dispose()
+            If dirEntry IsNot Nothing Then dirEntry.Dispose()
             dirEntry = Nothing
             dirsearch = Nothing
         End Try
@@ -568,6 +574,9 @@ Partial Public Class BuiltinReports
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetSelectedAccounts")
+        Finally
+            If rsSelectedAccount IsNot Nothing AndAlso rsSelectedAccount.State <> 0 Then rsSelectedAccount.Close()
+            If connSelectedAccount IsNot Nothing AndAlso connSelectedAccount.State <> 0 Then connSelectedAccount.Close()
         End Try
 
         Return dicSerAcc
@@ -601,7 +610,7 @@ Partial Public Class BuiltinReports
             bandl = LookupAccountName(systemname, username, IntPtr.Zero, cbSid, value, cchDomainName, peUse)
             Sid = Marshal.AllocHGlobal(cbSid)
             sbName.EnsureCapacity(cchDomainName)
-            bandl = LookupAccountName(systemname, username, Sid, cbSid, cchDomainName, cchDomainName, peUse)
+            bandl = LookupAccountName(systemname, username, Sid, cbSid, New String(ChrW(0), cchDomainName), cchDomainName, peUse)
             If bandl Then
                 ' ConvertSidToStringSid allocates the text form (such as S-1-5-11) in memory the
                 ' caller must release, so ptrsid is freed as soon as it has been copied into a
@@ -627,7 +636,7 @@ Partial Public Class BuiltinReports
                         bandl = LookupAccountName(systemname, username, IntPtr.Zero, cbSid, value, cchDomainName, peUse)
                         Sid = Marshal.AllocHGlobal(cbSid)
                         sbName.EnsureCapacity(cchDomainName)
-                        bandl = LookupAccountName(systemname, username, Sid, cbSid, cchDomainName, cchDomainName, peUse)
+                        bandl = LookupAccountName(systemname, username, Sid, cbSid, New String(ChrW(0), cchDomainName), cchDomainName, peUse)
                         If bandl Then
                             If ConvertSidToStringSid(Sid, ptrsid) Then
                                 strSid = Marshal.PtrToStringAuto(ptrsid)
