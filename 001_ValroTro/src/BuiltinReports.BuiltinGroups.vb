@@ -104,19 +104,20 @@ Partial Public Class BuiltinReports
 
                         lRetVal = NetUserGetLocalGroups(Servername, username, 0, 1, bBuf, 1024, pEntriesRead, pTotalEntries)
 
-                        If lRetVal = 0 Then
+                        If lRetVal = 0 OrElse lRetVal = 234 Then
 
                             ' The API does not list Users, so that name counts as a match whenever
                             ' the lookup succeeds.
                             If tempgroupname = "Users" Then
                                 bSuccessFlag = True
+                                NetApiBufferFree(bBuf)
                                 Exit Try
                             End If
 
                             For itemcount = 0 To pEntriesRead - 1
                                 ' Entries sit back to back in the buffer, so each one starts one
                                 ' structure size after the last.
-                                pItem = New IntPtr(bBuf.ToInt32 + itemoffset)
+                                pItem = New IntPtr(bBuf.ToInt64 + itemoffset)
                                 lvl0 = CType(Marshal.PtrToStructure(pItem, GetType(LOCALGROUP_USERS_INFO_0)), LOCALGROUP_USERS_INFO_0)
                                 itemoffset += Marshal.SizeOf(GetType(LOCALGROUP_USERS_INFO_0))
 
@@ -142,19 +143,21 @@ Partial Public Class BuiltinReports
 
             Else
 
+                If bBuf <> IntPtr.Zero Then NetApiBufferFree(bBuf)
                 lRetVal = NetUserGetLocalGroups(Servername, username, 0, 1, bBuf, 1024, pEntriesRead, pTotalEntries)
 
 
-                If lRetVal = 0 Then
+                If lRetVal = 0 OrElse lRetVal = 234 Then
 
                     If tempgroupname = "Users" Then
                         bSuccessFlag = True
+                        NetApiBufferFree(bBuf)
                         Exit Try
                     End If
 
 
                     For itemcount = 0 To pEntriesRead - 1
-                        pItem = New IntPtr(bBuf.ToInt32 + itemoffset)
+                        pItem = New IntPtr(bBuf.ToInt64 + itemoffset)
                         lvl0 = CType(Marshal.PtrToStructure(pItem, GetType(LOCALGROUP_USERS_INFO_0)), LOCALGROUP_USERS_INFO_0)
                         itemoffset += Marshal.SizeOf(GetType(LOCALGROUP_USERS_INFO_0))
 
@@ -276,6 +279,7 @@ Partial Public Class BuiltinReports
             strAdminPath = Nothing
             strTypeofGrp = Nothing
 
+            If oGroup IsNot Nothing Then oGroup.Dispose()
             oGroup = Nothing
 
         End Try
