@@ -145,6 +145,7 @@ Partial Public Class BuiltinReports
             End If
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetDomainAndComputerList")
+            CloseOpenAdoObjects(ADORS, ADOConn)
         Finally
             ArkObj = Nothing
             ADOConn = Nothing
@@ -152,6 +153,19 @@ Partial Public Class BuiltinReports
             strDomainName = Nothing
         End Try
     End Function
+    Private Sub CloseOpenAdoObjects(ByVal ADORS As Object, ByVal ADOConn As Object)
+        Try
+            If ADORS IsNot Nothing AndAlso ADORS.State <> 0 Then
+                If ADORS.EditMode <> 0 Then ADORS.CancelUpdate()
+            End If
+        Catch
+        End Try
+        CloseRecordset(ADORS, True)
+        Try
+            If ADOConn IsNot Nothing AndAlso ADOConn.State <> 0 Then ADOConn.Close()
+        Catch
+        End Try
+    End Sub
     ' purpose: Gets domainname for an entered servername
     Private Sub GetDomainNameFromServerName(ByVal strServerName As String, ByRef DomainName As String)
         Dim ADOConn As Object = Nothing
@@ -170,6 +184,7 @@ Partial Public Class BuiltinReports
             CloseConnection(ADOConn)
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetDomainNameFromServerName")
+            CloseOpenAdoObjects(ADORS, ADOConn)
         Finally
             ADOConn = Nothing
             ADORS = Nothing
@@ -214,6 +229,7 @@ Partial Public Class BuiltinReports
             CloseConnection(ADOConn)
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "StoreFolderSecuirty")
+            CloseOpenAdoObjects(ADORS, ADOConn)
         Finally
             ADOConn = Nothing
             ADORS = Nothing
@@ -257,6 +273,7 @@ Partial Public Class BuiltinReports
         Catch ex As Exception
             StoreFolderProperties = False
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "StoreFolderProperties")
+            CloseOpenAdoObjects(ADORS, ADOConn)
         Finally
             ADOConn = Nothing
             ADORS = Nothing
