@@ -151,6 +151,7 @@ Partial Public Class BuiltinReports
             End If
             ' The last output of the lookup is passed on as the numeric account type code.
             GetSidUsage(pSid, Type)
+            TranslateAccountSid = (lng <> 0)
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "TranslateAccountSid")
@@ -504,6 +505,9 @@ Partial Public Class BuiltinReports
             userabspath = Nothing
             admingrouppath = Nothing
             strGroupMember = Nothing
+            If Not mdire Is Nothing Then
+                mdire.Dispose()
+            End If
             mdire = Nothing
 
         End Try
@@ -653,7 +657,11 @@ Partial Public Class BuiltinReports
                                     mdire = New DirectoryEntry(DCgroup, mstrUserName, mstrPassword)
                                 End If
                                 Dim outmember As Object
-                                outmember = mdire.Invoke("ismember", New Object() {usersidpath})
+                                Try
+                                    outmember = mdire.Invoke("ismember", New Object() {usersidpath})
+                                Finally
+                                    mdire.Dispose()
+                                End Try
                                 If outmember = True Then
                                     GetUserMembershipFromDCgroups = True
                                     Exit Function
