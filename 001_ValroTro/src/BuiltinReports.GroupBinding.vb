@@ -116,6 +116,9 @@ Partial Public Class BuiltinReports
             ' Any exception is logged and the function returns False.
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "BindToDomainControllerPath")
         Finally
+            If Not tmpadsi Is Nothing Then tmpadsi.Dispose()
+            If Not tmpadsi2 Is Nothing Then tmpadsi2.Dispose()
+            If Not oDomain Is Nothing Then oDomain.Dispose()
             tmpadsi2 = Nothing
             oDomain = Nothing
             grouppath = Nothing
@@ -267,6 +270,7 @@ Partial Public Class BuiltinReports
         Dim strLocalGroupPath As String
         Dim ienum As IEnumerator
         Dim localmembers As Object
+        Dim intsegmentstart As Integer
         Dim mem As Object
         Dim tmp As DirectoryEntry
         Dim tmppath As String
@@ -343,13 +347,14 @@ Partial Public Class BuiltinReports
                         Username = Username.Replace("/", "\")
                         ' The domain group is added to the trail before the check and taken out
                         ' again when the check fails. The trail then holds only the chain that led
-                        ' to the user. Replace removes every copy of this segment.
+                        ' to the user. Only the segment added here is removed.
+                        intsegmentstart = strtraversedgrouppath.Length
                         strtraversedgrouppath = strtraversedgrouppath & "->" & memposition
                         blnUserFound = GetUserMembershipFromDCgroups(memposition, Username, strtraversedgrouppath)
                         If (blnUserFound = True) Then
                             Exit While
                         End If
-                        strtraversedgrouppath = strtraversedgrouppath.Replace("->" & memposition, "")
+                        strtraversedgrouppath = strtraversedgrouppath.Remove(intsegmentstart, ("->" & memposition).Length)
                     End If
                 End If
             End While
@@ -494,6 +499,7 @@ Partial Public Class BuiltinReports
             Next
 
             RemoveRepeatedPermissionsFromList(lstfinallistPositive)
+            lstfinallistPositive.Remove("")
 
             For Each Neg In Negsplitted
                 If Neg = "Full Control" Then
@@ -590,6 +596,7 @@ Partial Public Class BuiltinReports
             Else
                 username = AccountName
             End If
+            TranslateAccountSidWithoutType = (SysC <> 0)
         Catch objEx As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "TranslateAccountSidwithouttype")
             AccountName = ""
@@ -615,6 +622,7 @@ Partial Public Class BuiltinReports
     Private Sub GetGroupPathInDomainController(ByVal GroupPath As String, ByRef dcgrouppath As String)
         Dim objDCGroup As DirectoryEntry
         Dim objGroupSearcher As DirectorySearcher
+        Dim objResults As SearchResultCollection = Nothing
         Dim polledgroupname As String = String.Empty
         Dim groupname As String = String.Empty
         Dim ienum As IEnumerator
@@ -663,13 +671,17 @@ Partial Public Class BuiltinReports
             objGroupSearcher = New DirectorySearcher(objDCGroup, "( & (objectclass=group)(samaccountname=" & groupname & "))")
             ' When more than one result is found, the last one wins. With no results, dcgrouppath
             ' keeps its incoming value.
-            For Each Result In objGroupSearcher.FindAll()
+            objResults = objGroupSearcher.FindAll()
+            For Each Result In objResults
                 dcgrouppath = Result.Path
             Next
 
         Catch objEx As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetGroupPathInDomainController")
         Finally
+            If Not objResults Is Nothing Then objResults.Dispose()
+            If Not objGroupSearcher Is Nothing Then objGroupSearcher.Dispose()
+            If Not objDCGroup Is Nothing Then objDCGroup.Dispose()
             objDCGroup = Nothing
             objGroupSearcher = Nothing
         End Try
