@@ -58,14 +58,18 @@ Partial Public Class BuiltinReports
             mysearcher = New DirectorySearcher(UserEntry, "(& (objectclass=user)(samaccountname=" & If(username_d, "").Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29") & "))")
             ' If several entries match, the last one wins. If none match, dcgrouppath keeps
             ' whatever value the caller passed in.
-            For Each result As SearchResult In mysearcher.FindAll()
-                dcgrouppath = result.Path
-            Next
+            Using results As SearchResultCollection = mysearcher.FindAll()
+                For Each result As SearchResult In results
+                    dcgrouppath = result.Path
+                Next
+            End Using
             Exit Sub
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetUserPathInDomainController")
         Finally
+            If mysearcher IsNot Nothing Then mysearcher.Dispose()
+            If UserEntry IsNot Nothing Then UserEntry.Dispose()
             UserEntry = Nothing
             mysearcher = Nothing
             UserName = Nothing
@@ -120,7 +124,7 @@ Partial Public Class BuiltinReports
                 ConnectedStatus = "The operation was cancelled by the user"
             ElseIf errinfo = 1203 Then
                 ConnectedStatus = "Network Error"
-            ElseIf errinfo = -2147024896 Then
+            ElseIf errinfo = 5 Then
                 ConnectedStatus = "Access is denied"
             Else
                 ConnectedStatus = " Net Connection Failed"
@@ -148,7 +152,7 @@ Partial Public Class BuiltinReports
             DestinationName = ServerName
             temp = True
             CRED_UI.hwndParent = CType(lnghwnd, System.IntPtr)
-            CRED_UI.cbSize = 15
+            CRED_UI.cbSize = Marshal.SizeOf(CRED_UI)
             CRED_UI.pszCaptionText = "Connect to" & Space(1) & ServerName.ToLower
             CRED_UI.pszMessageText = "Connecting to" & Space(1) & ServerName.ToLower
             Dim flag As CREDUI_FLAGS = CREDUI_FLAGS.EXPECT_CONFIRMATION Or CREDUI_FLAGS.GENERIC_CREDENTIALS Or CREDUI_FLAGS.VALIDATE_USERNAME
@@ -158,8 +162,9 @@ Partial Public Class BuiltinReports
                 Dim id As String = String.Empty
                 ' DirectoryEntry binds lazily. Reading Guid forces the bind, so bad credentials
                 ' throw here, before anything is stored or confirmed.
-                Dim entry As DirectoryEntry = New DirectoryEntry("WinNT://" & DestinationName, UserName1, Password)
-                id = entry.Guid.ToString()
+                Using entry As DirectoryEntry = New DirectoryEntry("WinNT://" & DestinationName, UserName1, Password)
+                    id = entry.Guid.ToString()
+                End Using
                 ConnectStatus = True
                 EntredUsername = UserName1
                 EnteredPassword = Password
