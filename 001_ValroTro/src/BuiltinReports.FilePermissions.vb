@@ -489,6 +489,7 @@ Partial Public Class BuiltinReports
             CloseConnection(StoreConnection)
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "StoreFileSecuirty")
+            ReleaseStoreObjects(StoreRecordset, StoreConnection)
         Finally
             StoreConnection = Nothing
             StoreRecordset = Nothing
@@ -547,11 +548,29 @@ Partial Public Class BuiltinReports
         Catch ex As Exception
             StoreFileProperties = False
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "StoreFileProperties")
+            ReleaseStoreObjects(StoreRecordset, StoreConnection)
         Finally
             StoreConnection = Nothing
             StoreRecordset = Nothing
             strTempSharePath = Nothing
         End Try
     End Function
+
+    ''' <summary>
+    ''' Closes the recordset and connection left open when storing a row stops part way.
+    ''' </summary>
+    Private Sub ReleaseStoreObjects(ByVal StoreRecordset As Object, ByVal StoreConnection As Object)
+        Try
+            If StoreRecordset IsNot Nothing Then
+                If StoreRecordset.EditMode <> 0 Then StoreRecordset.CancelUpdate()
+            End If
+        Catch
+        End Try
+        CloseRecordset(StoreRecordset, True)
+        Try
+            If StoreConnection IsNot Nothing Then CloseConnection(StoreConnection)
+        Catch
+        End Try
+    End Sub
 
 End Class
