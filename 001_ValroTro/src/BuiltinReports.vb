@@ -264,7 +264,7 @@ Partial Public Class BuiltinReports
     Public Sub CollectPermissions(ByVal varShareFoldersList As Object(), ByVal varEnumShareFolderslevel As Object(), ByVal varSubFolderlevelList As Object(), ByVal strTableName1 As String, ByVal strTableName2 As String, ByVal blnHideIdenticalPermissons As Boolean)
         On Error GoTo ErrorHandler
         varShareFolderListForProcessing = varShareFoldersList
-        varEnumShareFolderLevelForProcessing = varSubFolderlevelList
+        varEnumShareFolderLevelForProcessing = varEnumShareFolderslevel
         varShareFolderLevelListForProcessing = varSubFolderlevelList
         mstrMainTableName = strTableName1
         mstrFolderSecurityTable = strTableName2
@@ -325,7 +325,7 @@ ErrorHandler:
         Call SetReportStatus("\\" & mstrHostName, mstrReportID, mstrReportID, mstrReportDBName, ReportType)
 
 ExitHandler:
-        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
 ErrorHandler:
         WriteToLog(Err.Number, Err.Description, MODULE_NAME, "PrepareReport")
@@ -350,6 +350,7 @@ ErrorHandler:
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
             mstrMainTableName = strTableName1
             mstrFolderSecurityTable = strTableName2
+            ' The caller's arrays (002 Reports.FolderPermissions) end in one empty slot, left out here.
             For i = 0 To varShareFoldersList.GetUpperBound(0) - 1
                 ' Cancellation is checked once per share, so the share already being walked
                 ' finishes its own checks before the loop exits.
@@ -398,6 +399,7 @@ ErrorHandler:
             mstrMainTableName = strTableName1
             mstrFolderSecurityTable = strTableName2
 
+            ' The caller's arrays (002 Reports.FolderPermissions) end in one empty slot, left out here.
             For i = 0 To varShareFoldersList.GetUpperBound(0) - 1
 
                 strServerName = GetServerNameFromUNCPath(CStr(varShareFoldersList(i)))
