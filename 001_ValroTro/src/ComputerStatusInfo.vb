@@ -106,6 +106,8 @@ Public Class ComputerStatusInfo
         mstrResourceName = strResourceName
         mstrTabName = strTabName
         mstrScanProfileName = strScanProfileName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
         objProcessingDlg = New ProcessingDialog
         Dim frmDlg As New frmProgressDialog
 
@@ -216,6 +218,7 @@ ErrHandler:
         Dim strMemoryUsed As String
         Dim strCurrentCPUPercent As String
         Dim objRegKey As RegistryKey
+        Dim objBaseKey As RegistryKey
         Dim strlogonserver1 As String, strlogonserver2 As String
 
         ConnStatus = ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
@@ -374,6 +377,7 @@ ErrHandler:
                                                 End If
                                                 Err.Clear()
                                                 dtLogonDateTime = #1/1/1601#
+                                                strLogonServer = Nothing
                                                 ' Logon time is looked up only when a current user
                                                 ' was returned.
                                                 If Not ISEmpty(vstrCurrentUser) Then
@@ -476,18 +480,22 @@ ErrHandler:
                                                 ' match the value assigned above exactly.
                                                 If vstrCurrentUser <> "No user has logged in" Then 'LogonServer can be retained from the earlier value if the above criteria is not satisfied
                                                     objRegKey = Nothing
+                                                    objBaseKey = Nothing
                                                     ' If the key cannot be opened, the Logon Server
                                                     ' column keeps the value assigned before it.
-                                                    ' strLogonServer is not reset per computer, so that
-                                                    ' value may come from an earlier computer.
-                                                    objRegKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.CurrentUser, strComputerName).OpenSubKey("Volatile Environment", False)
+                                                    ' strLogonServer is reset for each computer, so that
+                                                    ' value never comes from an earlier computer.
+                                                    objBaseKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.Users, strComputerName)
+                                                    objRegKey = objBaseKey.OpenSubKey(New System.Security.Principal.NTAccount(vstrCurrentUser).Translate(GetType(System.Security.Principal.SecurityIdentifier)).Value & "\Volatile Environment", False)
 
                                                     If Not objRegKey Is Nothing Then
 
                                                         strlogonserver1 = String.Empty
                                                         strlogonserver1 = CType(objRegKey.GetValue("LOGONSERVER"), String)
                                                         rsARKCurrentStatusADO("Logon Server") = strlogonserver1
+                                                        objRegKey.Close()
                                                     End If
+                                                    If Not objBaseKey Is Nothing Then objBaseKey.Close()
                                                 Else
                                                     strlogonserver2 = String.Empty
                                                     strlogonserver2 = String.Empty
