@@ -25,8 +25,8 @@ Public Class Domains
    Private miScanOption As Short
    Private mClientWndHandle As Integer
    ''' <summary>
-   ''' Set only by the cancel event handler. Nothing in this class clears it, so once set it stays
-   ''' set for the life of the instance and every later host loop stops at once.
+   ''' Set by the cancel event handler and cleared when Collectdata starts a new run, so a cancel
+   ''' stops only the host loops of the run in progress.
    ''' </summary>
    Private mblnReportCollectionCanceled As Boolean
    Private mblnReportCollectionComplete As Boolean
@@ -124,6 +124,8 @@ Public Class Domains
          mstrReportDBName = strDatabaseName
          mstrScanProfileName = strScanProfileName
          mstrTabName = strCollectionKey
+         mblnReportCollectionCanceled = False
+         mblnReportCollectionComplete = False
 
          'Creating use of the progress dialog in the domain
          objProcessingDlg = New ProcessingDialog
@@ -297,7 +299,7 @@ Public Class Domains
       'Updating the progress dialog
       objProcessingDlg.SetReportDescription("Collecting " & mstrTabName & " Information for " & Quotes(mstrDomainName) & "...")
       Call objProcessingDlg.SetProgress(iCurrentRec, iNumRecs)
-      Call objProcessingDlg.EnableCancelButton(False)
+      Call objProcessingDlg.EnableCancelButton(True)
 
       If OpenConnection(objDesthDB, strDatabaseName) Then
          ' WHERE 1=2 matches no rows, so this opens the table's structure without reading any
@@ -322,13 +324,14 @@ Public Class Domains
                      If IsRegistryAccessAllowed(strhostname, strRegistrykey) Then
                         strOSArchStatus = GetOSInstallBit(strhostname)
                         If String.Compare(strOSArchStatus, "x86", True) = 0 Then
+                           Call StoreApplicationInstallDetails(strhostname, strDatabaseName, "tblApplicationSummary", False)
                         Else
                            ' Every host whose architecture is not reported as "x86" (compared
                            ' case-insensitively) is read through the Wow6432Node view.
                            Call StoreApplicationInstallDetailsForX64(strhostname, strDatabaseName, "tblApplicationSummary", False)
                         End If
                      Else
-                        Call SetErrorInfo(strDatabaseName, strhostname, mstrTabName, "RemoteregistryAcces-Domains", strErrParams(0), strErrParams(1), MODULE_NAME, "GetPrinterInfo")
+                        Call SetErrorInfo(strDatabaseName, strhostname, mstrTabName, "RemoteregistryAcces-Domains", 5, "No Access to the Remote Registry", MODULE_NAME, "GetPrinterInfo")
                         strErrParams = Nothing
                      End If
 
@@ -372,6 +375,7 @@ Public Class Domains
       Dim strsqlStmt As String = String.Empty
       Dim objkey As RegistryKey = Nothing
       Dim objsubkey As RegistryKey = Nothing
+      Dim objbasekey As RegistryKey = Nothing
       Dim strSubKeyList() As String
       Dim strPublisher As String = String.Empty
       Dim insubkey As Integer
@@ -385,7 +389,8 @@ Public Class Domains
          ' Opens HKLM on the remote host under the identity of the calling process, which needs
          ' the Remote Registry service running there. If the Uninstall key is absent, OpenSubKey
          ' returns Nothing and the next line throws into the Catch.
-         objkey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strhostname).OpenSubKey(INSTALLED_APPLICATION_REGISTRY_KEY, False)
+         objbasekey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strhostname)
+         objkey = objbasekey.OpenSubKey(INSTALLED_APPLICATION_REGISTRY_KEY, False)
          strSubKeyList = objkey.GetSubKeyNames
          If OpenConnection(objdestDB, strDatabaseName) Then
 
@@ -398,7 +403,7 @@ Public Class Domains
             If OpenRecordSet(objdestRecordSet, strsqlStmt, objdestDB, mVariables.CursorTypeEnum.adOpenForwardOnly, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
                While Not objdestRecordSet.eof
                   For insubkey = 0 To objkey.SubKeyCount - 1
-                     objsubkey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strhostname).OpenSubKey(INSTALLED_APPLICATION_REGISTRY_KEY & "\" & strSubKeyList(insubkey), False)
+                     objsubkey = objbasekey.OpenSubKey(INSTALLED_APPLICATION_REGISTRY_KEY & "\" & strSubKeyList(insubkey), False)
                      strPublisher = String.Empty
                      strVersion = String.Empty
                      strLocation = String.Empty
@@ -442,6 +447,7 @@ Public Class Domains
                            End If
                         End If
                      End If
+                     objsubkey.Close()
                   Next
 
                   'Obtain the Next record
@@ -460,6 +466,9 @@ Public Class Domains
          ' exception skips the closes above.
          If objdestDB IsNot Nothing Then Call CloseConnection(objdestDB)
          If objdestRecordSet IsNot Nothing Then Call CloseRecordset(objdestRecordSet)
+         If objsubkey IsNot Nothing Then objsubkey.Close()
+         If objkey IsNot Nothing Then objkey.Close()
+         If objbasekey IsNot Nothing Then objbasekey.Close()
       End Try
    End Sub
    ''' <summary>
@@ -508,8 +517,9 @@ Public Class Domains
       Dim objdestRecordSet As Object = Nothing
       Dim strReportApplicationname As String
       Dim strsqlStmt As String = String.Empty
-      Dim objkey85 As RegistryKey
-      Dim objsubkey As RegistryKey
+      Dim objkey85 As RegistryKey = Nothing
+      Dim objsubkey As RegistryKey = Nothing
+      Dim objbasekey As RegistryKey = Nothing
       Dim strSubKeyList() As String
       Dim strPublisher As String = String.Empty
       Dim insubkey As Integer
@@ -521,7 +531,8 @@ Public Class Domains
       Dim Estimate As Long = 0
       Try
          WriteToLog(Err.Number, "Inside x64 function", "Test", "GetInstalled applications-5")
-         objkey85 = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strhostname).OpenSubKey("SOFTWARE\Wow6432Node\MICROSOFT\WINDOWS\CURRENTVERSION\UNINSTALL", False)
+         objbasekey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strhostname)
+         objkey85 = objbasekey.OpenSubKey("SOFTWARE\Wow6432Node\MICROSOFT\WINDOWS\CURRENTVERSION\UNINSTALL", False)
          WriteToLog(Err.Number, "Inside x64 function", objkey85.Name, "GetInstalled applications-5")
          strSubKeyList = objkey85.GetSubKeyNames
          If OpenConnection(objdestDB, strDatabaseName) Then
@@ -537,7 +548,7 @@ Public Class Domains
                While Not objdestRecordSet.eof
                   For insubkey = 0 To objkey85.SubKeyCount - 1
                      WriteToLog(Err.Number, "Inside Index count", "Test", "GetInstalled applications-5")
-                     objsubkey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strhostname).OpenSubKey("SOFTWARE\Wow6432Node\MICROSOFT\WINDOWS\CURRENTVERSION\UNINSTALL\" & strSubKeyList(insubkey), False)
+                     objsubkey = objbasekey.OpenSubKey("SOFTWARE\Wow6432Node\MICROSOFT\WINDOWS\CURRENTVERSION\UNINSTALL\" & strSubKeyList(insubkey), False)
                      strPublisher = String.Empty
                      strVersion = String.Empty
                      strLocation = String.Empty
@@ -582,6 +593,7 @@ Public Class Domains
                            End If
                         End If
                      End If
+                     objsubkey.Close()
                   Next
 
                   'Obtain the Next record
@@ -598,6 +610,9 @@ Public Class Domains
       Finally
          If objdestDB IsNot Nothing Then Call CloseConnection(objdestDB)
          If objdestRecordSet IsNot Nothing Then Call CloseRecordset(objdestRecordSet)
+         If objsubkey IsNot Nothing Then objsubkey.Close()
+         If objkey85 IsNot Nothing Then objkey85.Close()
+         If objbasekey IsNot Nothing Then objbasekey.Close()
       End Try
    End Sub
 
