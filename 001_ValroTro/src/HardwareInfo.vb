@@ -196,6 +196,9 @@ CollectData_Error:
 		
         On Error GoTo PrepareReport_Error
 		
+		mblnReportCollectionCanceled = False
+		mblnReportCollectionComplete = False
+		
 		
 		' Cancel stays off while the computer list may be rebuilt. Each collector enables it once
 		' the progress bar is sized.
@@ -230,8 +233,8 @@ CollectData_Error:
 		' it is cancelled.
 		objProcessingDlg.CloseDialog()
 		
-		' Neither flag is cleared anywhere in this class, so both keep their values across calls
-		' on the same instance.
+		' Both flags are cleared when PrepareReport starts, so each call on the same instance
+		' begins with fresh values.
 		If Not mblnReportCollectionCanceled Then mblnReportCollectionComplete = True
 		
 		Dim strReportStatus As String
@@ -700,7 +703,7 @@ PrepareReport_Error:
                                                         Case 4
                                                             strWMIMemoryType = "Cache DRAM"
                                                         Case 5
-                                                            strWMIMemoryType = "5 EDO"
+                                                            strWMIMemoryType = "EDO"
                                                         Case 6
                                                             strWMIMemoryType = "EDRAM"
                                                         Case 7
