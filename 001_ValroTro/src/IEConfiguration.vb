@@ -126,6 +126,8 @@ Imports System.Runtime.InteropServices
     Public Sub CollectData(ByVal strReportID As String, ByVal strResourceName As String, ByVal strTabName As String, ByVal strDatabaseName As String, ByVal iScanOption As Short, ByVal blnRefreshData As Boolean, ByVal lngWndHandle As Integer, Optional ByVal strScanProfileName As String = "")
         On Error GoTo ProcError
         mstrReportID = strReportID
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
         mClientWndHandle = lngWndHandle
         miScanOption = iScanOption
         mstrReportDBName = strDatabaseName
@@ -830,12 +832,18 @@ ProcError:
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetIESummaryFromRegistry")
         Finally
 
-            If (dbConn IsNot Nothing) Then
-                dbConn = Nothing
+            If (rsBuffer IsNot Nothing) Then
+                Try
+                    rsBuffer.CancelUpdate()
+                Catch
+                End Try
+                Call CloseRecordset(rsBuffer)
+                rsBuffer = Nothing
             End If
 
-            If (rsBuffer IsNot Nothing) Then
-                rsBuffer = Nothing
+            If (dbConn IsNot Nothing) Then
+                Call CloseConnection(dbConn)
+                dbConn = Nothing
             End If
 
             stock = Nothing
@@ -1026,7 +1034,9 @@ ProcError:
     ''' </summary>
     Public Function GetRegistryKeyValue(ByVal servername As String, ByVal keypath As String, ByVal keyname As String) As String
         Dim strkeyvalue As String = String.Empty
-        Dim getRemoteHive As RegistryKey
+        Dim getRemoteHive As RegistryKey = Nothing
+        Dim baseRegistryKey As RegistryKey = Nothing
+        Dim hKey As System.Runtime.InteropServices.SafeHandle = Nothing
 
         Try
             Dim phkResult As IntPtr = IntPtr.Zero
@@ -1045,11 +1055,11 @@ ProcError:
             ' rather than through RegistryKey.OpenSubKey. The result is then rewrapped so that the
             ' managed GetValue can read from it.
             retVal = RegOpenKeyEx(v_hkey, keypath, 0, 257, phkResult)
-            Dim hKey As System.Runtime.InteropServices.SafeHandle = CreateRegistrySafeHandle(phkResult)
+            hKey = CreateRegistrySafeHandle(phkResult)
             ' Builds a RegistryKey around the opened handle through a non-public constructor. If
             ' no matching constructor exists, CreateInstance throws and the method returns an
             ' empty string.
-            Dim baseRegistryKey As RegistryKey = CType(Activator.CreateInstance(GetType(RegistryKey), System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance, Nothing, {hKey, True}, Nothing), RegistryKey)
+            baseRegistryKey = CType(Activator.CreateInstance(GetType(RegistryKey), System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance, Nothing, {hKey, True}, Nothing), RegistryKey)
 
             ' A missing value makes GetValue return Nothing and ToString throw. An absent key and
             ' an absent value therefore both end as an empty string plus a log entry.
@@ -1058,6 +1068,10 @@ ProcError:
 
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetRegistryKeyValue")
 
+        Finally
+            If (baseRegistryKey IsNot Nothing) Then baseRegistryKey.Close()
+            If (hKey IsNot Nothing) Then hKey.Dispose()
+            If (getRemoteHive IsNot Nothing) Then getRemoteHive.Close()
         End Try
         Return strkeyvalue
     End Function
