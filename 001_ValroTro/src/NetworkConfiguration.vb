@@ -119,6 +119,8 @@ Option Explicit On
         mstrResourceName = strResourceName
         mstrTabName = strTabName
         mstrScanProfileName = strScanProfileName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
         ' A new dialog wrapper is created on every call. Because the field is WithEvents, its
         ' cancel event reaches objProcessingDlg_onReportCollectionCanceled.
         objProcessingDlg = New ProcessingDialog
