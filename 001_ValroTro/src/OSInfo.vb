@@ -106,6 +106,8 @@ Option Explicit On
         mstrResourceName = strResourceName
         mstrTabName = strTabName
         mstrScanProfileName = strScanProfileName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
 
         ' The Cancel button is shown but disabled here. The collection methods enable it once the
         ' host loop is about to start.
@@ -741,11 +743,12 @@ ErrHandler:
 
                                                     strFixComments = vbNullString
 
+                                                    Err.Clear()
                                                     If Not IsDBNull(vWMIObject.FixComments) Then
                                                         strFixComments = vWMIObject.FixComments
                                                     End If
 
-                                                    If Err.Number <> 0 Then mFunctions.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetHotFixes-Description")
+                                                    If Err.Number <> 0 Then mFunctions.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetHotFixes-Fix Comments")
 
                                                     ' Installed Date
                                                     dTempDate = #1/1/1601#
@@ -756,6 +759,14 @@ ErrHandler:
                                                     End If
 
                                                     If Err.Number <> 0 Then mFunctions.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetHotFixes-Installed Date")
+
+                                                    strServicePack = vbNullString
+
+                                                    Err.Clear()
+                                                    If Not IsDBNull(vWMIObject.ServicePackInEffect) Then
+                                                        strServicePack = vWMIObject.ServicePackInEffect
+                                                    End If
+                                                    If Err.Number <> 0 Then mFunctions.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetHotFixes-Service Pack")
 
                                                     ' When WMI gives no usable date, the install date is
                                                     ' looked up in the registry. The key is
@@ -986,6 +997,7 @@ ErrHandler:
 
         'Declare and initialize variables 
         Dim SoftWareKey As Microsoft.Win32.RegistryKey 'Hold the return key off the remote OpenRemoteBaseKey
+        Dim BaseKey As Microsoft.Win32.RegistryKey
 
         ' The remote key is opened only when the host is reachable and registry access is allowed.
         ' Otherwise the current Err values are logged.
@@ -995,9 +1007,11 @@ ErrHandler:
 
 
                 'Open the remote registry
-                SoftWareKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, mstrHostName)
+                BaseKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, mstrHostName)
                 'Open the key Software
-                SoftWareKey = SoftWareKey.OpenSubKey("SYSTEM\CurrentControlSet\Control\Session Manager\Memory Management", False)
+                SoftWareKey = BaseKey.OpenSubKey("SYSTEM\CurrentControlSet\Control\Session Manager\Memory Management", False)
+                If Not SoftWareKey Is Nothing Then SoftWareKey.Close()
+                BaseKey.Close()
             Else
                 mFunctions.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetPageFileInformationFromRegistry")
             End If
@@ -1162,8 +1176,8 @@ ErrHandler:
     End Function
 
     ''' <summary>
-    ''' This writes one tblEnvironmentInfo row for a host from six remote registry keys. Each
-    ''' OpenRemoteBaseKey call opens its own remote connection. A key that cannot be opened yields
+    ''' This writes one tblEnvironmentInfo row for a host from six remote registry keys. They are
+    ''' opened from a single remote base key. A key that cannot be opened yields
     ''' Nothing rather than an error.
     ''' </summary>
     Private Sub StoreenvironMentInfo(ByVal strDatabaseName As String, ByVal strDomainName As String, ByVal StrHostName As String)
@@ -1176,6 +1190,7 @@ ErrHandler:
         Dim vPathKey4 As Microsoft.Win32.RegistryKey
         Dim vPathKey5 As Microsoft.Win32.RegistryKey
         Dim vPathKey6 As Microsoft.Win32.RegistryKey
+        Dim vBaseKey As Microsoft.Win32.RegistryKey = Nothing
         Dim ProfileImagePathValue As String
         Dim CommonFilesDirvalue As String
         Dim DefaultUserDNSName As String
@@ -1248,12 +1263,13 @@ ErrHandler:
 
                     vProfileListQuery = "SOFTWARE\Microsoft\Windows NT\currentversion\ProfileList"
 
-                    vPathKey1 = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(vCurrentControlSetQuery, False)
-                    vPathKey2 = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(vwinntcurrentversionQuery, False)
-                    vPathKey3 = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(vDomainCacheQuery, False)
-                    vPathKey4 = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(vVersionQuery, False)
-                    vPathKey5 = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(vSessionQuery, False)
-                    vPathKey6 = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(vProfileListQuery, False)
+                    vBaseKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName)
+                    vPathKey1 = vBaseKey.OpenSubKey(vCurrentControlSetQuery, False)
+                    vPathKey2 = vBaseKey.OpenSubKey(vwinntcurrentversionQuery, False)
+                    vPathKey3 = vBaseKey.OpenSubKey(vDomainCacheQuery, False)
+                    vPathKey4 = vBaseKey.OpenSubKey(vVersionQuery, False)
+                    vPathKey5 = vBaseKey.OpenSubKey(vSessionQuery, False)
+                    vPathKey6 = vBaseKey.OpenSubKey(vProfileListQuery, False)
 
 
                     ' A row is written only when both the Environment and Winlogon keys opened.
@@ -1299,7 +1315,7 @@ ErrHandler:
                             DefaultUserDNSName = vbNullString
                             ' A missing DomainCache key is recorded as an error for the host, but
                             ' the row is still written with an empty DNS domain.
-                            mFunctions.SetErrorInfo(strDatabaseName, StrHostName, "EnvironmentInfo", "No Domain Info Available", Err.Number, MODULE_NAME, "Storeenvironment Info", "Store Domain Details")
+                            mFunctions.SetErrorInfo(strDatabaseName, StrHostName, "EnvironmentInfo", "Store Domain Details", -1, "No Domain Info Available", MODULE_NAME, "Storeenvironment Info")
                         Else
                             ' The DomainCache value is looked up by the default domain name. For
                             ' example, a DefaultDomainName of "CORP" reads the value named "CORP".
@@ -1368,6 +1384,14 @@ ErrHandler:
             If Not vEnvironcmentQuery Is Nothing Then
                 Call CloseRecordset(vEnvironcmentQuery, True)
             End If
+
+            If Not vPathKey1 Is Nothing Then vPathKey1.Close()
+            If Not vPathKey2 Is Nothing Then vPathKey2.Close()
+            If Not vPathKey3 Is Nothing Then vPathKey3.Close()
+            If Not vPathKey4 Is Nothing Then vPathKey4.Close()
+            If Not vPathKey5 Is Nothing Then vPathKey5.Close()
+            If Not vPathKey6 Is Nothing Then vPathKey6.Close()
+            If Not vBaseKey Is Nothing Then vBaseKey.Close()
 
         End Try
 
