@@ -285,7 +285,8 @@ ERROR_HANDLER:
             'to collect the groups and their descriptions
             'DirectoryEntry allows to access a single node
 
-            For Each objSearchResult In objSearcher.FindAll
+            Using objAllResults As SearchResultCollection = objSearcher.FindAll
+            For Each objSearchResult In objAllResults
                 ' Reset for each group so a result without a name or description gives an empty
                 ' field rather than the previous group's value.
                 strgroupname = String.Empty
@@ -341,6 +342,7 @@ ERROR_HANDLER:
                 End If
                 Call CloseConnection(objConnection)
             Next
+            End Using
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "EnumerateGroups")
         Finally
@@ -614,7 +616,7 @@ ERROR_HANDLER:
             strServerName = ServerName
 
             objCredUIInfo.hwndParent = lnghwnd
-            objCredUIInfo.cbSize = 15
+            objCredUIInfo.cbSize = Marshal.SizeOf(objCredUIInfo)
             objCredUIInfo.pszCaptionText = "Connect to" & Space(1) & ServerName.ToLower
 
             objCredUIInfo.pszMessageText = "Connecting to" & Space(1) & ServerName.ToLower
@@ -630,9 +632,6 @@ ERROR_HANDLER:
 
             If retVal = CredentialManager.CredUIReturnCodes.NO_ERROR Then
                 objCredUIInfo.cbSize = 0
-                ' With EXPECT_CONFIRMATION the caller has to confirm or reject the credentials
-                ' through ConfirmCredentials after the prompt.
-                CredentialManager.CredUI.ConfirmCredentials(strServerName, True)
 
                 Dim entrycheck As DirectoryEntry
                 Dim strobjguid As String = String.Empty
@@ -643,6 +642,9 @@ ERROR_HANDLER:
                 ' throw here and the function returns False without writing the ByRef outputs.
                 Dim strguid As Guid = entrycheck.Guid
                 strobjguid = strguid.ToString
+                ' With EXPECT_CONFIRMATION the caller has to confirm or reject the credentials
+                ' through ConfirmCredentials after the prompt.
+                CredentialManager.CredUI.ConfirmCredentials(strServerName, True)
                 ShowConnectAsDialog = True
                 EntredUsername = strUsername
                 EnteredPassword = pszPassword
@@ -655,7 +657,7 @@ ERROR_HANDLER:
                 SetErrorInfo(mstrReportDBName, mstrHostName, mstrReportID, "Not Found", Err.Number, "Specified user cannot be found", MODULE_NAME, "Show Connect As Dialog")
             ElseIf retVal = CredentialManager.CredUIReturnCodes.ERROR_INVALID_FLAGS Then
                 SetErrorInfo(mstrReportDBName, mstrHostName, mstrReportID, "Invalid Flag", Err.Number, "Invalid flag", MODULE_NAME, "Show Connect As Dialog")
-            ElseIf retVal <> CredentialManager.CredUIReturnCodes.ERROR_INSUFFICIENT_BUFFER Then
+            ElseIf retVal = CredentialManager.CredUIReturnCodes.ERROR_INSUFFICIENT_BUFFER Then
                 SetErrorInfo(mstrReportDBName, mstrHostName, mstrReportID, "Not Enough Memory", Err.Number, "Not enough memory", MODULE_NAME, "Show Connect As Dialog")
             End If
 
@@ -722,13 +724,15 @@ ERROR_HANDLER:
                 ' filter.
                 objSearcherPrimary.Tombstone = True
 
-                For Each objUsrSrchResult In objSearcherPrimary.FindAll()
+                Using objPrimaryResults As SearchResultCollection = objSearcherPrimary.FindAll()
+                For Each objUsrSrchResult In objPrimaryResults
                     Call StoreUserProperties2(objUsrSrchResult.Path, MainGroupName, MainGroupDescription)
                     ' This stops only the primary-group search; GetGroupMembers1 still walks the
                     ' member attribute of the current group before EnumerateGroups checks the flag
                     ' again.
                     If mblnReportCollectionCanceled = True Then Exit For
                 Next
+                End Using
 
             End If
         Catch ex As Exception
