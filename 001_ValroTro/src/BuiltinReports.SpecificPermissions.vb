@@ -316,6 +316,7 @@ Partial Public Class BuiltinReports
                     EffectivePermission &= "Read Permissions#Change Permissions" & "#"
                 End If
             End If
+            EffectivePermission = RemoveRepeatedPermissionsFromString(EffectivePermission)
             Dim EffectivePermissionarray As String() = Split(EffectivePermission, "#")
             Dim IsEmpty As Boolean = IsEmptyList(EffectivePermissionarray)
             If IsEmpty Then
@@ -446,14 +447,14 @@ Partial Public Class BuiltinReports
     End Function
 
     ''' <summary>
-    ''' The test is on the trailing characters of the SID string, not on its whole last
-    ''' sub-authority, so a SID ending in "-1501" also matches. A Nothing SID throws, is logged and
+    ''' The test is on the whole last sub-authority of the SID string, so a SID ending in
+    ''' "-1501" does not match. A Nothing SID throws, is logged and
     ''' gives False.
     ''' </summary>
     Public Function IsGuestAccount(ByVal usersid As String) As Boolean
         Dim boolguestaccount As Boolean = False
         Try
-            If usersid.EndsWith("501") Or usersid.EndsWith("514") Then
+            If usersid.EndsWith("-501") Or usersid.EndsWith("-514") Then
                 boolguestaccount = True
             End If
         Catch ex As Exception
@@ -463,10 +464,10 @@ Partial Public Class BuiltinReports
     End Function
 
     ''' <summary>
-    ''' For Everyone (S-1-1-0) rules the result is False only when PropagationFlags is exactly
+    ''' For Everyone (S-1-1-0) rules the result is False only when PropagationFlags includes
     ''' InheritOnly. Every other Everyone rule, and every rule for any other identity, is reported
-    ''' applicable. InheritOnly combined with NoPropagateInherit is not equal to InheritOnly, so
-    ''' that rule counts as applicable too. If an exception is logged, the result is False.
+    ''' applicable. InheritOnly combined with NoPropagateInherit also includes InheritOnly, so
+    ''' that rule counts as not applicable. If an exception is logged, the result is False.
     ''' </summary>
     Public Function IsPermissionAppllicable(ByVal objAce As FileSystemAccessRule) As Boolean
         Dim sub_folder_and_files As Boolean = False
@@ -477,7 +478,7 @@ Partial Public Class BuiltinReports
 
             If (objAce.IdentityReference.Value = "S-1-1-0") Then
 
-                If (objAce.PropagationFlags = PropagationFlags.InheritOnly) Then
+                If ((objAce.PropagationFlags And PropagationFlags.InheritOnly) <> 0) Then
                     sub_folder_and_files = True
 
                 End If
@@ -560,7 +561,7 @@ Partial Public Class BuiltinReports
                             For i = 0 To (lGroupMemberReadCount - 1)
                                 ' Entries lie back to back: entry i starts at pBuf plus i times
                                 ' the structure size s, so entry 3 starts 3s bytes in.
-                                bufptr1 = New IntPtr(pBuf.ToInt32 + offset)
+                                bufptr1 = New IntPtr(pBuf.ToInt64 + offset)
                                 accountmember = CType(Marshal.PtrToStructure(bufptr1, GetType(LOCALGROUP_MEMBERS_INFO_3)), LOCALGROUP_MEMBERS_INFO_3)
 
                                 offset += Marshal.SizeOf(GetType(LOCALGROUP_MEMBERS_INFO_3))
@@ -577,11 +578,12 @@ Partial Public Class BuiltinReports
                 End If
             Else
 
+                If pBuf <> IntPtr.Zero Then NetApiBufferFree(pBuf)
                 offset = 0
                 retVal = NetGroupGetUsers(ServerName, GroupName, 0, pBuf, -1, lGroupMemberReadCount, lGroupMemberTotalCount, Nothing)
                 If retVal = 0 Then
                     For i = 0 To (lGroupMemberReadCount - 1)
-                        bufptr = New IntPtr(pBuf.ToInt32 + offset)
+                        bufptr = New IntPtr(pBuf.ToInt64 + offset)
                         accountmember1 = CType(Marshal.PtrToStructure(bufptr, GetType(LOCALGROUP_MEMBERS_INFO_3)), LOCALGROUP_MEMBERS_INFO_3)
 
                         offset += Marshal.SizeOf(GetType(LOCALGROUP_MEMBERS_INFO_3))
