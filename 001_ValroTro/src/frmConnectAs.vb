@@ -116,6 +116,14 @@ Friend Class frmConnectAs
 						Cursor.Current = System.Windows.Forms.Cursors.Default
 						Exit Sub
 
+					Else
+
+						MsgBox("Unable to connect to " & strHostName & ".", MsgBoxStyle.Exclamation, "SELLETO")
+
+						blnProcessing = False
+						Cursor.Current = System.Windows.Forms.Cursors.Default
+						Exit Sub
+
 					End If
 
 				Else
