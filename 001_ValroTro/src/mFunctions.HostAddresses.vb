@@ -121,10 +121,10 @@ Err_:
             End If
 
             If Err.Number Then
-                ' The code stored in slot 0 comes from the last Win32 error, not from Err.Number,
+                ' The code stored in slot 0 comes from Err.Number,
                 ' while slot 1 holds Err.Description; callers reading varErrorInfo get a
                 ' two-element array of code and text.
-                lngErrorCode = System.Runtime.InteropServices.Marshal.GetHRForLastWin32Error()
+                lngErrorCode = Err.Number
                 strErrorDescription = Err.Description
                 varErrorInfo = New Object(1) {}
                 varErrorInfo(0) = lngErrorCode
@@ -159,9 +159,12 @@ Err_:
 		
 		Exit Function
 Err_: 
-		' Errors are logged and reported as False; the connection opened above is not closed on
+		' Errors are logged and reported as False; the connection opened above is closed on
 		' this path.
 		Call WriteToLog(Err.Number, Err.Description, MODULE_NAME, "Zap")
+		If Not (cnADO Is Nothing) Then
+			Call CloseConnection(cnADO)
+		End If
 		Zap = False
 	End Function
 
