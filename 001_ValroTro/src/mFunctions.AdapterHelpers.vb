@@ -133,6 +133,8 @@ CatchError:
 		
 		Dim objConn As Object
 		Dim objRs As Object
+		Dim lError As Integer
+		Dim strError As String
 		
 		objConn = Nothing
 		objRs = Nothing
@@ -161,6 +163,9 @@ CatchError:
 ' closed above are not closed twice.
 ErrHandler: 
 		
+		lError = Err.Number
+		strError = Err.Description
+		
 		If Not objRs Is Nothing Then
 			If objRs.State Then objRs.Close()
 		End If
@@ -169,6 +174,8 @@ ErrHandler:
 		
 		objRs = Nothing
 		objConn = Nothing
+		
+		If lError <> 0 Then Err.Raise(lError, MODULE_NAME, strError)
 		
 	End Function
 	
