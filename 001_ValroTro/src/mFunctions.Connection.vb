@@ -80,7 +80,7 @@ Partial Module mFunctions
 						' 0 = Remote RPC failed: generic error: Possibly a DCOM - Firewall issue.
 						'     Can also be that TCP/IP is not enabled but named pipes is.
 						' 1 = Access is denied - User id and password must be passed.
-						If varErrorInfo(0) = -2147024896 Or varErrorInfo(0) = -2147217405 Or -2147024896 Then
+						If varErrorInfo(0) = -2147024896 Or varErrorInfo(0) = -2147217405 Or varErrorInfo(0) = -2147024891 Or varErrorInfo(0) = -2147023174 Then
 							' Before you set this you need to check if this domain object
 							' is all ready created.
 							If Not (objConnMGR Is Nothing) Then
@@ -115,6 +115,7 @@ Partial Module mFunctions
 									' Modal with no owner, so this blocks until the user closes
 									' the prompt.
 									frmConnectAs.ShowDialog()
+									frmConnectAs.Dispose()
 									
 									' Check if the login was canceled
 									If objConnectAsInfoRef.GetInfo(mVariables.ConMGRPropertyEnum.ConMGRPropertyLoginCanceled) = False Then
@@ -297,7 +298,7 @@ ExceptionHandler:
 						' 0 = Remote RPC failed: generic error: Possibly a DCOM - Firewall issue.
 						'     Can also be that TCP/IP is not enabled but named pipes is.
 						' 1 = Access is denied - User id and password must be passed.
-						If (varErrorInfo(0) = -2147024896) Or (varErrorInfo(0) = -2147217405) Or -2147024896 Then
+						If (varErrorInfo(0) = -2147024896) Or (varErrorInfo(0) = -2147217405) Or (varErrorInfo(0) = -2147024891) Or (varErrorInfo(0) = -2147023174) Then
 
 							' Before you set this you need to check if this domain object
 							' is all ready created.
@@ -330,6 +331,7 @@ ExceptionHandler:
 									' Owned by currentowner when one is given. With Nothing,
 									' ShowDialog picks the owner.
 									frmConnectAs.ShowDialog(currentowner)
+									frmConnectAs.Dispose()
 
 									' Check if the login was canceled
 									If objConnectAsInfoRef.GetInfo(mVariables.ConMGRPropertyEnum.ConMGRPropertyLoginCanceled) = False Then
