@@ -242,7 +242,7 @@ MERR:
                         Else
                             ReDim Preserve astrPageFileLocations(iNumPageFileLocations)
                         End If
-                        astrPageFileLocations(iNumPageFileLocations) = objWBEMServiceMW.Caption
+                        astrPageFileLocations(iNumPageFileLocations) = objWBEMServiceMW.Name
                     End If
                 Next
                 bOK = True
