@@ -330,8 +330,8 @@ PROC_ERR:
                     strProc = strProcDesc & " " & strManufacturer
                     If iMhz > 0 Then
                         strProc = strProc & " " & iMhz & " MHz"
-                        astrProcessors(iNumProcessors_Renamed) = strProc
                     End If
+                    astrProcessors(iNumProcessors_Renamed) = strProc
                     '******************
                 Next
 
