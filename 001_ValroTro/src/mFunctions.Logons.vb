@@ -156,8 +156,8 @@ errHandler:
 						If Not IsDBNull(objItem.Name) Then
 							If LCase(objItem.Name) = LCase(Trim(strCurrentlyLoggedonUser)) Then
 								' A matching profile only counts if it has a LastLogon; its
-								' LogonServer is taken without a null check.
-								If Not IsDBNull(objItem.LastLogon) Then
+								' LogonServer is taken only when it is not null.
+								If Not IsDBNull(objItem.LastLogon) AndAlso Not IsDBNull(objItem.LogonServer) Then
 									strLogonServer = objItem.LogonServer
 								End If
 							End If
@@ -345,8 +345,8 @@ errHandler:
 					For Each objItem In colItems
                         strControllerName = Nothing
 
-                        strControllerName = CStr(objItem.DomainControllerName)
 						If Not IsDBNull(objItem.DomainControllerName) Then
+                        strControllerName = CStr(objItem.DomainControllerName)
                         End If
 						If Not IsDBNull(objItem.StartTime) Then
 							LogonSessionDate2 = WMIDateToString(objItem.StartTime)
