@@ -37,7 +37,10 @@ Partial Module mFunctions
         Dim objRemoteRegistry As RegistryKey
         Dim boolAccess As Boolean = False
         Try
-            objRemoteRegistry = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, strHostName).OpenSubKey(Registrypath, False)
+            Using objBaseKey As RegistryKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, strHostName)
+                objRemoteRegistry = objBaseKey.OpenSubKey(Registrypath, False)
+                If objRemoteRegistry IsNot Nothing Then objRemoteRegistry.Close()
+            End Using
             boolAccess = True
             Return boolAccess
         Catch ex As Exception
@@ -256,6 +259,8 @@ Partial Module mFunctions
         <MarshalAs(UnmanagedType.LPTStr)> Public sv101_comment As String
     End Structure 'SERVER_INFO_101
 
+    Private Declare Function NetApiBufferRelease Lib "netapi32.dll" Alias "NetApiBufferFree" (ByVal Buffer As IntPtr) As Integer
+
 
     ''' <summary>
     ''' The OS name is passed back through ServerOS, which is left unchanged when the session check
@@ -284,8 +289,10 @@ Partial Module mFunctions
 
                     serverInfo = New SERVER_INFO_101
                     serverInfo = CType(Marshal.PtrToStructure(lpPtr, GetType(SERVER_INFO_101)), SERVER_INFO_101)
+                    NetApiBufferRelease(lpPtr)
                     strOsType = String.Empty
                     ServerOS = GetOSType(serverInfo.sv101_version_major, serverInfo.sv101_version_minor, serverInfo.sv101_type)
+                    GetServerInfo = True
                 End If
             End If
 
@@ -377,8 +384,12 @@ Partial Module mFunctions
         Dim strBit As String = String.Empty
         Try
             If IsRegistryAccessAllowed(servername, "SYSTEM\CurrentControlSet\Control\Session Manager\Environment") Then
-                objKeyRegistry = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, servername).OpenSubKey("SYSTEM\CurrentControlSet\Control\Session Manager\Environment", False)
-                strBit = objKeyRegistry.GetValue("PROCESSOR_ARCHITECTURE").ToString
+                Using objBaseKey As RegistryKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, servername)
+                    objKeyRegistry = objBaseKey.OpenSubKey("SYSTEM\CurrentControlSet\Control\Session Manager\Environment", False)
+                    Using objKeyRegistry
+                        strBit = objKeyRegistry.GetValue("PROCESSOR_ARCHITECTURE").ToString
+                    End Using
+                End Using
             End If
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetOSInstallBit")
