@@ -196,7 +196,7 @@ CharSet:=System.Runtime.InteropServices.CharSet.Auto)> _
         End If
 PROC_EXIT:
         If objConnection IsNot Nothing Then CloseConnection(objConnection)
-        If objConnection IsNot Nothing Then CloseRecordset(objRecordset)
+        If objRecordset IsNot Nothing Then CloseRecordset(objRecordset)
         Exit Function
 PROC_ERR:
         WriteToLog(CInt(Err.Number), Err.Description(), MODULE_NAME, "GetRecordCount")
