@@ -278,6 +278,7 @@ L1:
 ' run.
 L2: 
 		objDCSiteResolver = Nothing
+		On Error Resume Next
 		' The domain is wrapped in parentheses, so it is passed ByVal.
 		strStatus = GetReportStatus((MObj_DataHandler.GStr_Domain), TReportName, TName, bCurrentMachineIsScanned)
 		Collect = bCont
