@@ -549,6 +549,7 @@ ErrHandl:
 		On Error GoTo ErrHandl
 		Dim i As Short
 		Dim blnIsInteractive As Boolean
+		Dim blnStatusRead As Boolean
 		Dim enumResult As MsgBoxResult
 
 		Dim objCollector As Object
@@ -659,6 +660,7 @@ SkipDelete:
 
 ex:
 		objCollector = Nothing
+		blnStatusRead = True
 
 
 		' Get report status
@@ -669,6 +671,7 @@ ex:
 
 ErrHandl:
 		WriteToLog(Err.Number, Err.Description, MODULE_NAME, "Collect")
+		If blnStatusRead Then Exit Function
 		Resume ex
 
 	End Function
