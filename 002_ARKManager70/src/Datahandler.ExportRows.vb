@@ -16,6 +16,7 @@ Partial Public Class DataHandler
 		Dim lintCLoop As Short
 		Dim lintRLoop As Integer
 		Dim lblnNullwrite As Boolean
+		Dim lblnSaveFailed As Boolean
 		Dim lintLoopCount As Integer
 		Dim lrsDb As Object
 		Dim lcndb As Object
@@ -82,6 +83,9 @@ Partial Public Class DataHandler
 		
 		If Err.Number Then
 			MsgBox(Err.Description)
+			lcndb.Close()
+			lcndb = Nothing
+			lrsDb = Nothing
 			Exit Function
 		End If
 		
@@ -123,6 +127,13 @@ Partial Public Class DataHandler
 			
 			If Not lblnNullwrite Then
 				lrsDb.Update()
+				If Err.Number Then
+					WriteToLog(Err.Number, Err.Description, "DataHandler", GStr_Tab & "- ExportAsMDB")
+					lblnSaveFailed = True
+					Err.Clear()
+					lrsDb.CancelUpdate()
+					Err.Clear()
+				End If
 			Else
 				lrsDb.CancelUpdate()
 			End If
@@ -131,7 +142,7 @@ Partial Public Class DataHandler
 		lcndb.Close()
 		lcndb = Nothing
 		lrsDb = Nothing
-		ExportAsMDB = True
+		ExportAsMDB = Not lblnSaveFailed
 		
 	End Function
 	
