@@ -27,7 +27,7 @@ Partial Public Class DataHandler
             Exit Function
         End If
         If Not GStr_Resource = "Reports" Then
-            PrintLine(LInt_File, "<" & IIf(Len(GStr_Domain) = 0, GStr_Host, GStr_Domain) & ">")
+            PrintLine(LInt_File, "<" & XmlElementName(IIf(Len(GStr_Domain) = 0, GStr_Host, GStr_Domain)) & ">")
         End If
         ' Row 0 holds the column headers, so one row means there is no data.
         If GFrm.grd1.Rows = 1 Then
@@ -48,11 +48,19 @@ Partial Public Class DataHandler
             Next
         End If
         If Not GStr_Resource = "Reports" Then
-            PrintLine(LInt_File, "</" & IIf(Len(GStr_Domain) = 0, GStr_Host, GStr_Domain) & ">")
+            PrintLine(LInt_File, "</" & XmlElementName(IIf(Len(GStr_Domain) = 0, GStr_Host, GStr_Domain)) & ">")
         End If
 
         FileClose(LInt_File)
         ExportAsXML = True
+    End Function
+
+    ' An XML element name cannot begin with a digit, so such a name is given a leading underscore.
+    Private Function XmlElementName(ByVal AStr_Name As String) As String
+        If Len(AStr_Name) > 0 AndAlso Char.IsDigit(AStr_Name, 0) Then
+            Return "_" & AStr_Name
+        End If
+        Return AStr_Name
     End Function
 
     Private Function ExportAsCSV(ByVal ABlnFullVersion As Boolean) As Boolean
@@ -232,6 +240,7 @@ Partial Public Class DataHandler
         Next objTable
         oCat = Nothing
         objTable = Nothing
+        oCn.Close()
         oCn = Nothing
 
     End Function
@@ -254,6 +263,8 @@ Partial Public Class DataHandler
         oCn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDBName)
         rs.Open("Select " & AStr_Field & " from " & AStr_Table, oCn, 3, 2)
 
+        rs.Close()
+        oCn.Close()
         oCn = Nothing
         rs = Nothing
         Exit Function
