@@ -26,6 +26,7 @@ Partial Public Class DataHandler
         objConn = CreateObject("ADODB.Connection")
 
         objConn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDBName)
+        Try
 
         'Code for changing size of some of the fields of the ARK Access database
         If strResource = "DomainList" Or strResource = "ServerList" Then
@@ -130,12 +131,15 @@ Partial Public Class DataHandler
 
                 ' Saved criteria that use the old "ex:" wording are changed to "e.g.". Rows
                 ' already using the new wording do not match the where clause and are left alone.
-                objConn.execute("Update tblcriteria1 set criteria1 = " & Quotes("OS type (e.g. Windows 2000 Server)") & " where criteria1 = " & Quotes("OS type (ex: Windows 2000 Server)"), , 128S)
-                objConn.execute("update tblcriteria1 set criteria1 = " & Quotes("Server type (e.g. Domain Controller, Member Server)") & " where criteria1 = " & Quotes("Server type (ex: Domain Controller, Member Server)"), , 128S)
+                If TableExists(strDBName, "tblCriteria1") Then
+                    objConn.execute("Update tblcriteria1 set criteria1 = " & Quotes("OS type (e.g. Windows 2000 Server)") & " where criteria1 = " & Quotes("OS type (ex: Windows 2000 Server)"), , 128S)
+                    objConn.execute("update tblcriteria1 set criteria1 = " & Quotes("Server type (e.g. Domain Controller, Member Server)") & " where criteria1 = " & Quotes("Server type (ex: Domain Controller, Member Server)"), , 128S)
+                End If
 
-            Else
+            End If
+
                 ' Tables that already existed get their name fields widened to 255. Tables created
-                ' in this call already have that size.
+                ' in this call already have that size, so the change leaves them as they are.
                 If TableExists(strDBName, "tblDomainSummaryHostsList") Then
 
                     objConn.Execute("ALTER TABLE [tblDomainSummaryHostsList] ALTER COLUMN [Domain Name] Text(255)")
@@ -146,8 +150,6 @@ Partial Public Class DataHandler
                     objConn.Execute("ALTER TABLE [tblDomainScanOption] ALTER COLUMN [Domain Name] Text(255)")
 
                 End If
-
-            End If
 
             'Added table tblRegKeyHistory: For identifying the recent keys viewed 
             If Not TableExists(strDBName, "tblRegKeyHistory") Then
@@ -209,6 +211,9 @@ Partial Public Class DataHandler
             objConn.Close()
             objConn = Nothing
         End If
+        Finally
+            If objConn IsNot Nothing Then objConn.Close()
+        End Try
 
     End Sub
 
