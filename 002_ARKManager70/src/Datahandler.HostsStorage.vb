@@ -81,8 +81,7 @@ Partial Public Class DataHandler
 
                     strFolder = rsListDom.Fields("Src Name").Value
                     strTask = rsListDom.Fields("TaskName").Value
-                    strSTab = rsListDom.Fields("STab").Value
-                    strSTab = Nvl(strSTab, "")
+                    strSTab = Nvl(rsListDom.Fields("STab").Value, "")
                     ' An empty STab marks a domain-level entry, and its domain is held in
                     ' RLevel.
                     If ISEmpty(strSTab) Then
@@ -138,6 +137,13 @@ Partial Public Class DataHandler
             cnnDB.Close()
         End If
 Xit:
+        On Error Resume Next
+        If objRSHyst IsNot Nothing AndAlso objRSHyst.State <> 0 Then objRSHyst.Close()
+        If rsHysMain IsNot Nothing AndAlso rsHysMain.State <> 0 Then rsHysMain.Close()
+        If rsListDom IsNot Nothing AndAlso rsListDom.State <> 0 Then rsListDom.Close()
+        If cnnSrv IsNot Nothing AndAlso cnnSrv.State <> 0 Then cnnSrv.Close()
+        If cnnDM IsNot Nothing AndAlso cnnDM.State <> 0 Then cnnDM.Close()
+        If cnnDB IsNot Nothing AndAlso cnnDB.State <> 0 Then cnnDB.Close()
         rsListDom = Nothing
         objRSHyst = Nothing
         cnnDB = Nothing
@@ -172,8 +178,8 @@ ErrorCode:
         End If
         Exit Sub
 ErrorCode:
-        ' Errors are ignored, and execution continues with the next statement.
-        Resume Next
+        ' Errors are passed on to the caller.
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 #End Region
 
