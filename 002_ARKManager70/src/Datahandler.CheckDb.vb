@@ -56,6 +56,8 @@ Partial Public Class DataHandler
                                 Exit Function
                             End If
                     End Select
+                    LCon_MyCon.Close()
+                    LCon_MyCon = Nothing
                 End If
 
         End Select
