@@ -97,8 +97,10 @@ Partial Public Class DataHandler
         ' Cleared only on success, so the next export starts as "not collected". An error jumps
         ' past this line, keeping the flag and leaving the result False.
         MblnDataCollected = False
+        Exit Function
 
 Err_Renamed:
+        If GInt_ExportFile <> 0 Then FileClose(GInt_ExportFile)
 
 
     End Function
@@ -276,6 +278,7 @@ Err_Renamed:
 
         Exit Function
 Err_Renamed:
+        If GInt_ExportFile <> 0 Then FileClose(GInt_ExportFile)
         OpenCSV = False
     End Function
 
@@ -323,6 +326,7 @@ Err_Renamed:
 
         Exit Function
 Err_Renamed:
+        If GInt_ExportFile <> 0 Then FileClose(GInt_ExportFile)
         OpenHTML = False
     End Function
 
@@ -362,6 +366,7 @@ Err_Renamed:
 
         Exit Function
 Err_Renamed:
+        If GInt_ExportFile <> 0 Then FileClose(GInt_ExportFile)
         OpenXML = False
     End Function
 
