@@ -190,7 +190,7 @@ RoutineError:
             ' its row in the new table here, even though tblDomSummaryHostsList has no matching
             ' entry.
             rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] = " & Quotes("summary") & " And [Option Number] = " & CStr(intOption), cnDomScanMap, 0, 1)
-            Do Until rsDomScanMap.EOF
+            Do Until rsDomScanMap.State = 0 OrElse rsDomScanMap.EOF
                 strSQL = strTableInsert & ") Values(" & Quotes(rsDomScanMap("Domain Name").Value) & ", " & CStr(intOption) & ", " & Quotes("Domains-Summary") & ")"
                 cnDomScanMap.execute(strSQL, , 128S) 'adExecuteNoRecords
                 rsDomScanMap.MoveNext()
@@ -206,7 +206,7 @@ RoutineError:
             ' task is copied with its TaskName, but only when tblScheduleMain holds a Standard
             ' summary task. A domain without such an entry is copied without a TaskName.
             rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] = " & Quotes("summary") & " And [Option Number] = " & CStr(intOption), cnDomScanMap, 0, 1)
-            Do Until rsDomScanMap.EOF
+            Do Until rsDomScanMap.State = 0 OrElse rsDomScanMap.EOF
                 blnHasHostScan = HasData("Select [TaskName] from tblDomSummaryHostsList  where [TaskName] = " & Quotes("summary") & " and [Domain Name] = " & Quotes(rsDomScanMap("Domain Name").Value), strDBName)
                 ' Cleared on every row. A host-list domain with no Standard summary task then
                 ' inserts nothing, instead of re-running the previous row's statement.
@@ -226,7 +226,7 @@ RoutineError:
 			
             '/* Now copy everything else: scan option can be anything else  */
             rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] <> " & Quotes("summary"), cnDomScanMap, 0, 1)
-            Do Until rsDomScanMap.EOF
+            Do Until rsDomScanMap.State = 0 OrElse rsDomScanMap.EOF
                 If HasData("Select [TaskName] from tblScheduleMain where [TaskName] = " & Quotes(rsDomScanMap("TaskName").Value), strDBName) Then
                     ' The option number goes in quoted here, while the summary inserts above write
                     ' it unquoted.
