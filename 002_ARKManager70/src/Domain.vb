@@ -411,8 +411,12 @@ ErrHandler:
         Dim Bflag As Boolean = False
         Try
             Dim regkey As RegistryKey
-            regkey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strHostName).OpenSubKey(Registrypath, False)
-            Bflag = True
+            Using baseKey As RegistryKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strHostName)
+                regkey = baseKey.OpenSubKey(Registrypath, False)
+                Using regkey
+                    Bflag = True
+                End Using
+            End Using
             IsRegistryAccessAllowed = Bflag
         Catch ex As Exception
             Dim iError As Long
