@@ -86,7 +86,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
                 ' Status is read for the first pending server only, after ARKInfo has been
                 ' released.
                 GetReportStatus _
-                (LStr_Servers(0), _
+                ("\\" & LStr_Servers(0), _
                 .CollectionKey(), _
                 .DbName(RESOURCE_NAME), _
                  (MObj_DataHandler.GStr_Interactive = "Y"))
@@ -137,6 +137,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
                 For Each strDicKey In varServers.Keys
                     LStr_Computer = String.Empty
                     varServers.TryGetValue(strDicKey, LStr_Computer)
+                    If Array.IndexOf(LStr_Servers, LStr_Computer) >= 0 Then
 
                     LO_ARKInfo.EnumerateObjects(LStr_Computer, _
                                        .CollectionKey(), .DbName(RESOURCE_NAME))
@@ -145,6 +146,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
                     ' have already been written.
                     UpdateSharesWithDomainInfo(LStr_Computer, .CollectionKey(), .DbName(RESOURCE_NAME), strDicKey)
 
+                    End If
                 Next
                 LO_ARKInfo = Nothing
                 GetReportStatus("\\" & LStr_Servers(0), .CollectionKey(), .DbName(RESOURCE_NAME), _
