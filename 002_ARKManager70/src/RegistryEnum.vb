@@ -188,9 +188,9 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 					' The host is matched with the same "\\" prefix that From uses.
 					Zap((Tables(LInt_Count2)), .DbName(), "[Host Name]=" & Quotes("\\" & .GStr_Host))
 				Next 
-				' The status row is matched on the host name without the "\\" prefix, together
+				' The status row is matched on the host name with the same "\\" prefix, together
 				' with the collection key.
-				Zap("tblStatus", .DbName(), "Src=" & Quotes(.GStr_Host) & " And " & "ReportName=" & Quotes(.CollectionKey()))
+				Zap("tblStatus", .DbName(), "Src=" & Quotes("\\" & .GStr_Host) & " And " & "ReportName=" & Quotes(.CollectionKey()))
 			End If
 			
             ' The object is late bound through its ProgID, which relies on Option Strict Off.
@@ -244,7 +244,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
                 For LInt_Count2 = 0 To UBound(Tables)
                     Zap((Tables(LInt_Count2)), .DbName(), "[Host Name]=" & Quotes("\\" & .GStr_Host))
                 Next
-                Zap("tblStatus", .DbName(), "Src=" & Quotes(.GStr_Host) & " And " & "ReportName=" & Quotes(.CollectionKey()))
+                Zap("tblStatus", .DbName(), "Src=" & Quotes("\\" & .GStr_Host) & " And " & "ReportName=" & Quotes(.CollectionKey()))
             End If
             LObj_RegEnum = New ValroTro.RegistryEnumeration
             LObj_RegEnum.IsInteractive = MObj_DataHandler.GStr_Interactive
