@@ -41,7 +41,7 @@ Partial Public Class Reports
                     strCriteria1 = VB6.CopyArray(GetCriteria2)
                     strCriteriaField = "Detail"
                 Case Else
-
+                    strCriteria1 = New String() {}
             End Select
             For lngVal = 0 To UBound(strCriteria1)
                 ' Single quotes are doubled so the criterion can sit inside the SQL literal. A
@@ -83,7 +83,7 @@ Partial Public Class Reports
                     strCriteria1 = VB6.CopyArray(GetCriteria2)
                     strCriteriaField = "Detail"
                 Case Else
-
+                    strCriteria1 = New String() {}
             End Select
             For lngVal = 0 To UBound(strCriteria1)
                 If HasData("Select " & strCriteriaField & " from tblReportConfig where " & strCriteriaField & " = '" & VB.Replace(strCriteria1(lngVal), "'", "''") & "'", .DbName(".")) = True Then
