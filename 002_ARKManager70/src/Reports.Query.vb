@@ -44,7 +44,7 @@ Partial Public Class Reports
                         strFrom = " From tblDomainMaster Where DomainName in (Select detail1 from tblReportConfig where detail1 is not null) And ( OSType in (select name from tblReportConfig " & "where name is not null) or OSType like 'Error%')"
 
                     Case "Report4"
-                        strFrom = " From tblDomainMaster Where DomainName in (Select detail1 from tblReportConfig where detail1 is not null) And servertype in (select detail from tblReportConfig " & "where detail is not null) And  ostype in (select name from tblReportConfig " & "where name is not null) or servername like 'Error%'"
+                        strFrom = " From tblDomainMaster Where DomainName in (Select detail1 from tblReportConfig where detail1 is not null) And ((servertype in (select detail from tblReportConfig " & "where detail is not null) And  ostype in (select name from tblReportConfig " & "where name is not null)) or servername like 'Error%')"
                     Case "Report5"
                         'App Servers
                         strFrom = " From tblAppServers,tblDomainMaster Where tblAppServers.DomainName = tblDomainMaster.DomainName " & " And tblAppServers.ServerName = tblDomainMaster.ServerName " & " And ( OSType in (Select Name from tblReportConfig Where Name <> null)" & " or OSType like 'Error%')" & " And tblAppServers.DomainName in  (Select detail1 from tblReportConfig Where detail1 <> null)"
@@ -83,7 +83,7 @@ Partial Public Class Reports
                         ' AND binds tighter than OR, so a ServerName match counts only for rows
                         ' whose DomainName is a single space; rows with a real domain must match
                         ' on DomainName.
-                        strFrom = " From tbluser where (type in (Select name from tblReportConfig where name <> null)" & " or " & strSubQuery & ")" & " And ReportID = 'Report8' And (DomainName in (Select detail1 from tblReportConfig where detail1 <> null)" & " or ServerName in (Select detail1 from tblReportConfig where detail1 <> null)" & " and DomainName = ' ')"
+                        strFrom = " From tbluser where (type in (Select name from tblReportConfig where name <> null)" & IIf(strSubQuery = "", "", " or " & strSubQuery) & ")" & " And ReportID = 'Report8' And (DomainName in (Select detail1 from tblReportConfig where detail1 <> null)" & " or ServerName in (Select detail1 from tblReportConfig where detail1 <> null)" & " and DomainName = ' ')"
                     Case "Report9"
                         'Global List of Users
                         strFrom = " From tbluser where (type in (Select name from tblReportConfig where name <> null)" & " or UserName like 'Error:%') And ReportID = 'Report9'" & " And (DomainName in (Select detail1 from tblReportConfig where detail1 <> null)" & " or ServerName in (Select detail1 from tblReportConfig where detail1 <> null)" & " and DomainName = ' ')"
@@ -102,7 +102,7 @@ Partial Public Class Reports
                         Next iC
                         strSubQuery = "(" & strSubQuery & ")"
 
-                        strFrom = " From tbluser where (type in (Select name from tblReportConfig where name <> null)" & " or (GroupName like 'Error%' and Type in " & strSubQuery & ")) And ReportID = 'Report10'" & " And (DomainName in (Select detail1 from tblReportConfig where detail1 <> null)" & " or ServerName in (Select detail1 from tblReportConfig where detail1 <> null)" & " and DomainName = ' ')"
+                        strFrom = " From tbluser where (type in (Select name from tblReportConfig where name <> null)" & IIf(strSubQuery = "()", "", " or (GroupName like 'Error%' and Type in " & strSubQuery & ")") & ") And ReportID = 'Report10'" & " And (DomainName in (Select detail1 from tblReportConfig where detail1 <> null)" & " or ServerName in (Select detail1 from tblReportConfig where detail1 <> null)" & " and DomainName = ' ')"
                     Case "Report11"
                         'Account Status
                         strFrom = " From tbluser where (DomainName in (Select detail1 from tblReportConfig where detail1 <> null)" & " or ServerName in (Select detail1 from tblReportConfig where detail1 <> null)" & " and DomainName = ' ') and (type in (Select name from tblReportConfig where name <> null)" & " And Status in (Select detail from tblReportConfig where detail <> null) or UserName like 'Error%')" & " And ReportID = 'Report11'"
