@@ -61,8 +61,11 @@ Partial Public Class Reports
                                 sqlstring = "DomainName = ' ' " & "And ServerName = " & Quotes(Replace(varServers(cnt), "\", "")) & GetDelCondition(strReportID)
 
                                 Zap(Tables(y), DataHandler.DbName("."), sqlstring)
-                                ' Removes status rows whose ReportName starts with this report ID.
-                                Zap("tblStatus", DataHandler.DbName("."), "Src=" & Quotes(varServers(cnt)) & " And ReportName Like " & Quotes(strReportID & "%"))
+                                ' Removes status rows for this report ID.
+                                Zap("tblStatus", DataHandler.DbName("."), "Src=" & Quotes(varServers(cnt)) & " And ReportName=" & Quotes(strReportID))
+                                If EnumMode = 1 And InStr(varServers(cnt), "\") <> 0 Then
+                                    Zap("tblStatus", DataHandler.DbName("."), "Src=" & Quotes("\\" & Mid(varServers(cnt), InStr(varServers(cnt), "\") + 1)) & " And ReportName=" & Quotes(strReportID))
+                                End If
                             Next
                         End If
 
@@ -79,7 +82,7 @@ Partial Public Class Reports
 
                                 ' Domain status rows use the domain name exactly as given, with no
                                 ' stripping.
-                                Zap("tblStatus", DataHandler.DbName("."), "Src=" & Quotes(varDomains(cnt)) & " And ReportName Like " & Quotes(strReportID & "%"))
+                                Zap("tblStatus", DataHandler.DbName("."), "Src=" & Quotes(varDomains(cnt)) & " And ReportName=" & Quotes(strReportID))
                             Next
                         End If
                     Next
@@ -515,9 +518,9 @@ Partial Public Class Reports
             ' SystemToCollect, matching the lookup made when that list was built. Server and
             ' domain lists get no status rows in this branch.
             If strReportID = "Report2" Or strReportID = "Report3" Or strReportID = "Report5" Or strReportID = "Report6" Or strReportID = "Report7" Then
-                If ResultsToCollect > 0 Then
+                If index > 0 Then
                     If strReportID <> "Report114" Then
-                        For cnt = 0 To ResultsToCollect - 1
+                        For cnt = 0 To index - 1
                             If Trim(SystemToCollect(cnt)) <> "" Then
                                 SetStatus(SystemToCollect(cnt), strReportID, DataHandler.DbName("."), "")
                             End If
