@@ -34,6 +34,9 @@ Partial Public Class Reports
 			' Errors are logged here and not raised, so the caller sees only an unchanged
 			' vardomalist.
 			WriteToLog(Err.Number, Err.Description, "reports", "CollectDomainList")
+		Finally
+			If RST Is Nothing = False Then CloseRecordset(RST, True)
+			If ADOCon Is Nothing = False Then CloseConnection(ADOCon)
 		End Try
 	End Sub
 
@@ -147,7 +150,7 @@ ExitFunction:
 			RST.MoveNext()
 		End While
 		
-		If Not IsNothing(strSharedFoldersList) Then
+		If strSharedFoldersList <> "" Then
 			vardatabasename = "(" & strSharedFoldersList & ")"
 		End If
 		
