@@ -103,12 +103,12 @@ Partial Public Class Reports
                     MysrvCount = 0
                     For lCounter = 0 To UBound(varServers)
                         If Trim(varServers(lCounter)) <> "" Then
-                            ' Any status row whose name matches ID%group% counts as done, so
+                            ' A status row named exactly ID-group counts as done, so
                             ' without a forced run a source is skipped once it has been marked.
                             varSQL = "Select ReportStatus from tblStatus" & " Where Src=" & _
                               Quotes(varServers(lCounter)) & _
-                              "And ReportName Like " & Quotes(strReportID & "%" & _
-                                varGroups(ListCounter) & "%")
+                              " And ReportName = " & Quotes(strReportID & "-" & _
+                                varGroups(ListCounter))
                             If Not HasData(varSQL, m_Dbname.DbName(".")) Then
                                 MysrvCount = MysrvCount + 1
                                 ' The array always gets one slot more than it fills. For example,
@@ -154,7 +154,7 @@ Partial Public Class Reports
                         If Trim(varDomains(lCounter)) <> "" Then
                             varSQL = "Select ReportStatus from tblStatus" & " Where Src=" & _
                               Quotes(varDomains(lCounter)) & _
-                              "And ReportName Like " & Quotes(strReportID & "%" & varGroups(ListCounter) & "%")
+                              " And ReportName = " & Quotes(strReportID & "-" & varGroups(ListCounter))
                             If Not HasData(varSQL, m_Dbname.DbName(".")) Then
                                 MygrpCount = MygrpCount + 1
                                 ReDim Preserve arrMembers(MygrpCount)
@@ -235,6 +235,10 @@ err_h:
         If Err.Number <> 0 Then
 
         End If
+        If Not IsNothing(DBDll) Then
+            If DBDll.State <> 0 Then DBDll.Close()
+        End If
+        DBDll = Nothing
     End Sub
 
 
