@@ -84,7 +84,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
                         ' For the domain controller, members come from tblAllGroups1 and
                         ' tblGroups1, which Collect clears only for the controller.
-                        If String.Equals(.GStr_Host, CuurentDcname) Then
+                        If String.Equals(.GStr_Host, CuurentDcname, System.StringComparison.OrdinalIgnoreCase) Then
                             From = " From tblAllGroups1 left join tblGroups1" & _
                                          " on tblAllGroups1.[Group Name] = tblGroups1.[Member of]" & _
                                          " And tblGroups1.[Host Name] = tblAllGroups1.[Server Name]" & _
@@ -154,7 +154,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
                         St(0) = "tblGroups"
                     Case "Group-Members"
                         lname = String.Empty
-                        If String.Equals(.GStr_Host, CuurentDcname) Then
+                        If String.Equals(.GStr_Host, CuurentDcname, System.StringComparison.OrdinalIgnoreCase) Then
                             ReDim St(0)
                             St(0) = "tblGroups1"
                         Else
@@ -256,10 +256,10 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
                 If MObj_DataHandler.CollectionKey = "Groups" And .GStr_Tab = "Users-Group-Members" Then
                     Me.CuurentDcname = Me.GetDomainController(.GStr_Domain)
                     ' The "\\" prefix is stripped so the name can match GStr_Host, which is a
-                    ' bare name. String.Equals compares case-sensitively, so a host name
-                    ' differing only in case is not treated as the controller.
+                    ' bare name. The comparison ignores letter case, so a host name
+                    ' differing only in case is still treated as the controller.
                     Me.CuurentDcname = Me.CuurentDcname.Replace("\\", "").Trim()
-                    If String.Equals(.GStr_Host, CuurentDcname) Then
+                    If String.Equals(.GStr_Host, CuurentDcname, System.StringComparison.OrdinalIgnoreCase) Then
                         AStr_Status = GetReportStatus("\\" & .GStr_Host, "DCGROUPS", .DbName("."), _
                        MObj_DataHandler.GStr_Interactive = "Y")
                     End If
@@ -328,7 +328,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
                 ' On the domain controller, the "1" tables and its DCGROUPS status row are
                 ' cleared too, because the Group-Members query reads from them there.
-                If String.Equals(.GStr_Host, CuurentDcname) Then
+                If String.Equals(.GStr_Host, CuurentDcname, System.StringComparison.OrdinalIgnoreCase) Then
                     Zap("tblGroups1", .DbName("."), "[Server Name]=" & Quotes("\\" & .GStr_Host))
                     Zap("tblAllGroups1", .DbName("."), "[Server Name]=" & Quotes("\\" & .GStr_Host))
                     Zap("tblStatus", .DbName("."), "Src=" & Quotes("\\" & .GStr_Host) & " And ReportName=" & _
@@ -339,7 +339,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
             End If
 lblCollect:
             If MObj_DataHandler.CollectionKey = "Groups" And .GStr_Tab = "Users-Group-Members" Then
-                If String.Equals(.GStr_Host, CuurentDcname) Then
+                If String.Equals(.GStr_Host, CuurentDcname, System.StringComparison.OrdinalIgnoreCase) Then
 
                     obj_ARKInfo = New ValroTro.User
                     obj_ARKInfo.AppPath = MObj_DataHandler.GStr_Path
