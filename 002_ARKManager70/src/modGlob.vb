@@ -199,7 +199,6 @@ Err:
         ' Errors with this number are only logged. All others are also shown to the user.
         If lint_Err <> -2147467259 Then
             MsgBox(lstr_Description, MsgBoxStyle.Exclamation, GStr_MsgCap)
-            WriteToLog(lint_Err, lstr_Description, "modGlob", "GetReportStatus")
         End If
         ' Any trapped error makes the result "Error".
         GetReportStatus = "Error"
@@ -260,6 +259,7 @@ Err:
         Zap = True
         Exit Function
 ErrHnd:
+        CloseConnection(objConn)
     End Function
     Public Function CreateMDB(ByRef AStr_Path As String) As Boolean
         On Error GoTo ErrTrap
@@ -270,6 +270,8 @@ ErrHnd:
         AccessCatalog = Nothing
         Exit Function
 ErrTrap:
+        ' A file that is already there counts as created, so the caller still adds its missing tables.
+        CreateMDB = System.IO.File.Exists(AStr_Path)
     End Function
     ''' <summary>
     ''' True when the query returns at least one row. False when it returns none, or on any failure,
@@ -589,8 +591,8 @@ Err_Trap:
     ''' </summary>
     Public Function UpdateSharesWithDomainInfo(ByVal servername As String, ByVal CollectionKey As String, ByVal dbname As String, ByVal domainname As String) As Boolean
 
+        Dim Obj_MyCon As Object = Nothing, Obj_MyRS As Object = Nothing
         Try
-            Dim Obj_MyCon As Object, Obj_MyRS As Object
             Dim Str_Qry As String
 
             Obj_MyCon = CreateObject("ADODB.Connection")
@@ -605,12 +607,15 @@ Err_Trap:
                         Obj_MyRS.Update()
                         Obj_MyRS.MoveNext()
                     Loop
+                    UpdateSharesWithDomainInfo = True
                 End If
                 Call CloseRecordset(Obj_MyRS, True)
             End If
             Call CloseConnection(Obj_MyCon)
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, "Mglob", "UpdateSharesWithDomainInfo")
+            Call CloseRecordset(Obj_MyRS, True)
+            Call CloseConnection(Obj_MyCon)
         End Try
 
     End Function
