@@ -402,6 +402,8 @@ L1:
         Catch ex As Exception
             ' An exception part way through leaves the domains already added in the table.
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "LoadADDomainList")
+            CloseRecordset(objDomainRS, True)
+            CloseConnection(objDomainCN)
         Finally
             If objDomainCN IsNot Nothing Then
                 objDomainCN = Nothing
@@ -587,6 +589,7 @@ L1:
                         ' Only useraccountcontrol and name are loaded, which are the two
                         ' properties read below.
                         objDirectorySearcher = New DirectorySearcher(objDomainEntry, "(&(objectcategory=computer))", strPropertiesToLoad)
+                        objDirectorySearcher.PageSize = 1000
                         objSearchResultCollection = objDirectorySearcher.FindAll()
                         For Each objDirectorySearchResult In objSearchResultCollection
                             strServerName = String.Empty
@@ -635,6 +638,10 @@ L1:
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "EnumerateComputersTreeNode for domain=" & strDomainName)
 
         Finally
+            If objSearchResultCollection IsNot Nothing Then objSearchResultCollection.Dispose()
+            If objDirectorySearcher IsNot Nothing Then objDirectorySearcher.Dispose()
+            If objDomainEntry IsNot Nothing Then objDomainEntry.Dispose()
+            If objDomain IsNot Nothing Then objDomain.Dispose()
             sdCntxt = Nothing
             objSearchResultCollection = Nothing
             objDomain = Nothing
@@ -913,6 +920,7 @@ L0:
          Optional ByVal ParentWindow As IWin32Window = Nothing) As Boolean
         Dim blnResult As Boolean = False
         Dim strDCName As String = String.Empty
+        Dim objMyWNTDomain As DirectoryEntry = Nothing
 
 
         Try
@@ -920,7 +928,6 @@ L0:
             ' to the same catch and its message handling.
             strDCName = GetDomainController(strDomainName)
             strDCName = strDCName.Replace("\\", "").Trim
-            Dim objMyWNTDomain As DirectoryEntry
             If IsLocal = False Then
                 If String.IsNullOrEmpty(strDCName) = False Then
                     objMyWNTDomain = New DirectoryEntry("LDAP://" & strDCName, Username, Password)
@@ -982,6 +989,8 @@ L0:
             End If
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MakeBinding for domain=" & strDomainName)
             Return False
+        Finally
+            If objMyWNTDomain IsNot Nothing Then objMyWNTDomain.Dispose()
         End Try
 
 
@@ -1403,7 +1412,7 @@ L1:
                             processupdater.OnProcessStatusUpdate("Binding to domain:" & Space(1) & strDomainname)
 
                             dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Value = "Connected"
-                            dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Style.BackColor = Color.Green
+                            dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Style.ForeColor = Color.Green
                             ServerEnumUserName = strusername
                             ServerEnumPassword = strPassword
 
@@ -1482,6 +1491,7 @@ L1:
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "EstablishLDAPConnection")
         End Try
+        Return blnConnection
     End Function
 
 #Region "Enumerate All Domains "
@@ -2072,6 +2082,7 @@ L1:
 
                 frmEnum.ConnectInfo = objconnectInfo
                 frmEnum.ShowDialog()
+                frmEnum.Dispose()
                 frmEnum = Nothing
 
                 Exit For
@@ -2081,6 +2092,7 @@ L1:
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "EditExistingConnection")
         Finally
+            If frmEnum IsNot Nothing Then frmEnum.Dispose()
             ' Releases the default form instance so a later use starts fresh.
             frmEnumeration = Nothing
         End Try
