@@ -420,11 +420,13 @@ ErrHandler:
             With New SystemInfoForm
                 .ResourceCategoryName = "DisplayConfigurations"
 
-                ' The pending text is applied to the new window but is not cleared here.
+                ' The pending text is applied to the new window and cleared after Show.
                 If Not ReportController.ISEmpty(_pendingFilterText) Then .SelectedTabNameFromAP = _pendingFilterText
 
                 Me.Refresh()
                 .Show()
+                ' REM : Make AP tab name blank  after opening the form
+                _pendingFilterText = String.Empty
             End With
         End Sub
         Public Sub mnuSysInfoHardwareInfo_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnuSysInfoHardwareInfo.Click
@@ -435,6 +437,8 @@ ErrHandler:
 
                 Me.Refresh()
                 .Show()
+                ' REM : Make AP tab name blank  after opening the form
+                _pendingFilterText = String.Empty
             End With
         End Sub
         Public Sub mnuSysInfoIEConfiguration_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnuSysInfoIEConfiguration.Click
@@ -445,6 +449,8 @@ ErrHandler:
 
                 Me.Refresh()
                 .Show()
+                ' REM : Make AP tab name blank  after opening the form
+                _pendingFilterText = String.Empty
             End With
         End Sub
         Public Sub mnuSysInfoNetworkConfiguration_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnuSysInfoNetworkConfiguration.Click
@@ -455,6 +461,8 @@ ErrHandler:
 
                 Me.Refresh()
                 .Show()
+                ' REM : Make AP tab name blank  after opening the form
+                _pendingFilterText = String.Empty
             End With
         End Sub
         Public Sub mnuSysInfoOSHotFixes_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnuSysInfoOSHotFixes.Click
@@ -465,6 +473,8 @@ ErrHandler:
 
                 Me.Refresh()
                 .Show()
+                ' REM : Make AP tab name blank  after opening the form
+                _pendingFilterText = String.Empty
             End With
         End Sub
         Public Sub mnuSysInfoPrinterInfo_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnuSysInfoPrinterInfo.Click
@@ -475,6 +485,8 @@ ErrHandler:
 
                 Me.Refresh()
                 .Show()
+                ' REM : Make AP tab name blank  after opening the form
+                _pendingFilterText = String.Empty
             End With
         End Sub
 
@@ -486,6 +498,8 @@ ErrHandler:
 
                 Me.Refresh()
                 .Show()
+                ' REM : Make AP tab name blank  after opening the form
+                _pendingFilterText = String.Empty
             End With
         End Sub
 
