@@ -62,6 +62,7 @@ Partial Friend Class MainForm
         Dim AExportSettingsInfoObj As New SELLETOCommon.ExportSettingsInfo
         Me.Refresh()
         Call ReportController.LockWindowUpdate(CObj(ActiveMdiChild).Handle.ToInt32)
+        Try
         If ActiveMdiChild.Name = "frmBuiltinReport" Or ActiveMdiChild.Name = "frmPowerSearchReports" Then
             ' A permission report that is not also a search report goes through this path. Search
             ' reports always take the Else branch.
@@ -137,12 +138,14 @@ Partial Friend Class MainForm
             End If
             ReportController.ExportReportsUsingCustomExport(AExportSettingsInfoObj)
         End If
+        Finally
         If ADConnectionManager.BackEndDatabaseBackUp = EnumBackEndType.SQL Then
             ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseBackUp
             ADConnectionManager.BackEndDatabaseBackUp = 0
         End If
 
         Call ReportController.LockWindowUpdate(0)
+        End Try
     End Sub
     ''' <summary>
     ''' The Filtered status label also opens this, so both routes show the same modal dialog.
@@ -275,6 +278,9 @@ Partial Friend Class MainForm
         Else
             PObj = CreateObject("ARKPreview_MSH.IARKPrinter_MSH")
         End If
+        ' A child without ResourceCategoryName gets the standard preview above; from here on
+        ' errors go to the handler at the end, which tells the user.
+        On Error GoTo PreviewError
         PObj.ProductName = "SELLETO"
         PObj.EvalMsg = gStr_EvalMesg + " Please purchase the product to activate all features. Thank you for evaluating SELLETO."
         PObj.Evalversion = False
@@ -302,6 +308,10 @@ Partial Friend Class MainForm
         PObj.SourceGrid = CObj(ActiveMdiChild).Grd1
         Cursor.Current = Cursors.Default
         PObj.ShowPreview()
+        PObj = Nothing
+        Exit Sub
+PreviewError:
+        MsgBox("Unable to show preview. " & Err.Description, MsgBoxStyle.Exclamation, "SELLETO")
         PObj = Nothing
     End Sub
 #End Region
