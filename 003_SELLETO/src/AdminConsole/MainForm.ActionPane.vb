@@ -18,8 +18,8 @@ Namespace Global.AdminConsole
 
 #Region "PrintMenu_Click"
         Public Sub PrintReport()
-            ' Errors from here on do not stop the method; each failing statement is skipped, and
-            ' the Err.Number check below exits if anything before it failed.
+            ' Errors up to the choice of printer do not stop the method; each failing statement is
+            ' skipped, and the Err.Number check below exits if anything before it failed.
             On Error Resume Next
             If ActiveMdiChild Is Nothing Then Exit Sub
             If Not _printerAvailable Then
@@ -42,6 +42,9 @@ Namespace Global.AdminConsole
             Else
                 ObjPrintReport = CreateObject("ARKPreview_MSH.IARKPrinter_MSH")
             End If
+            ' From here on errors jump to the handler at the end of the method, which reports
+            ' them to the user.
+            On Error GoTo PrintReport_Err
 
             With ObjPrintReport
                 .ProductName = "SELLETO"
@@ -79,7 +82,10 @@ Namespace Global.AdminConsole
                 .PrintReport()
             End With
             ObjPrintReport = Nothing
+            Exit Sub
 
+PrintReport_Err:
+            MsgBox("Unable to print the report. " & Err.Description, MsgBoxStyle.Exclamation, "SELLETO")
         End Sub
 #End Region
 
