@@ -20,7 +20,7 @@ Partial Friend Class MainForm
         ' Only nodes tagged "SR" or "BR", or with an empty tag, go further. Report leaves built by
         ' LoadReportTree carry their description as the tag, so any other tag makes this call do
         ' nothing.
-        If TvwActionStandard.SelectedNode.Tag = "SR" Or TvwActionStandard.SelectedNode.Tag = "BR" Or TvwActionStandard.SelectedNode.Tag = "" Then
+        If (TvwActionStandard.SelectedNode.Tag = "SR" Or TvwActionStandard.SelectedNode.Tag = "BR" Or TvwActionStandard.SelectedNode.Tag = "") AndAlso Not TvwActionStandard.SelectedNode.Parent Is Nothing Then
             If (ADConnectionManager.BackEndDatabase = Pelvera.Management.DBType.ADSI) Then
                 ' Category node names are the lowercased category text (see LoadReportTree), so
                 ' "Users and Groups" matches "users and groups" here.
@@ -123,7 +123,7 @@ Partial Friend Class MainForm
                         End If
                         Call EnvironmentInfoClick(eventSender, New System.EventArgs())
                     Case "inventoryreports"
-                        If TvwActionStandard.SelectedNode.Name <> "InventoryReports" Then
+                        If TvwActionStandard.SelectedNode.Name <> "inventoryreports" Then
                             _pendingFilterText = TvwActionStandard.SelectedNode.Name
                         End If
                         Call MnuNewInventoryReports_Click(eventSender, New System.EventArgs())
