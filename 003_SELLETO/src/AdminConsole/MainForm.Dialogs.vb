@@ -86,12 +86,12 @@ Partial Friend Class MainForm
                 'now color the first node
                 Me._foundNodes(Me._foundIndex).BackColor = Color.DarkBlue
                 Me._foundNodes(Me._foundIndex).ForeColor = Color.White
-                ' Root nodes are always visible, so only a nested match needs its parent expanded
-                ' and the node scrolled into view.
+                ' Only a nested match needs its parent expanded, and every match is scrolled
+                ' into view.
                 If Not Me._foundNodes(Me._foundIndex).Parent Is Nothing Then
                     Me._foundNodes(Me._foundIndex).Parent.Expand()
-                    Me._foundNodes(Me._foundIndex).EnsureVisible()
                 End If
+                Me._foundNodes(Me._foundIndex).EnsureVisible()
                 ' _foundIndex always points at the next node to highlight, not the one just shown.
                 Me._foundIndex += 1
                 Me.cmdFind.Tag = "Find Next"
@@ -109,8 +109,8 @@ Partial Friend Class MainForm
                 Me._foundNodes(Me._foundIndex).ForeColor = Color.White
                 If Not Me._foundNodes(Me._foundIndex).Parent Is Nothing Then
                     Me._foundNodes(Me._foundIndex).Parent.Expand()
-                    Me._foundNodes(Me._foundIndex).EnsureVisible()
                 End If
+                Me._foundNodes(Me._foundIndex).EnsureVisible()
                 Me._foundIndex += 1
                 Exit Sub
             End If
@@ -119,8 +119,8 @@ Partial Friend Class MainForm
             Me._foundNodes(Me._foundIndex).ForeColor = Color.White
             If Not Me._foundNodes(Me._foundIndex).Parent Is Nothing Then
                 Me._foundNodes(Me._foundIndex).Parent.Expand()
-                Me._foundNodes(Me._foundIndex).EnsureVisible()
             End If
+            Me._foundNodes(Me._foundIndex).EnsureVisible()
             Me._foundIndex += 1
         End If
     End Sub
@@ -278,6 +278,7 @@ Err_Handler:
         Dim gObjSearchInfo As New SELLETOCommon.SearchInfo
         Dim frmObj As New SELLETODomainScanner.frmShareProfile
         frmObj.ShowDialog()
+        frmObj.Dispose()
 
     End Sub
 
@@ -328,6 +329,7 @@ Err_Handler:
         Try
             Dim objfrmStartupWizard As New SELLETO.frmStartupWizard(True)
             objfrmStartupWizard.ShowDialog()
+            objfrmStartupWizard.Dispose()
             objfrmStartupWizard = Nothing
         Catch er As Exception
             SELLETOCommon.mGlob.WriteToLog(Err.Number, Err.Description, "mdifrm", "ConfigurationWizardToolStripMenuItem")
