@@ -36,7 +36,7 @@ Friend Class RegistryBrowseForm
                     End If
                 End If
             End With
-        Else
+        ElseIf Not tvwUsefulKeys.SelectedNode Is Nothing Then
             ' Useful-key text must hold "root\key" with at least one backslash, because the split
             ' below depends on it.
             CObj(My.Forms.mdiARK.ActiveMdiChild).cmbkey.Text = Mid(tvwUsefulKeys.SelectedNode.Text, InStr(tvwUsefulKeys.SelectedNode.Text, "\") + 1)
@@ -162,9 +162,9 @@ Friend Class RegistryBrowseForm
             Else
                 cmbServer.BackColor = System.Drawing.SystemColors.Control
                 If Not tvwUsefulKeys.SelectedNode Is Nothing Then
-                Else
-                    ' This defaults to the first useful key so OK has a node to read, and it
-                    ' requires tblUsefulKeys to hold at least one row.
+                ElseIf tvwUsefulKeys.Nodes.Count > 0 Then
+                    ' This defaults to the first useful key, when tblUsefulKeys holds at least
+                    ' one row, so OK has a node to read.
                     tvwUsefulKeys.SelectedNode = tvwUsefulKeys.Nodes(0)
                 End If
             End If
@@ -357,11 +357,17 @@ Friend Class RegistryBrowseForm
         My.Forms.mdiARK.HidePbar()
 
         Exit Sub
-' On any error the status text is cleared and execution continues with the next statement, so the
-' remaining steps and cleanup still run.
+' Any error stops loading, releases redraw and puts the placeholder back so the level can be
+' collected again.
 L0:
+        AppHelpers.LockWindowUpdate(0)
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        TV.Enabled = True
+        My.Forms.mdiARK.HidePbar()
         My.Forms.mdiARK.msg.Text = ""
-        Resume Next
+        Node.Nodes.Clear()
+        Node.Nodes.Add("", "Loading keys...", "torch", "torch")
+        MsgBox("Keys could not be loaded: " & Err.Description, MsgBoxStyle.Exclamation, "SELLETO")
     End Sub
 End Class
 End Namespace
