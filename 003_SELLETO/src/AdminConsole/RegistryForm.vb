@@ -402,7 +402,7 @@ Partial Friend Class RegistryForm
 				End Select
                 ' The permission type combo is enabled only for "Permissions Allowed".
                 cmbPermType.Enabled = (Index = 6)
-                cmbPermType.BackColor = IIf(Index = 5, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.Control)
+                cmbPermType.BackColor = IIf(Index = 6, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.Control)
 				ResetGrid(True)
 			End If
 		End With
