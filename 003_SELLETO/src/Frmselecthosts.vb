@@ -21,6 +21,8 @@ Friend Class frmSelectHosts
     Dim mstrReportName As String
     Dim mstrReportRootName As String = String.Empty ' bug fix skip report-filter dlg when task is edited.
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 	Private Sub cmdEditProfile_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEditProfile.Click
 		Dim strScanProfile As String
 		Dim msg As String
@@ -208,6 +210,7 @@ L0:
             objfrmM.GStr_SrcFrmName = Me.Name
             objfrmM.GStrDomainName = GStrDomain
             objfrmM.ShowDialog()
+            objfrmM.Dispose()
             objfrmM = Nothing
 		End If
         EnableOKButton()
@@ -242,6 +245,8 @@ L0:
         lstFavourites.Items.Clear()
 		
         If Not mb_IsSchedule Then
+            lstrTableName = "tblDomainSummaryHostsList"
+        Else
             lstrTableName = "tblDomainSummaryHostsList"
         End If
 		
@@ -306,7 +311,7 @@ L0:
             If miScanOption = 1 Then
                 If lstFavourites.Items.Count <= 0 Then
                     System.Windows.Forms.MessageBox.Show("Select atleast one server.", "SELLETO", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
-                    Exit Sub
+                    GoTo L0
                 End If
             End If
             Call SetDomainScanOption(GStrDomain, miScanOption, mstrReportName, "", False)
@@ -515,7 +520,9 @@ Err_Renamed:
         'UPGRADE_WARNING: Screen property Screen.MousePointer has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="25F2BCF2-95AD-4D75-AC46-92D50FBC1652"'
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         soapImg = mdiARK.ImgToolBar.Images.Item("domains")
-        Me.Icon = System.Drawing.Icon.FromHandle(soapImg.GetHicon())
+        Dim hIcon As IntPtr = soapImg.GetHicon()
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         mdiARK.msg.Text = ""
 

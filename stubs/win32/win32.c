@@ -199,6 +199,7 @@ int SetParent(int child, int parent) { (void)child; (void)parent; return 0; } /*
 int SendMessageA(int hwnd, int msg, int wparam, void *lparam) { (void)hwnd; (void)msg; (void)wparam; (void)lparam; return 0; }
 int GetWindowLongA(int hwnd, int index) { (void)hwnd; (void)index; return 0; }
 int EnableWindow(int hwnd, int enable) { (void)hwnd; (void)enable; return 0; } /* was enabled */
+int DestroyIcon(intptr_t hicon) { (void)hicon; return 1; }      /* Mono keeps its own icons */
 
 /* ---------- kernel32: this machine ---------- */
 
