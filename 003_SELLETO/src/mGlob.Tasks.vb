@@ -238,7 +238,7 @@ Partial Module mGlob
 
     ''' <summary>
     ''' Returns False when an existing task matches the name without regard to case, once ".job" is
-    ''' removed. Exceptions are swallowed, and the result is whatever was set before the exception.
+    ''' removed. Exceptions are swallowed, and the result is then False.
     ''' </summary>
     Function CheckTaskName(ByRef strtaskname As Object) As Boolean
         Dim objTaskMgr As Object
@@ -271,6 +271,7 @@ Partial Module mGlob
                 End If
             Next
         Catch ex As Exception
+            CheckTaskName = False
         Finally
             objTaskMgr = Nothing
         End Try
