@@ -235,7 +235,7 @@ Friend Class ProcessingDialog
     Public Sub ShowMarquee(ByVal blnShow As Boolean)
         If (objProgressDlg Is Nothing) = False Then
             If (blnDialogLoaded) Then
-                objProgressDlg.pbrProgress.Style = ProgressBarStyle.Marquee
+                objProgressDlg.pbrProgress.Style = If(blnShow, ProgressBarStyle.Marquee, ProgressBarStyle.Blocks)
             End If
         End If
     End Sub
