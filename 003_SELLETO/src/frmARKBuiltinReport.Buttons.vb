@@ -442,9 +442,9 @@ L0:
 		sKey = tvwAccounts.SelectedNode.Name
 		
 		' The neighbour is chosen before removal: the next node, or the previous one if the
-		' removed node is last. Selection then moves there and not to nothing.
+		' removed node is last. Selection then moves there, or to nothing when no node is left.
 		If tvwAccounts.Nodes.Item(sKey).NextNode Is Nothing Then
-			sPrevKey = tvwAccounts.Nodes.Item(sKey).PrevNode.Name
+			If Not tvwAccounts.Nodes.Item(sKey).PrevNode Is Nothing Then sPrevKey = tvwAccounts.Nodes.Item(sKey).PrevNode.Name
 		Else
 			sPrevKey = tvwAccounts.Nodes.Item(sKey).NextNode.Name
 		End If
@@ -457,7 +457,7 @@ L0:
 
         tvwAccounts.Nodes.RemoveByKey(sKey)
         tvwAccounts.SelectedNode = tvwAccounts.Nodes.Item(sPrevKey)
-        Call tvwAccounts_NodeClick(tvwAccounts, New System.Windows.Forms.TreeNodeMouseClickEventArgs(tvwAccounts.SelectedNode, System.Windows.Forms.MouseButtons.None, 0, 0, 0))
+        If Not tvwAccounts.SelectedNode Is Nothing Then Call tvwAccounts_NodeClick(tvwAccounts, New System.Windows.Forms.TreeNodeMouseClickEventArgs(tvwAccounts.SelectedNode, System.Windows.Forms.MouseButtons.None, 0, 0, 0))
 
         Call SetCriteria2Count(tvwAccounts)
         ' Next stays disabled until the recount finds at least one account.
