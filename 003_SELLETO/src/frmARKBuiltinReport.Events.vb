@@ -91,7 +91,7 @@ Partial Friend Class frmARKBuiltinReport
         'Hide the frames
         frServer.Visible = False
         frUserListServerSelection.Visible = False
-        frSelectAccounts.Text = CStr(False)
+        frSelectAccounts.Visible = False
         frShareListServerSelection.Visible = False
         frFolders.Visible = False
         frCriteria.Visible = False
@@ -137,8 +137,8 @@ Partial Friend Class frmARKBuiltinReport
     ''' Redraw stays locked until LockWindowUpdate(0).
     ''' </summary>
     Private Sub frmARKBuiltinReport_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' If deleting the Reports database fails, the error is logged under "FormUnload" and the
-        ' remaining cleanup is skipped.
+        ' If deleting the Reports database fails, the error is logged under "FormUnload", redraw is
+        ' unlocked and the remaining cleanup is skipped.
         On Error GoTo ErrHandler
 
         Cursor.Current = Cursors.WaitCursor
@@ -171,6 +171,7 @@ Partial Friend Class frmARKBuiltinReport
         Exit Sub
 ErrHandler:
         WriteToLog(Err.Number, Err.Description, Me.Name, "FormUnload")
+        LockWindowUpdate(0)
 
     End Sub
     Private Sub Grd1_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
