@@ -165,7 +165,7 @@ Partial Friend Class frmARKBuiltinReport
             Do Until NodY Is Nothing
                 iDomainCounter = iDomainCounter + 1
                 ReDim Preserve MyDomain(iDomainCounter)
-                MyDomain(iDomainCounter) = NodY.Text
+                MyDomain(iDomainCounter - 1) = NodY.Text
                 NodY = NodY.NextNode
             Loop
             Call Zap("tblReportConfig", mMain.GObj_DataHandler.DBName("Reports"), "TaskName is null")
