@@ -35,7 +35,10 @@ Partial Friend Class frmARKBuiltinReport
 		' If the Reports database cannot be opened, nothing is stored and the caller is not told.
 		If (Not OpenConnection(objDB, GObj_DataHandler.DBName("Reports"))) Then Exit Sub
 		rsReportConfig = CreateObject("ADODB.Recordset")
-		OpenRecordSet(rsReportConfig, "select * from tblReportConfig", objDB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
+		If Not OpenRecordSet(rsReportConfig, "select * from tblReportConfig", objDB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic) Then
+			CloseConnection(objDB)
+			Exit Sub
+		End If
 
 		If blnStoreCriteria Then
 			For itmX = 0 To tvwCriteria1.Nodes.Count - 1
@@ -273,7 +276,7 @@ Partial Friend Class frmARKBuiltinReport
 		If objNewItem.SubItems.Count > 1 Then
 			objNewItem.SubItems.Item(0).Text = objListItem.SubItems.Item(0).Text
 		Else
-			objNewItem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, objListItem.SubItems.Item(0).Text))
+			objNewItem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, objListItem.SubItems.Item(1).Text))
 		End If
 
 	End Sub
@@ -287,7 +290,7 @@ Partial Friend Class frmARKBuiltinReport
 				' the selected list.
 				If Not ListItemPresent(lvwSelectedAccounts, lvwAccountsList.SelectedItems.Item(0).Name) Then
 					AddAccountToListView(lvwSelectedAccounts, lvwAccountsList.SelectedItems.Item(0))
-					lvwSelectedAccounts.Items.Item(lvwSelectedAccounts.Items.Count - 1).Selected = True
+					lvwSelectedAccounts.Items.Item(lvwAccountsList.SelectedItems.Item(0).Name).Selected = True
 				End If
 			End If
 		End If
