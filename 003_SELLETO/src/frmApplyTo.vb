@@ -36,12 +36,28 @@ Friend Class frmApplyTo
 		Dim strSourceNodeName As String
 		For intItemCount = 0 To lstReports.Items.Count - 1
 			If lstReports.GetItemChecked(intItemCount) Then
-				strSourceNodeName = gSourceTree.Nodes(VB6.GetItemData(lstReports, intItemCount)).Name
+				strSourceNodeName = GetListedSourceNode(VB6.GetItemData(lstReports, intItemCount)).Name
 				' Node key is the source node's name, and its text is the list caption.
 				Call ApplyToReportsTree.Nodes.Add(strSourceNodeName, lstReports.Items(intItemCount).ToString)
 			End If
 		Next 
 	End Sub
+	
+	Private Function GetListedSourceNode(ByVal intOrdinal As Integer) As System.Windows.Forms.TreeNode
+		Dim rootNode As System.Windows.Forms.TreeNode = gSourceTree.Nodes(0)
+		Dim tNode As System.Windows.Forms.TreeNode
+		If rootNode.GetNodeCount(False) = 0 Then Return gSourceTree.Nodes(intOrdinal)
+		Do While Not rootNode Is Nothing
+			tNode = rootNode.FirstNode
+			Do While Not tNode Is Nothing
+				If intOrdinal = 0 Then Return tNode
+				intOrdinal = intOrdinal - 1
+				tNode = tNode.NextNode
+			Loop
+			rootNode = rootNode.NextNode
+		Loop
+		Return Nothing
+	End Function
 	
 	Private Sub cmdSelectAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSelectAll.Click
 		Call SetSelected(lstReports, True)
@@ -98,8 +114,8 @@ Friend Class frmApplyTo
 		tNode = SourceNode
 		Do While Not tNode Is Nothing
 			intIndex = lstReports.Items.Add(tNode.Text)
-			' Item data holds the node's index among its own siblings.
-			VB6.SetItemData(lstReports, intIndex, tNode.Index)
+			' Item data holds the node's position in the order the source tree was walked.
+			VB6.SetItemData(lstReports, intIndex, lstReports.Items.Count - 1)
 			tNode = tNode.NextNode
 		Loop 
 	End Sub
