@@ -210,6 +210,7 @@ Partial Public Class frmArchiveComparisonwizard
                                         IncreaseStepByDate()
                                     End If
                                 End If
+                                myvalidationdialog.Dispose()
 
 
                             Else
@@ -360,6 +361,7 @@ Partial Public Class frmArchiveComparisonwizard
                         flag = True
                     Else
                         flag = False
+                        Exit For
                     End If
                 Next
 
