@@ -520,6 +520,7 @@ Partial Public Class frmArchiveComparisonwizard
         Dim strSQL As String = String.Empty
 
         Dim blnret As Boolean
+        Dim cnOpened As Boolean = False
 
         Dim keywords As String
         Try
@@ -529,6 +530,7 @@ Partial Public Class frmArchiveComparisonwizard
             grp.Clear()
             keywords = "Archive.src"
             blnret = OpenConnection(cn, CurrentPath(keywords, True))
+            cnOpened = blnret
             If blnret = True Then
                 strSQL = "Select distinct [Archive Name] from [tblArchiveHistory]"
 
@@ -545,14 +547,13 @@ Partial Public Class frmArchiveComparisonwizard
                         rs.MoveNext()
                     Loop
                 End If
-
-                CloseRecordset(rs, True)
             End If
 
-            CloseConnection(cn)
         Catch e As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetUniqueArchiveNames")
         Finally
+            If cnOpened AndAlso rs IsNot Nothing Then CloseRecordset(rs, True)
+            If cn IsNot Nothing Then CloseConnection(cn)
             If cn IsNot Nothing Then cn = Nothing
             If rs IsNot Nothing Then rs = Nothing
         End Try
