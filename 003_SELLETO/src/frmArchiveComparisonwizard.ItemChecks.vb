@@ -9,7 +9,7 @@ Partial Public Class frmArchiveComparisonwizard
             displayarea.Items.Clear()
             For Each cr As String In itemstoload
                 If displayarea.Items.ContainsKey(cr) = False Then
-                    displayarea.Items.Add(GetArchiveFormatDetails(cr), cr)
+                    displayarea.Items.Add(cr, GetArchiveFormatDetails(cr), cr)
                 End If
             Next
         Catch ex As Exception
@@ -62,8 +62,10 @@ Partial Public Class frmArchiveComparisonwizard
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "LoadArchiveTimeDetailsByGroup")
         Finally
 
-            ' Only drops the references; the recordset and connection are closed inside the Try,
-            ' so an exception there leaves them open.
+            ' Closes the recordset and connection that an exception in the Try left open, then
+            ' drops the references.
+            CloseRecordset(dsArchive, True)
+            CloseConnection(cn)
             If cn IsNot Nothing Then
                 cn = Nothing
             End If
