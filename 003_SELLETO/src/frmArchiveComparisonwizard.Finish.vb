@@ -82,7 +82,7 @@ Partial Public Class frmArchiveComparisonwizard
                 tempreportlist.Add(j)
                 tempcompare.ReferenceArchive = "TempReportName" & j
                 tempcompare.CompareArchive = ValidComparedarchives_byreports
-                tempcompare.Absolutereports = tempreportlist
+                tempcompare.Absolutereports = New List(Of String)(tempreportlist)
                 tempcompare.Exportpath = "TempExportPath" & j
                 multiplecompare.Add(tempcompare)
             Next
@@ -438,6 +438,7 @@ Partial Public Class frmArchiveComparisonwizard
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "Prepare")
+            objProcessingDlg.CloseDialog()
         End Try
     End Sub
     Private Sub GetRootItemsForReports(ByVal path As String, ByVal itemlist As List(Of String))
@@ -496,14 +497,16 @@ Partial Public Class frmArchiveComparisonwizard
                         rsObj.MoveNext()
                     Loop
                 End If
-                ' The recordset is closed before the connection; the Finally block only drops the
-                ' references.
+                ' The recordset is closed before the connection; the Finally block closes any that
+                ' are still open and drops the references.
                 CloseRecordset(rsObj, True)
             End If
             CloseConnection(conObj)
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetArchiveReports")
         Finally
+            If Not rsObj Is Nothing AndAlso rsObj.State <> 0 Then rsObj.Close()
+            If Not conObj Is Nothing AndAlso conObj.State <> 0 Then conObj.Close()
             If Not conObj Is Nothing Then conObj = Nothing
             If Not rsObj Is Nothing Then rsObj = Nothing
         End Try
