@@ -330,7 +330,7 @@ Partial Public Class frmArchiveComparisonwizard
     ''' buttons and the caption are all set again before each ShowDialog.
     ''' </summary>
     Private Sub DataGridView_ServerSelection_byreports_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgServerSelByreports.CellClick
-        If e.RowIndex >= 0 Then
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
             If dgServerSelByreports.Columns(e.ColumnIndex).Name = "Refserver" Then
                 'reference server
                 Dim ServerName_ReportName As New Dictionary(Of String, String)
@@ -341,7 +341,7 @@ Partial Public Class frmArchiveComparisonwizard
                 objProgressDlg.CmdSelectAll.Visible = False
                 objProgressDlg.cmdClearAll.Visible = False
                 objProgressDlg.Text = "Select reference server"
-                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "Add") Then
+                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "Add" & vbCrLf) Then
                     CheckPreviousItemsReference(dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, objProgressDlg)
                 End If
                 objProgressDlg.ShowDialog()
@@ -361,7 +361,7 @@ Partial Public Class frmArchiveComparisonwizard
                 objProgressDlg.CmdSelectAll.Visible = True
                 objProgressDlg.cmdClearAll.Visible = True
                 objProgressDlg.Text = "Select compared server(s)"
-                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "Add") Then
+                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "Add" & vbCrLf) Then
                     Dim Previoueitems As New List(Of String)
                     Dim ConcatenatedStr As String = String.Empty
                     ConcatenatedStr = dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
@@ -395,7 +395,7 @@ Partial Public Class frmArchiveComparisonwizard
                 objProgressDlg.CmdSelectAll.Visible = False
                 objProgressDlg.cmdClearAll.Visible = False
                 objProgressDlg.Text = "Select reference domain"
-                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "") Then
+                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "Add" & vbCrLf) Then
                     CheckPreviousItemsReference(dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, objProgressDlg)
                 End If
                 objProgressDlg.ShowDialog()
@@ -413,7 +413,7 @@ Partial Public Class frmArchiveComparisonwizard
                 objProgressDlg.CmdSelectAll.Visible = True
                 objProgressDlg.cmdClearAll.Visible = True
                 objProgressDlg.Text = "Select compared domain(s)"
-                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "Add") Then
+                If (dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> "Add" & vbCrLf) Then
                     Dim Previoueitems As New List(Of String)
                     Dim ConcatenatedStr As String = String.Empty
                     ConcatenatedStr = dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
