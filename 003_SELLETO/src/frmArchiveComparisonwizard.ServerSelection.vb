@@ -423,6 +423,7 @@ Partial Public Class frmArchiveComparisonwizard
                     reportDialog.ListView1.Items.Add(report)
                 Next
                 reportDialog.ShowDialog()
+                reportDialog.Dispose()
 
             End If
         Catch ex As Exception
@@ -512,6 +513,7 @@ Partial Public Class frmArchiveComparisonwizard
             If (reportDialog.DialogResult = DialogResult.OK) Or (reportDialog.DialogResult = DialogResult.None) Then
                 ApplyServers(itemlist)
             End If
+            reportDialog.Dispose()
 
         Catch ex As Exception
 
