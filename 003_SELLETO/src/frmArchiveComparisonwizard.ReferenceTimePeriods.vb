@@ -233,6 +233,8 @@ Partial Public Class frmArchiveComparisonwizard
             mMain.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetDomians_ForSelectedReport")
         Finally
             '---------> Cleanup all the connection objects here
+            If Not objRecordset Is Nothing AndAlso objRecordset.State <> 0 Then CloseRecordset(objRecordset, True)
+            If Not objConnection Is Nothing AndAlso objConnection.State <> 0 Then CloseConnection(objConnection)
             If Not objConnection Is Nothing Then objConnection = Nothing
             If Not objRecordset Is Nothing Then objRecordset = Nothing
         End Try
@@ -454,11 +456,15 @@ Partial Public Class frmArchiveComparisonwizard
 
     Private Sub TreeView_RefServerTimeperiodSelection_byreports_NodeMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles trvRefServerTimeSelByreports.NodeMouseClick
         Try
-            ' A click on any node other than a report node enables Add, including a
-            ' selected-period node.
+            ' A click on a selected-period node enables Remove; a click on any other
+            ' non-report node enables Add.
             If e.Node.Name = "Reftimeperiodreport" & e.Node.Text Then
                 cmdRemoveRefServerTimeByreports.Enabled = False
                 cmdAddRefServerTimeByreports.Enabled = False
+
+            ElseIf e.Node.Name = "RefTimePeriodSelected" & e.Node.Text Then
+                cmdAddRefServerTimeByreports.Enabled = False
+                cmdRemoveRefServerTimeByreports.Enabled = True
 
             Else
                 cmdRemoveRefServerTimeByreports.Enabled = False
