@@ -32,6 +32,8 @@ Partial Public Class frmArchiveComparisonwizard
             CloseConnection(cnHistory)
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetExportedTimeperiods")
+            If Not rsHistory Is Nothing Then CloseRecordset(rsHistory, True)
+            If Not cnHistory Is Nothing Then CloseConnection(cnHistory)
         Finally
             If Not cnHistory Is Nothing Then
                 cnHistory = Nothing
@@ -77,6 +79,8 @@ Partial Public Class frmArchiveComparisonwizard
             CloseConnection(cnHistory)
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetExportedTimeperiodsUsingDictionary")
+            If Not rsHistory Is Nothing Then CloseRecordset(rsHistory, True)
+            If Not cnHistory Is Nothing Then CloseConnection(cnHistory)
         Finally
             If Not cnHistory Is Nothing Then
                 cnHistory = Nothing
@@ -249,11 +253,14 @@ Partial Public Class frmArchiveComparisonwizard
 
     Private Sub TreeView_ComparedTimePeriodSelection_NodeMouseClick(ByVal sender As Object, ByVal e As TreeNodeMouseClickEventArgs) Handles trvCompTimeSelection.NodeMouseClick
         Try
-            ' Here every node that is not a report node enables Add and disables Remove, date
-            ' nodes included.
+            ' Here chosen date nodes enable only Remove, and every other node that is not a
+            ' report node enables Add and disables Remove.
             If (e.Node.Name = "Comptimeperiodreport" & e.Node.Text) Then
                 cmdRemove.Enabled = False
                 cmdAddComparedTimeByreports.Enabled = False
+            ElseIf e.Node.Name = "CompTimePeriodSelected" & e.Node.Text Then
+                cmdAddComparedTimeByreports.Enabled = False
+                cmdRemove.Enabled = True
             Else
                 cmdRemove.Enabled = False
                 cmdAddComparedTimeByreports.Enabled = True
