@@ -129,6 +129,7 @@ Partial Friend Class frmArchiveExport
 			Exit Sub
 		End If
 		
+		Try
 		If ISEmpty(strTaskName) = False Then
 			' With a task name, only that task's rows are removed. Without one, the deletes below
 			' reach every task's rows whose report is not in the combo.
@@ -159,14 +160,16 @@ Partial Friend Class frmArchiveExport
 			End If
 		End If
 		
-		Call CloseConnection(objConnect)
-		objConnect = Nothing
+		Finally
+			Call CloseConnection(objConnect)
+			objConnect = Nothing
+		End Try
 		
 	End Sub
 	
 	
 	Private Function LoadTaskDetails(ByRef strTaskName As String, ByRef ATaskInfo As ScheduleInfo) As Boolean
-		' Errors are ignored from here on, so a failed assignment below still ends with True.
+		' Errors do not stop loading from here on, but a failed assignment below ends with False.
 		On Error Resume Next
 		Dim blnTaskExists As Boolean
 		
@@ -191,6 +194,8 @@ Partial Friend Class frmArchiveExport
 			System.Windows.Forms.Cursor.Current = Cursors.Default
 			Exit Function
 		End If
+		
+		VB.Information.Err.Clear()
 		
 		' A task missing from the scheduler is flagged as re-created. Only the name and Run As
 		' boxes are filled for it, and the schedule controls stay as they were.
@@ -247,6 +252,11 @@ Partial Friend Class frmArchiveExport
 				Case 0, 1, 2, 3
 					dtpStartTime.Value = CDate("#" & ATaskInfo.m_strStartDate & " " & ATaskInfo.m_strStartTime & "#")
 			End Select
+		End If
+		If VB.Information.Err.Number <> 0 Then
+			LoadTaskDetails = False
+			System.Windows.Forms.Cursor.Current = Cursors.Default
+			Exit Function
 		End If
 		LoadTaskDetails = True
 		System.Windows.Forms.Cursor.Current = Cursors.Default
