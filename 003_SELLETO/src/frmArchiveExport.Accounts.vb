@@ -57,7 +57,7 @@ Partial Friend Class frmArchiveExport
     End Function
 
     Private Sub CollectAllUserAndGroupAccounts(ByRef strReportID As String, ByRef strEnumObjectType As String)
-        Dim hasNoData As Boolean
+        Dim hasNoData As Boolean = True
         Dim i As Short
         Dim objCon As Object = Nothing
         Dim objEnum As Object = Nothing
@@ -304,8 +304,8 @@ Partial Friend Class frmArchiveExport
                     ' no duplicates.
                     If (Not ListItemPresent(lvwSelectedAccounts, dgAccountList.SelectedRows(lngRowIndex).Cells(0).Value.ToString())) Then
                         AddSelectedRowsToListView(lvwSelectedAccounts, dgAccountList.SelectedRows(lngRowIndex))
-                        ' Selects the account that was just added, which is the last item.
-                        lvwSelectedAccounts.Items.Item(lvwSelectedAccounts.Items.Count - 1).Selected = True
+                        ' Selects the account that was just added, found by its key.
+                        lvwSelectedAccounts.Items.Item(dgAccountList.SelectedRows(lngRowIndex).Cells(0).Value.ToString()).Selected = True
                         'Add the account to the database 
                         SaveSelectedAccountsIntoDB(Trim(TxtTaskName.Text), tvwReports.SelectedNode.Name, GObj_DataHandler.DBName("TempScheduleInfo"))
                     End If
