@@ -289,7 +289,8 @@ ErrHandler:
 		'Initialize the adodb connection
 		objADOConnection = CreateObject("ADODB.Connection")
 
-		' If the connection or recordset fails to open, blnterminate stays False.
+		blnterminate = True
+		' If the connection or recordset fails to open, blnterminate stays True.
 		If OpenConnection(objADOConnection, GObj_DataHandler.DBName("TempScheduleInfo")) Then
 			objADORecordset = CreateObject("ADODB.Recordset")
 			' 3 is adUseClient. A client-side cursor reports a real RecordCount, which sizes
