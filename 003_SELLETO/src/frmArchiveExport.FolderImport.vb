@@ -110,6 +110,7 @@ Partial Friend Class frmArchiveExport
         'show the open file dialog
         mdiARK.dlgOpenFileDialog.FileName = ""
         mdiARK.dlgOpenFileDialog.Filter = "Text Documents (*.txt)|*.txt"
+        mstrFolderUNCPathFileName = Nothing
         If mdiARK.dlgOpenFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             mstrFolderUNCPathFileName = mdiARK.dlgOpenFileDialog.FileName
         End If
@@ -382,6 +383,7 @@ ResumeHandler:
                 .Cursor = Cursors.Default
             End If
         End With
+        objGraphics.Dispose()
     End Sub
 
     ''' <summary>
