@@ -537,7 +537,7 @@ Partial Friend Class frmArchiveExport
     End Sub
 
     Private Sub cboSavedProfiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSavedProfiles.SelectedIndexChanged
-        If Not (Me.cboSavedProfiles.SelectedItem.ToString = "--Select a Profile--") Then
+        If Me.cboSavedProfiles.SelectedItem IsNot Nothing AndAlso Not (Me.cboSavedProfiles.SelectedItem.ToString = "--Select a Profile--") Then
             Me.cmdNext.Enabled = True
         Else
             Me.cmdNext.Enabled = False
