@@ -165,7 +165,7 @@ Partial Friend Class frmArchiveExport
         objReportSettings.ExportPath = Me.txtExportPath.Text.Trim
         objReportSettings.ExportFormat = strExportFormat
         objReportSettings.PrinterName = VB6.GetItemString(Me.cboPrinters, Me.cboPrinters.SelectedIndex)
-        objReportSettings.ExportPath = Me.txtExportPath.Text
+        objReportSettings.ExportPath = Me.txtExportPath.Text.Trim
         ' After being copied into the settings, strExportFormat goes back to Archive, so a later
         ' save with no new radio selection stores Archive.
         strExportFormat = "Archive"
