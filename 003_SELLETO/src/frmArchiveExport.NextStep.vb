@@ -173,9 +173,10 @@ Partial Friend Class frmArchiveExport
                 ' The flag is set before the question, so the question is asked at most once per
                 ' form instance. After a No answer, the next click proceeds without asking.
                 If Not blnPrintOptionAlertShown Then
-                    blnPrintOptionAlertShown = True
                     If ChkPrint.CheckState = System.Windows.Forms.CheckState.Checked Then
+                        blnPrintOptionAlertShown = True
                         If MsgBox("Selecting the Print option will send all pages of the reports directly to the printer using default print settings." & vbCrLf & vbCrLf & "Continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "SELLETO") = vbNo Then
+                            If msbox = Windows.Forms.DialogResult.Cancel Then iCurrentStep = iCurrentStep + 1
                             Exit Sub
                         End If
                     End If
