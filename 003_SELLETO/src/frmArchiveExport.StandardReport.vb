@@ -109,12 +109,13 @@ Partial Friend Class frmArchiveExport
 			' Call Functions to Save the SCHEDULE and EXPORT information
 			blnSelectedScheduleTask = SaveScheduleDetails(gTaskSettings.Mode)
 			
-			' TaskError is true only when the schedule save failed.
+			' TaskError is true when the schedule save failed, or when SaveTaskInDB below fails.
 			gTaskSettings.TaskError = (blnSelectedScheduleTask = False)
 			' Only a new task gets a row in tblScheduleMain. An edited task keeps its existing
 			' row.
 			If gTaskSettings.Mode = "Create" Then
 				SaveTaskInDB(Trim(TxtTaskName.Text), blnIsStandardReport)
+				blnSelectedScheduleTask = Not gTaskSettings.TaskError
 			End If
 			' When editing, the task name is passed to the cleanup. When creating, an empty name
 			' is passed.
@@ -260,8 +261,8 @@ Partial Friend Class frmArchiveExport
 					If blnDomainReportSelected And blnServerReportSelected Then
 						' Next knob click handling code
 						'Display the schdule settings fraame
-						objScheduleInfo = New ScheduleInfo
 						If cboScheduleTask.SelectedIndex = -1 Then
+							objScheduleInfo = New ScheduleInfo
 							' Loading the first time
 							If gTaskSettings.Mode = "Create" Then
 								SetDefaultSchedule(objScheduleInfo)
@@ -332,6 +333,7 @@ Exit_Handler:
 		
 Error_Handler: 
 		WriteToLog(Err.Number, Err.Description, "frmArchiveExport", "SaveTaskInDB")
+		gTaskSettings.TaskError = True
 		Resume Exit_Handler
 		
 	End Sub
