@@ -107,12 +107,17 @@ Partial Friend Class frmArchiveExport
                 Do While Not rs.EOF
                     ' Searches all levels by node key and takes the first match for the scheduled
                     ' report name. With no match the empty result raises an error that is skipped.
+                    SelectedNode = Nothing
                     SelectedNode = Me.tvwReports.Nodes.Find(rs.Fields("Report Name").Value, True)(0)
-                    SelectedNode.Checked = True
+                    If SelectedNode Is Nothing Then
+                        WriteToLog(0, "Scheduled report not found in tree: " & rs.Fields("Report Name").Value, MODULE_NAME, "SelectReportsInTree")
+                    Else
+                        SelectedNode.Checked = True
 
-                    ' Calls the click handler directly so the per-report details update as if the
-                    ' user had clicked the node.
-                    Me.tvwReports_NodeClick(Me.tvwReports, New TreeNodeMouseClickEventArgs(SelectedNode, MouseButtons.None, 0, 0, 0))
+                        ' Calls the click handler directly so the per-report details update as if the
+                        ' user had clicked the node.
+                        Me.tvwReports_NodeClick(Me.tvwReports, New TreeNodeMouseClickEventArgs(SelectedNode, MouseButtons.None, 0, 0, 0))
+                    End If
 
                     rs.MoveNext()
                 Loop
