@@ -135,7 +135,7 @@ Partial Friend Class frmArchiveExport
 
         If blnIgnoreReportClick = True Then Exit Sub
         If blnIsStandardReport = True Then
-            Call PrepareLoadSelectedHostsForReport(grdServers, Node.Name, blnIsStandardReport, ReportHostTypeEnum.ReportHostTypeComputer)
+            Call PrepareLoadSelectedHostsForReport(grdServers, Node.Text, blnIsStandardReport, ReportHostTypeEnum.ReportHostTypeComputer)
         Else
             Call PrepareLoadSelectedHostsForReport(grdServers, Node.Name, blnIsStandardReport, ReportHostTypeEnum.ReportHostTypeComputer)
         End If
