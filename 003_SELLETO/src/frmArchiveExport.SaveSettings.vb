@@ -137,9 +137,11 @@ Partial Friend Class frmArchiveExport
 
         cnDB = CreateObject("ADODB.Connection")
         If OpenConnection(cnDB, GObj_DataHandler.DBName("TempScheduleInfo")) = True Then
+            Try
             rsDB = CreateObject("ADODB.Recordset")
             ' The 1=2 filter returns no rows. The recordset is opened only to add new rows.
             If OpenRecordSet(rsDB, "Select * from tblScheduledReports where 1=2", cnDB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic) = True Then
+                Try
 
                 ' Defaults are written only for reports with no schedule row, so existing
                 ' schedules survive.
@@ -217,9 +219,13 @@ Partial Friend Class frmArchiveExport
                     rsDB.Update()
                     objExportSettings.IsDirty = False
                 End If
+                Finally
                 Call CloseRecordset(rsDB, True)
+                End Try
             End If
+            Finally
             Call CloseConnection(cnDB)
+            End Try
         End If
     End Sub
 
