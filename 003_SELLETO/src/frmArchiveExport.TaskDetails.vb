@@ -17,8 +17,9 @@ Partial Friend Class frmArchiveExport
     'Outputs: ATaskInfo
 
     Private Function GetTaskDetails(ByRef strTaskName As String, ByRef ATaskInfo As ScheduleInfo) As Boolean
-        ' Every failure below is skipped. Only a failure to create or open the scheduler sets the
-        ' False result, so later failures still return True with ATaskInfo partly filled.
+        ' Every failure below is skipped so reading goes on, but any failure for a task the
+        ' scheduler holds sets the False result. A task missing from the scheduler still returns
+        ' True with only its name filled, so the caller can re-create it.
         On Error Resume Next
 
         Dim bSuccess As Boolean
@@ -98,7 +99,7 @@ Partial Friend Class frmArchiveExport
         ' date and repeat flags cleared.
         Select Case objTaskSched.ScheduleType
             Case 0, 1, 2, 3, 4
-                ATaskInfo.m_strStartDate = VB6.Format(objTaskSched.StartDate, "MM/dd/yyyy")
+                If objTaskSched.ScheduleType <> 4 Then ATaskInfo.m_strStartDate = VB6.Format(objTaskSched.StartDate, "MM/dd/yyyy")
                 ATaskInfo.m_strEndDate = VB6.Format(objTaskSched.EndDate, "MM/dd/yyyy")
                 ATaskInfo.m_strStartTime = objTaskSched.StartTime
                 ' The end date is treated as set only when the scheduler returns a non-empty end
@@ -120,6 +121,12 @@ Partial Friend Class frmArchiveExport
         objTaskAbstract = Nothing
         objJobSched = Nothing
         objJobSched = Nothing
+
+        If Err.Number <> 0 Then
+            WriteToLog(Err.Number, Err.Description, "ModGlob", "GetTaskDetails")
+            Err.Clear()
+            If IsTaskExists(strTaskName) Then bSuccess = False
+        End If
 
         GetTaskDetails = bSuccess
     End Function
