@@ -66,6 +66,7 @@ Partial Class frmArchiveExport1
             ' row is kept.
             If gTaskSettings.Mode = "Create" Then
                 SaveTaskInDB(Trim(TxtTaskName.Text), blnIsStandardReport)
+                blnRes = Not gTaskSettings.TaskError
             End If
 
             ' Only edit mode passes the task name to CleanUpTempTables. Create mode passes no
@@ -227,8 +228,8 @@ Partial Class frmArchiveExport1
                     End If
                 Case 5
                     If blnDomainReportSelected And blnServerReportSelected Then
-                        objScheduleInfo = New ScheduleInfo
                         If cboScheduleTask.SelectedIndex = -1 Then
+                            objScheduleInfo = New ScheduleInfo
                             If gTaskSettings.Mode = "Create" Then
                                 SetDefaultSchedule(objScheduleInfo)
                             Else
@@ -263,7 +264,7 @@ Partial Class frmArchiveExport1
     End Sub
     ''' <summary>
     ''' Inserts one row into tblScheduleMain with the task name and "Standard" or "Built-in".
-    ''' Errors are written to the log and not raised, so the caller gets no failure signal. If
+    ''' Errors are written to the log and not raised; they set gTaskSettings.TaskError instead. If
     ''' the connection does not open, nothing is inserted.
     ''' </summary>
     Private Sub SaveTaskInDB(ByRef strTaskName As String, ByRef blnStandardReport As Boolean)
@@ -300,6 +301,7 @@ ErrExit:
 
 ErrHandler:
         Call WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SaveTaskInDB")
+        gTaskSettings.TaskError = True
         Resume ErrExit
 
     End Sub
