@@ -398,6 +398,7 @@ Partial Friend Class frmArchiveExport
         theMin = VB.Minute(aDate)
         theDate = IIf(theHour <= 11, " AM", " PM")
         If theHour > 12 Then theHour = theHour - 12
+        If theHour = 0 Then theHour = 12
         MakeTime = Compatibility.VB6.Format(theHour, "0#") & ":" & Compatibility.VB6.Format(theMin, "0#") & " " & theDate
     End Function
 
