@@ -192,6 +192,7 @@ Partial Friend Class frmArchiveExport1
 
             Exit Sub
         End If
+        Try
         If Not mGlob.ISEmpty(strTaskName) Then
             ' 128 is the ADO adExecuteNoRecords option, since these deletes return no recordset.
             objSourceDB.Execute("Delete from tblScheduledReports where [TaskName] = " & Quotes(strTaskName) & " and  [Report Name] not in (" & strTaskList & ")", , CShort(128))
@@ -224,8 +225,10 @@ Partial Friend Class frmArchiveExport1
             'If there are any other built-in reports - known only by the programming team, you can add those
             'deletes below.
         End If
-        CloseConnection(objSourceDB)
-        objSourceDB = Nothing
+        Finally
+            CloseConnection(objSourceDB)
+            objSourceDB = Nothing
+        End Try
     End Sub
 #End Region
 
@@ -233,8 +236,8 @@ Partial Friend Class frmArchiveExport1
 #Region "Make Time"
     ''' <summary>
     ''' Formats a time as two-digit 12-hour text. 14:05 gives "02:05  PM", with two spaces, because
-    ''' strAMPM already begins with one. Only hours above 12 are reduced, so 12:30 stays "12:30
-    ''' PM".
+    ''' strAMPM already begins with one. Hours above 12 are reduced and hour 0 becomes 12, so
+    ''' 12:30 stays "12:30 PM" and 00:30 gives "12:30 AM".
     ''' </summary>
     Private Function MakeTime(ByVal aDate As DateTime) As String
         Dim lngHr As Short
@@ -246,6 +249,8 @@ Partial Friend Class frmArchiveExport1
         strAMPM = IIf(lngHr <= 11, " AM", " PM")
         If lngHr > 12 Then
             lngHr = lngHr - 12
+        ElseIf lngHr = 0 Then
+            lngHr = 12
         End If
         MakeTime = VB6.Format(lngHr, "0#") & ":" & VB6.Format(lngMinutes, "0#") & " " & strAMPM
     End Function
