@@ -37,6 +37,8 @@ Partial Friend Class frmArchiveExport1
             Exit Function
         End If
 
+        Err.Clear()
+
         ' The existence check runs before the details are read, and this flag is set from that
         ' check.
         ATaskInfo.m_blnIsReCreated = Not b_IsTaskExists
@@ -102,6 +104,12 @@ Partial Friend Class frmArchiveExport1
 
         End If
 
+        ' A failed assignment above is skipped, but the result is then False.
+        If Err.Number <> 0 Then
+            LoadTaskDetails = False
+            Cursor.Current = System.Windows.Forms.Cursors.Default
+            Exit Function
+        End If
         LoadTaskDetails = True
         Cursor.Current = System.Windows.Forms.Cursors.Default
 
@@ -135,8 +143,8 @@ Partial Friend Class frmArchiveExport1
         oJobSch = CreateObject("VSSSCHEDULEMGR.JobScheduler")
 
         oJobSch.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286"
-        ' Only errors raised while creating the scheduler or setting its handle are logged and
-        ' turn the result False.
+        ' Errors raised while creating the scheduler or setting its handle are logged and turn
+        ' the result False; later errors do so too, unless the task is missing from the scheduler.
         If Err.Number Then
             WriteToLog(Err.Number, Err.Description, "ModGlob", "GetTaskDetails")
             Err.Clear()
@@ -179,7 +187,7 @@ Partial Friend Class frmArchiveExport1
         End Select
         Select Case aJobSchedule.ScheduleType
             Case 0, 1, 2, 3, 4
-                ATaskInfo.m_strStartDate = VB6.Format(aJobSchedule.StartDate, "MM/dd/yyyy")
+                If aJobSchedule.ScheduleType <> 4 Then ATaskInfo.m_strStartDate = VB6.Format(aJobSchedule.StartDate, "MM/dd/yyyy")
                 ATaskInfo.m_strEndDate = VB6.Format(aJobSchedule.EndDate, "MM/dd/yyyy")
                 ATaskInfo.m_strStartTime = aJobSchedule.StartTime
                 ' An empty end date from the scheduler means the task has no end date.
@@ -194,6 +202,11 @@ Partial Friend Class frmArchiveExport1
                 ATaskInfo.m_blnEndDate = False
                 ATaskInfo.m_blnRepeat = False
         End Select
+        If Err.Number Then
+            WriteToLog(Err.Number, Err.Description, "ModGlob", "GetTaskDetails")
+            Err.Clear()
+            If IsTaskExists(strTaskName) Then GetTaskDetails = False
+        End If
         aJobSchedule = Nothing
         ITaskDb = Nothing : oJobs = Nothing
         oJobSch = Nothing
