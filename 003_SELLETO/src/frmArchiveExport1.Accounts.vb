@@ -92,6 +92,7 @@ Partial Friend Class frmArchiveExport1
 		blnCorrect = False
 		objConn = Nothing
 		objTempRS = Nothing
+		blnHostSelChanged = True
 
 		i = 0
 
@@ -410,7 +411,7 @@ Partial Friend Class frmArchiveExport1
 				' selected list is refused.
 				If Not ListItemPresent(lvwSelectedAccounts, lvwAccountsList.SelectedItems(0).Name) Then
 					AddAccountToListView(lvwSelectedAccounts, lvwAccountsList.SelectedItems(0))
-					lvwSelectedAccounts.Items(lvwSelectedAccounts.Items.Count - 1).Selected = True
+					lvwSelectedAccounts.Items(lvwAccountsList.SelectedItems(0).Name).Selected = True
 					' Every add rewrites the saved account list for all hosts of the report from
 					' the whole selected list. The report ID comes from the selected tree node, so
 					' a node must be selected.
