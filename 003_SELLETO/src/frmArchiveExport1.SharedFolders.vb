@@ -342,9 +342,9 @@ ErrHandl:
 	
 	Private Sub SetSummaryGridPropertiesForPermissionsReport()
 		With grdSummary
-			' Clearing the columns first lets a second call switch between the two layouts. If
-			' neither flag is set, the grid has no columns.
-			.ColumnCount = 0
+			' Clearing the columns when the layout changes lets a second call switch between the
+			' two layouts. If neither flag is set, the grid has no columns.
+			If Not ((blnUsersListSelectionReportSelected AndAlso .ColumnCount = 6) OrElse (Not blnUsersListSelectionReportSelected AndAlso blnShareListSelectionReportSelected AndAlso .ColumnCount = 5)) Then .ColumnCount = 0
 			.DefaultCellStyle.WrapMode = DataGridViewTriState.True
 			If blnUsersListSelectionReportSelected = True Then
 				.ColumnCount = 6
