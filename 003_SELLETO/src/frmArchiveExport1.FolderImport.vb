@@ -317,6 +317,7 @@ ErrorHandler:
                 .Cursor = Cursors.Default
             End If
         End With
+        objGraphic.Dispose()
     End Sub
 
 
