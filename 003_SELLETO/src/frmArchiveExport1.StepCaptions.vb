@@ -277,6 +277,7 @@ Partial Friend Class frmArchiveExport1
                 End If
                 CloseRecordset(objRs, True)
             End If
+            CloseConnection(objCon)
         End If
 
 
