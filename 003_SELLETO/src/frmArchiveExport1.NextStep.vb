@@ -120,9 +120,9 @@ Partial Friend Class frmArchiveExport1
             ' once per form instance, whatever the answer.
             If (iCurrentStep >= 3) And (iCurrentStep <= 6) Then
                 If Not blnPrintOptionAlertShown Then
-                    blnPrintOptionAlertShown = True
 
                     If ChkPrint.CheckState = CheckState.Checked Then
+                        blnPrintOptionAlertShown = True
                         ' 36 is vbYesNo plus vbQuestion. Answering No keeps the wizard on this
                         ' step, but the export options have already been saved by then.
                         If (MsgBox("Selecting the Print option will send all pages of the reports directly to the printer using default print settings." & vbNewLine & vbNewLine & "Continue?", 36, "SELLETO") = vbNo) Then
