@@ -90,12 +90,17 @@ Partial Friend Class frmArchiveExport1
                 While Not rsScheduleOptions.EOF
 
                     ' Report Name is matched against node keys at every level of the tree.
+                    objNode = Nothing
                     objNode = tvwReports.Nodes.Find(rsScheduleOptions("Report Name").Value, True)(0)
 
-                    objNode.Checked = True
-                    ' The click handler is called directly so each stored report gets the same
-                    ' handling as a user click.
-                    tvwReports_NodeClick(tvwReports, New System.Windows.Forms.TreeNodeMouseClickEventArgs(objNode, Windows.Forms.MouseButtons.None, 0, 0, 0))
+                    If objNode Is Nothing Then
+                        Call WriteToLog(0, "Report not found in tree: " & rsScheduleOptions("Report Name").Value, MODULE_NAME, "SelectReportsInTree")
+                    Else
+                        objNode.Checked = True
+                        ' The click handler is called directly so each stored report gets the same
+                        ' handling as a user click.
+                        tvwReports_NodeClick(tvwReports, New System.Windows.Forms.TreeNodeMouseClickEventArgs(objNode, Windows.Forms.MouseButtons.None, 0, 0, 0))
+                    End If
 
 
                     rsScheduleOptions.MoveNext()
