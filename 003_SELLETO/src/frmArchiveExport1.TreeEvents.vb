@@ -142,7 +142,7 @@ Partial Friend Class frmArchiveExport1
 		If blnIgnoreReportClick Then Exit Sub
 
 		If blnIsStandardReport Then
-			Call PrepareLoadSelectedHostsForReport(grdServers, CStr(Node.Name), blnIsStandardReport, mVariables.ReportHostTypeEnum.ReportHostTypeComputer)
+			Call PrepareLoadSelectedHostsForReport(grdServers, CStr(Node.Text), blnIsStandardReport, mVariables.ReportHostTypeEnum.ReportHostTypeComputer)
 		Else
 			Call PrepareLoadSelectedHostsForReport(grdServers, CStr(Node.Name), blnIsStandardReport, mVariables.ReportHostTypeEnum.ReportHostTypeComputer)
 		End If
