@@ -35,7 +35,7 @@ Friend Class frmBrowseRegistry
 					End If
 				End If
 			End With
-		Else
+		ElseIf Not Me.tvwUsefulKeys.SelectedNode Is Nothing Then
 			' Useful key names are expected in the form "ROOT\path" and are split the same way as
 			' tree paths.
 			CObj(mdiARK.ActiveMdiChild).cmbkey.Text = Mid(Me.tvwUsefulKeys.SelectedNode.Text, InStr(Me.tvwUsefulKeys.SelectedNode.Text, "\") + 1)
@@ -158,8 +158,10 @@ Friend Class frmBrowseRegistry
 			Else
 				Me.cmbServer.BackColor = System.Drawing.SystemColors.Control
 				If Me.tvwUsefulKeys.SelectedNode Is Nothing Then
-					' This assumes tblUsefulKeys returned at least one row.
-					Me.tvwUsefulKeys.SelectedNode = Me.tvwUsefulKeys.Nodes.Item(0)
+					' The first useful key is selected when tblUsefulKeys returned any rows.
+					If Me.tvwUsefulKeys.Nodes.Count > 0 Then
+						Me.tvwUsefulKeys.SelectedNode = Me.tvwUsefulKeys.Nodes.Item(0)
+					End If
 				End If
 			End If
 		End If
@@ -337,8 +339,16 @@ Friend Class frmBrowseRegistry
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 		mdiARK.HidePbar()
 		Exit Sub
-' Any error resumes at the next statement, so loading carries on and redraw is still released.
+' Any error stops loading, releases redraw and puts the placeholder back so the level can be
+' collected again.
 CollectRegistryHandler:
-		Resume Next
+		Call LockWindowUpdate(0)
+		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+		mdiARK.HidePbar()
+		mdiARK.msg.Text = ""
+		ANode.Nodes.Clear()
+		ANode.Nodes.Add("", "Loading keys...", "torch", "torch")
+		MsgBox("Keys could not be loaded: " & Err.Description, MsgBoxStyle.Exclamation, "SELLETO")
+		Exit Sub
 	End Sub
 End Class
