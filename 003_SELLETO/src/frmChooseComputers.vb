@@ -16,7 +16,7 @@ Friend Class frmChooseComputers
 	Public GBUnloadNow As Boolean
 
 	''' <summary>
-	''' Set by arrow keys; makes the next NodeClick call do nothing.
+	''' Set by arrow keys; makes the next NodeClick call that no mouse button made do nothing.
 	''' </summary>
 	Dim mbFromKeyBoard As Boolean
 	''' <summary>
@@ -136,7 +136,7 @@ Friend Class frmChooseComputers
 		On Error Resume Next
 		If mbFromKeyBoard = True Then
 			mbFromKeyBoard = False
-			Exit Sub
+			If eventArgs.Button = System.Windows.Forms.MouseButtons.None Then Exit Sub
 		End If
 		' Only "unchecked" and "checked" nodes toggle; other images are ignored.
 		If ANode.ImageKey = "unchecked" Then
@@ -173,7 +173,7 @@ Friend Class frmChooseComputers
 		Do
 			' Marks stored keys under this domain: "CORP" matches "DCORP\SRV1".
 			If InStr(tnCurNode.Name, ANode.Text & "\") Then
-				tvwEnterprise.Nodes(tnCurNode.Name).ImageKey = "checked"
+				tvwEnterprise.Nodes.Find(tnCurNode.Name, True)(0).ImageKey = "checked"
 			End If
 			tnCurNode = tnCurNode.NextNode
 		Loop Until (tnCurNode Is Nothing)
