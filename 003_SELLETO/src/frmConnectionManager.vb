@@ -107,7 +107,7 @@ Public Class frmConnectionManager
 
                         If objADconnectionManager.MakeBinding(strDomainName, strUserName, strPassword, False, Me.statusupdater.UpdaterUI) Then
                             dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Value = "Connected"
-                            dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Style.BackColor = Color.Green
+                            dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Style.ForeColor = Color.Green
                             mGlob.ServerEnumUserName = strUserName
                             mGlob.ServerEnumPassword = strPassword
                             objADconnectionManager.UpdateConnectionTable(strDomainName, "Connected")
@@ -438,7 +438,7 @@ Public Class frmConnectionManager
 
                         If objADconnectionManager.MakeBinding(strDomainName, strUserName, strPassword, False, Me.statusupdater.UpdaterUI) Then
                             dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Value = "Connected"
-                            dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Style.BackColor = Color.Green
+                            dgConnectEntries.SelectedRows(0).Cells("ConnectionStatus").Style.ForeColor = Color.Green
                             mGlob.ServerEnumUserName = strUserName
                             mGlob.ServerEnumPassword = strPassword
                             objADconnectionManager.UpdateConnectionTable(strDomainName, "Connected")
