@@ -22,7 +22,7 @@ Friend Class frmConnectionProperties
     Private PermReportObjectType As ObjectTypeEnum
     Private lngTitleBarHeight As Integer
     Private Const HYPERLINK_COL_WIDTH As Short = 1750
-    Private miHyperlinkColIndex As Short
+    Private miHyperlinkColIndex As Short = -1
 #End Region
 
 #Region "Private Methods/Functions"
@@ -280,8 +280,8 @@ ErrHandler:
         If e.RowIndex = -1 Then Exit Sub
 
         If e.RowIndex > -1 Then
-            ' The index starts at 0 until a scan profile row is loaded, so before that, clicks in
-            ' the first column also reach PreviewScanProfile.
+            ' The index starts at -1 until a scan profile row is loaded, so before that, no
+            ' column click reaches PreviewScanProfile.
             If e.ColumnIndex = miHyperlinkColIndex Then
                 ' The profile name is read from column 0 of CurrentRow, which with single full-row
                 ' selection is the row just clicked. Any error from the preview is ignored.
