@@ -84,14 +84,14 @@ Friend Class frmCriteria
 				blnTV2 = True
 			End If
 			
-			objTreeView.Nodes.Clear()
+			If Not objTreeView Is Nothing Then objTreeView.Nodes.Clear()
 			
 			'~ Load criteria 2.
 			If blnShow = True Then
 				strCriteria = VB6.CopyArray(.GetCriteria2)
 				For i = 0 To UBound(strCriteria)
 					strNodeText = VB.LCase(CStr(strCriteria(i)))
-					objTreeView.Nodes.Add(strNodeText, strCriteria(i))
+					If Not objTreeView Is Nothing Then objTreeView.Nodes.Add(strNodeText, strCriteria(i))
 				Next i
 				fraCriteria2.Text = .GetCriteria2Caption()
 				lblCriteria2.Text = .GetCriteria2Caption()
@@ -198,6 +198,7 @@ Friend Class frmCriteria
 		strCriteria2 = ""
 		strCustomItemList = ""
 		
+		If Not objTreeView Is Nothing Then
 		For i = 0 To objTreeView.Nodes.Count - 1
 			strNodeTag = objTreeView.Nodes(i).Tag
 			If blnTV2 = True And strNodeTag <> "" Then
@@ -217,6 +218,7 @@ Friend Class frmCriteria
 				
 			End If
 		Next i
+		End If
 		
 		If ISEmpty(strCustomItemList) = False Then
 			strCustomItemList = VB.Left(strCustomItemList, (Len(strCustomItemList) - 1))
@@ -281,12 +283,14 @@ Friend Class frmCriteria
 		Dim smCount2 As Short
 		Dim x As Short
 		
+		If Not objTreeView Is Nothing Then
 		For i = 0 To objTreeView.Nodes.Count - 1
 			If objTreeView.Nodes(i).Checked = True Then
 				smCount2 = smCount2 + 1
 				Exit For
 			End If
 		Next i
+		End If
 		
 		'~ TV1 is empty...
 		blnReturn = smCount1_Renamed > 0
