@@ -345,6 +345,9 @@ Exit_Renamed:
         Exit Sub
 Error_Renamed:
         Call mMain.WriteToLog(Err.Number, Err.Description, "frmDomains", "tbrTools_ButtonClick")
+        If ToolItem.Name = "refreshex" Then
+            Call mGlob.DisableToolBarIcons(mMain.GObj_DataHandler.gstr_resource, tbrTools, True)
+        End If
         Resume Exit_Renamed
     End Sub
 
