@@ -159,12 +159,13 @@ Public Class frmE_MailWindow
                 End If
             End If
             ' ReportName becomes the export file name, so characters Windows forbids in file names
-            ' are replaced. "<>" is matched only as a two-character sequence.
-            If ReportName.Contains("/") Or ReportName.Contains("\") Or ReportName.Contains("|") Or ReportName.Contains("<>") Or ReportName.Contains("*") Or ReportName.Contains("?") Or ReportName.Contains(":") Or ReportName.Contains(Chr(34)) Then
+            ' are replaced. "<" and ">" are each matched on their own.
+            If ReportName.Contains("/") Or ReportName.Contains("\") Or ReportName.Contains("|") Or ReportName.Contains("<") Or ReportName.Contains(">") Or ReportName.Contains("*") Or ReportName.Contains("?") Or ReportName.Contains(":") Or ReportName.Contains(Chr(34)) Then
                 ReportName = ReportName.Replace("/", "_")
                 ReportName = ReportName.Replace("\", "_")
                 ReportName = ReportName.Replace("|", "_")
-                ReportName = ReportName.Replace("<>", "_")
+                ReportName = ReportName.Replace("<", "_")
+                ReportName = ReportName.Replace(">", "_")
                 ReportName = ReportName.Replace("*", "_")
                 ReportName = ReportName.Replace("?", "_")
                 ReportName = ReportName.Replace(":", "_")
@@ -178,7 +179,7 @@ Public Class frmE_MailWindow
                     If Not String.IsNullOrEmpty(strFromAddress) And Not String.IsNullOrEmpty(strToAddress) Then
 
                         ' Create time stamp folder to store the reports to send as attachment
-                        strCurrentTimeStamp = Format(Today, "yyyy-mm-dd") & " " & Replace(TimeOfDay, ":", ".")
+                        strCurrentTimeStamp = Format(Today, "yyyy-MM-dd") & " " & Replace(TimeOfDay, ":", ".")
                         strExportTimeStampPath = String.Empty
                         strExportTimeStampPath = System.IO.Path.Combine(CurrentPath("Export", True), strCurrentTimeStamp)
                         strTimeStampFolderPath = String.Empty
@@ -244,7 +245,7 @@ Public Class frmE_MailWindow
 Outloop:
                         ' The raw From text is passed as the display name, while strFromAddress
                         ' holds the resolved address.
-                        bReturn = SendEmail(strFromAddress, strToAddress, stringSubject, strBodyText, strAttachmentFormat, strSMTPServerName, strAttachmentPath, blnIsZipNeeded, attachmentFileName, , txtFromAddress.Text)
+                        bReturn = SendEmail(strFromAddress, strToAddress, stringSubject, strBodyText, strAttachmentFormat, strSMTPServerName, strAttachmentPath, blnIsZipNeeded, attachmentFileName, strMsg, txtFromAddress.Text)
 
                         ' Settings are saved only after a successful send, preferring the resolved
                         ' address. Close does not leave this method, so the folder deletion below
@@ -260,6 +261,7 @@ Outloop:
 
                         Else
                             If Not String.IsNullOrEmpty(strMsg) Then
+                                MessageBox.Show(strMsg, "E-mail", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             End If
                         End If
 
@@ -331,7 +333,7 @@ Outloop:
 
         Try
             If Not String.IsNullOrEmpty(ToTextBox.Text.Trim) Then
-                strTempAddressArray = ToTextBox.Text.Split(";"c)
+                strTempAddressArray = ToTextBox.Text.Trim.TrimEnd(";"c, " "c).Split(";"c)
                 For iCount = 0 To strTempAddressArray.GetUpperBound(0)
                     ' Resolve the entry to a proper address
                     If Not String.IsNullOrEmpty(strTempAddressArray(iCount)) Then
@@ -431,7 +433,7 @@ Outloop:
 
                 msg.Attachments.Add(AttachmentObject)
 
-                Dim client As System.Net.Mail.SmtpClient
+                Dim client As System.Net.Mail.SmtpClient = Nothing
 
                 Try
 
@@ -461,6 +463,10 @@ Outloop:
                     SendEmail = False
                     strMailFailureStatus = strMailFailureStatus & ex.Message
                     WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SendEmail")
+                Finally
+                    AttachmentObject.Dispose()
+                    msg.Dispose()
+                    If TypeOf client Is IDisposable Then DirectCast(client, IDisposable).Dispose()
                 End Try
             Else
                 strMailFailureStatus = strMailFailureStatus & "SMTP Server name is not set. Go to Tools menu and click E-mail Settings to Enter SMTP Server name."
@@ -886,7 +892,7 @@ Outloop:
             ShowReportViewer_Email = False
         Finally
             objARKRV = Nothing
-            If Not adoRs = Nothing Then CloseRecordset(adoRs, True)
+            If Not adoRs Is Nothing Then CloseRecordset(adoRs, True)
             If Not adoConn Is Nothing Then CloseConnection(adoConn)
         End Try
     End Function
@@ -983,6 +989,7 @@ Outloop:
             ' evaluation-based value set at the start. It is -1 (True) only after Export ran; an
             ' early Exit Function or an exception gives 0 (False).
             ShowReportViewerEX_Email = counter
+            If Not adoConnnew Is Nothing Then CloseOLEDBConnection(adoConnnew)
         End Try
     End Function
 End Class
