@@ -127,7 +127,7 @@ L1:
             Exit Function
         End If
         For iRpt = 0 To ApplyToReportsTree.Nodes.Count - 1
-            If ApplyToReportsTree.Nodes(iRpt).text = "Domains-Trust" Then
+            If ApplyToReportsTree.Nodes(iRpt).Name = "Domains-Trust" Then
                 MsgBox("A Scan Profile cannot be applied to " & Quotes(ApplyToReportsTree.Nodes(iRpt).Text) & " report.", MsgBoxStyle.Information, "SELLETO")
                 blnIsApplicable = False
             End If
@@ -503,7 +503,7 @@ L1:
                 strDomainName = Mid(gobjReportInfo.ReportName, InStr(gobjReportInfo.ReportName, "|") + 1)
                 tvwApplyToReports.Nodes.Add(strDomainName, strReportName)
             Else
-                tvwApplyToReports.Nodes.Add(gobjReportInfo.ReportName)
+                tvwApplyToReports.Nodes.Add(gobjReportInfo.ReportName, gobjReportInfo.ReportName)
             End If
         End If
 
@@ -638,16 +638,15 @@ L1:
 
                                     If gobjReportInfo.IsPermissionsReport Then
                                         strParentNodeKey = String.Empty
-                                        ' Only the last node's Name survives the loop, so the
-                                        ' input option is saved once, for the last report in
+                                        ' The input option is saved for each report in
                                         ' tvwApplyToReports. The list has at least one node here
                                         ' because a default report is added above when it is
                                         ' empty.
                                         For i As Integer = 0 To tvwApplyToReports.Nodes.Count - 1
                                             strParentNodeKey = tvwApplyToReports.Nodes.Item(i).Name
+                                            'Save Report-Host list input option to DB
+                                            SaveReportHostInputOption(strParentNodeKey, Nothing, True, mHostInputOption, strDomainName, enumProfileType)
                                         Next
-                                        'Save Report-Host list input option to DB
-                                        SaveReportHostInputOption(strParentNodeKey, Nothing, True, mHostInputOption, strDomainName, enumProfileType)
                                     End If
                                 End If
                             End If
@@ -729,7 +728,7 @@ L1:
             Exit Function
         End If
         For iRpt = 0 To ApplyToReportsTree.Nodes.Count - 1
-            If ApplyToReportsTree.Nodes(iRpt).Text = "Domains-Trust" Then
+            If ApplyToReportsTree.Nodes(iRpt).Name = "Domains-Trust" Then
                 If blnIsServerSelected And blnIsDomainSelected = False Then
                     MsgBox("Selected server(s) may not be applicable for all the reports", MsgBoxStyle.Information, "SELLETO")
                     blnERROR_FOUND = False
@@ -1129,10 +1128,10 @@ L1:
             ' Now SET all this servers to check state as user has explicitily checked the node
             If objSenderNode.Checked Then
                 ' blnIgnoreKeyBoardInput must be cleared first, or NodeClick returns at once. The
-                ' test above guarantees the node was checked, so it is unchecked before the call.
+                ' test above guarantees the node was checked, and it stays checked for the call.
                 If objSenderNode.Checked Or Not objSenderNode.Checked Then
                     blnIgnoreKeyBoardInput = False
-                    objSenderNode.Checked = IIf(objSenderNode.Checked, False, True)
+                    objSenderNode.Checked = True
                     tvwEnterprise_NodeClick(tvwEnterprise, New System.Windows.Forms.TreeNodeMouseClickEventArgs(objSenderNode, Windows.Forms.MouseButtons.None, 0, 0, 0))
                 End If
             End If
@@ -1331,6 +1330,7 @@ L1:
                                             ' "DCORP\SRV1".
                                             strHostName = "D" & objChildRS.Fields("Domain Name").value & "\" & objChildRS.Fields("Host Name").value
                                             ' First uncheck the node if it is already loaded, otherwise load the servers of its domain
+                                            objPrevNode = Nothing
                                             objPrevNode = TreeView.Nodes.Find(strHostName, True)(0)
                                             If Not objPrevNode Is Nothing Then
                                                 objPrevNode.Checked = False
