@@ -300,6 +300,7 @@ ExitHandler:
 
 ErrHandler:
         WriteToLog(Err.Number, Err.Description, MODULE_NAME, "tbrTools_ButtonClick")
+        If Button.Name = "refreshex" Then DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
         Resume ExitHandler
     End Sub
 
