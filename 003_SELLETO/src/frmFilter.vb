@@ -369,9 +369,10 @@ L0:
                 End If
                 CloseRecordset(LObj_Rs, True)
             End If
-            Call CloseConnection(LObj_Cn)
         Catch Exceptionobj As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "LoadFields")
+        Finally
+            Call CloseConnection(LObj_Cn)
         End Try
     End Sub
 
@@ -478,8 +479,8 @@ L0:
     Private Sub UpdateRecords()
         Dim LShrt_Index As Short
         Call OpenConnection(LObj_Cn, GObj_DataHandler.DBName("Filter"))
-        ' Domain is always part of this filter here; host is added only when non-empty.
-        Call OpenRecordSet(LObj_Rs, "Select * from tblFilter Where RLevel=" & Quotes(MStr_Level) & " And STab=" & Quotes(MStr_Tab) & " And [Domain Name]=" & Quotes(MStr_Domain) & IIf(Len(MStr_Host) = 0, "", " And [Host Name]=" & Quotes(MStr_Host)) & " Order By Sno", LObj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
+        ' Domain and host are added only when non-empty, matching the rows LoadConditions shows.
+        Call OpenRecordSet(LObj_Rs, "Select * from tblFilter Where RLevel=" & Quotes(MStr_Level) & " And STab=" & Quotes(MStr_Tab) & IIf(Len(MStr_Domain) = 0, "", " And [Domain Name]=" & Quotes(MStr_Domain)) & IIf(Len(MStr_Host) = 0, "", " And [Host Name]=" & Quotes(MStr_Host)) & " Order By Sno", LObj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
         ' Every stored row for this level, tab, domain and host is deleted before the list is
         ' written, so the table ends up holding exactly the current list. Requery after each
         ' delete moves to the next remaining row.
