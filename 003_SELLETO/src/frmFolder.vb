@@ -11,6 +11,8 @@ Friend Class frmFolder
 	Const CAPTION_FILES As String = "Files and Permissions"
 	Const CAPTION_FOLDERS As String = "Folders and Permissions"
 
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 	Public Property objectType() As ObjectTypeEnum
 		Get
 			objectType = m_ObjectType
@@ -26,7 +28,6 @@ Friend Class frmFolder
 		chkTraverse.Enabled = chkinclude.CheckState
 		lblLevel.Enabled = chkinclude.CheckState
 		UDLevel.Enabled = chkTraverse.CheckState And chkTraverse.Enabled
-		UDLevel.Enabled = chkTraverse.CheckState
 		' A disabled level box is painted in the Control colour, an enabled one in the Window
 		' colour.
 		UDLevel.BackColor = System.Drawing.ColorTranslator.FromOle(VB.IIf(UDLevel.Enabled, System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window), System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)))
@@ -195,17 +196,22 @@ Friend Class frmFolder
 	
 	Private Sub frmFolder_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Dim TmpImage As System.Drawing.Bitmap
+		Dim hIcon As IntPtr
 		CObj(mdiARK.ActiveMdiChild).IsCancelled = True
         If objectType = ObjectTypeEnum.ObjectTypeFiles Then
             Me.Text = CAPTION_FILES
             Me.lblHideIdenticalPerm.Text = "&Do not display files that have the same permissions as the parent folder"
             TmpImage = CType(mdiARK.iml16by16BMP.Images("files"), System.Drawing.Bitmap)
-            Me.Icon = System.Drawing.Icon.FromHandle(TmpImage.GetHicon)
+            hIcon = TmpImage.GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            DestroyIcon(hIcon)
         ElseIf objectType = ObjectTypeEnum.ObjectTypeFolders Then
             Me.Text = CAPTION_FOLDERS
             Me.lblHideIdenticalPerm.Text = "&Do not display folders that have the same permissions as the parent folder"
             TmpImage = CType(mdiARK.iml16by16BMP.Images("folders"), System.Drawing.Bitmap)
-            Me.Icon = System.Drawing.Icon.FromHandle(TmpImage.GetHicon)
+            hIcon = TmpImage.GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            DestroyIcon(hIcon)
         End If
 
         ' Hiding items with the same permissions as the parent is on by default. This avoids the
@@ -376,8 +382,8 @@ Friend Class frmFolder
 	End Sub
 	
 	''' <summary>
-	''' Arrow-key navigation sets the flag that makes tvwShares_NodeClick ignore the call. Any other
-	''' key clears it.
+	''' Arrow-key navigation sets the flag that makes tvwShares_NodeClick ignore a call that no
+	''' mouse button made. Any other key clears it.
 	''' </summary>
 	Private Sub tvwShares_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles tvwShares.KeyDown
 		Dim KeyCode As Short = eventArgs.KeyCode
@@ -414,7 +420,7 @@ Friend Class frmFolder
     Private Sub tvwShares_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvwShares.NodeMouseClick
         Dim Node As System.Windows.Forms.TreeNode
         Node = eventArgs.Node
-        If mb_FromKeyBoard Then
+        If mb_FromKeyBoard And eventArgs.Button = Windows.Forms.MouseButtons.None Then
             Exit Sub
         End If
 
