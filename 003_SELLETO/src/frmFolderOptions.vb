@@ -12,7 +12,7 @@ Friend Class frmFolderOptions
         ' Unchecking Include also disables the level, even while Traverse stays checked.
         chkTraverse.Enabled = bChecked
         lblLevel.Enabled = bChecked
-        UDLevel.Enabled = bChecked
+        UDLevel.Enabled = bChecked And (chkTraverse.CheckState = System.Windows.Forms.CheckState.Checked)
         UDLevel.BackColor = System.Drawing.ColorTranslator.FromOle(IIf(UDLevel.Enabled = True, System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window), System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)))
 
     End Sub
