@@ -255,10 +255,9 @@ Public Class frmInventoryReports
             ' The window takes two thirds of the parent height; a parent 900 high gives 600.
             Me.Height = Me.Parent.DisplayRectangle.Height - (Me.Parent.DisplayRectangle.Height / 3)
 
-            ' A Nothing SelectedNode throws here. The catch then skips everything below, including
-            ' the button visibility step.
-            If tvwEnterprise.SelectedNode.ImageKey = "computers" Or _
-               tvwEnterprise.SelectedNode.ImageKey = "domainerror" Then
+            ' With no node selected, the status strip is hidden and the steps below still run.
+            If tvwEnterprise.SelectedNode IsNot Nothing AndAlso (tvwEnterprise.SelectedNode.ImageKey = "computers" Or _
+               tvwEnterprise.SelectedNode.ImageKey = "domainerror") Then
                 StatusTable.Visible = True
             Else
                 StatusTable.Visible = False
@@ -363,6 +362,7 @@ Public Class frmInventoryReports
                 Case Me.filter.Name, Me.MnuPopupFilter.Name
                     Dim FilterObj As New FilterDialog
                     FilterObj.ShowDialog(Me)
+                    FilterObj.Dispose()
                     FilterObj = Nothing
                 Case Me.customize.Name, Me.MnuPopupCustomize.Name
                     frmCustomView.ShowDialog()
