@@ -542,6 +542,7 @@ Exit_Renamed:
         Exit Sub
 Error_Renamed:
         WriteToLog(Err.Number, Err.Description, MODULE_NAME, "tbrTools_ButtonClick")
+        If lobjToolBarButton.Name = "refreshex" Then Call DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
         Resume Exit_Renamed
 
     End Sub
