@@ -450,9 +450,10 @@ Private Function MakeTime(ByVal aDate As Date) As String
 
     strAMPM = VB.IIf(lHours <= 11, " AM", " PM")
 
-    ' Hours 0 to 11 are AM. 14:05 gives "02:05" with PM. Midnight stays "00" with AM, and noon
+    ' Hours 0 to 11 are AM. 14:05 gives "02:05" with PM. Midnight gives "12" with AM, and noon
     ' stays "12" with PM.
     If lHours > 12 Then lHours = lHours - 12
+    If lHours = 0 Then lHours = 12
 
     MakeTime = VB6.Format(lHours, "0#") & ":" & VB6.Format(lMinutes, "0#") & " " & strAMPM
 
