@@ -144,6 +144,7 @@ Partial Friend Class frmPowerExport
         ' Late-bound ADODB connection. It is closed only when the open succeeds.
         objRs = VB.CreateObject("ADODB.Connection")
         If OpenConnection(objRs, GObj_DataHandler.DBName("TempScheduleInfo")) Then
+            Try
             'delete all the records that is not in scheduled reports.
             If Not ISEmpty(strTaskName) Then
                 objRs.Execute("Delete from tblScheduledReports where [TaskName] = " & Quotes(strTaskName) & " and  [Report Name] not in (" & strReportName & ")", , adExecuteNoRecords)
@@ -173,7 +174,9 @@ Partial Friend Class frmPowerExport
                     objRs.Execute("Delete from tblCriteria2 where [ReportID] not in (" & strReportName & ")", , adExecuteNoRecords)
                 End If
             End If
+            Finally
             CloseConnection(objRs)
+            End Try
         End If
         objRs = Nothing
 
@@ -182,7 +185,7 @@ Partial Friend Class frmPowerExport
     ''' <summary>
     ''' Fills the form from the named scheduled task. It returns False if defaults cannot be set or
     ''' details cannot be read. The On Error Resume Next below makes a failing control assignment
-    ''' get skipped while the function still returns True.
+    ''' get skipped, but the function then returns False.
     ''' </summary>
     Private Function LoadTaskDetails(ByRef strTaskName As String, ByRef ATaskInfo As ScheduleInfo) As Boolean
 
@@ -209,6 +212,8 @@ Partial Friend Class frmPowerExport
 
             Exit Function
         End If
+
+        Err.Clear()
 
         ' Marks the task as re-created when details were read although the task did not exist
         ' beforehand.
@@ -270,11 +275,16 @@ Partial Friend Class frmPowerExport
             ' the picker unchanged.
             Select Case cboScheduleTask.SelectedIndex
                 Case 0, 1, 2, 3
-                    dtpStartTime.Value = "#" & ATaskInfo.m_strStartDate & " " & ATaskInfo.m_strStartTime & "#"
+                    dtpStartTime.Value = CDate(ATaskInfo.m_strStartDate & " " & ATaskInfo.m_strStartTime)
 
             End Select
         End If
 
+        If Err.Number <> 0 Then
+            LoadTaskDetails = False
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            Exit Function
+        End If
         LoadTaskDetails = True
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
