@@ -73,7 +73,7 @@ Partial Friend Class frmPowerExport
         Dim strAllHosts() As String = Nothing
         Dim strHostName As String
         Dim intIndex As Short
-        Dim blnListCleared As Boolean
+        Dim blnListCleared As Boolean = True
 
         objUsersListConn = Nothing
         objUsersListRS = Nothing
@@ -348,8 +348,8 @@ Partial Friend Class frmPowerExport
                     ' is listed twice.
                     If ListItemPresent(lvwSelectedAccounts, dgAccountList.SelectedRows(lngIndex).Cells(0).Value.ToString) = False Then
                         AddSelectedRowsToListView(lvwSelectedAccounts, dgAccountList.SelectedRows(lngIndex))
-                        ' The new item goes last in the collection, so it is the one selected.
-                        lvwSelectedAccounts.Items.Item(lvwSelectedAccounts.Items.Count - 1).Selected = True
+                        ' The new item is found by its key, so it is the one selected.
+                        lvwSelectedAccounts.Items.Item(dgAccountList.SelectedRows(lngIndex).Cells(0).Value.ToString).Selected = True
                         ' The save runs once per added row, inside the loop.
                         Me.SaveSelectedAccountsIntoDB(Trim(TxtTaskName.Text), tvwReports.SelectedNode.Name, mMain.GObj_DataHandler.DBName("TempScheduleInfo"))
                     End If
