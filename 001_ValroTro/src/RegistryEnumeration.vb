@@ -860,7 +860,7 @@ L1:
 
                 path = ServerName
                 ci.hwndParent = lnghwnd
-                ci.cbSize = 15
+                ci.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(ci)
                 ci.pszCaptionText = "Connect to" & Space(1) & ServerName.ToLower
                 ci.pszMessageText = "Connecting to" & Space(1) & ServerName.ToLower
 
