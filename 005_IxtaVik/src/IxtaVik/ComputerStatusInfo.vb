@@ -93,6 +93,8 @@ Namespace IxtaVik
         mstrResourceName = strResourceName
         mstrTabName = strTabName
         mstrScanProfileName = strScanProfileName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
 
         ' Create the Processing window.
         objProcessingDlg = New ProcessingDialog()
