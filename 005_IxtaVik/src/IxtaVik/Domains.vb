@@ -240,6 +240,8 @@ Public Class Domains
             mstrReportDBName = strDatabaseName
             mstrProfileName = strScanProfileName
             mstrTabName = strCollectionKey
+            mblnReportCollectionCanceled = False
+            mblnReportCollectionComplete = False
             ' objProcessingDlg is created here and set back to Nothing in Finally once ShowDialog
             ' returns. PrepareReport and the collectors all call into it, so they work only while
             ' this dialog is showing.
@@ -686,6 +688,7 @@ Public Class Domains
         Dim regInstallSoftwareKey As Microsoft.Win32.RegistryKey = Nothing
         Dim regAppPathsSubkey As Microsoft.Win32.RegistryKey = Nothing
         Dim regAppInstance As Microsoft.Win32.RegistryKey = Nothing
+        Dim regBaseKey As Microsoft.Win32.RegistryKey = Nothing
         Dim strPublisher As String = String.Empty
         Dim strApplicationName As String = String.Empty
         Dim strVersion As String = String.Empty
@@ -703,9 +706,8 @@ Public Class Domains
             ' The remote HKLM is opened in the requested view. If the Uninstall key is missing,
             ' OpenSubKey returns Nothing and GetSubKeyNames throws. The Catch logs it, and nothing
             ' is stored for that view.
-            regInstallSoftwareKey =
-                Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(
-                    Microsoft.Win32.RegistryHive.LocalMachine, strComputer, regView).OpenSubKey(INSTALLED_APPLICATION_REGISTRY_KEY, False)
+            regBaseKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, strComputer, regView)
+            regInstallSoftwareKey = regBaseKey.OpenSubKey(INSTALLED_APPLICATION_REGISTRY_KEY, False)
             strInstalledApps = regInstallSoftwareKey.GetSubKeyNames()
 
             If ADConnectionManager.BackEndDatabase = 0 Then
@@ -741,9 +743,7 @@ Public Class Domains
                         strIP = strIP.TrimEnd(","c)
                     End If
                     For lngIndex = 0 To regInstallSoftwareKey.SubKeyCount - 1
-                        regAppInstance =
-                                Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(
-                                        Microsoft.Win32.RegistryHive.LocalMachine, strComputer, regView).OpenSubKey(Domains.INSTALLED_APPLICATION_REGISTRY_KEY & "\" & strInstalledApps(lngIndex), False)
+                        regAppInstance = regBaseKey.OpenSubKey(Domains.INSTALLED_APPLICATION_REGISTRY_KEY & "\" & strInstalledApps(lngIndex), False)
 
                         strPublisher = String.Empty
                         strVersion = String.Empty
@@ -780,9 +780,10 @@ Public Class Domains
                                     End If
                                     strAppPath = String.Empty
                                     strAppPath = "SOFTWARE\MICROSOFT\WINDOWS\CURRENTVERSION\App Paths\" & strAppName
-                                    regAppPathsSubkey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, strComputer, regView).OpenSubKey(strAppPath, False)
+                                    regAppPathsSubkey = regBaseKey.OpenSubKey(strAppPath, False)
                                     If (Not regAppPathsSubkey Is Nothing) Then
                                         strPathx86 = regAppPathsSubkey.GetValue("")
+                                        regAppPathsSubkey.Close()
                                     End If
                                 End If
                             End If
@@ -828,6 +829,7 @@ Public Class Domains
                                 WriteToLog(Err.Number, Err.Description, c_strDomains, "GetRegistryInstallDetails")
                             End If
                         End If
+                        regAppInstance.Close()
 
                     Next
                     If ADConnectionManager.BackEndDatabase = 0 Then
@@ -861,6 +863,10 @@ Public Class Domains
                     CloseRecordsetEx(objRecordSet)
                 End If
             End If
+            If Not regAppPathsSubkey Is Nothing Then regAppPathsSubkey.Close()
+            If Not regAppInstance Is Nothing Then regAppInstance.Close()
+            If Not regInstallSoftwareKey Is Nothing Then regInstallSoftwareKey.Close()
+            If Not regBaseKey Is Nothing Then regBaseKey.Close()
 
         End Try
     End Sub
