@@ -1560,7 +1560,8 @@ ErrHandler:
                 End If
                 If blnCreateTable Then
                     objProcessingDlg.EnableCancelButton(True)
-                    For Each Result In objDirChild.FindAll
+                    Using colResults As SearchResultCollection = objDirChild.FindAll
+                    For Each Result In colResults
                         coll = Result.Properties
 
                         For Each ispd In coll.PropertyNames
@@ -1602,6 +1603,7 @@ ErrHandler:
                         End If
                         GetGroupMembers(rsGroupDB, strMachine, Result.Path, strLocalGroup, strGroupDesc)
                     Next
+                    End Using
                 End If
                 If BackEndDatabase = 0 Then
                     CloseRecordset(rsDB, True)
@@ -1750,13 +1752,15 @@ ErrHandler:
                 isDirSearcher.CacheResults = False
                 ' Tombstone True also returns deleted objects that still match the filter.
                 isDirSearcher.Tombstone = True
-                For Each member In isDirSearcher.FindAll
+                Using colMembers As SearchResultCollection = isDirSearcher.FindAll
+                For Each member In colMembers
                     Call StoreUserProperties(objRecdSet, member.Path, MainGroupName, MainGroupDescription)
                     ' Cancel is checked after storing, so the member just found is always written.
                     If mblnReportCollectionCanceled Then
                         Exit For
                     End If
                 Next
+                End Using
             End If
 
         Catch ex As Exception
