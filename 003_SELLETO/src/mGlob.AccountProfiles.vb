@@ -45,13 +45,14 @@ Partial Module mGlob
                     strReportName = strReportName.Substring(0, 48)
                 End If
             End If
-            ' Characters not allowed in file names become "_". Only the two-character sequence
-            ' "<>" is replaced, so a lone "<" or ">" stays.
-            If strReportName.Contains("/") Or strReportName.Contains("\") Or strReportName.Contains("|") Or strReportName.Contains("<>") Or strReportName.Contains("*") Or strReportName.Contains("?") Or strReportName.Contains(":") Or strReportName.Contains("""") Then
+            ' Characters not allowed in file names become "_". "<" and ">" are each replaced on
+            ' their own.
+            If strReportName.Contains("/") Or strReportName.Contains("\") Or strReportName.Contains("|") Or strReportName.Contains("<") Or strReportName.Contains(">") Or strReportName.Contains("*") Or strReportName.Contains("?") Or strReportName.Contains(":") Or strReportName.Contains("""") Then
                 strReportName = strReportName.Replace("/", "_")
                 strReportName = strReportName.Replace("\", "_")
                 strReportName = strReportName.Replace("|", "_")
-                strReportName = strReportName.Replace("<>", "_")
+                strReportName = strReportName.Replace("<", "_")
+                strReportName = strReportName.Replace(">", "_")
                 strReportName = strReportName.Replace("*", "_")
                 strReportName = strReportName.Replace("?", "_")
                 strReportName = strReportName.Replace(":", "_")
