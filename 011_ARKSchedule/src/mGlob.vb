@@ -992,13 +992,14 @@ Err_Handler:
                         DomainOrServerDisplayname = DomainOrServerName
                     End If
                     ' Characters not allowed in Windows file names become "_". For example,
-                    ' "Shares/Printers: all" becomes "Shares_Printers_ all". "<>" is replaced only
-                    ' as a pair.
-                    If (Reportname.Contains("/")) Or (Reportname.Contains("\")) Or (Reportname.Contains("|")) Or (Reportname.Contains("<>")) Or (Reportname.Contains("*")) Or (Reportname.Contains("?")) Or (Reportname.Contains(":")) Or (Reportname.Contains(""""c)) Then
+                    ' "Shares/Printers: all" becomes "Shares_Printers_ all". "<" and ">" are each
+                    ' replaced on their own.
+                    If (Reportname.Contains("/")) Or (Reportname.Contains("\")) Or (Reportname.Contains("|")) Or (Reportname.Contains("<")) Or (Reportname.Contains(">")) Or (Reportname.Contains("*")) Or (Reportname.Contains("?")) Or (Reportname.Contains(":")) Or (Reportname.Contains(""""c)) Then
                         Reportname = Reportname.Replace("/", "_")
                         Reportname = Reportname.Replace("\", "_")
                         Reportname = Reportname.Replace("|", "_")
-                        Reportname = Reportname.Replace("<>", "_")
+                        Reportname = Reportname.Replace("<", "_")
+                        Reportname = Reportname.Replace(">", "_")
                         Reportname = Reportname.Replace("*", "_")
                         Reportname = Reportname.Replace("?", "_")
                         Reportname = Reportname.Replace(":", "_")
@@ -1047,11 +1048,12 @@ Err_Handler:
                     Else
                         DomainOrServerDisplayname = DomainOrServerName
                     End If
-                    If (Reportname.Contains("/")) Or (Reportname.Contains("\")) Or (Reportname.Contains("|")) Or (Reportname.Contains("<>")) Or (Reportname.Contains("*")) Or (Reportname.Contains("?")) Or (Reportname.Contains(":")) Or (Reportname.Contains(""""c)) Then
+                    If (Reportname.Contains("/")) Or (Reportname.Contains("\")) Or (Reportname.Contains("|")) Or (Reportname.Contains("<")) Or (Reportname.Contains(">")) Or (Reportname.Contains("*")) Or (Reportname.Contains("?")) Or (Reportname.Contains(":")) Or (Reportname.Contains(""""c)) Then
                         Reportname = Reportname.Replace("/", "_")
                         Reportname = Reportname.Replace("\", "_")
                         Reportname = Reportname.Replace("|", "_")
-                        Reportname = Reportname.Replace("<>", "_")
+                        Reportname = Reportname.Replace("<", "_")
+                        Reportname = Reportname.Replace(">", "_")
                         Reportname = Reportname.Replace("*", "_")
                         Reportname = Reportname.Replace("?", "_")
                         Reportname = Reportname.Replace(":", "_")
