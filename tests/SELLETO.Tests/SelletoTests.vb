@@ -84,11 +84,17 @@ Public Class SelletoTests
         SelectTab(window, "disks")
         Shows(window, "/")
         ' With a level of sub-folders the Folders list scrolls; the Files tab then still shows its rows.
-        ' Each tab's dialog is titled for its own kind.
+        ' Each tab's dialog is titled for its own kind. A share clicked after moving through the
+        ' list with the arrow keys is checked.
         Dim titles As New List(Of String)
         AnswerWhenReady("frmFolder", Function(f) CType(Item(f, "tvwShares"), TreeView).Nodes.Count > 0,
                         Sub(f)
                             titles.Add(f.Text)
+                            Dim shares As TreeView = CType(Item(f, "tvwShares"), TreeView)
+                            CType(Item(f, "optSelectShare1"), RadioButton).Checked = True
+                            GetType(TreeView).GetMethod("OnKeyDown", Members).Invoke(shares, New Object() {New KeyEventArgs(Keys.Down)})
+                            NodeClick(shares, "print$")
+                            Assert.Equal("checked", Find(shares, "print$").ImageKey)
                             CType(Item(f, "chkinclude"), CheckBox).Checked = True
                             CType(Item(f, "chkTraverse"), CheckBox).Checked = True
                             Click(f, "cmdOK")
