@@ -85,8 +85,9 @@ Public Class ExportWizardTests
         End Sub
     End Class
 
-    ' Report selection: Services - General; its server: this machine, picked in the domain tree.
-    Private Shared Function ReportsForThisMachine(ByVal wizard As String) As User
+    ' Report selection: Services - General; its server: this machine, picked in the domain tree
+    ' (with domainFirst, after its domain was checked before it was expanded, which checks it).
+    Private Shared Function ReportsForThisMachine(ByVal wizard As String, Optional ByVal domainFirst As Boolean = False) As User
         Dim user As New User
         user.Then(wizard, Sub(w)
                               Dim reports As TreeView = Ctl(Of TreeView)(w, "tvwReports")
@@ -98,8 +99,11 @@ Public Class ExportWizardTests
                           End Sub)
         user.Then("frmEnterprise", Sub(d)
                                        Dim tree As TreeView = Ctl(Of TreeView)(d, "tvwEnterprise")
+                                       If domainFirst Then ClickNode(tree, tree.Nodes(0), True)
                                        tree.Nodes(0).Expand()
-                                       ClickNode(tree, tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) String.Equals(n.Text, Net.Dns.GetHostName(), StringComparison.OrdinalIgnoreCase)), True)
+                                       Dim host As TreeNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) String.Equals(n.Text, Net.Dns.GetHostName(), StringComparison.OrdinalIgnoreCase))
+                                       If domainFirst Then Assert.True(host.Checked)
+                                       ClickNode(tree, host, True)
                                        Ctl(Of Button)(d, "cmdOK").PerformClick()
                                    End Sub)
         Return user
@@ -179,7 +183,7 @@ Public Class ExportWizardTests
 
     <Fact>
     Public Sub ArchiveExportSavesAOnceTaskThatArchives()
-        Dim user As User = ReportsForThisMachine("frmArchiveExport")
+        Dim user As User = ReportsForThisMachine("frmArchiveExport", True)
         user.Then("frmArchiveExport", Sub(w)
                                           Ctl(Of Button)(w, "cmdNext").PerformClick()
                                           Ctl(Of Button)(w, "cmdNext").PerformClick()
