@@ -56,6 +56,7 @@ Partial Public Class frmArchiveComparisonwizard
                 FilterInvalidListItems(obj, ValidList)
                 ApplyItemsToApplicableList(itemtoapply, ValidList)
             End If
+            obj.Dispose()
         Catch ex As Exception
             ' Errors are logged and swallowed. If the loop fails, no dialog is shown and nothing
             ' is applied.
