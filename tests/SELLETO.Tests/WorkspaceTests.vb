@@ -242,4 +242,43 @@ Public Class WorkspaceTests
         Assert.Equal(2, rows().Count())
     End Sub
 
+    ' Archive Manager > Compare, by date: a report is compared only when every compared run holds
+    ' it. The first of two compared runs has lost its report file, the last still holds it, so
+    ' the wizard finds no report in common.
+    <Fact>
+    Public Sub ComparisonNeedsTheReportInEveryComparedRun()
+        Dim main As Form = Start()
+        Dim release As String = File.ReadAllText("/etc/os-release")
+        RunArchiveTask(release, release, release)
+        Dim runs() As String = Directory.GetDirectories(Path.Combine(_export, _task)).OrderBy(Function(d) d).ToArray()
+        Dim said As String = Nothing
+
+        Answer("frmArchiveComparisonwizard", Sub(f) f.BeginInvoke(Sub()
+                                                                       Try
+                                                                           Dim reference As TreeView = CType(Item(f, "trvRefNameSelByArchives"), TreeView)
+                                                                           Find(reference, _task)
+                                                                           Click(f, "cmdNext")
+                                                                           NodeClick(reference, _task)
+                                                                           Check(f, "lstRefArchiveNameSelectionByArchives", runs(0))
+                                                                           Click(f, "cmdNext")
+                                                                           NodeClick(CType(Item(f, "trvArchiveNameCompSelByArchives"), TreeView), _task)
+                                                                           Check(f, "lstvArchiveNameCompSelByArchives", runs(1))
+                                                                           Check(f, "lstvArchiveNameCompSelByArchives", runs(2))
+                                                                           Dim first As String = Replace(CType(Item(f, "lstvArchiveNameCompSelByArchives"), ListView).CheckedItems(0).ImageKey, "\", "/")
+                                                                           For Each report As String In Directory.GetFiles(first).Where(Function(r) r.EndsWith(".csv", StringComparison.OrdinalIgnoreCase))
+                                                                               File.Delete(report)
+                                                                           Next
+                                                                           Answer("MessageBoxForm", Sub(box)
+                                                                                                        said = CStr(box.GetType().GetField("msgbox_text", Members).GetValue(box))
+                                                                                                        box.Controls.OfType(Of Button).First().PerformClick()
+                                                                                                    End Sub)
+                                                                           Click(f, "cmdNext")
+                                                                       Finally
+                                                                           f.Close()
+                                                                       End Try
+                                                                   End Sub))
+        Click(main, "CompareToolStripMenuItem")
+        Assert.StartsWith("The selected compared archives doesnot have any of the reports in common", said)
+    End Sub
+
 End Class
