@@ -511,12 +511,12 @@ Partial Friend Class mdiARK
                 mNodecollection(i).BackColor = Color.DarkBlue
                 mNodecollection(i).ForeColor = Color.White
 
-                ' A match at the root has no parent, so it is highlighted but not scrolled into
-                ' view.
+                ' A match at the root has no parent to expand, but it is scrolled into view like
+                ' any other.
                 If Not mNodecollection(i).Parent Is Nothing Then
                     mNodecollection(i).Parent.Expand()
-                    mNodecollection(i).EnsureVisible()
                 End If
+                mNodecollection(i).EnsureVisible()
 
                 i = i + 1
 
@@ -534,8 +534,8 @@ Partial Friend Class mdiARK
 
                 If Not mNodecollection(i).Parent Is Nothing Then
                     mNodecollection(i).Parent.Expand()
-                    mNodecollection(i).EnsureVisible()
                 End If
+                mNodecollection(i).EnsureVisible()
 
                 i = i + 1
 
@@ -546,8 +546,8 @@ Partial Friend Class mdiARK
 
                 If Not mNodecollection(i).Parent Is Nothing Then
                     mNodecollection(i).Parent.Expand()
-                    mNodecollection(i).EnsureVisible()
                 End If
+                mNodecollection(i).EnsureVisible()
 
                 i = i + 1
 
