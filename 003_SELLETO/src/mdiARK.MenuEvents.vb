@@ -518,6 +518,8 @@ ErrHandler:
         Me.Refresh()
         frm.Show()
 
+        mstrSelectedTabName = String.Empty
+
     End Sub
 
     Public Sub mnuSysInfoHardwareInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSysInfoHardwareInfo.Click
@@ -534,6 +536,8 @@ ErrHandler:
         Me.Refresh()
         frm.Show()
 
+        mstrSelectedTabName = String.Empty
+
     End Sub
 
     Public Sub mnuSysInfoIEConfiguration_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSysInfoIEConfiguration.Click
@@ -548,6 +552,8 @@ ErrHandler:
 
         Me.Refresh()
         frm.Show()
+
+        mstrSelectedTabName = String.Empty
 
     End Sub
 
@@ -564,6 +570,8 @@ ErrHandler:
         Me.Refresh()
         frm.Show()
 
+        mstrSelectedTabName = String.Empty
+
     End Sub
 
     Public Sub mnuSysInfoOSHotFixes_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSysInfoOSHotFixes.Click
@@ -579,6 +587,8 @@ ErrHandler:
         Me.Refresh()
         frm.Show()
 
+        mstrSelectedTabName = String.Empty
+
     End Sub
 
     Public Sub mnuSysInfoPrinterInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSysInfoPrinterInfo.Click
@@ -593,6 +603,8 @@ ErrHandler:
 
         Me.Refresh()
         frm.Show()
+
+        mstrSelectedTabName = String.Empty
 
     End Sub
 
