@@ -83,6 +83,7 @@ Partial Friend Class mdiARK
         End If
         Me.Refresh()
         frmObject.Show()
+        mstrSelectedTabName = String.Empty
 
     End Sub
 
