@@ -408,7 +408,7 @@ Friend Class frmRegistry
 			End If
 			' The permission type combo is enabled only for Permissions Allowed.
 			cmbPermType.Enabled = iTag = 6
-			cmbPermType.BackColor = IIf(iTag = 5, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.Control)
+			cmbPermType.BackColor = IIf(iTag = 6, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.Control)
 			SetNewReport(True)
 		End If
 	End Sub
