@@ -85,16 +85,26 @@ Public Class WorkspaceTests
     End Sub
 
     ' The OS & Hot Fixes report of System Info names this machine's system, as /etc/os-release does.
+    ' Its Hot Fixes from the Reports pane opens on that tab; the menu after it, on the first tab.
     <Fact>
     Public Sub SystemInfoGivesThisMachinesOperatingSystem()
         Answer("frmSelectHosts", Sub(f)
                                      WaitUntil(Function() CType(Item(f, "cmdOK"), Button).Enabled)
                                      Click(f, "cmdOK")
                                  End Sub)
-        Click(Start(), "mnuSysInfoOSHotFixes")
+        Dim main As Form = Start()
+        Click(main, "mnuSysInfoOSHotFixes")
         Dim window As Form = Desktop.Window("frmSystemInfo")
         NodeClick(CType(Item(window, "tvwEnterprise"), TreeView), "WORKGROUP")
         WaitUntil(Function() Cells(window).Contains(PrettyName(File.ReadAllText("/etc/os-release"))))
+        NodeClick(CType(Item(main, "TvwActionStandard"), TreeView), "Hot Fixes")
+        Click(main, "cmdOpen")
+        WaitUntil(Function() Desktop.Window("frmSystemInfo") IsNot window)
+        window = Desktop.Window("frmSystemInfo")
+        Assert.Equal("hot fixes", CType(Item(window, "tabMode"), TabControl).SelectedTab.Name)
+        Click(main, "mnuSysInfoOSHotFixes")
+        WaitUntil(Function() Desktop.Window("frmSystemInfo") IsNot window)
+        Assert.Equal(0, CType(Item(Desktop.Window("frmSystemInfo"), "tabMode"), TabControl).SelectedIndex)
     End Sub
 
     <Fact>
