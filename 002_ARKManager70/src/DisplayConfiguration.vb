@@ -266,6 +266,7 @@ PROC_EXIT:
         ' This runs after success and after an error, so strStatus always holds the status read
         ' after the attempt.
         objDisplayConfiguration = Nothing
+        On Error Resume Next
         strStatus = GetReportStatus(MObj_DataHandler.GStr_Domain, CollectionKey, strSource, blnGridUse)
         Exit Function
 ExceptionHandler:
