@@ -282,6 +282,7 @@ Leave:
 ' Status is reread after collection and after errors, but not on the early exits.
 HandleExit:
         objCollector = Nothing
+        On Error Resume Next
         strStatus = GetReportStatus((MObj_DataHandler.GStr_Domain), strCollection, strDBName, blnIsInteractive)
         Exit Function
 
