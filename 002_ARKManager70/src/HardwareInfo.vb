@@ -327,6 +327,7 @@ Leave:
 ' before collecting.
 HandleExit:
         objCollector = Nothing
+        On Error Resume Next
         strStatus = GetReportStatus((MObj_DataHandler.GStr_Domain), strCollection, strDBName, blnIsInteractive)
         Exit Function
 
