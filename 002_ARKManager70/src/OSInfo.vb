@@ -247,6 +247,7 @@ Exit_Handler:
         ' Errors resume here too, so the status is read again after a failed scan, and Collect
         ' stays True.
         objOsinfo = Nothing
+        On Error Resume Next
         strStatus = GetReportStatus(MObj_DataHandler.GStr_Domain, strReportName, strDBName, bHavePreviousData)
         Exit Function
 
