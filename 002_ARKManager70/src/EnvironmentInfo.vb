@@ -365,6 +365,7 @@ LocalObjectCleanup:
 
         'Cleanup
         LO_ARKEnvironmentInfoCollector = Nothing
+        On Error Resume Next
 
         'Return the status of the current enumeration
         strStatus = GetReportStatus(MObj_DataHandler.GStr_Domain, LStr_CollectionKey, LStr_DbName, LBln_IsInteractive)
