@@ -343,6 +343,7 @@ NextItem:
 
 GetStatus:
         objNWC = Nothing
+        On Error Resume Next
 
         ' Re-read after collection, or after an error, so the caller sees the outcome the
         ' collector recorded.
