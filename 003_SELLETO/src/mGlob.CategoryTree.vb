@@ -35,6 +35,7 @@ Partial Module mGlob
 ' Any failure while opening or executing lands here, so False covers both a bad database name and
 ' a bad statement.
 ErrHandler: 
+		Call CloseConnection(lObj_Con)
 		Zap = False
 	End Function
     '--------------------------------------------------------------------------
