@@ -400,6 +400,7 @@ ErrHandler:
         CloseConnection(objConn)
         Return True
 ErrHandler:
+        CloseConnection(objConn)
         Return False
     End Function
 
