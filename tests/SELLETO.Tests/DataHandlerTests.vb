@@ -48,4 +48,31 @@ Public Class DataHandlerTests
         End Try
     End Sub
 
+    ' The share enumeration of the export wizards, run again after a computer was added: the
+    ' computer already collected is not enumerated again, so it keeps its one status row.
+    <Fact>
+    Public Sub ShareEnumerationSkipsAComputerAlreadyCollected()
+        Dim folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "dh" & Guid.NewGuid.ToString("N"))
+        System.IO.Directory.CreateDirectory(folder)
+        Try
+            Dim handler As DataHandler = NewHandler("Reports")
+            handler.GStr_Path = folder & "/"
+            handler.GStr_Tab = "Reports-Enumeration-Shares"
+            handler.GStr_Interactive = "N"
+            Assert.True(handler.CheckDb("Enumerator"))
+            Dim host As String = Net.Dns.GetHostName()
+            Dim shares As New Enumerator
+            shares.GObj_DataHandler = handler
+            shares.CollectFolderWithDictionary(New Dictionary(Of String, String) From {{"WORKGROUP\" & host, host}}, False)
+            shares.CollectFolderWithDictionary(New Dictionary(Of String, String) From {{"WORKGROUP\" & host, host}, {"WORKGROUP\otherhost", "otherhost"}}, False)
+
+            Dim cn As Object = CreateObject("ADODB.Connection")
+            cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & handler.DbName("Enumerator"))
+            Assert.Equal(1, CInt(cn.Execute("Select count(*) from tblStatus where Src = '\\" & host & "'")(0).Value))
+            cn.Close()
+        Finally
+            System.IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
 End Class
