@@ -73,6 +73,31 @@ Public Class JetStandInTests
     End Sub
 
     <Fact>
+    Public Sub CheckDbUpgradesAnOlderScheduleFileWithoutTheCriteriaTables()
+        Dim folder As String = NewFolder()
+        Dim handler As DataHandler = NewHandler(folder, "Filter")
+        Assert.True(handler.CheckDb("DomainList"))
+        Dim file As String = handler.DbName("Filter")
+        Dim catalog As Object = CreateObject("ADOX.Catalog")
+        catalog.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
+        For Each table As String In {"[tblFilter] ([RLevel] Text(255), [Domain Name] Text(255), [Host Name] Text(255), [STab] Text(255), [Sno] Integer, [Conditions] Memo)",
+                                     "[tblCustomView] ([RLevel] Text(255), [Domain Name] Text(255), [Host Name] Text(255), [STab] Text(255), [SFields] Memo)",
+                                     "[tblSchedules] ([TaskName] Text(255), [Src Name] Text(255), [RLevel] Text(25), [STab] Text(50))",
+                                     "[tblScheduleMast] ([TaskName] Text(255), [Src Name] Text(255), [File Name] Text(255), [Report Title] Text(255))",
+                                     "[tblScheduleMain] ([TaskName] Text(255))",
+                                     "tblDomSummaryHostsList (TaskName Text(255), [Domain Name] Text(25), [Host Name] Text(25))",
+                                     "tblDomScanOption (TaskName Text(255), [Domain Name] Text(25), [Option Number] Integer)"}
+            catalog.ActiveConnection.Execute("Create Table " & table, , 128)
+        Next
+        catalog.ActiveConnection.Close()
+
+        ' The first start after the update moves the old settings and still adds every newer table.
+        Assert.True(handler.CheckDb("Filter"))
+        Assert.Empty(ReadColumn(file, "Select [Criteria1] from tblCriteria1"))
+        Assert.Empty(ReadColumn(file, "Select [Host Input Option] from tblReportHostInputSettings"))
+    End Sub
+
+    <Fact>
     Public Sub EventQueryWithADateFilterSelectsTheLaterEvents()
         Dim folder As String = NewFolder()
         Dim handler As DataHandler = NewHandler(folder, "Events")
