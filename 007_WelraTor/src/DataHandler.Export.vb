@@ -81,6 +81,7 @@ Partial Public Class DataHandler
         MblnDataCollected = False
         Exit Function
 ErrHandler:
+        If intFileNo <> 0 Then FileClose(intFileNo)
         CloseExport = False
     End Function
 
@@ -205,6 +206,7 @@ ErrHandler:
         FileClose(intFileNo)
         Exit Function
 ErrHandler:
+        If intFileNo <> 0 Then FileClose(intFileNo)
         ExportCSV = False
     End Function
 
@@ -243,6 +245,7 @@ ErrHandler:
 
         Exit Function
 ErrHandler:
+        If intFileNo <> 0 Then FileClose(intFileNo)
         ExportHTML = False
     End Function
 
@@ -271,6 +274,7 @@ ErrHandler:
 
         Exit Function
 ErrHandler:
+        If intFileNo <> 0 Then FileClose(intFileNo)
         ExportXML = False
     End Function
 
