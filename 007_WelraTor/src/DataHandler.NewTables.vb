@@ -24,6 +24,7 @@ Partial Public Class DataHandler
             conObj = CreateObject("ADODB.Connection")
             ' The file path is concatenated straight into the connection string.
             conObj.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDBFilePath)
+            Try
 
             If strDBName = "Power Search" Then
                 If Not DoesTableExist(strDBFilePath, "tblSelectedAuditTypes") Then
@@ -202,11 +203,13 @@ Partial Public Class DataHandler
                     Migrate_tblScheduledReportsSchedule(strDBFilePath)
                     ' Rewrites the stored wording of two criteria from "ex:" to "e.g.". This is
                     ' tied to the first-time path so it runs along with the migration rather than
-                    ' on every upgrade. It expects tblCriteria1 to exist already, because that
-                    ' table is only created further down.
+                    ' on every upgrade. A file without tblCriteria1 has no such rows; that table
+                    ' is created further down.
+                    If DoesTableExist(strDBFilePath, "tblCriteria1") Then
                     conObj.execute("Update tblcriteria1 set criteria1 = " & AppGlobals.Utility.Quotes("OS type (e.g. Windows 2000 Server)") & " where criteria1 = " & AppGlobals.Utility.Quotes("OS type (ex: Windows 2000 Server)"), , adExecuteNoRecords)
                     conObj.execute("update tblcriteria1 set criteria1 = " & AppGlobals.Utility.Quotes("Server type (e.g. Domain Controller, Member Server)") & " where criteria1 = " & AppGlobals.Utility.Quotes("Server type (ex: Domain Controller, Member Server)"), , adExecuteNoRecords)
-                Else
+                    End If
+                End If
                     'Add new fields into tables here
                     If DoesTableExist(strDBFilePath, "tblDomainSummaryHostsList") Then
                         ' Unlike the other calls, no adExecuteNoRecords option is passed here.
@@ -216,7 +219,6 @@ Partial Public Class DataHandler
                     If DoesTableExist(strDBFilePath, "tblDomainScanOption") Then
                         conObj.execute("ALTER TABLE [tblDomainScanOption] ALTER COLUMN [Domain Name] Text(255)")
                     End If
-                End If
 
                 ' These tables hold settings and history with no upgrade path. They are only
                 ' created when missing and are never altered.
@@ -259,6 +261,9 @@ Partial Public Class DataHandler
                 conObj.Close()
                 conObj = Nothing
             End If
+            Finally
+                If conObj IsNot Nothing Then conObj.Close()
+            End Try
         End If
     End Sub
 End Class
