@@ -67,6 +67,8 @@ Partial Public Class DataHandler
                                 Exit Function
                             End If
                     End Select
+                    LObj_Con.Close()
+                    LObj_Con = Nothing
                 End If
         End Select
 
