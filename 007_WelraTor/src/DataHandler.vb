@@ -181,7 +181,7 @@ ErrHandler:
             ' Cursor type 0 is forward-only and lock type 1 is read-only, which is enough for a
             ' single pass.
             rs.Open("Select [TaskName], [Domain Name], [Option Number] from " & StrTable & " Where [TaskName] = " & modGlobal.objGlobal.Quotes("summary") & " And [Option Number] = " & intOptionNumber, cn, 0, 1)
-            While Not rs.EOF()
+            While rs.State <> 0 AndAlso Not rs.EOF()
                 strCommand = strCom & ") Values(" & modGlobal.objGlobal.Quotes(rs("Domain Name").Value) & ", " & intOptionNumber & ", " & modGlobal.objGlobal.Quotes("Domains-Summary") & ")"
                 ' Option 128 is adExecuteNoRecords, so ADO builds no recordset for the insert.
                 cn.Execute(strCommand, , 128S)
@@ -196,7 +196,7 @@ ErrHandler:
             intOptionNumber = 1
 
             rs.Open("Select [TaskName], [Domain Name], [Option Number] from " & StrTable & " Where [TaskName] = " & modGlobal.objGlobal.Quotes("summary") & " And [Option Number] = " & intOptionNumber, cn, 0, 1)
-            While Not rs.EOF()
+            While rs.State <> 0 AndAlso Not rs.EOF()
                 blnSummaryExists = modGlobal.objGlobal.HasData("Select [TaskName] from tblDomSummaryHostsList  where [TaskName] = " & modGlobal.objGlobal.Quotes("summary") & " and [Domain Name] = " & modGlobal.objGlobal.Quotes(rs("Domain Name").Value), strFile)
                 ' This is reset for every row, so a skipped row does not run the previous row's
                 ' insert again. Len(Nothing) is 0.
@@ -218,7 +218,7 @@ ErrHandler:
 
             ' Here the option number is copied from the source row rather than fixed at 0 or 1.
             rs.Open("Select [TaskName], [Domain Name], [Option Number] from " & StrTable & " Where [TaskName] <> " & modGlobal.objGlobal.Quotes("summary"), cn, 0, 1)
-            While Not rs.EOF()
+            While rs.State <> 0 AndAlso Not rs.EOF()
                 If modGlobal.objGlobal.HasData("Select [TaskName] from tblScheduleMain where [TaskName] = " & modGlobal.objGlobal.Quotes(rs("TaskName").Value), strFile) Then
                     strCommand = strCom & ", [TaskName]) Values(" & modGlobal.objGlobal.Quotes(rs("Domain Name").Value) & ", " & modGlobal.objGlobal.Quotes(rs("Option Number").Value) & ", " & modGlobal.objGlobal.Quotes("Domains-Summary") & ", " & modGlobal.objGlobal.Quotes(rs("TaskName").Value) & ")"
                     cn.Execute(strCommand, , 128S)
