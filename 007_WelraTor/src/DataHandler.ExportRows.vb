@@ -16,6 +16,7 @@ Partial Public Class DataHandler
         On Error Resume Next
         Dim vL_I As Short, vL_K As Integer, vL_TotRows As Integer, vL_DBTable As String = ""
         Dim vL_RecordError As Boolean, vL_Field1 As String = "", vL_Value1 As String = ""
+        Dim vL_SaveFailed As Boolean
         ExportAsMDB = False
 
         Dim vL_FileName As String
@@ -53,6 +54,9 @@ Partial Public Class DataHandler
         adoRecordSet.Open("Select * from [tbl" & Replace(vL_DBTable, "]", "") & "]", adoConnection, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         If Err.Number <> 0 Then
             MsgBox(Err.Description)
+            adoConnection.Close()
+            adoConnection = Nothing
+            adoRecordSet = Nothing
             Exit Function
         End If
         If Not GStr_Resource = "Reports" And Not GStr_Resource = "Registrys" Then
@@ -80,6 +84,13 @@ Partial Public Class DataHandler
             ' drops the whole row, so no partial records are written.
             If vL_RecordError = False Then
                 adoRecordSet.Update()
+                If Err.Number <> 0 Then
+                    WriteToLog(Err.Number, Err.Description, "DataHandler", GStr_Tab & "- ExportAsMDB")
+                    vL_SaveFailed = True
+                    Err.Clear()
+                    adoRecordSet.CancelUpdate()
+                    Err.Clear()
+                End If
             Else
                 adoRecordSet.CancelUpdate()
             End If
@@ -88,8 +99,9 @@ Partial Public Class DataHandler
         adoConnection.Close()
         adoConnection = Nothing
         adoRecordSet = Nothing
-        ' Returns True even when rows were rejected, because those errors are only logged.
-        ExportAsMDB = True
+        ' Rows rejected while their cells were set are only logged; a row that could not be saved
+        ' makes the result False.
+        ExportAsMDB = Not vL_SaveFailed
     End Function
 
     Private Function ExportAsHTML(ByVal e_AllRows As Boolean) As Boolean
