@@ -42,7 +42,7 @@ Partial Public Class DataHandler
         'resource name to be part of export file name or item inserted into 
         If GStr_Resource <> "Reports" Then
             ' The domain name is used when set, otherwise the host name.
-            PrintLine(Lint_FFile, "<" & IIf(Len(GStr_Domain) <> 0, GStr_Domain, GStr_Host) & ">")
+            PrintLine(Lint_FFile, "<" & XmlElementName(IIf(Len(GStr_Domain) <> 0, GStr_Domain, GStr_Host)) & ">")
         End If
 
         'check for no reports/checked in 
@@ -67,11 +67,19 @@ Partial Public Class DataHandler
             Next
         End If
         If GStr_Resource <> "Reports" Then
-            PrintLine(Lint_FFile, "</" & IIf(Len(GStr_Domain) <> 0, GStr_Domain, GStr_Host) & ">")
+            PrintLine(Lint_FFile, "</" & XmlElementName(IIf(Len(GStr_Domain) <> 0, GStr_Domain, GStr_Host)) & ">")
         End If
 
         FileClose(Lint_FFile)
         ExportConnections = True
+    End Function
+
+    ' An XML element name cannot begin with a digit, so such a name is given a leading underscore.
+    Private Function XmlElementName(ByVal AStr_Name As String) As String
+        If Len(AStr_Name) > 0 AndAlso Char.IsDigit(AStr_Name, 0) Then
+            Return "_" & AStr_Name
+        End If
+        Return AStr_Name
     End Function
     ''' <summary>
     ''' Writes one comma-separated line per grid row. Every field, including the last, is followed
