@@ -85,8 +85,9 @@ Partial Friend Class frmPowerExport
 
 			gTaskSettings.TaskError = Not blnSave 'If the task has been created successfully, set the TaskError to false. 
 			' The database row is written only in Create mode, and it runs whether or not
-			' SaveScheduleDetails succeeded.
+			' SaveScheduleDetails succeeded. A failed insert sets TaskError.
 			If gTaskSettings.Mode = "Create" Then SaveTaskInDB(Trim(TxtTaskName.Text), blnIsStandardReport)
+			If gTaskSettings.Mode = "Create" Then blnSave = Not gTaskSettings.TaskError
 
 			' In edit mode the task name goes to the cleanup; in Create mode an empty name is
 			' passed.
@@ -246,8 +247,8 @@ Partial Friend Class frmPowerExport
 					End If
 				Case 5
 					If blnDomainReportSelected And blnServerReportSelected Then
-						objScheduleInfo = New ScheduleInfo
 						If cboScheduleTask.SelectedIndex = -1 Then
+							objScheduleInfo = New ScheduleInfo
 							If gTaskSettings.Mode = "Create" Then
 								SetDefaultSchedule(objScheduleInfo)
 							Else
@@ -284,7 +285,8 @@ Partial Friend Class frmPowerExport
 	End Sub
 
 	''' <summary>
-	''' Errors are logged and control jumps to Cleanup, so the connection is closed on every path.
+	''' Errors are logged, set gTaskSettings.TaskError and jump to Cleanup, so the connection is
+	''' closed on every path.
 	''' If the connection fails to open, nothing is inserted.
 	''' </summary>
 	Private Sub SaveTaskInDB(ByRef strTaskName As String, ByRef blnStandardReport As Boolean)
@@ -321,6 +323,7 @@ Cleanup:
 		Exit Sub
 ErrHandler:
 		WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SaveTaskInDB")
+		gTaskSettings.TaskError = True
 		Resume Cleanup
 	End Sub
 
