@@ -283,7 +283,7 @@ ErrHandler:
         objArray = Nothing
         objRecordSet = Nothing
         dbTemp = CreateObject("ADODB.Connection")
-        blnEof = False
+        blnEof = True
         If OpenConnection(dbTemp, GObj_DataHandler.DBName("TempScheduleInfo")) Then
             objRecordSet = CreateObject("ADODB.Recordset")
             ' A client-side cursor makes RecordCount return the real row count, which the ReDim
@@ -324,8 +324,8 @@ ErrHandler:
             End If
             Call CloseConnection(dbTemp)
         End If
-        ' blnEof is True when no host rows matched this report and share-enumeration type, and
-        ' enumeration is then skipped.
+        ' blnEof is True when no host rows matched this report and share-enumeration type, or when
+        ' the database could not be read, and enumeration is then skipped.
         If Not blnEof Then
             enumObject.CollectFolderWithDictionary(dict, False)
         End If
