@@ -135,12 +135,12 @@ Partial Friend Class frmPowerExport
         With mdiARK.dlgOpenFileDialog
             .FileName = ""
             .Filter = "Text Documents (*.txt)|*.txt"
+            mstrFolderUNCPathFileName = Nothing
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                 mstrFolderUNCPathFileName = .FileName()
             End If
         End With
-        ' The field is not cleared between clicks, so it is Nothing only until a file has been
-        ' chosen once.
+        ' The field is cleared before the dialog, so it is Nothing when the dialog is cancelled.
         If IsNothing(mstrFolderUNCPathFileName) = False Then
             mobjProcessingDialog = New ProcessingDialog
             mobjProcessingDialog.DialogCaption = "Importing..."
@@ -317,6 +317,7 @@ ErrHandler:
 
 
         End With
+        gr.Dispose()
     End Sub
 
 #End Region
