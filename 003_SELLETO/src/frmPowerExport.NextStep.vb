@@ -15,6 +15,7 @@ Partial Friend Class frmPowerExport
     ''' </summary>
     Private Sub cmdnext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNext.Click
         Dim iResult As MsgBoxResult
+        Dim result As New DialogResult
         Dim tvwSelectedTree As System.Windows.Forms.TreeView = Nothing
         Dim strHostType As String = ""
 
@@ -158,7 +159,6 @@ Partial Friend Class frmPowerExport
                             ' the sender address is still empty. On OK, its values become the
                             ' stored mail settings.
                             objadditonalsettings.txtToaddress.Text = txttoaddress.Text.Trim
-                            Dim result As New DialogResult
                             result = objadditonalsettings.ShowDialog()
                             If result = DialogResult.OK Then
                                 strmailbody = objadditonalsettings.rchmailbody.Text
@@ -182,10 +182,11 @@ Partial Friend Class frmPowerExport
             If iCurrentStep >= 3 And iCurrentStep <= 6 Then
                 'Check print feature
                 If Not blnPrintOptionAlertShown Then
-                    blnPrintOptionAlertShown = True
                     If ChkPrint.CheckState = 1 Then
+                        blnPrintOptionAlertShown = True
                         iResult = MsgBox("Selecting the Print option will send all pages of the reports directly to the printer using default print settings." & VB.vbCrLf & VB.vbCrLf & "Continue?", CType((MsgBoxStyle.Question + MsgBoxStyle.YesNo), MsgBoxStyle), "SELLETO")
                         If iResult = MsgBoxResult.No Then
+                            If result = DialogResult.Cancel Then iCurrentStep = iCurrentStep + 1
                             Exit Sub
                         End If
                     End If
