@@ -103,12 +103,18 @@ Partial Friend Class frmPowerExport
 				
 				Do While Not ADORst.EOF
 					' Find matches the node key (Name) at every depth, so a report key stored
-					' under a category node is found; only the first match is used.
+					' under a category node is found; only the first match is used. With no match
+					' the empty result raises an error that is skipped.
+					RSReports = Nothing
 					RSReports = tvwReports.Nodes.Find(ADORst.Fields("Report Name").Value, True)(0)
-					RSReports.Checked = True
-					' Calls the click handler directly so a checked node from the schedule gets
-					' the same handling as a user click, with no mouse button and zero clicks.
-					tvwReports_NodeClick(tvwReports, New System.Windows.Forms.TreeNodeMouseClickEventArgs(RSReports, Windows.Forms.MouseButtons.None, 0, 0, 0))
+					If RSReports Is Nothing Then
+						WriteToLog(0, "Scheduled report not found in tree: " & ADORst.Fields("Report Name").Value, MODULE_NAME, "SelectReportsInTree")
+					Else
+						RSReports.Checked = True
+						' Calls the click handler directly so a checked node from the schedule gets
+						' the same handling as a user click, with no mouse button and zero clicks.
+						tvwReports_NodeClick(tvwReports, New System.Windows.Forms.TreeNodeMouseClickEventArgs(RSReports, Windows.Forms.MouseButtons.None, 0, 0, 0))
+					End If
 					ADORst.MoveNext()
 				Loop 
 				CloseRecordset(ADORst)
