@@ -148,7 +148,7 @@ Partial Friend Class frmPowerExport
             Exit Sub
         End If
         If blnIsStandardReport Then
-            PrepareLoadSelectedHostsForReport(grdServers, Node.Name, blnIsStandardReport, ReportHostTypeEnum.ReportHostTypeComputer)
+            PrepareLoadSelectedHostsForReport(grdServers, Node.Text, blnIsStandardReport, ReportHostTypeEnum.ReportHostTypeComputer)
         Else
             PrepareLoadSelectedHostsForReport(grdServers, Node.Name, blnIsStandardReport, ReportHostTypeEnum.ReportHostTypeComputer)
         End If
