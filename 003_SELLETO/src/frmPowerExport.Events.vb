@@ -286,20 +286,24 @@ Partial Friend Class frmPowerExport
                 tvwDomainReports_NodeClick(tvwDomainReports, New System.Windows.Forms.TreeNodeMouseClickEventArgs(tvwDomainReports.SelectedNode, System.Windows.Forms.MouseButtons.None, 0, 0, 0))
             End If
         ElseIf blnAllowUserSel Then
-            LoadSelectedServersForObjectEnum(txtUsersListServerName, oTreeView.SelectedNode.Name, "Reports-Enumeration-UserGroups")
+            If oTreeView.SelectedNode IsNot Nothing Then
+                LoadSelectedServersForObjectEnum(txtUsersListServerName, oTreeView.SelectedNode.Name, "Reports-Enumeration-UserGroups")
+            End If
         ElseIf blnIsSharesReport Then
             ' Repaints before the share collection blocks the UI, then shows a wait cursor until
             ' the list view is filled.
-            Me.Refresh()
-            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-            ' Shares are collected again only when the host selection has changed. The list view
-            ' is reloaded either way.
-            If HostSelChangedForObjectEnumeration(tvwReports.SelectedNode.Name, "Reports-Enumeration-Shares", GObj_DataHandler.DBName("Enumerator")) Then
-                CollectShares(tvwReports.SelectedNode.Name)
+            If tvwReports.SelectedNode IsNot Nothing Then
+                Me.Refresh()
+                System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+                ' Shares are collected again only when the host selection has changed. The list view
+                ' is reloaded either way.
+                If HostSelChangedForObjectEnumeration(tvwReports.SelectedNode.Name, "Reports-Enumeration-Shares", GObj_DataHandler.DBName("Enumerator")) Then
+                    CollectShares(tvwReports.SelectedNode.Name)
+                End If
+                LoadSharesToListView(lvwFolders, tvwReports.SelectedNode.Name, GObj_DataHandler.DBName("Enumerator"), colSharedFoldersInfo)
+                EnableFolderOptionsButtions()
+                System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             End If
-            LoadSharesToListView(lvwFolders, tvwReports.SelectedNode.Name, GObj_DataHandler.DBName("Enumerator"), colSharedFoldersInfo)
-            EnableFolderOptionsButtions()
-            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Else
             If Not tvwServerReports.SelectedNode Is Nothing Then
                 tvwserverReports_NodeClick(tvwServerReports, New System.Windows.Forms.TreeNodeMouseClickEventArgs(tvwServerReports.SelectedNode, System.Windows.Forms.MouseButtons.None, 0, 0, 0))
@@ -323,7 +327,7 @@ Partial Friend Class frmPowerExport
         With frmPassword
             ' Places the password dialog just under the scheduled task label. The sums are done in
             ' twips, and +15 twips is one pixel at 96 DPI.
-            .Top = Compatibility.VB6.TwipsToPixelsY(Compatibility.VB6.PixelsToTwipsY(Me.Top) + (Compatibility.VB6.PixelsToTwipsY(Me.ClientRectangle.Height) - Compatibility.VB6.PixelsToTwipsY(fraScheduleSettings.Height)) + (Compatibility.VB6.PixelsToTwipsY(lblScheduledTask.Top) - Compatibility.VB6.PixelsToTwipsY(lblScheduledTask.Height)) + 15)
+            .Top = Compatibility.VB6.TwipsToPixelsY(Compatibility.VB6.PixelsToTwipsY(Me.Top) + (Compatibility.VB6.PixelsToTwipsY(Me.ClientRectangle.Height) - Compatibility.VB6.PixelsToTwipsY(fraScheduleSettings.Height)) + (Compatibility.VB6.PixelsToTwipsY(lblScheduledTask.Top) + Compatibility.VB6.PixelsToTwipsY(lblScheduledTask.Height)) + 15)
             ' The +30 twips is a two-pixel inset at 96 DPI.
             .Left = Compatibility.VB6.TwipsToPixelsX(Compatibility.VB6.PixelsToTwipsX(Me.Left) + Compatibility.VB6.PixelsToTwipsX(fraScheduleSettings.Left) + Compatibility.VB6.PixelsToTwipsX(lblScheduledTask.Left) + 30)
             .ShowDialog()
