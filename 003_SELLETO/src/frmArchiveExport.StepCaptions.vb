@@ -83,6 +83,7 @@ Partial Friend Class frmArchiveExport
 			' out by this point.
 			CloseRecordset(objRecordset, True)
 		End If
+		CloseConnection(objConnection)
 	End Sub
 
 	'****************************************************************************************************
