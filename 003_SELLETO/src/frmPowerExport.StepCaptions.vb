@@ -66,6 +66,7 @@ Partial Friend Class frmPowerExport
 				End If
 				CloseRecordset(objRs, True)
 			End If
+			CloseConnection(objCn)
 		End If
 
 	End Sub
