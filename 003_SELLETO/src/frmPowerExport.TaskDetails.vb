@@ -14,9 +14,9 @@ Partial Friend Class frmPowerExport
 
 
 	''' <summary>
-	''' Returns True unless ATaskInfo is Nothing or the scheduler object cannot be created. Under On
-	''' Error Resume Next any other failing statement is skipped, and its field in ATaskInfo keeps
-	''' whatever it held before.
+	''' Returns True unless ATaskInfo is Nothing, the scheduler object cannot be created, or reading
+	''' a task the scheduler holds fails. Under On Error Resume Next a failing statement is skipped,
+	''' and its field in ATaskInfo keeps whatever it held before.
 	''' </summary>
 	Private Function GetTaskDetails(ByRef strTaskName As String, ByRef ATaskInfo As ScheduleInfo) As Boolean
 		'----------------------------------------------------------------------------
@@ -109,8 +109,8 @@ Partial Friend Class frmPowerExport
 				ATaskInfo.m_varMonthsSel = MonthsSel
 				
 			Case 4 ' Once
-				' Type 4 also matches the next Select, so this day-month name-year start date is
-				' overwritten there by the MM/dd/yyyy one.
+				' Type 4 also matches the next Select, which keeps this day-month name-year start
+				' date.
 				ATaskInfo.m_strStartDate = GetFormattedDate(TaskSchedule.StartDate)
 				
 			Case 5 ' Reboot
@@ -127,7 +127,7 @@ Partial Friend Class frmPowerExport
 		
 		Select Case TaskSchedule.ScheduleType
 			Case 0, 1, 2, 3, 4
-				ATaskInfo.m_strStartDate = Format(TaskSchedule.StartDate, "MM/dd/yyyy")
+				If TaskSchedule.ScheduleType <> 4 Then ATaskInfo.m_strStartDate = Format(TaskSchedule.StartDate, "MM/dd/yyyy")
 				ATaskInfo.m_strEndDate = Format(TaskSchedule.EndDate, "MM/dd/yyyy")
 				ATaskInfo.m_strStartTime = TaskSchedule.StartTime
 				' m_blnEndDate is True only when the scheduler returns a non-empty EndDate.
@@ -150,6 +150,12 @@ Partial Friend Class frmPowerExport
 				ATaskInfo.m_blnEndDate = False
 				ATaskInfo.m_blnRepeat = False
 		End Select
+		
+		If Err.Number <> 0 Then
+			WriteToLog(Err.Number, Err.Description, "ModGlob", "GetTaskDetails")
+			Err.Clear()
+			If IsTaskExists(strTaskName) Then GetTaskDetails = False
+		End If
 		
 		TaskSchedule = Nothing
 		TaskObj = Nothing
