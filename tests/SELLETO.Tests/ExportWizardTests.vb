@@ -142,11 +142,14 @@ Public Class ExportWizardTests
     End Function
 
     ' Power Export: Services - General for this machine, exported as CSV and printed, monthly in
-    ' January and February; Finish saves it as that task.
+    ' January and February; Finish saves it as that task. The export step is left once without
+    ' Print; back there, Print is checked and its warning comes on the next Next.
     Friend Shared Sub SavePowerExportTask(ByVal task As String)
         Dim user As User = ReportsForThisMachine("frmPowerExport")
         user.Then("frmPowerExport", Sub(w)
                                         Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                        Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                        Ctl(Of Button)(w, "cmdBack").PerformClick()
                                         Ctl(Of CheckBox)(w, "ChkPrint").Checked = True
                                         Ctl(Of RadioButton)(w, "OptExportType2").PerformClick()
                                         Ctl(Of Button)(w, "cmdNext").PerformClick()
