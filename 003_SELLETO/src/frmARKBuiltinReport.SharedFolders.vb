@@ -520,6 +520,7 @@ ErrorHandler:
 
         ' Cleared so the dialog does not open with the previously chosen file.
         mdiARK.dlgOpenFileDialog.FileName = ""
+        mstrFolderUNCPathFileName = Nothing
 
         If mdiARK.dlgOpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             mstrFolderUNCPathFileName = mdiARK.dlgOpenFileDialog.FileName
