@@ -308,6 +308,7 @@ Cleanup:
         Exit Sub
 ErrHandler:
         WriteToLog(Err.Number, Err.Description, "frmServices", "tbrTools_ButtonClick")
+        If Button.Name = "refreshex" Then DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
         Resume Cleanup
     End Sub
     Private Sub Grd1_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles Grd1.CellPainting
