@@ -358,6 +358,7 @@ ExitHandler:
         Exit Sub
 ErrorHandler:
         Call WriteToLog(Err.Number, Err.Description, "frmSystemInfo", "tbrTools_ButtonClick")
+        If Button.Name = "refreshex" Then DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
         Resume ExitHandler
     End Sub
 
