@@ -351,6 +351,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
         WriteToLog(Err.Number, Err.Description, "frmRASInfo", "tbrTools_ButtonClick")
+        If ButtonEvent.Name = "refreshex" Then DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
 		Resume ExitProc
     End Sub
 
