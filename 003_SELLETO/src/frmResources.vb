@@ -477,6 +477,7 @@ Friend Class frmResources
 ErrHandler:
         ' Errors are logged with the form and procedure names, then the handler exits.
         WriteToLog(Err.Number, Err.Description, "frmResources", "tbrTools_ButtonClick")
+        If Toolitem.Name = "refreshex" Then DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
         Resume ExitSub
 
 ExitSub:
