@@ -537,6 +537,7 @@ Friend Class frmRegistry
         End Select
 ' Normal completion also falls through here. Err.Number is then 0, so nothing is logged.
 ErrHand:
+        If Err.Number <> 0 AndAlso Button.Name = "refreshex" Then DisableToolBarIcons(mMain.GObj_DataHandler.gstr_resource, tbrTools, True)
         Button = Nothing
         If Err.Number <> 0 Then WriteToLog(Err.Number, Err.Description, Me.Name, "tbrTools_ButtonClick")
     End Sub
