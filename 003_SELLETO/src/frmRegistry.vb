@@ -408,7 +408,7 @@ Friend Class frmRegistry
 			End If
 			' The permission type combo is enabled only for Permissions Allowed.
 			cmbPermType.Enabled = iTag = 6
-			cmbPermType.BackColor = IIf(iTag = 5, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.Control)
+			cmbPermType.BackColor = IIf(iTag = 6, System.Drawing.SystemColors.Window, System.Drawing.SystemColors.Control)
 			SetNewReport(True)
 		End If
 	End Sub
@@ -537,6 +537,7 @@ Friend Class frmRegistry
         End Select
 ' Normal completion also falls through here. Err.Number is then 0, so nothing is logged.
 ErrHand:
+        If Err.Number <> 0 AndAlso Button.Name = "refreshex" Then DisableToolBarIcons(mMain.GObj_DataHandler.gstr_resource, tbrTools, True)
         Button = Nothing
         If Err.Number <> 0 Then WriteToLog(Err.Number, Err.Description, Me.Name, "tbrTools_ButtonClick")
     End Sub

@@ -85,8 +85,9 @@ Public Class ExportWizardTests
         End Sub
     End Class
 
-    ' Report selection: Services - General; its server: this machine, picked in the domain tree.
-    Private Shared Function ReportsForThisMachine(ByVal wizard As String) As User
+    ' Report selection: Services - General; its server: this machine, picked in the domain tree
+    ' (with domainFirst, after its domain was checked before it was expanded, which checks it).
+    Private Shared Function ReportsForThisMachine(ByVal wizard As String, Optional ByVal domainFirst As Boolean = False) As User
         Dim user As New User
         user.Then(wizard, Sub(w)
                               Dim reports As TreeView = Ctl(Of TreeView)(w, "tvwReports")
@@ -98,8 +99,11 @@ Public Class ExportWizardTests
                           End Sub)
         user.Then("frmEnterprise", Sub(d)
                                        Dim tree As TreeView = Ctl(Of TreeView)(d, "tvwEnterprise")
+                                       If domainFirst Then ClickNode(tree, tree.Nodes(0), True)
                                        tree.Nodes(0).Expand()
-                                       ClickNode(tree, tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) String.Equals(n.Text, Net.Dns.GetHostName(), StringComparison.OrdinalIgnoreCase)), True)
+                                       Dim host As TreeNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) String.Equals(n.Text, Net.Dns.GetHostName(), StringComparison.OrdinalIgnoreCase))
+                                       If domainFirst Then Assert.True(host.Checked)
+                                       ClickNode(tree, host, True)
                                        Ctl(Of Button)(d, "cmdOK").PerformClick()
                                    End Sub)
         Return user
@@ -138,11 +142,14 @@ Public Class ExportWizardTests
     End Function
 
     ' Power Export: Services - General for this machine, exported as CSV and printed, monthly in
-    ' January and February; Finish saves it as that task.
+    ' January and February; Finish saves it as that task. The export step is left once without
+    ' Print; back there, Print is checked and its warning comes on the next Next.
     Friend Shared Sub SavePowerExportTask(ByVal task As String)
         Dim user As User = ReportsForThisMachine("frmPowerExport")
         user.Then("frmPowerExport", Sub(w)
                                         Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                        Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                        Ctl(Of Button)(w, "cmdBack").PerformClick()
                                         Ctl(Of CheckBox)(w, "ChkPrint").Checked = True
                                         Ctl(Of RadioButton)(w, "OptExportType2").PerformClick()
                                         Ctl(Of Button)(w, "cmdNext").PerformClick()
@@ -179,7 +186,7 @@ Public Class ExportWizardTests
 
     <Fact>
     Public Sub ArchiveExportSavesAOnceTaskThatArchives()
-        Dim user As User = ReportsForThisMachine("frmArchiveExport")
+        Dim user As User = ReportsForThisMachine("frmArchiveExport", True)
         user.Then("frmArchiveExport", Sub(w)
                                           Ctl(Of Button)(w, "cmdNext").PerformClick()
                                           Ctl(Of Button)(w, "cmdNext").PerformClick()

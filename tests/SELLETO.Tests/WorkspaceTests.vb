@@ -85,16 +85,26 @@ Public Class WorkspaceTests
     End Sub
 
     ' The OS & Hot Fixes report of System Info names this machine's system, as /etc/os-release does.
+    ' Its Hot Fixes from the Reports pane opens on that tab; the menu after it, on the first tab.
     <Fact>
     Public Sub SystemInfoGivesThisMachinesOperatingSystem()
         Answer("frmSelectHosts", Sub(f)
                                      WaitUntil(Function() CType(Item(f, "cmdOK"), Button).Enabled)
                                      Click(f, "cmdOK")
                                  End Sub)
-        Click(Start(), "mnuSysInfoOSHotFixes")
+        Dim main As Form = Start()
+        Click(main, "mnuSysInfoOSHotFixes")
         Dim window As Form = Desktop.Window("frmSystemInfo")
         NodeClick(CType(Item(window, "tvwEnterprise"), TreeView), "WORKGROUP")
         WaitUntil(Function() Cells(window).Contains(PrettyName(File.ReadAllText("/etc/os-release"))))
+        NodeClick(CType(Item(main, "TvwActionStandard"), TreeView), "Hot Fixes")
+        Click(main, "cmdOpen")
+        WaitUntil(Function() Desktop.Window("frmSystemInfo") IsNot window)
+        window = Desktop.Window("frmSystemInfo")
+        Assert.Equal("hot fixes", CType(Item(window, "tabMode"), TabControl).SelectedTab.Name)
+        Click(main, "mnuSysInfoOSHotFixes")
+        WaitUntil(Function() Desktop.Window("frmSystemInfo") IsNot window)
+        Assert.Equal(0, CType(Item(Desktop.Window("frmSystemInfo"), "tabMode"), TabControl).SelectedIndex)
     End Sub
 
     <Fact>
@@ -240,6 +250,45 @@ Public Class WorkspaceTests
         WaitUntil(Function() rows().Any(Function(r) r(0) = "Added" AndAlso r.Contains("Upgraded " & _task)))
         Assert.Contains(rows(), Function(r) r(0) = "Removed" AndAlso r.Contains(PrettyName(release)))
         Assert.Equal(2, rows().Count())
+    End Sub
+
+    ' Archive Manager > Compare, by date: a report is compared only when every compared run holds
+    ' it. The first of two compared runs has lost its report file, the last still holds it, so
+    ' the wizard finds no report in common.
+    <Fact>
+    Public Sub ComparisonNeedsTheReportInEveryComparedRun()
+        Dim main As Form = Start()
+        Dim release As String = File.ReadAllText("/etc/os-release")
+        RunArchiveTask(release, release, release)
+        Dim runs() As String = Directory.GetDirectories(Path.Combine(_export, _task)).OrderBy(Function(d) d).ToArray()
+        Dim said As String = Nothing
+
+        Answer("frmArchiveComparisonwizard", Sub(f) f.BeginInvoke(Sub()
+                                                                       Try
+                                                                           Dim reference As TreeView = CType(Item(f, "trvRefNameSelByArchives"), TreeView)
+                                                                           Find(reference, _task)
+                                                                           Click(f, "cmdNext")
+                                                                           NodeClick(reference, _task)
+                                                                           Check(f, "lstRefArchiveNameSelectionByArchives", runs(0))
+                                                                           Click(f, "cmdNext")
+                                                                           NodeClick(CType(Item(f, "trvArchiveNameCompSelByArchives"), TreeView), _task)
+                                                                           Check(f, "lstvArchiveNameCompSelByArchives", runs(1))
+                                                                           Check(f, "lstvArchiveNameCompSelByArchives", runs(2))
+                                                                           Dim first As String = Replace(CType(Item(f, "lstvArchiveNameCompSelByArchives"), ListView).CheckedItems(0).ImageKey, "\", "/")
+                                                                           For Each report As String In Directory.GetFiles(first).Where(Function(r) r.EndsWith(".csv", StringComparison.OrdinalIgnoreCase))
+                                                                               File.Delete(report)
+                                                                           Next
+                                                                           Answer("MessageBoxForm", Sub(box)
+                                                                                                        said = CStr(box.GetType().GetField("msgbox_text", Members).GetValue(box))
+                                                                                                        box.Controls.OfType(Of Button).First().PerformClick()
+                                                                                                    End Sub)
+                                                                           Click(f, "cmdNext")
+                                                                       Finally
+                                                                           f.Close()
+                                                                       End Try
+                                                                   End Sub))
+        Click(main, "CompareToolStripMenuItem")
+        Assert.StartsWith("The selected compared archives doesnot have any of the reports in common", said)
     End Sub
 
 End Class
