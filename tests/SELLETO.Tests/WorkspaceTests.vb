@@ -78,6 +78,20 @@ Public Class WorkspaceTests
         Return release.Split(CChar(vbLf)).First(Function(l) l.StartsWith("PRETTY_NAME=")).Split("="c)(1).Trim(""""c)
     End Function
 
+    ' The comparison wizard's first steps, by archive: the task's reference run, then its compared runs.
+    Private Sub PickRuns(ByVal wizard As Form, ByVal reference As String, ByVal ParamArray compared() As String)
+        Dim tree As TreeView = CType(Item(wizard, "trvRefNameSelByArchives"), TreeView)
+        Find(tree, _task)
+        Click(wizard, "cmdNext")
+        NodeClick(tree, _task)
+        Check(wizard, "lstRefArchiveNameSelectionByArchives", reference)
+        Click(wizard, "cmdNext")
+        NodeClick(CType(Item(wizard, "trvArchiveNameCompSelByArchives"), TreeView), _task)
+        For Each run As String In compared
+            Check(wizard, "lstvArchiveNameCompSelByArchives", run)
+        Next
+    End Sub
+
     ' Ticks the entry of an archive list that stands for that run's folder.
     Private Shared Sub Check(ByVal window As Form, ByVal name As String, ByVal folder As String)
         Dim list As ListView = CType(Item(window, name), ListView)
@@ -231,14 +245,7 @@ Public Class WorkspaceTests
         Dim runs() As String = Directory.GetDirectories(Path.Combine(_export, _task)).OrderBy(Function(d) d).ToArray()
 
         Answer("frmArchiveComparisonwizard", Sub(f)
-                                                 Dim reference As TreeView = CType(Item(f, "trvRefNameSelByArchives"), TreeView)
-                                                 Find(reference, _task)
-                                                 Click(f, "cmdNext")
-                                                 NodeClick(reference, _task)
-                                                 Check(f, "lstRefArchiveNameSelectionByArchives", runs(0))
-                                                 Click(f, "cmdNext")
-                                                 NodeClick(CType(Item(f, "trvArchiveNameCompSelByArchives"), TreeView), _task)
-                                                 Check(f, "lstvArchiveNameCompSelByArchives", runs(1))
+                                                 PickRuns(f, runs(0), runs(1))
                                                  Click(f, "cmdNext")
                                                  Click(f, "cmdNext")
                                                  Click(f, "cmdFinish")
@@ -265,15 +272,7 @@ Public Class WorkspaceTests
 
         Answer("frmArchiveComparisonwizard", Sub(f) f.BeginInvoke(Sub()
                                                                        Try
-                                                                           Dim reference As TreeView = CType(Item(f, "trvRefNameSelByArchives"), TreeView)
-                                                                           Find(reference, _task)
-                                                                           Click(f, "cmdNext")
-                                                                           NodeClick(reference, _task)
-                                                                           Check(f, "lstRefArchiveNameSelectionByArchives", runs(0))
-                                                                           Click(f, "cmdNext")
-                                                                           NodeClick(CType(Item(f, "trvArchiveNameCompSelByArchives"), TreeView), _task)
-                                                                           Check(f, "lstvArchiveNameCompSelByArchives", runs(1))
-                                                                           Check(f, "lstvArchiveNameCompSelByArchives", runs(2))
+                                                                           PickRuns(f, runs(0), runs(1), runs(2))
                                                                            Dim first As String = Replace(CType(Item(f, "lstvArchiveNameCompSelByArchives"), ListView).CheckedItems(0).ImageKey, "\", "/")
                                                                            For Each report As String In Directory.GetFiles(first).Where(Function(r) r.EndsWith(".csv", StringComparison.OrdinalIgnoreCase))
                                                                                File.Delete(report)
