@@ -444,7 +444,9 @@ Partial Friend Class frmPowerExport
         Dim cmdADODB As Object = Nothing
         Dim rsObj As Object = Nothing
 
-        ' This routine has no Try; failures here pass up to the caller's Catch.
+        ' This routine has no Catch; failures here pass up to the caller's Catch after the
+        ' Finally closes whatever is still open.
+        Try
         cmdADODB = CreateObject("ADODB.Connection")
         If OpenConnection(cmdADODB, GObj_DataHandler.DBName("TempScheduleInfo")) = True Then
             strNameShort = ReportName
@@ -476,6 +478,14 @@ Partial Friend Class frmPowerExport
             End If
             CloseConnection(cmdADODB)
         End If
+        Finally
+            If rsObj IsNot Nothing AndAlso rsObj.State <> 0 Then
+                CloseRecordset(rsObj, True)
+            End If
+            If cmdADODB IsNot Nothing AndAlso cmdADODB.State <> 0 Then
+                CloseConnection(cmdADODB)
+            End If
+        End Try
     End Sub
 
     Private Sub HostSelChangedForObjectEnumeration_Profile(ByVal Serverlist As List(Of String), ByRef strTabName As String, ByRef strDBName As String, ByRef DataCollectionList As List(Of String))
