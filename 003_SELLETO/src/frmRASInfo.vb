@@ -322,8 +322,8 @@ Friend Class frmRasInfo
                 frmFilter = Nothing
             Case "customize"
                 frmCustomView.ShowDialog()
-                'UPGRADE_NOTE: Object frmFilter may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
-                frmFilter = Nothing
+                'UPGRADE_NOTE: Object frmCustomView may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
+                frmCustomView = Nothing
         End Select
 ExitHandler:
         P_strServerName = Nothing
