@@ -26,6 +26,7 @@ Friend Class frmReadMe
 		FileOpen(lFreefileNum, mGlob.ProgramFilePath(strFName, False) & "\" & "readme.txt", OpenMode.Input)
 		Do Until EOF(lFreefileNum)
 			strstatus = LineInput(lFreefileNum)
+			If Err.Number <> 0 Then Exit Do
             tbReadMe.Text = tbReadMe.Text & strstatus & vbCrLf
 		Loop 
 		FileClose(lFreefileNum)
