@@ -125,6 +125,7 @@ ErrHandler:
         varDB = Nothing
         varRS = Nothing
 
+        On Error GoTo ErrHandler
 
         ' Repainting is held off while rows are added one by one. It must be paired with
         ' LockWindowUpdate(0) at the end.
@@ -246,6 +247,17 @@ ErrHandler:
         Call SetGridProperties(False, DEFAULT_HEADER, iCols)
 
 
+        Call LockWindowUpdate(0)
+        Exit Sub
+
+ErrHandler:
+        WriteToLog(Err.Number, Err.Description, MODULE_NAME, "LoadHostsForReport")
+        Resume ErrCleanup
+ErrCleanup:
+        On Error Resume Next
+        If Not varRS2 Is Nothing Then Call CloseRecordset(varRS2, True)
+        If Not varDB Is Nothing Then Call CloseRecordset(varDB, True)
+        If Not varRS Is Nothing Then Call CloseConnection(varRS)
         Call LockWindowUpdate(0)
     End Sub
 
@@ -486,6 +498,7 @@ ErrHandler:
                 End If
             End If
         End With
+        graph.Dispose()
 
     End Sub
 
