@@ -106,6 +106,8 @@ Friend Class frmSchedule
         End With
         If (Err.Number) Then
             Call mMain.WriteToLog(Err.Number, Err.Description, "frmSchedule", "FillTreeWithTasks - retrieve RunAs")
+            Call LockWindowUpdate(0)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
 
@@ -236,6 +238,8 @@ Friend Class frmSchedule
         End If
         objTaskStats = Nothing
         objJobs = Nothing
+        Call mGlob.CloseRecordset(rs1, True)
+        Call mGlob.CloseConnection(cn1)
         Call LockWindowUpdate(0)
         mdiARK.msg.Text = ""
     End Function
@@ -286,6 +290,11 @@ Friend Class frmSchedule
             ElseIf mScheduledReportsCategory = frmPowerExport.BuiltinReportCategoryEnum.BuiltinReportCategory_PERMISSIONS_REPORTS Then
                 Call mGlob.GetScheduledReportUserAndShareListSelectionProperties(strTaskName, mMain.GObj_DataHandler.DBName("Schedule"), Nothing, mblnHasReportRequiringUsersListSelection, mblnHasReportRequiringSharesListSelection)
             End If
+        Else
+            mScheduledReportsCategory = frmPowerExport.BuiltinReportCategoryEnum.BuiltinReportCategory_Unknown
+            mblnHasCustomData = False
+            mblnHasReportRequiringSharesListSelection = False
+            mblnHasReportRequiringUsersListSelection = False
         End If
 
         Call Me.GetScheduledReportExportFormat(strTaskName, mMain.GObj_DataHandler.DBName("Schedule"), mobjTaskDetails.TaskExportFormat)
@@ -408,7 +417,6 @@ ErrorHandler:
             .Columns(2).HeaderText = "Schedule"
             .Columns(3).HeaderText = "Report Type"
             .Columns(4).HeaderText = "Exported Files"
-            .Columns(5).HeaderText = "E-mail"
         End With
     End Sub
 
@@ -626,7 +634,7 @@ ErrorHandler:
         cn1.Execute("insert into " & strDataTable1 & " select * from " & strDestTable1 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
         cn1.Execute("insert into " & strDataTable2 & " select * from " & strDestTable2 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
         'FOR STANDARD REPORT
-        blnIfExists = InStr(tvwEnterprise.SelectedNode.Name, "Standard") = 0
+        blnIfExists = tvwEnterprise.SelectedNode.Tag <> "S"
         If Not blnIfExists Then
             ' Domain summary hosts and scan options are copied only when this task's schedule
             ' includes the Domains-Summary tab.
@@ -724,6 +732,7 @@ ErrorHandler:
         Dim strExportFolder As String
 
         strExportFolder = GetExportPathForTask(tvwEnterprise.SelectedNode.Text)
+        If Len(Trim(strExportFolder)) = 0 Then Exit Sub
         If Strings.Right(strExportFolder, 1) <> "\" Then
             strExportFolder = strExportFolder & "\" & tvwEnterprise.SelectedNode.Text
         Else
@@ -896,7 +905,9 @@ ErrorHandler:
                  & Quotes(strTaskName), cn1, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
 
             If blnResult Then
-                CurrentExportFormat = rs1("Export Format").value
+                If Not rs1.EOF Then
+                    CurrentExportFormat = rs1("Export Format").value
+                End If
                 Call mGlob.CloseRecordset(rs1, True)
             End If
             Call mGlob.CloseConnection(cn1)
@@ -1007,6 +1018,7 @@ ErrorHandler:
                 End If
             End If
         End With
+        g.Dispose()
         Err.Clear()
     End Sub
 
