@@ -341,7 +341,7 @@ Friend Class frmUser
                 frmFilter = Nothing
             Case "customize"
                 frmCustomView.ShowDialog()
-                frmFilter = Nothing
+                frmCustomView = Nothing
             Case "email"
                 GetDomain_Host(tvwEnterprise, GObj_DataHandler.gstr_resource, pstrDomainName, pstrHostName)
                 Call EmailReportViewerDataEX(Me, Me.ReportViewerSQLQuery, Me.ReportDBName, "", pstrDomainName, pstrHostName, False)
