@@ -24,9 +24,8 @@ Partial Module mGlob
     ''' strTaskName, and only that task's old rows are removed first.
     ''' </summary>
     Private Sub MoveHostsInfoOfReportsForTask(ByRef strMoveDataTo As String, ByRef strSourceDB As String, ByRef strDestDB As String, ByRef blnStandardTask As Boolean, Optional ByRef strTaskName As String = "", Optional ByRef blnpermissionreport As Boolean = False, Optional ByRef blnbuiltinreports As Boolean = False)
-        ' A failing Execute or field read is skipped and the loops carry on, so a bad row does not
-        ' stop the other rows from copying.
-        On Error Resume Next
+        ' A failing Execute or field read is logged and undoes every change made to the target.
+        On Error GoTo MoveFailed
 
         Dim adoConnection_Source As Object
         Dim adoConnection_Target As Object
@@ -38,6 +37,7 @@ Partial Module mGlob
         adoRecordset = CreateObject("ADODB.Recordset")
         If OpenConnection(adoConnection_Source, strSourceDB) Then
             If OpenConnection(adoConnection_Target, strDestDB) Then
+                adoConnection_Target.BeginTrans()
                 'delete all the records from the hostinfo related tables of the task
                 Dim strHostScanoptionsTable As String
                 Dim strHostScanoptionsTable_temp As String
@@ -168,6 +168,7 @@ Partial Module mGlob
                     End If
                 End If
 
+                adoConnection_Target.CommitTrans()
                 'Close the connection
                 CloseConnection(adoConnection_Target)
 
@@ -177,6 +178,18 @@ Partial Module mGlob
             CloseConnection(adoConnection_Source)
         End If
         ' The COM references are released whether or not the connections opened.
+        adoRecordset = Nothing
+        adoConnection_Source = Nothing
+        adoConnection_Target = Nothing
+        Exit Sub
+MoveFailed:
+        WriteToLog(Err.Number, Err.Description, "mGlob", "MoveHostsInfoOfReportsForTask")
+        Resume MoveCleanup
+MoveCleanup:
+        On Error Resume Next
+        adoConnection_Target.RollbackTrans()
+        CloseConnection(adoConnection_Target)
+        CloseConnection(adoConnection_Source)
         adoRecordset = Nothing
         adoConnection_Source = Nothing
         adoConnection_Target = Nothing
