@@ -23,6 +23,7 @@ Partial Module mGlob
     Dim strDestTable_SharesList As String
     Dim strDestTable_HostsList As String
     Dim strDestTable_Level As String
+    Dim blnInTrans As Boolean
     
     cnSource = Nothing
     cnDest = Nothing
@@ -40,6 +41,9 @@ Partial Module mGlob
         strDestTable_SharesList = "tblSharedFoldersList"
         strDestTable_HostsList = "tblHostsListForObjectEnum"
         strDestTable_Level = "tblFolderPermReportLevelOptions"
+        
+        cnDest.BeginTrans()
+        blnInTrans = True
         
         If strMoveDataTo = "Temp" Then
           strSQL_UsersList = "Select * from " & strDestTable_UsersList & " Where [TaskName] = " & Quotes(strTaskName)
@@ -161,6 +165,8 @@ Partial Module mGlob
           CloseRecordset(rsSource, True)
         End If
 
+        cnDest.CommitTrans()
+        blnInTrans = False
         CloseConnection(cnDest)
       End If
       CloseConnection(cnSource)
@@ -177,8 +183,12 @@ LocalExit:
 
 LocalError:
     ' Errors are only logged, not raised, so the caller cannot tell a failed copy. The deletes
-    ' have already run by then, so the destination may be left cleared or partly filled.
+    ' and copies on the destination run in one transaction, which is rolled back here.
     mMain.WriteToLog(Err.Number, Err.Description, "mGlob", "MoveSettingsInfoOfPermissionsReportForTask")
+    If blnInTrans Then
+      blnInTrans = False
+      cnDest.RollbackTrans()
+    End If
     Resume LocalExit
 End Sub
 #End Region
