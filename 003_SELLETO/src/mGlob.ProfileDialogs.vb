@@ -140,7 +140,7 @@ LocalError:
 				Case UCase("SystemInfos")
 					RootNodeReference = objTreeview.Nodes.Add("", "Enterprise - " & UCase("SystemInfo"), strNodeImage, strNodeImage)
 				Case UCase("NetworkConfigurations")
-					RootNodeReference = objTreeview.Nodes.Add("", "Enterprise - " & UCase("Network Configuration"), strNodeImage)
+					RootNodeReference = objTreeview.Nodes.Add("", "Enterprise - " & UCase("Network Configuration"), strNodeImage, strNodeImage)
 				Case UCase("OSInfos")
 					RootNodeReference = objTreeview.Nodes.Add("", "Enterprise - " & UCase("Operating System & Hot Fixes"), strNodeImage, strNodeImage)
 				Case UCase("PrinterInfos")
