@@ -288,7 +288,9 @@ ErrorHandler:
 				pblnProfileCreated = mobjProfile.CreateProfileFromComputerList("Favorites", ScanProfileTypeEnum.spTypeSelectedComputerList, ScanProfileCreationDispositionEnum.spDispositionCreateNew, strHostnames)
 			End If
 			' clean up the tblFavorites table
-			Zap("tblFavorites", strFavSrc, "")
+			If pblnProfileCreated Then
+				Zap("tblFavorites", strFavSrc, "")
+			End If
 		End If
 ExitProc:
 		' Cleanup also runs after an error, so the connection and recordset are closed on every
