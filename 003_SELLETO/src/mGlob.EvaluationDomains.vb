@@ -40,6 +40,7 @@ Partial Module mGlob
                 ' 2 gives a count of 3.
                 SetAppEvalDomainCount(UBound(varAppEvaluationDomainList) + 1)
             End If
+            UpdateAppEvalDomainList = True
         End If
 
     End Function
@@ -253,10 +254,10 @@ ErrHandler:
                 'If Use Root node When Selecting Scan profile is
                 'specified. Code below is to get the value of this option
                 If blnHasRootNode Then
-                    ' With a root node, the domains are the children of the second top-level
+                    ' With a root node, the domains are the children of the first top-level
                     ' node. If that node does not exist, the error handler logs the failure
                     ' and the function returns False.
-                    objDomainNode = objTreeview.Nodes.Item(1).FirstNode
+                    objDomainNode = objTreeview.Nodes.Item(0).FirstNode
                 Else
                     objDomainNode = objTreeview.Nodes.Item(0)
                 End If
@@ -689,6 +690,9 @@ ErrHandler:
             LockWindowUpdate(0)
         Catch
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "ShowReportViewer")
+            LockWindowUpdate(0)
+            Call CloseRecordset(rsData, True)
+            Call CloseConnection(conAccess)
             iVal = False
         Finally
             ReportView = Nothing
