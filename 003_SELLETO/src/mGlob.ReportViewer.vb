@@ -118,6 +118,7 @@ Partial Module mGlob
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "ShowReportViewer")
             IsViewerStarted = 0
+            CloseOLEDBConnection(OLEDBConnection)
             LockWindowUpdate(0)
         Finally
             VObj_ARKReportViewer = Nothing
