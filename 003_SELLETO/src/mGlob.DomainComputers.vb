@@ -20,7 +20,7 @@ Partial Module mGlob
 		End If
 
 
-		' Stays True even when an error is logged, since the handler never resets it.
+		' Stays True unless an error is logged, in which case the handler resets it to False.
 		GetComputersInDomain = True
 
 		' The list is built only when the domain has no rows yet. Doubling quotes keeps a name
@@ -84,6 +84,7 @@ PROC_EXIT:
 		Exit Function
 
 PROC_ERR:
+		GetComputersInDomain = False
 		WriteToLog(Err.Number, Err.Description, "mGlob", "GetComputersInDomain")
 		Resume PROC_EXIT
 	End Function
