@@ -41,7 +41,9 @@ Partial Module mGlob
                             strLine = Trim(e.Value.ToString)
                         End If
 
-                        strNextLine = Trim(DataGridView.Rows(e.RowIndex + 1).Cells(ColumnIndex).Value.ToString)
+                        If e.RowIndex < DataGridView.Rows.Count - 1 Then
+                            strNextLine = Trim(Convert.ToString(DataGridView.Rows(e.RowIndex + 1).Cells(ColumnIndex).Value))
+                        End If
 
                         'Click on cell raw
                         If (e.RowIndex < DataGridView.Rows.Count - 1) AndAlso (strNextLine <> strLine) Then
@@ -236,7 +238,7 @@ Partial Module mGlob
                 'Click on specefic cell
                 BackColor = e.CellStyle.BackColor
 
-                If (DGridView.CurrentCell.ColumnIndex = e.ColumnIndex) AndAlso (DGridView.CurrentCell.RowIndex = e.RowIndex) Then
+                If DGridView.CurrentCell IsNot Nothing AndAlso (DGridView.CurrentCell.ColumnIndex = e.ColumnIndex) AndAlso (DGridView.CurrentCell.RowIndex = e.RowIndex) Then
                     BackColor = Color.LightBlue
                 End If
 
@@ -300,7 +302,7 @@ Partial Module mGlob
 
                         End If
 
-                        If e.ColumnIndex > 0 AndAlso e.RowIndex <= DGridView.Rows.Count - 1 Then
+                        If e.ColumnIndex > 0 AndAlso e.RowIndex <= DGridView.Rows.Count - 1 AndAlso e.RowIndex > 0 AndAlso DGridView.Rows(e.RowIndex - 1).Cells(ColumnIndex).Value.ToString = e.Value.ToString Then
 
                             ' The text is also drawn on the first row of any new group in a left
                             ' column. Matching columns are skipped, and the first differing one
@@ -326,7 +328,7 @@ Partial Module mGlob
 
                 ' Drawn after the Using block so the current cell's value sits on top of whatever
                 ' the merge logic left.
-                If (DGridView.CurrentCell.ColumnIndex = e.ColumnIndex) AndAlso (DGridView.CurrentCell.RowIndex = e.RowIndex) Then
+                If DGridView.CurrentCell IsNot Nothing AndAlso (DGridView.CurrentCell.ColumnIndex = e.ColumnIndex) AndAlso (DGridView.CurrentCell.RowIndex = e.RowIndex) Then
                     If Not IsDBNull(DGridView.CurrentCell.Value) Then
                         e.Graphics.DrawString(DGridView.CurrentCell.Value, e.CellStyle.Font, Brushes.Black, e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
                     End If
@@ -408,7 +410,7 @@ Partial Module mGlob
                     End If
 
                     'if there are more than one rows mreged
-                    If e.ColumnIndex > 0 AndAlso e.RowIndex <= DGridView.Rows.Count - 1 Then
+                    If e.ColumnIndex > 0 AndAlso e.RowIndex <= DGridView.Rows.Count - 1 AndAlso e.RowIndex > 0 AndAlso DGridView.Rows(e.RowIndex - 1).Cells(ColumnIndex).Value.ToString = e.Value.ToString Then
                         ' The text is redrawn where any left column starts a new group between the
                         ' row above and this one, even though this column's value continues.
                         For ColumnIndex2 = ColumnIndex - 1 To 0 Step -1
