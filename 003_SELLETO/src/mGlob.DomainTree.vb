@@ -273,7 +273,7 @@ tryErr1:
                     Call AddNodes(ATTreeView, ANodeDomain, ABWithSelectedPicture, AStr_SelPict, AStr_DomainName, ABWithRoot)
                     ' FirstNode is relabelled, so the domain node must already hold at least one
                     ' child, such as the "Searching computers..." placeholder.
-                    If ANodeDomain.ImageKey = "domainerror" Then
+                    If Not ANodeDomain Is Nothing AndAlso ANodeDomain.ImageKey = "domainerror" Then
                         ANodeDomain.FirstNode.Text = "No Servers/Workstations found"
                         ANodeDomain.ImageKey = "domainerror"
                         ANodeDomain.FirstNode.ImageKey = "computererror"
@@ -282,7 +282,7 @@ tryErr1:
                 End If
             Else
                 Call AddNodes(ATTreeView, ANodeDomain, ABWithSelectedPicture, AStr_SelPict, AStr_DomainName, ABWithRoot)
-                If ANodeDomain.ImageKey = "domainerror" Then
+                If Not ANodeDomain Is Nothing AndAlso ANodeDomain.ImageKey = "domainerror" Then
                     ANodeDomain.FirstNode.Text = "No Servers/Workstations found"
                     ANodeDomain.ImageKey = "domainerror"
                     ANodeDomain.FirstNode.ImageKey = "computererror"
