@@ -33,8 +33,8 @@ Partial Module mGlob
         Else
             strDomainName = AStr_DomainName
         End If
-        ' The result is set to True before any lookup and is never set to False, so callers get
-        ' True even when an error was logged.
+        ' The result is set to True before any lookup; the error handler sets it to False so
+        ' callers can detect a failed or partial load.
         GetComputersInDomainEX = True
         ' The external ARKSupport70 enumeration runs only when ARKMain.lst has no rows for this
         ' domain, so a domain already listed is read from the file and not rescanned.
@@ -96,6 +96,7 @@ Out:
         Exit Function
 Err:
         WriteToLog(Err.Number, Err.Description, "mGlob", "GetComputersInDomainex")
+        GetComputersInDomainEX = False
         ' Resuming at Out closes the recordset and connection after the error is logged.
         Resume Out
     End Function
