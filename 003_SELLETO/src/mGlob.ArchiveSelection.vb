@@ -192,13 +192,14 @@ err:
                 dateandtime = FormatDateTime(CDate(datetime), DateFormat.LongDate)
                 dateandtime = dateandtime & Space(1) & timee
 
-                Dim label As ListViewItem = New ListViewItem(dateandtime, dateandtime)
+                Dim label As ListViewItem = New ListViewItem(dateandtime, "")
 
                 label.Tag = dr(3).ToString
+                label.Name = dateandtime
                 ' The display text is also the item key, so two exports with the same date and
                 ' time appear once.
                 If Not Displayarea.Items.ContainsKey(dateandtime) Then
-                    Displayarea.Items.Add(dateandtime, dateandtime, "")
+                    Displayarea.Items.Add(label)
                 End If
             Next
 
@@ -237,7 +238,7 @@ err:
         Try
 
             varxmlfile.ReadXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
-            varfilter = "[mainitem]='" & mainitem & "'"
+            varfilter = "[mainitem]='" & mainitem.Replace("'", "''") & "'"
             If varxmlfile.Tables.Count > 0 Then
 
 
@@ -266,7 +267,7 @@ err:
         Try
 
             varxmlfile.ReadXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
-            varfilter = "[mainitem]='" & mainitem & "'"
+            varfilter = "[mainitem]='" & mainitem.Replace("'", "''") & "'"
             If varxmlfile.Tables.Count > 0 Then
 
                 If varxmlfile.Tables.Contains("SelectedReportdetails") = True Then
@@ -365,7 +366,7 @@ err:
 
                 Dim varfilter As String = String.Empty
                 varxmlfile.ReadXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
-                varfilter = "[mainitem] ='" & mainitem & "'"
+                varfilter = "[mainitem] ='" & mainitem.Replace("'", "''") & "'"
 
                 ' If the file has no Selecteddetails table, this lookup throws and the catch
                 ' leaves the file unchanged.
@@ -376,6 +377,10 @@ err:
 
                     varxmlfile.Tables("Selecteddetails").Rows.Remove(dr)
                 Next
+
+                If subitems.Count = 0 Then
+                    varxmlfile.WriteXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
+                End If
 
 
                 If subitems.Count <> 0 Then
@@ -435,7 +440,7 @@ err:
         Try
 
             varxmlfile.ReadXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
-            varfilter = "[mainitem]='" & mainitem & "'"
+            varfilter = "[mainitem]='" & mainitem.Replace("'", "''") & "'"
 
             Dim rows() As DataRow = varxmlfile.Tables("Selecteddetails").Select(varfilter)
             For Each dr As DataRow In rows
@@ -461,7 +466,7 @@ err:
         Try
 
             varxmlfile.ReadXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
-            varfilter = "[mainitem]='" & mainitem & "'"
+            varfilter = "[mainitem]='" & mainitem.Replace("'", "''") & "'"
 
             Dim rows() As DataRow = varxmlfile.Tables("SelectedReportdetails").Select(varfilter)
             For Each dr As DataRow In rows
@@ -512,7 +517,7 @@ err:
                 For Each m1 As ListViewItem In displayarea.Items
 
 
-                    If String.Equals(m, m1.Text) Then
+                    If String.Equals(m, m1.Text) AndAlso m1.Group Is groupname Then
 
                         m1.Checked = True
                     End If
@@ -643,7 +648,7 @@ err:
 
                 Dim varfilter As String = String.Empty
                 varxmlfile.ReadXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
-                varfilter = "[mainitem] ='" & mainitem & "'"
+                varfilter = "[mainitem] ='" & mainitem.Replace("'", "''") & "'"
 
                 Dim rows() As DataRow = varxmlfile.Tables("SelectedReportdetails").Select(varfilter)
                 ' Removes every row for the main item, so it ends with at most one row after the
@@ -652,6 +657,10 @@ err:
 
                     varxmlfile.Tables("SelectedReportdetails").Rows.Remove(dr)
                 Next
+
+                If subitems.Count = 0 Then
+                    varxmlfile.WriteXml(Path.Combine(My.Application.Info.DirectoryPath, "ReferenceSelecteddetails.xml"))
+                End If
 
 
                 If subitems.Count <> 0 Then
