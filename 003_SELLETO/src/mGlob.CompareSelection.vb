@@ -54,7 +54,7 @@ Partial Module mGlob
         Try
             If IsPresentAlready = False Then
                 If subitems.Count <> 0 Then
-                    CheckCreateTempFileForReference()
+                    CheckCreateTempFileForCompared()
                     ExistingSelection.ReadXml(Path.Combine(My.Application.Info.DirectoryPath, "ComparedSelecteddetails.xml"))
                     If MergeExistingSelection.Columns.Contains("mainitem") = False Then
                         MergeExistingSelection.Columns.Add("mainitem")
@@ -369,13 +369,17 @@ Partial Module mGlob
         Dim adoCn As Object = New Object
         Dim adoRst As Object = New Object
         Dim strSql As String = String.Empty
+        Dim cnOpened As Boolean = False
+        Dim rstOpened As Boolean = False
         ' Cleared first, so a failed lookup returns an empty list rather than stale keys.
         keylist.Clear()
         Try
             If OpenConnection(adoCn, CurrentPath("ArkInfo.src", True)) = True Then
+                cnOpened = True
                 strSql = "Select * from [tblPrimaryKeyList] where [Report Name]=" & Quotes(reportname)
                 If OpenRecordSet(adoRst, strSql, adoCn, mGlob.CursorTypeEnum.adOpenForwardOnly, _
                                  mGlob.LockTypeEnum.adLockReadOnly) = True Then
+                    rstOpened = True
                     If Not adoRst.Eof Then
                         ' Only the first matching row is read. Columns Key1 to Key7 are taken in
                         ' order, and empty ones are skipped.
@@ -389,6 +393,13 @@ Partial Module mGlob
             End If
         Catch ex As Exception
 
+        Finally
+            If rstOpened Then
+                adoRst.Close()
+            End If
+            If cnOpened Then
+                adoCn.Close()
+            End If
         End Try
     End Sub
 
@@ -440,6 +451,8 @@ Partial Module mGlob
                         If trvview.Nodes.Item("ArchiveNamesRootNode").Nodes.Item("ArchiveNamesSubNodes" + RootCategory).Nodes.ContainsKey("ArchiveNamesSubNodes1" + Grp) = False Then
                             trvview.Nodes.Item("ArchiveNamesRootNode").Nodes.Item("ArchiveNamesSubNodes" + RootCategory).Nodes.Add("ArchiveNamesSubNodes1" + Grp, Grp)
                         End If
+                        trvview.Nodes.Item("ArchiveNamesRootNode").Nodes.Item("ArchiveNamesSubNodes" + RootCategory).Nodes.Item("ArchiveNamesSubNodes1" + Grp).ImageKey = "root2"
+                        trvview.Nodes.Item("ArchiveNamesRootNode").Nodes.Item("ArchiveNamesSubNodes" + RootCategory).Nodes.Item("ArchiveNamesSubNodes1" + Grp).SelectedImageKey = "root2"
                     Else
                         If trvview.Nodes.Item("ArchiveNamesRootNode").Nodes.Item("ArchiveNamesSubNodes" + RootCategory).Nodes.ContainsKey("ArchiveNamesSubNodes1" + Grp) = False Then
                             trvview.Nodes.Item("ArchiveNamesRootNode").Nodes.Item("ArchiveNamesSubNodes" + RootCategory).Nodes.Add("ArchiveNamesSubNodes1" + Grp, Grp)
