@@ -45,6 +45,8 @@ Partial Module mGlob
                         If Not trvview.Nodes("ArchiveNamesRootNode").Nodes("ArchiveNamesSubNodes" & scategory).Nodes.ContainsKey("ArchiveNamesSubNodes1" & sreportname) Then
                             trvview.Nodes("ArchiveNamesRootNode").Nodes("ArchiveNamesSubNodes" & scategory).Nodes.Add("ArchiveNamesSubNodes1" & sreportname, sreportname)
                         End If
+                        trvview.Nodes("ArchiveNamesRootNode").Nodes("ArchiveNamesSubNodes" & scategory).Nodes("ArchiveNamesSubNodes1" & sreportname).ImageKey = "root2"
+                        trvview.Nodes("ArchiveNamesRootNode").Nodes("ArchiveNamesSubNodes" & scategory).Nodes("ArchiveNamesSubNodes1" & sreportname).SelectedImageKey = "root2"
 
                     Else
                         If Not trvview.Nodes("ArchiveNamesRootNode").Nodes("ArchiveNamesSubNodes" & scategory).Nodes.ContainsKey("ArchiveNamesSubNodes1" & sreportname) Then
