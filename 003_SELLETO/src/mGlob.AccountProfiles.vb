@@ -85,10 +85,10 @@ Partial Module mGlob
 
                 ' The literal "Nothing" default marks an argument that was not passed. A non-empty
                 ' domain is shown in preference to the host, and the host is shown only when the
-                ' domain is an empty string.
+                ' domain is an empty string or was not passed.
                 If Not (String.IsNullOrEmpty(strDomainName)) Or Not (String.IsNullOrEmpty(strHostName)) Then
                     If strDomainName <> "Nothing" Or strHostName <> "Nothing" Then
-                        If (strDomainName <> "") Then
+                        If (strDomainName <> "" AndAlso strDomainName <> "Nothing") Then
                             ObjRpt.AddReportHeader("Domain ", strDomainName)
                         Else
                             ObjRpt.AddReportHeader("Server ", strHostName)
@@ -102,6 +102,7 @@ Partial Module mGlob
 
             LockWindowUpdate(0)
             lngReccount = CInt(ObjRpt.ShowEmailDialog(oDS.Tables("ResultTable")))
+            If lngReccount = CInt(Pelvera.DirectoryServices.SendStatus.EMAILSENT) Then dblRet = 1
             ' Settings are stored when the mail was sent and also when the dialog was closed with
             ' Escape, but only if a From address was entered.
             If lngReccount = CInt(Pelvera.DirectoryServices.SendStatus.ESCAPEPRESSED) Or lngReccount = CInt(Pelvera.DirectoryServices.SendStatus.EMAILSENT) Then
@@ -111,6 +112,7 @@ Partial Module mGlob
             End If
         Catch ex As Exception
             LockWindowUpdate(0)
+            Call CloseOLEDBConnection(oConnection)
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "ShowReportViewer")
             dblRet = 0
         Finally
@@ -546,7 +548,7 @@ ErrorTrap:
             Dim strtempMessage As String = "SavedUserProfile.dat"
             strDBName = CurrentPath(strtempMessage, True)
             strCondition = "[Profile Name]=" & Quotes(strProfileName)
-            If GetRecordCount("tblUserSavedProfiles", strDBName, strCondition) <> 0 Then
+            If GetRecordCount("tblUserSavedProfiles", strDBName, strCondition) > 0 Then
                 IsSavedAccountProfileExists = True
             Else
                 IsSavedAccountProfileExists = False
