@@ -249,6 +249,7 @@ ErrHandler:
 		' Redraw of the whole form is suspended while the tree is rebuilt. Passing 0 below
 		' releases it.
 		LockWindowUpdate(ATree.FindForm.Handle.ToInt32)
+		Try
 		ATree.FindForm.Enabled = False
 		System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 		
@@ -270,9 +271,11 @@ ErrHandler:
             ATree.Nodes.Add(AStr_Category & "-" & Replace(lstr_FieldName, " ", ""), lstr_FieldName, "unchecked")
         Next
 
+        Finally
         ATree.FindForm.Enabled = True
         System.Windows.Forms.Cursor.Current = Cursors.Default
         LockWindowUpdate(0)
+        End Try
 
 		lobj_Tmp = Nothing
 		lobj_DataHandler = Nothing
