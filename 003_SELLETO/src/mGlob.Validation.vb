@@ -192,7 +192,7 @@ Err_Renamed:
                     .Nodes.Remove(iNum)
                     ' Removing a node shifts later indexes, so the scan restarts instead of
                     ' advancing.
-                    iNum = 1
+                    iNum = 0
                 Else
                     iNum = iNum + 1
                 End If
