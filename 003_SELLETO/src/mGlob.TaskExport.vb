@@ -19,6 +19,7 @@ Partial Module mGlob
         Dim cnSourceDB, cnDestDB, rsExportInfo As Object
         Dim strTableName, strSQL As String
         Dim vCloseRs As Boolean
+        Dim blnInTrans As Boolean
 
         ' CreateObject late-binds ADO, so the ADODB COM classes must be registered on the machine.
         cnSourceDB = CreateObject("ADODB.Connection")
@@ -28,6 +29,8 @@ Partial Module mGlob
         ' If either database fails to open, nothing is deleted or copied.
         If OpenConnection(cnSourceDB, strSourceDB) Then
             If OpenConnection(cnDestDB, strDestDB) Then
+                cnDestDB.BeginTrans()
+                blnInTrans = True
                 ' Move Export info from perm location to temp location
                 If strMoveDataTo = "Temp" Then
                     ' To Temp, only this task's source rows are read, and the whole destination
@@ -44,8 +47,8 @@ Partial Module mGlob
                     cnDestDB.Execute("Delete from " & strTableName & " Where [TaskName] =" & Quotes(strTaskName), , adExecuteNoRecords)
                 End If
 
-                ' The delete above has already run, so if this open fails, the destination is left
-                ' with those rows removed and nothing copied.
+                ' The delete above runs inside the destination transaction, so if this open fails,
+                ' it is rolled back and the destination rows are kept.
                 If OpenRecordSet(rsExportInfo, strSQL, cnSourceDB, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
                     'Copy the export info from the source DB to dest DB
                     While Not rsExportInfo.EOF
@@ -74,6 +77,11 @@ Partial Module mGlob
                     End While
                     vCloseRs = True
                     CloseRecordset(rsExportInfo, vCloseRs)
+                    blnInTrans = False
+                    cnDestDB.CommitTrans()
+                Else
+                    blnInTrans = False
+                    cnDestDB.RollbackTrans()
                 End If
                 CloseConnection(cnSourceDB)
             End If
@@ -95,8 +103,12 @@ ExitPoint:
         End If
         Exit Sub
 ErrHnd:
-        ' Rows deleted or inserted before the failure stay in place. No rollback is done.
+        ' Rows deleted or inserted before the failure are rolled back when the transaction is open.
         Call WriteToLog(Err.Number, Err.Description, "mGlob", "MoveExportInfoOfReportsForTask")
+        If blnInTrans Then
+            blnInTrans = False
+            cnDestDB.RollbackTrans()
+        End If
         Resume ExitPoint
     End Sub
 
