@@ -265,6 +265,8 @@ Friend Class ReportSettings
         strTooaddress = Nothing
         strFromaddress = Nothing
         strsmtpserver = Nothing
+        stremailformat = Nothing
+        blnIsZip = False
         strmailbody = Nothing
         strmailsubject = Nothing
         strdispalyname = Nothing
