@@ -26,6 +26,9 @@ Partial Class mdiARK
         ' LockWindowUpdate(0) at the end must run to let it paint again, and Win32 allows only one
         ' locked window at a time. An active MDI child is required because its Handle and Name are
         ' read directly.
+        If ActiveMdiChild Is Nothing Then
+            Exit Sub
+        End If
         LockWindowUpdate(ActiveMdiChild.Handle.ToInt32)
         If ActiveMdiChild.Name = "frmBuiltinReport" Then
             If CObj(ActiveMdiChild).BRSelectionInfoObject.IspermissionReport Then
