@@ -12,8 +12,9 @@ Partial Friend Class mdiARK
 
 
     ''' <summary>
-    ''' With On Error Resume Next, a failure in any later call is skipped and the next line runs, so
-    ''' a failed print shows no error to the user.
+    ''' Up to the choice of printer a failing statement is skipped, so a child without
+    ''' ResourceCategoryName gets the standard printer; from there a failure stops the print and
+    ''' the error is shown to the user.
     ''' </summary>
     Public Sub PrintReport()
         On Error Resume Next
@@ -36,6 +37,7 @@ Partial Friend Class mdiARK
         Else
             mobjPrinter = CreateObject("ARKPreview_MSH.IARKPrinter_MSH")
         End If
+        On Error GoTo PrintError
 
         mobjPrinter.ProductName = "SELLETO"
         mobjPrinter.EvalMsg = gStr_EvalMesg & " Please purchase the product to activate all features. Thank you for evaluating SELLETO."
@@ -71,6 +73,10 @@ Partial Friend Class mdiARK
         mobjPrinter.SourceGrid = CType(Me.ActiveMdiChild, Object).Grd1
         mobjPrinter.PrintReport()
         mobjPrinter = Nothing
+        Exit Sub
+PrintError:
+        mobjPrinter = Nothing
+        MsgBox("Unable to print the report. " & Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "SELLETO")
     End Sub
 
     Public Sub ActivateMDIForm()
