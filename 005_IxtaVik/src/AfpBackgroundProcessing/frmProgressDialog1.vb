@@ -67,8 +67,8 @@ Friend Class frmProgressDialog1
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        ' Exceptions are swallowed here, so RunWorkerCompleted closes the form just as it does on
-        ' success.
+        ' Exceptions are rethrown here, so RunWorkerCompleted sees them in e.Error rather than
+        ' closing the form as it does on success.
         Try
 
             Dim worker As BackgroundWorker
@@ -91,7 +91,8 @@ Friend Class frmProgressDialog1
                 e.Cancel = True
             End If
         Catch ex As Exception
-
+            If TypeOf ex Is System.Reflection.TargetInvocationException AndAlso ex.InnerException IsNot Nothing Then Throw ex.InnerException
+            Throw
         End Try
     End Sub
 
