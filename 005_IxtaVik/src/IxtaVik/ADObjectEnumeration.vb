@@ -475,7 +475,8 @@ errhandler:
         objProcessingDlg.EnableCancelButton(False)
         ' Each directory entry opens its own connection and recordset and closes them before the
         ' next entry. The cancel flag is checked at the start and again after the row is written.
-        For Each resEnt In DirSrchr.FindAll
+        Dim resColl As SearchResultCollection = DirSrchr.FindAll
+        For Each resEnt In resColl
             If mbUserCanceled = True Then Exit For
             If BackEndDatabase = 0 Then
                 IsdataBase = OpenConnection(objHKLMDBConnection, strDataBaseName)
@@ -542,6 +543,9 @@ errhandler:
         Next
         If objHKLMDBConnection IsNot Nothing Then objHKLMDBConnection = Nothing
         If objHKLMDBrecordset IsNot Nothing Then objHKLMDBrecordset = Nothing
+        If resColl IsNot Nothing Then resColl.Dispose()
+        DirSrchr.Dispose()
+        DirEtry.Dispose()
         DirEtry = Nothing
         DirSrchr = Nothing
         strSql = Nothing
@@ -590,7 +594,8 @@ errhandler:
         DirSrchr.CacheResults = False
         DirSrchr.PageSize = 1000
         objProcessingDlg.EnableCancelButton(False)
-        For Each resEnt In DirSrchr.FindAll
+        Dim resColl As SearchResultCollection = DirSrchr.FindAll
+        For Each resEnt In resColl
             If mbUserCanceled = True Then Exit For
             If BackEndDatabase = 0 Then
                 IsdataBase = OpenConnection(objHKLMDBConnection, strDataBaseName)
@@ -649,6 +654,9 @@ errhandler:
         Next
         If objHKLMDBConnection IsNot Nothing Then objHKLMDBConnection = Nothing
         If objHKLMDBrecordset IsNot Nothing Then objHKLMDBrecordset = Nothing
+        If resColl IsNot Nothing Then resColl.Dispose()
+        DirSrchr.Dispose()
+        DirEtry.Dispose()
         DirEtry = Nothing
         DirSrchr = Nothing
         strSql = Nothing
@@ -677,6 +685,7 @@ errhandler:
             retval = False
             mHasRights = False
         Finally
+            If DirEntryAD IsNot Nothing Then DirEntryAD.Dispose()
             DirEntryAD = Nothing
         End Try
         Return retval
