@@ -196,8 +196,10 @@ Namespace IxtaVik
                         If ADConnectionManager.EnumerationMode = 0 Then
                             '--Build the Server list----
                             bufPtr = IntPtr.Zero
+                            Dim ptrDomain As IntPtr = Marshal.StringToHGlobalAuto(Me.strHostDomainName)
                             nStatus = Utilities.NetServerEnum(hResumeHandle, dwServerType, bufPtr, dwPrefMaxLen, dwEntriesRead, dwTotalEntries, 2, _
-                                                    Marshal.StringToHGlobalAuto(Me.strHostDomainName), Nothing)
+                                                    ptrDomain, Nothing)
+                            Marshal.FreeHGlobal(ptrDomain)
                             ' 0 is success and 234 is ERROR_MORE_DATA. In both cases only the
                             ' dwEntriesRead entries in this buffer are walked; no further call is
                             ' made with the resume handle.
@@ -337,11 +339,14 @@ Namespace IxtaVik
                                 objProcessingDlg.EnableCancelButton(True)
                                 For Each objSC As SearchResult In objSE
                                     If Me.blnReportCanceled = True Then Exit For
-                                    EnumerateGroupMembersForDomainController(objSC.GetDirectoryEntry())
+                                    Using objGroupDE As DirectoryEntry = objSC.GetDirectoryEntry()
+                                        EnumerateGroupMembersForDomainController(objGroupDE)
+                                    End Using
                                     SaveGroupMembersInDB(objDBCon)
                                     lstBuiltinGroupMembers.Clear()
                                 Next
                                 mGlob.CloseDatabaseConnectionForInsert(objDBCon, objCmd)
+                                objDBCon = Nothing
                             End If
                             ' Rows added after this point would fail inside
                             ' WriteGroupMembersToList and only be logged.
@@ -354,6 +359,7 @@ Namespace IxtaVik
             Finally
                 ' Runs even when no session was established; nSessionID is then 0.
                 Utilities.RemoveSession(strFQDN, nSessionID)
+                If objDBCon IsNot Nothing Then mGlob.CloseDatabaseConnectionForInsert(objDBCon, objCmd)
                 If objDBCon IsNot Nothing Then objDBCon = Nothing
                 If objCmd IsNot Nothing Then objCmd = Nothing
             End Try
@@ -759,6 +765,7 @@ Namespace IxtaVik
                 ' MachineSID must be set before any group is enumerated.
                 ' EnumerateLocalGroupMembers compares nested group SIDs against it.
                 Me.MachineSID = GetMachineSID(objCDE)
+                objCDE.Dispose()
                 objCDE = Nothing
                 If ADConnectionManager.BackEndDatabase = DataBaseBackEnd.DB_ACCESS Then
                     strDBTableName = "Select * from [tblGroupMembers] where 1=2"
@@ -789,24 +796,29 @@ Namespace IxtaVik
                         objChilds.SchemaFilter.Add(strObjectFilter)
                         objProcessingDlg.EnableCancelButton(True)
                         For Each objSC As DirectoryEntry In objChilds
-                            If Me.blnReportCanceled = True Then Exit For
-                            GetGroupMembers(objSC)
-                            SaveGroupMembersInDB(objDBCon)
-                            lstBuiltinGroupMembers.Clear()
+                            Using objSC
+                                If Me.blnReportCanceled = True Then Exit For
+                                GetGroupMembers(objSC)
+                                SaveGroupMembersInDB(objDBCon)
+                                lstBuiltinGroupMembers.Clear()
+                            End Using
                         Next
                     End If
                     mGlob.CloseDatabaseConnectionForInsert(objDBCon, objCmd)
+                    objDBCon = Nothing
                 End If
                 Me.lstBuiltinGroupMembers = Nothing
             Catch ex As Exception
                 WriteToLog(Err.Number, strFQDN & Space(3) & Err.Description, strTHIS_MODULE, "GetLocalGroupMembers")
             Finally
+                If objDE IsNot Nothing Then objDE.Dispose()
                 objDE = Nothing
                 objDEG = Nothing
                 ' Sessions are removed in reverse order of opening. RemoveSession is called even
                 ' when no session was opened, with nSessionID left at 0.
                 Utilities.RemoveSession(Me.strHostDCName, nSessionID)
                 Utilities.RemoveSession(strFQDN, nSessionID)
+                If objDBCon IsNot Nothing Then mGlob.CloseDatabaseConnectionForInsert(objDBCon, objCmd)
             End Try
         End Sub
         ''' <summary>
@@ -893,6 +905,8 @@ Namespace IxtaVik
                 strDSD = Me.strHostUserName
                 strDPD = Me.strHostPassword
                 objOrgGroupDE = objOrignalDE
+                Dim objOrgOuter As DirectoryEntry = objOuter
+                Dim objOrgInner As DirectoryEntry = objInner
                 strDCGroup = strGroupSID
                 Dim sidOrgGroup As New SecurityIdentifier(objInner.Properties("ObjectSid").Value, 0)
                 If lstUserDetailsFound.Contains(sidOrgGroup.Value) = False Then
@@ -1014,11 +1028,16 @@ Namespace IxtaVik
                                     ' happened. The next member of this local group relies on the
                                     ' values captured at the top of this call. This must stay
                                     ' after the call.
+                                    If String.IsNullOrWhiteSpace(strGroupDC) = False Then
+                                        Utilities.RemoveSession(strGroupDC, nSessionID)
+                                        Utilities.RemoveSession(strGroupDomain, nSessionID)
+                                        strGroupDC = String.Empty
+                                    End If
                                     strGroup = strCurrentGroupName
                                     strGroupSID = strDCGroup
                                     objOrignalDE = objOrgGroupDE
-                                    objOuter = objOrgGroupDE
-                                    objInner = objOrgGroupDE
+                                    objOuter = objOrgOuter
+                                    objInner = objOrgInner
                                     Me.strHostDCName = strGroupFQDN
                                     Me.strHostUserName = strDSD
                                     Me.strHostPassword = strDPD
@@ -1405,6 +1424,7 @@ Namespace IxtaVik
                 End Try
             Finally
                 If ADConnectionManager.BackEndDatabase = DataBaseBackEnd.DB_ACCESS Then
+                    If objCon IsNot Nothing AndAlso objCon.State <> 0 Then objCon.Close()
                     objCon = Nothing
                 ElseIf ADConnectionManager.BackEndDatabase = DataBaseBackEnd.DB_SQLSERVER Then
                     mGlob.CloseDBConnectionEx(objCon)
