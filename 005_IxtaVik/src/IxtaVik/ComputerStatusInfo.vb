@@ -306,6 +306,11 @@ errHandler:
                                     userSessionSince = Nothing
                                     loggedOnSinceTime = String.Empty
                                     consoleUserName = Nothing
+                                    historicUptime = Nothing
+                                    currentSysTime = Nothing
+                                    freePhysMemory = 0
+                                    totalMemory = 0
+                                    CPULoad = 0
 
                                     ' Save off Server name and location.
                                     strServer = rsEventLog("Host Name").Value
