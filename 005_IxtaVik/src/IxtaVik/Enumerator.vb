@@ -254,6 +254,7 @@ ErrHandler1:
                         Next
                     End If
 
+                    lrecOpen = False
                     If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                         CloseRecordset(rs, True)
                     Else
@@ -261,6 +262,7 @@ ErrHandler1:
                     End If
                 End If
 
+                lblnOpen = False
                 If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                     CloseConnection(adc)
                 Else
@@ -270,6 +272,12 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateLocalUserAccounts")
+            If lrecOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(rs, True) Else CloseRecordsetEx(rs)
+            End If
+            If lblnOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(adc) Else CloseDBConnectionEx(adc)
+            End If
         Finally
             If Not rs Is Nothing Then
                 rs = Nothing
@@ -278,6 +286,7 @@ ErrHandler1:
                 adc = Nothing
             End If
             oChildren = Nothing
+            If Not oServer Is Nothing Then oServer.Dispose()
             oServer = Nothing
         End Try
 
@@ -354,12 +363,14 @@ ErrHandler1:
                             End If
                         Next
                     End If
+                    lrecOpen = False
                     If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                         CloseRecordset(rs, True)
                     Else
                         CloseRecordsetEx(rs)
                     End If
                 End If
+                lblnOpen = False
                 If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                     CloseConnection(adc)
                 Else
@@ -369,7 +380,16 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateADUserAccounts")
+            If lrecOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(rs, True) Else CloseRecordsetEx(rs)
+            End If
+            If lblnOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(adc) Else CloseDBConnectionEx(adc)
+            End If
         Finally
+            If Not results Is Nothing Then results.Dispose()
+            If Not srch Is Nothing Then srch.Dispose()
+            If Not context Is Nothing Then context.Dispose()
             If Not rs Is Nothing Then rs = Nothing
             If Not adc Is Nothing Then adc = Nothing
         End Try
@@ -451,12 +471,14 @@ ErrHandler1:
                         Next
                     End If
                     RemoveSession(mstrHostName, intEstablishedSession)
+                    lrecOpen = False
                     If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                         CloseRecordset(rs, True)
                     Else
                         CloseRecordsetEx(rs)
                     End If
                 End If
+                lblnOpen = False
                 If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                     CloseConnection(adc)
                 Else
@@ -466,8 +488,17 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, strModuleName, "EnumerateADUserAccounts")
+            If lrecOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(rs, True) Else CloseRecordsetEx(rs)
+            End If
+            If lblnOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(adc) Else CloseDBConnectionEx(adc)
+            End If
         Finally
             RemoveSession(mstrHostName, intEstablishedSession)
+            If Not results Is Nothing Then results.Dispose()
+            If Not srch Is Nothing Then srch.Dispose()
+            If Not context Is Nothing Then context.Dispose()
             If Not rs Is Nothing Then rs = Nothing
             If Not adc Is Nothing Then adc = Nothing
         End Try
@@ -553,6 +584,7 @@ ErrHandler1:
                         End If
                     Next
                 End If
+                lrecOpen = False
                 If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                     CloseRecordset(adc, True)
                 Else
@@ -560,6 +592,7 @@ ErrHandler1:
                 End If
             End If
 
+            lblnOpen = False
             If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                 CloseConnection(rsd)
             Else
@@ -569,7 +602,14 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateLocalGroupAccounts")
+            If lrecOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(adc, True) Else CloseRecordsetEx(adc)
+            End If
+            If lblnOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(rsd) Else CloseDBConnectionEx(rsd)
+            End If
         Finally
+            If Not oServer Is Nothing Then oServer.Dispose()
             If Not adc Is Nothing Then adc = Nothing
             If Not rsd Is Nothing Then rsd = Nothing
         End Try
@@ -656,12 +696,14 @@ ErrHandler1:
                             End If
                         Next
                     End If
+                    lrecOpen = False
                     If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                         CloseRecordset(adc1, True)
                     Else
                         CloseRecordsetEx(adc1)
                     End If
                 End If
+                lblnOpen = False
                 If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then
                     CloseConnection(rsd)
                 Else
@@ -671,7 +713,16 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateADGroupAccounts")
+            If lrecOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(adc1, True) Else CloseRecordsetEx(adc1)
+            End If
+            If lblnOpen Then
+                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(rsd) Else CloseDBConnectionEx(rsd)
+            End If
         Finally
+            If Not results Is Nothing Then results.Dispose()
+            If Not srch Is Nothing Then srch.Dispose()
+            If Not context Is Nothing Then context.Dispose()
             If Not adc1 Is Nothing Then adc1 = Nothing
             If Not rsd Is Nothing Then rsd = Nothing
         End Try
