@@ -292,10 +292,27 @@ ErrorHandler:
 
         Catch objError
             CommonFunctions.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName, Err.Number, Err.Description, c_ModuleName, "GetEventDetails", "Events", TimeStamp)
+            If blnRecordSetOpened Then
+                If ADConnectionManager.BackEndDatabase = ConnectionManager.enumBackEndDatabase.Access Then
+                    mGlob.CloseRecordset(DBRecordSetObj, True)
+                Else
+                    mGlob.CloseRecordsetEx(DBRecordSetObj)
+                End If
+            End If
+            If blnDBOpened Then
+                If ADConnectionManager.BackEndDatabase = ConnectionManager.enumBackEndDatabase.Access Then
+                    mGlob.CloseConnection(DBConnectionObj)
+                Else
+                    mGlob.CloseDBConnectionEx(DBConnectionObj)
+                End If
+            End If
         Finally
             ' This runs on every exit, including the Exit Sub above. It also runs when no session
             ' was established, in which case nSessionID is still 0.
             SELLETOCommon.Utilities.RemoveSession(mstrHostName, nSessionID)
+            If (Not objLog Is Nothing) Then
+                objLog.Dispose()
+            End If
             If (Not DBRecordSetObj Is Nothing) Then
                 DBRecordSetObj = Nothing
             End If
@@ -373,6 +390,7 @@ ErrorHandler:
                             Exit Sub
                         End If
                     End While
+                    objEventLogReaderTemp.Dispose()
                     objProcessingDlg.SetMaxProgressBarValue(recordCount)
 
                     objEventLogReader = New EventLogReader(SavedLogFileName, PathType.FilePath)
@@ -408,7 +426,7 @@ ErrorHandler:
                                 DBRecordSetObj("Event Type") = rEvents.LevelDisplayName.ToString()
                             End If
 
-                            DBRecordSetObj("Category") = IIf(rEvents.Task = "(0)", "None", rEvents.Task)
+                            DBRecordSetObj("Category") = IIf(rEvents.TaskDisplayName = "(0)", "None", rEvents.TaskDisplayName)
 
                             Call DBRecordSetObj.UpDate
                             currentRecordCount = currentRecordCount + 1
@@ -416,6 +434,7 @@ ErrorHandler:
                         End If
 
                     End While
+                    objEventLogReader.Dispose()
 
                 End If
             End If
