@@ -69,6 +69,11 @@ Public Class InventoryReports
     ''' </summary>
     Private objADObject As Object
 
+    ''' <summary>
+    ''' Serializes the parallel hardware workers that add rows to the shared report recordset.
+    ''' </summary>
+    Private ReadOnly mobjHardwareRecordsetLock As New Object
+
 #Region "Properties"
 
     ''' <summary>
@@ -555,6 +560,16 @@ CollectData_Error:
     End Function
 
     ''' <summary>
+    ''' Returns the array item at the index, or Nothing when the array is Nothing or too short
+    ''' </summary>
+    Private Shared Function GetArrayItem(ByVal arrValues As Array, ByVal intIndex As Integer) As Object
+        If arrValues Is Nothing OrElse intIndex < 0 OrElse intIndex > arrValues.GetUpperBound(0) Then
+            Return Nothing
+        End If
+        Return arrValues.GetValue(intIndex)
+    End Function
+
+    ''' <summary>
     ''' For collecting the system software information
     ''' </summary>
     Public Sub GetComputerInformation(ByVal objComputerInformation As Object, ByVal strDatabaseName As String)
@@ -924,7 +939,7 @@ CollectData_Error:
                     ' that is up to 8 hosts in flight.
                     pOptions.MaxDegreeOfParallelism = Environment.ProcessorCount
 
-                    Dim result1 As ParallelLoopResult = Parallel.ForEach(Of String)(ReportItemsCollection, pOptions,
+                    Dim result1 As ParallelLoopResult = Parallel.ForEach(Of String)(strComputers, pOptions,
                                                                                         Sub(ByVal strHost As String)
                                                                                             ' Cancelling skips items not yet started, but they
                                                                                             ' still advance the progress, so the bar reaches its
@@ -933,8 +948,8 @@ CollectData_Error:
                                                                                                 GetSystemSoftwareSummaryInfoParallel(strHost, mstrDomainName, mstrUserName, mstrPassword, strDatabaseName)
                                                                                             End If
 
-                                                                                            i = i + 1 ' increase progress
-                                                                                            objProcessingDlg.SetProgress(i, lngFileTime)
+                                                                                            Dim intDone As Integer = System.Threading.Interlocked.Increment(i) ' increase progress
+                                                                                            objProcessingDlg.SetProgress(intDone, lngFileTime)
 
                                                                                         End Sub)
 
@@ -1295,6 +1310,14 @@ CollectData_Error:
             ' Any error ends this host's collection, and the next host in the parallel loop still
             ' runs.
             WriteToLog(Err.Number, ex.Message, MODULE_NAME, "GetSystemSoftwareSummaryInfoParallel")
+        Finally
+            If ADConnectionManager.BackEndDatabase = ADConnectionManager.Database.Access Then
+                CloseOLEDBConnection(objConnection)
+            Else
+                If ADConnectionManager.BackEndDatabase = ADConnectionManager.Database.SQLServer Then
+                    CloseSQLConnection(conn_M_P, False)
+                End If
+            End If
         End Try
     End Sub
 
@@ -2028,7 +2051,7 @@ CollectData_Error:
 
                     ReadExistingConnection(Path.Combine(RetrieveDataFromConfiguration(), "Settings", "ConnectionDetails.xml"))
 
-                    CollectADComputersInDomainForSchedule(mstrDomainName, strDatabaseName, GetSQLTablesPrefixName("HardwareInfos", TimeStamp), DC, Servers, Computers)
+                    CollectADComputersInDomainForSchedule(mstrDomainName, strDatabaseName, GetSQLTablesPrefixName("Inventory Summary", TimeStamp), DC, Servers, Computers)
 
                 End If
                 strDBServerName = strDatabaseName
@@ -2080,13 +2103,13 @@ CollectData_Error:
                 ' queries at most 4 hosts at a time.
                 pOptions.MaxDegreeOfParallelism = Environment.ProcessorCount
 
-                ' Each worker writes into the shared rs passed by reference; the progress is
-                ' updated from the worker threads.
+                ' Each worker writes into the shared rs passed by reference, one row at a time
+                ' under a lock; the progress is updated from the worker threads.
                 result1 = Parallel.ForEach(Of String)(strComputers, pOptions,
                                                       Sub(ByVal strHost As String)
                                                           GetSystemHardwareInformationForHost(strHost, mstrDomainName, mstrUserName, mstrPassword, strDatabaseName, rs)
-                                                          i = i + 1 ' increase progress
-                                                          objProcessingDlg.SetProgress(i, lngFileTime)
+                                                          Dim intDone As Integer = System.Threading.Interlocked.Increment(i) ' increase progress
+                                                          objProcessingDlg.SetProgress(intDone, lngFileTime)
                                                       End Sub)
 
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.Database.Access Then
@@ -2318,11 +2341,11 @@ CollectData_Error:
                     ExecQuery(objConnection, conn_M_P, "Insert into tblHardwareSummary ([Domain Name], [Host Name], [Number of Processor(s)], [System Model], [System Manufacturer], [System type], [Total Physical Memory (MB)], [Processor(s)], [BIOS Version], [Network Adapter(s)], [IP Address], [Disk(s)], [Number of Partitions in Disk], [Disk Capacity (GB)], [Boot Device], [Windows Directory], [System Directory], [System Locale]) " & _
                               "values(@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17)", _
                               strDomainName, strHostName, intProcCount, strSystemModel, strSystemManufacturer, strSystemType, strTotalDisk, _
-                              strProcessors(intDiskSubRow), strBIOSVersion, strNetworkAdapters(intRowIndex), strIPAddresses(intLocaleRowIndx), _
-                              strDisks(intDiskSubRow), intPartitions(intDiskSubRow), strFreeDisk, strBootDevice, strWindowsDirectory, strSystemDirectory, strSystemLocale)
+                              GetArrayItem(strProcessors, intDiskSubRow), strBIOSVersion, GetArrayItem(strNetworkAdapters, intRowIndex), GetArrayItem(strIPAddresses, intLocaleRowIndx), _
+                              GetArrayItem(strDisks, intDiskSubRow), GetArrayItem(intPartitions, intDiskSubRow), strFreeDisk, strBootDevice, strWindowsDirectory, strSystemDirectory, strSystemLocale)
                     ' ExecQuery logs its own failures. Err here only reflects failures while
-                    ' building the arguments, such as an index past the end of an array; under
-                    ' Resume Next that skips the insert for this row.
+                    ' building the arguments; under Resume Next that skips the insert for this
+                    ' row.
                     If Err.Number <> 0 Then
                         WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetHardwareSummary")
                     End If
@@ -2336,6 +2359,14 @@ CollectData_Error:
                 SetErrorInfo(strDatabaseName, strHostName, mstrTabName, "Connect to computer", varComputerHeader(0), varComputerHeader(1), _
                     MODULE_NAME, "GetBIOSProps", "HardwareInfos", TimeStamp)
                 varComputerHeader = Nothing
+            End If
+        End If
+
+        If ADConnectionManager.BackEndDatabase = ADConnectionManager.Database.Access Then
+            CloseOLEDBConnection(objConnection)
+        Else
+            If ADConnectionManager.BackEndDatabase = ADConnectionManager.Database.SQLServer Then
+                CloseSQLConnection(conn_M_P, False)
             End If
         End If
 
@@ -2488,6 +2519,7 @@ CollectData_Error:
                     Err.Clear()
                     ' The row layout is the same as in GetSystemHardwareInformation: one row per
                     ' adapter IP, with processors and disks spread over the rows in order.
+                    SyncLock mobjHardwareRecordsetLock
                     rs.AddNew()
                     If intLocaleRowIndx > UBound(strIPAddresses) Then
                         rs("IP Address") = Nothing
@@ -2528,6 +2560,7 @@ CollectData_Error:
                         WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetHardwareSummary")
                         rs.CancelUpdate()
                     End If
+                    End SyncLock
                     intDiskSubRow = intDiskSubRow + 1
                 Next
             Next
