@@ -112,7 +112,7 @@ Public Class Network
                         DomainNames(i) = SI100.sv100_name
                         ' Entries lie back to back; in a 32-bit process each is 8 bytes (platform
                         ' id plus name pointer), so entry 2 starts 16 bytes past PDom.
-                        pBuf = CType(CInt(pBuf) + Marshal.SizeOf(SI100), IntPtr)
+                        pBuf = New IntPtr(pBuf.ToInt64() + Marshal.SizeOf(SI100))
                     Next
 
                 Catch ex As Exception
@@ -172,12 +172,14 @@ Public Class Network
         Dim i As Integer
         Dim Stat As Integer
         Dim TempErr As Integer = 0
+        Dim PDomain As IntPtr = IntPtr.Zero
 
         Try
             'call the API
+            PDomain = Marshal.StringToHGlobalAuto(DomainName)
             Stat = NetServerEnum(ResumeHandle, Level, _
               PWrk, PreferedMaxSize, TotalRead, TotalEntries, _
-              ServerType, Marshal.StringToHGlobalAuto(DomainName), IntPtr.Zero)
+              ServerType, PDomain, IntPtr.Zero)
 
             If Stat = NoError OrElse Stat = ERROR_MORE_DATA Then
                 Try
@@ -198,7 +200,7 @@ Public Class Network
                         ServerNames(i) = SI101.sv101_name.ToString
                         ' In a 32-bit process a SERVER_INFO_101 is 24 bytes (six 4-byte fields),
                         ' so entry i starts 24 * i bytes past PWrk.
-                        bufptr = CType(CInt(bufptr) + Marshal.SizeOf(SI101), IntPtr)
+                        bufptr = New IntPtr(bufptr.ToInt64() + Marshal.SizeOf(SI101))
                     Next
 
                 Catch ex As Exception
@@ -213,6 +215,9 @@ Public Class Network
         Finally
             If IntPtr.Zero <> PWrk Then
                 NetApiBufferFree(PWrk)
+            End If
+            If IntPtr.Zero <> PDomain Then
+                Marshal.FreeHGlobal(PDomain)
             End If
         End Try
 
@@ -302,7 +307,7 @@ Public Class Network
                 While Counter < readed
 
                     ' obtain the current ShareInfo1 struct
-                    pCurrSI = New IntPtr(pSI.ToInt32())
+                    pCurrSI = New IntPtr(pSI.ToInt64())
 
                     ' obtain the current struct from the pointer
                     SI1 = DirectCast(Marshal.PtrToStructure(pCurrSI, _
@@ -332,7 +337,7 @@ Public Class Network
                     Counter = Counter + 1
                     ' In a 32-bit process a SHARE_INFO_1 is 12 bytes, so entry i starts 12 * i
                     ' bytes past PI.
-                    pSI = New IntPtr(pSI.ToInt32() + SI1Size)
+                    pSI = New IntPtr(pSI.ToInt64() + SI1Size)
 
                 End While
 
