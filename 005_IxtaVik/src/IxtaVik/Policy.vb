@@ -322,12 +322,14 @@ ErrHandler:
                     Else
                         CloseRecordsetEx(objRecordset)
                     End If
+                    objRecordset = Nothing
                 End If
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
                     CloseConnection(objConnection)
                 Else
                     CloseDBConnectionEx(objConnection)
                 End If
+                objConnection = Nothing
             Else
                 Dim objErr As Win32Exception
                 objErr = New Win32Exception(lngRetValue)
@@ -347,11 +349,31 @@ ErrHandler:
                 pbuffer = IntPtr.Zero
             End If
             udtUSER_MODALS = Nothing
+            CloseReportObjects(objRecordset, objConnection)
             If Not objRecordset Is Nothing Then objRecordset = Nothing
             If Not objConnection Is Nothing Then objConnection = Nothing
             RemoveSession(mstrHostName, lngLogonInfo)
 
         End Try
+    End Sub
+
+    Private Sub CloseReportObjects(ByRef objRecordset As Object, ByRef objConnection As Object)
+        If Not objRecordset Is Nothing Then
+            If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
+                CloseRecordset(objRecordset, True)
+            Else
+                CloseRecordsetEx(objRecordset)
+            End If
+            objRecordset = Nothing
+        End If
+        If Not objConnection Is Nothing Then
+            If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
+                CloseConnection(objConnection)
+            Else
+                CloseDBConnectionEx(objConnection)
+            End If
+            objConnection = Nothing
+        End If
     End Sub
 
     Public Sub GetAdditionalPasswordInfo(ByRef objRecordSet As Object)
@@ -467,6 +489,7 @@ ErrHandler:
                     Else
                         CloseRecordsetEx(objRecordset)
                     End If
+                    objRecordset = Nothing
                 End If
 
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
@@ -474,6 +497,7 @@ ErrHandler:
                 Else
                     CloseDBConnectionEx(objConnection)
                 End If
+                objConnection = Nothing
             Else
                 Dim objErr As Win32Exception
                 objErr = New Win32Exception(lngRetValue)
@@ -490,6 +514,7 @@ ErrHandler:
                 pbuffer = IntPtr.Zero
             End If
             udtUSER_MODALS = Nothing
+            CloseReportObjects(objRecordset, objConnection)
             If Not objRecordset Is Nothing Then objRecordset = Nothing
             If Not objConnection Is Nothing Then objConnection = Nothing
             RemoveSession(mstrHostName, lngLogonInfo)
@@ -545,6 +570,10 @@ ErrHandler:
 
             If lngRetValue = 0 Then
                 lngRetValue = CInt(LsaQueryInformationPolicy(hPolicy, LSA_AUDIT_EVENTS_INFO_LEVEL, pbuffer))
+                If lngRetValue <> 0 Then
+                    SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName, lngRetValue, New Win32Exception(LsaNtStatusToWinError(lngRetValue)).Message, strModule, "GetAuditPolicy", "Policies", TimeStamp)
+                    Exit Try
+                End If
 
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
                     strSQL = "Select * from [tblAuditPolicy] where 1=2"
@@ -610,8 +639,10 @@ ErrHandler:
                         End If
 
                         LsaFreeMemory(pbuffer)
+                        pbuffer = IntPtr.Zero
 
                         LsaClose(hPolicy)
+                        hPolicy = IntPtr.Zero
 
                     End If
                     RemoveSession(mstrHostName, lngLogonInfo)
@@ -620,6 +651,7 @@ ErrHandler:
                     Else
                         CloseRecordsetEx(objRecordset)
                     End If
+                    objRecordset = Nothing
                 End If
 
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
@@ -627,6 +659,7 @@ ErrHandler:
                 Else
                     CloseDBConnectionEx(objConnection)
                 End If
+                objConnection = Nothing
             Else
                 Dim objErr As Win32Exception
 
@@ -640,13 +673,16 @@ ErrHandler:
             WriteToLog(Err.Number, Err.Description, strModule, "GetAuditPolicy")
         Finally
             If IntPtr.Zero <> pbuffer Then
+                LsaFreeMemory(pbuffer)
                 pbuffer = IntPtr.Zero
             End If
             If IntPtr.Zero <> hPolicy Then
+                LsaClose(hPolicy)
                 hPolicy = IntPtr.Zero
             End If
             toggles = Nothing
             udtPolicyAudit = Nothing
+            CloseReportObjects(objRecordset, objConnection)
             If Not objRecordset Is Nothing Then objRecordset = Nothing
             If Not objConnection Is Nothing Then objConnection = Nothing
             RemoveSession(mstrHostName, lngLogonInfo)
@@ -780,6 +816,7 @@ ErrHandler:
                     Else
                         CloseRecordsetEx(objRecordset)
                     End If
+                    objRecordset = Nothing
                 End If
 
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
@@ -787,6 +824,7 @@ ErrHandler:
                 Else
                     CloseDBConnectionEx(objConnection)
                 End If
+                objConnection = Nothing
             Else
 
                 Dim objErr As Win32Exception
@@ -808,6 +846,7 @@ ErrHandler:
             pPrivilegeName = Nothing
             privileges = Nothing
             accountList = Nothing
+            CloseReportObjects(objRecordset, objConnection)
             If Not objRecordset Is Nothing Then objRecordset = Nothing
             If Not objConnection Is Nothing Then objConnection = Nothing
             RemoveSession(mstrHostName, lngLogonInfo)
@@ -854,6 +893,7 @@ ErrHandler:
         Dim objConnection As Object = Nothing
         Dim objRegKey As RegistryKey = Nothing
         Dim objSubKey As RegistryKey = Nothing
+        Dim objBaseKey As RegistryKey = Nothing
         Dim intLogInfo As Integer = 0
         Dim intResult As Integer = 0
         Dim strActivePolicy As String = Nothing
@@ -894,7 +934,8 @@ ErrHandler:
 
                     If blnRecordset Then
 
-                        objRegKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, mstrHostName, RegistryView.Default).OpenSubKey(strSubKey, False)
+                        objBaseKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, mstrHostName, RegistryView.Default)
+                        objRegKey = objBaseKey.OpenSubKey(strSubKey, False)
                         ' When ActivePolicy is absent or empty, every policy is marked "No".
                         strActivePolicy = CType(objRegKey.GetValue("ActivePolicy"), String)
 
@@ -902,6 +943,7 @@ ErrHandler:
                         subcount = objRegKey.SubKeyCount
 
                         For subLoop As Integer = 0 To subcount - 1
+                            If objSubKey IsNot Nothing Then objSubKey.Close()
                             objSubKey = objRegKey.OpenSubKey(subkeynames(subLoop), False)
                             strClassName = CType(objSubKey.GetValue("ClassName"), String)
                             ' Only subkeys whose ClassName is "ipsecPolicy", compared
@@ -944,6 +986,7 @@ ErrHandler:
                     Else
                         CloseRecordsetEx(objRecordset)
                     End If
+                    objRecordset = Nothing
                 End If
 
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
@@ -951,6 +994,7 @@ ErrHandler:
                 Else
                     CloseDBConnectionEx(objConnection)
                 End If
+                objConnection = Nothing
 
             Else
                 ' A nonzero session code takes priority. The registry check's result is reported
@@ -971,8 +1015,12 @@ ErrHandler:
             WriteToLog(Err.Number, Err.Description, strModule, "GetIPSecurityPolicy")
         Finally
             subkeynames = Nothing
+            If objSubKey IsNot Nothing Then objSubKey.Close()
+            If objRegKey IsNot Nothing Then objRegKey.Close()
+            If objBaseKey IsNot Nothing Then objBaseKey.Close()
             objRegKey = Nothing
             objSubKey = Nothing
+            CloseReportObjects(objRecordset, objConnection)
             If Not objRecordset Is Nothing Then objRecordset = Nothing
             If Not objConnection Is Nothing Then objConnection = Nothing
 
@@ -988,6 +1036,7 @@ ErrHandler:
         Dim objConnection As Object = Nothing
         Dim objSecurityOptionKey As RegistryKey = Nothing
         Dim regSecurityOptionsKey As RegistryKey = Nothing
+        Dim objBaseKey As RegistryKey = Nothing
         Dim regSecurityOptionsSubKeys As String() = Nothing
         Dim secEditKeySettings As Dictionary(Of String, String()) = Nothing
         Dim lngLogonInfo As Int32 = 0
@@ -1033,7 +1082,8 @@ ErrHandler:
                         secEditKeySettings = GetSecEditKeysDisplayNames()
                         ' Registry64 makes a 32-bit process read the 64-bit view of the remote
                         ' hive instead of the redirected 32-bit branch.
-                        regSecurityOptionsKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, mstrHostName, RegistryView.Registry64).OpenSubKey(strSubKey, False)
+                        objBaseKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, mstrHostName, RegistryView.Registry64)
+                        regSecurityOptionsKey = objBaseKey.OpenSubKey(strSubKey, False)
                         regSecurityOptionsSubKeys = regSecurityOptionsKey.GetSubKeyNames()
                         intSubKeyCount = regSecurityOptionsKey.SubKeyCount
                         objProcessingDlg.EnableCancelButton(True)
@@ -1072,7 +1122,8 @@ ErrHandler:
                                         ' next line.
                                         strActualValuePolicyRegKey = strActualValuePolicyRegKey.Remove(0, strActualValuePolicyRegKey.IndexOf("\", 0) + 1)
                                         enmDisplayType = CType(strSubKeyDetails(2), PolicyDisplayType)
-                                        objSecurityOptionKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, mstrHostName, RegistryView.Registry64).OpenSubKey(strActualValuePolicyRegKey, False)
+                                        If objSecurityOptionKey IsNot Nothing Then objSecurityOptionKey.Close()
+                                        objSecurityOptionKey = objBaseKey.OpenSubKey(strActualValuePolicyRegKey, False)
                                         If objSecurityOptionKey IsNot Nothing Then
                                             Dim subKeyValueNames As String() = objSecurityOptionKey.GetValueNames()
                                             ' Value names are matched case-insensitively, as the
@@ -1087,6 +1138,7 @@ ErrHandler:
                                                 ' Multi-string entries are joined one per line.
                                                 intValueType = CInt(objSecurityOptionKey.GetValueKind(strValueName))
                                                 'https://msdn.microsoft.com/en-us/library/windows/desktop/dd542741(v=vs.85).aspx
+                                                strValue = Nothing
                                                 Select Case intValueType
                                                     Case 0
                                                         'REG_NONE
@@ -1146,6 +1198,7 @@ ErrHandler:
                             Catch ex As Exception
                                 SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName & " - " & strPolicyName, lngLogonInfo, Err.Description, strModule, "GetSecurityOptions", "Policies", TimeStamp)
                             Finally
+                                If objSecurityOptionKey IsNot Nothing Then objSecurityOptionKey.Close()
                                 objSecurityOptionKey = Nothing
                                 strSubKeyDetails = Nothing
                                 intValueType = 0
@@ -1171,12 +1224,14 @@ ErrHandler:
                 Else
                     CloseRecordsetEx(objRecordset)
                 End If
+                objRecordset = Nothing
 
                 If ADConnectionManager.BackEndDatabase = ADConnectionManager.BackEndDatabaseEnum.ACCESS Then
                     CloseConnection(objConnection)
                 Else
                     CloseDBConnectionEx(objConnection)
                 End If
+                objConnection = Nothing
 
             Else
                 If lngLogonInfo = 0 Then
@@ -1193,9 +1248,12 @@ ErrHandler:
             WriteToLog(Err.Number, Err.Description, strModule, "GetSecurityOptions")
         Finally
             regSecurityOptionsSubKeys = Nothing
+            If regSecurityOptionsKey IsNot Nothing Then regSecurityOptionsKey.Close()
+            If objBaseKey IsNot Nothing Then objBaseKey.Close()
             regSecurityOptionsKey = Nothing
             objSecurityOptionKey = Nothing
             secEditKeySettings = Nothing
+            CloseReportObjects(objRecordset, objConnection)
             If Not objRecordset Is Nothing Then objRecordset = Nothing
             If Not objConnection Is Nothing Then objConnection = Nothing
             RemoveSession(mstrHostName, lngLogonInfo)
