@@ -269,6 +269,7 @@ L0:
         Public Sub PrepareReport()
             On Error GoTo L1
 
+            m_Iscancelpressed = False
             objProcessingDlg.SetReportDescription("Preparing to collect registry keys...")
             Windows.Forms.Cursor.Current = Cursors.Default
             Select Case (m_TableName)
@@ -296,6 +297,8 @@ L0:
             objProcessingDlg.CloseDialog()
             If (m_Iscancelpressed = False) Then
                 m_ProcessorProgressStatus = True
+            Else
+                m_ProcessorProgressStatus = False
             End If
             Dim strStatus As String = "D"
             If (m_ProcessorProgressStatus = False) Then
@@ -584,12 +587,14 @@ L1:
             'checking the kind of registry root 
             lnghkey = GetReghivePath(regkeypath, strRootKey)
 
-            Dim objRoot As RegistryKey
+            Dim objRoot As RegistryKey = Nothing
+            Dim objBase As RegistryKey = Nothing
             Try
                 If (strCurrentPath.Contains("\")) Then
                     Dim Strregpath As String = String.Empty
                     Strregpath = strCurrentPath.Replace(strRootKey + "\", "")
-                    objRoot = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, servername).OpenSubKey(Strregpath)
+                    objBase = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, servername)
+                    objRoot = objBase.OpenSubKey(Strregpath)
                 Else
                     objRoot = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, servername)
                 End If
@@ -621,7 +626,8 @@ L1:
             Catch ex As Exception
                 WriteToLog(Err.Number, Err.Description, MODULE_NAME, "EnumerateSubkeys")
             Finally
-
+                If objRoot IsNot Nothing Then objRoot.Close()
+                If objBase IsNot Nothing Then objBase.Close()
             End Try
         End Sub
 
@@ -765,6 +771,8 @@ L1:
 
             Catch ex As Exception
                 WriteToLog(Err.Number, Err.Description, MODULE_NAME, "StoreKeyValues")
+                CloseRecordset(objRecordset)
+                CloseConnection(objConnection)
             Finally
                 If objRecordset Is Nothing = False Then
                     objRecordset = Nothing
@@ -872,9 +880,6 @@ L1:
                     Case CredUIReturnCodes.NO_ERROR
                         'Gets the user input credentials
                         ci.cbSize = 0
-                        ' The credentials are confirmed before the connection is tried, so they
-                        ' stay confirmed even if Connect then fails.
-                        CredentialManager.CredUI.ConfirmCredentials(path, True)
 
                         wmiConnectionSettings.Username = name
                         wmiConnectionSettings.Password = passwd
@@ -886,6 +891,8 @@ L1:
 
                         'WMI connection establishment check
                         res.Connect()
+                        ' The credentials are confirmed only when the connection succeeds.
+                        CredentialManager.CredUI.ConfirmCredentials(path, res.IsConnected)
                         If (res.IsConnected = True) Then
                             Connection = True
                             EntredUsername = name
@@ -1242,6 +1249,8 @@ L1:
                 CloseConnection(objConnection)
             Catch ex As Exception
                 WriteToLog(Err.Number, Err.Description, MODULE_NAME, "StoreRegistryKeyValues")
+                CloseRecordset(objRecordset)
+                CloseConnection(objConnection)
             Finally
                 If objRecordset Is Nothing = False Then
                     objRecordset = Nothing
@@ -1304,6 +1313,8 @@ L1:
                 CloseConnection(objConnection)
             Catch ex As Exception
                 WriteToLog(Err.Number, Err.Description, MODULE_NAME, "StoreKeySecurity")
+                CloseRecordset(objRecordset)
+                CloseConnection(objConnection)
 
             Finally
                 If objRecordset Is Nothing = False Then
@@ -1407,6 +1418,8 @@ L1:
 
             strcurrentpath = String.Empty
 
+            Dim objBase As Microsoft.Win32.RegistryKey = Nothing
+            objRoot = Nothing
             Try
 
                 strcurrentpath = registrypath
@@ -1425,7 +1438,8 @@ L1:
                     Sub_Reg_Key = strcurrentpath.Replace(strRootKey + "\", "")
                     ' The key is opened read-only. OpenSubKey returns Nothing when the key is
                     ' missing.
-                    objRoot = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, ServerName).OpenSubKey(Sub_Reg_Key, False)
+                    objBase = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, ServerName)
+                    objRoot = objBase.OpenSubKey(Sub_Reg_Key, False)
                 Else
                     objRoot = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, ServerName)
                 End If
@@ -1434,6 +1448,9 @@ L1:
 
             Catch ex As Exception
                 WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetKeyValues")
+            Finally
+                If objRoot IsNot Nothing Then objRoot.Close()
+                If objBase IsNot Nothing Then objBase.Close()
             End Try
         End Sub
 
@@ -1446,6 +1463,8 @@ L1:
 
             strcurrentpath = String.Empty
 
+            Dim objBase As Microsoft.Win32.RegistryKey = Nothing
+            objRoot = Nothing
             Try
 
                 strcurrentpath = registrypath
@@ -1462,7 +1481,8 @@ L1:
                     ' Trim removes surrounding spaces from the subkey name before it is opened;
                     ' GetKeyValues does not do this.
                     Sub_Reg_Key = Trim(Sub_Reg_Key)
-                    objRoot = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, ServerName).OpenSubKey(Sub_Reg_Key, False)
+                    objBase = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, ServerName)
+                    objRoot = objBase.OpenSubKey(Sub_Reg_Key, False)
                 Else
                     objRoot = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(lnghkey, ServerName)
                 End If
@@ -1471,6 +1491,9 @@ L1:
 
             Catch ex As Exception
                 WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetKeyPermission")
+            Finally
+                If objRoot IsNot Nothing Then objRoot.Close()
+                If objBase IsNot Nothing Then objBase.Close()
             End Try
         End Sub
 
@@ -1483,10 +1506,9 @@ L1:
             Dim name As String
             Try
 
-                ' All sections include the audit section, which needs the security privilege on
-                ' the reading account. Without it this call throws and no permissions are stored
-                ' for the key.
-                RegSec = registrypath.GetAccessControl(AccessControlSections.All)
+                ' Only the access section is read, which needs no security privilege on the
+                ' reading account.
+                RegSec = registrypath.GetAccessControl(AccessControlSections.Access)
                 ' Both explicit and inherited rules are returned, with identities as
                 ' SecurityIdentifier, which the DirectCast below relies on.
                 RegAccessRules = RegSec.GetAccessRules(True, True, GetType(SecurityIdentifier))
@@ -1763,8 +1785,8 @@ L1:
         End Function
 
         ''' <summary>
-        ''' The flag is never reset, so collection loops on this instance skip every item after the
-        ''' first cancel.
+        ''' The flag is reset when PrepareReport starts, so a cancel affects only the collection in
+        ''' progress.
         ''' </summary>
         Private Sub objProcessingDlg_onReportCollectionCanceled() Handles objProcessingDlg.onReportCollectionCanceled
             Me.m_Iscancelpressed = True
