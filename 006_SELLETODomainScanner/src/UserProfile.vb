@@ -101,6 +101,7 @@ Public Class UserProfile
             ' appears.
             frmUserProfile.ReLoadProfiles()
             frmUserProfile.ShowDialog()
+            frmUserProfile.Dispose()
         Catch ex As Exception
             ' Inside Catch, Err carries the caught exception. The failure is logged only and never
             ' reaches the caller.
@@ -113,6 +114,8 @@ Public Class UserProfile
             InitializeUserProfileDB()
             Dim frmUserProfile As New frmAccountProfile()
             frmUserProfile.ShowDialog()
+            frmUserProfile.Dispose()
+            InvokeUserProfileManager = True
         Catch ex As Exception
             WriteToLogFile(mstrErrorLogFileName, Err.Number, Err.Description, MODULE_NAME, "InvokeUserProfileManager", Nothing)
         End Try
@@ -146,6 +149,7 @@ Public Class UserProfile
             Else
                 blnRetValue = True
             End If
+            Dim blnProfileDBRetValue As Boolean = blnRetValue
             ' The enumeration store is checked and created whether or not the profile store step
             ' succeeded. blnRetValue is overwritten here.
             If (ADConnectionManager.BackEndDatabase = DatabaseOption.MDB) Then
@@ -167,6 +171,7 @@ Public Class UserProfile
             Else
                 blnRetValue = True
             End If
+            InitializeUserProfileDB = blnProfileDBRetValue And blnRetValue
         Catch ex As Exception
             WriteToLogFile(mstrErrorLogFileName, Err.Number, Err.Description, MODULE_NAME, "InitializeUserProfileDB", String.Empty)
         End Try
