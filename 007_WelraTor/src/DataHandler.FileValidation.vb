@@ -16,8 +16,8 @@ Partial Public Class DataHandler
 		Dim oADOConn As Object 'ADODB.Connection
 		Dim oADODset As Object 'ADODB.Recordset
 		On Error GoTo onError
-		' Defaults to True. Only the rejected-query error below sets False, so other errors, such
-		' as the file failing to open, still return True.
+		' Defaults to True. Any error below sets False, including the file failing to open or
+		' the query being rejected.
 		ValidateDatabaseFile = True
 		' With BackEndDatabase 0 and no file given, there is nothing to open, so True is returned.
 		If (ADConnectionManager.BackEndDatabase = 0) AndAlso (Len(eDbFile) = 0) Then Exit Function
@@ -36,8 +36,8 @@ Partial Public Class DataHandler
 		
 		Exit Function
 onError: 
-		' If the query is rejected, assume table or field cannot be loaded
-		If Err.Number = -2147217904 Then ValidateDatabaseFile = False
+		' If the file cannot be opened or the query is rejected, the database cannot be used
+		ValidateDatabaseFile = False
 		' Depending on which step failed, either object may be Nothing or already closed. State 0
 		' means closed.
 		If Not oADODset Is Nothing Then
