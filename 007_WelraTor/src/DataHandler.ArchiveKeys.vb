@@ -151,8 +151,15 @@ Partial Public Class DataHandler
             ' Inside a Catch, Err carries the caught exception's number and description. If an
             ' exception occurs between inserts, the rows already written stay in place, because
             ' nothing wraps them in a transaction. The table is then no longer empty, so a later
-            ' call adds none of the remaining defaults. An exception also skips both close calls.
+            ' call adds none of the remaining defaults. An exception skips both close calls above,
+            ' so they are made here instead.
             Call WriteToLog(Err.Number, Err.Description, "DataHandler", "UpdateNewPrimaryKeys")
+            If Not Rst Is Nothing Then
+                Call CloseRecordset(Rst, True)
+            End If
+            If Not Cnn Is Nothing Then
+                Call CloseConnection(Cnn)
+            End If
         Finally
             ' Setting these to Nothing only drops this method's references; it does not call Close
             ' on the connection or the recordset.
