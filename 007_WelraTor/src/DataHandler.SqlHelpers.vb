@@ -71,8 +71,8 @@ Partial Public Class DataHandler
 			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of permissions for files','Built-in','Folder/File Path','','','','','','','','','')", , 128S)
 			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of effective permissions for users and groups on folders','Built-in','Folder Path','Sub-Folders','Owner','User/Group Name','Type (Inherited & Explicit)','Effective Permissions','','','','')", , 128S)
 			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of effective permissions for users and groups on files','Built-in','Folder/File Path','','','','','','','','','')", , 128S)
-			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of effective permissions for specific users and groups on folders','Built-in','Folder Path','Sub-Folders','Owner','User/Group Name','Type (Inherited & Explicit)','Effective Permissions','')", , 128S)
-			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of effective permissions for specific users and groups on files','Built-in','Folder/File Path','Folder/File Name','Folder/File Type','Owner','User/Group Name','Type (Inherited & Explicit)','Effective Permissions')", , 128S)
+			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of effective permissions for specific users and groups on folders','Built-in','Folder Path','Sub-Folders','Owner','User/Group Name','Type (Inherited & Explicit)','Effective Permissions','','','','')", , 128S)
+			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of effective permissions for specific users and groups on files','Built-in','Folder/File Path','Folder/File Name','Folder/File Type','Owner','User/Group Name','Type (Inherited & Explicit)','Effective Permissions','','','')", , 128S)
 			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of Shares','Built-in','Domain/Server','Share Name','','','','','','','','')", , 128S)
 			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of Shares with permissions','Built-in','Domain/Server','Share Name','','','','','','','','')", , 128S)
 			ObjSqlConnection.execute("insert into tblPrimaryKeyList values ('List of printers','Built-in','Domain/Server','Printer Name','c','d','','','','','','')", , 128S)
@@ -82,11 +82,19 @@ Partial Public Class DataHandler
 	End Sub
 	
 	Public Sub MakeDefaultSQLTables(ByRef ObjSqlConnection As Object, ByVal stDBName As String)
-		' All three statements share one Try. The first failure skips the remaining creates and is
+		' Each statement has its own Try. A failure does not skip the other creates and is
 		' only logged, never raised.
 		Try
             ObjSqlConnection.Execute("Create Table [tblError]  (Src nvarchar(255), ReportName nvarchar(255), ErrorNumber bigint, ErrorItemName nvarchar(255), ErrorMessage nvarchar(max))", , 128S)
+        Catch ex As Exception
+			WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MakeDefaultSQLTables")
+		End Try
+		Try
             ObjSqlConnection.Execute("Create Table [tblStatus] (Src nvarchar(255), ReportName nvarchar(255), ReportStatus nvarchar(2),[ReportDate] nvarchar(100))", , 128S)
+        Catch ex As Exception
+			WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MakeDefaultSQLTables")
+		End Try
+		Try
             ObjSqlConnection.Execute("Create Table [tblComparison] (Category nvarchar(255), Property nvarchar(255), Value1 nvarchar(max), Value2 nvarchar(max), Value3 nvarchar(max), Value4 nvarchar(max), Value5 nvarchar(max), Value6 nvarchar(max), Sno Integer)", , 128S)
         Catch ex As Exception
 			WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MakeDefaultSQLTables")
@@ -111,6 +119,7 @@ Partial Public Class DataHandler
 			Next 
 			ObjCat = Nothing
 			ObjTable = Nothing
+			CloseDBConnectionEx(ObjCon)
 			ObjCon = Nothing
 		End If
 		
@@ -122,9 +131,9 @@ Partial Public Class DataHandler
 		Dim stQuery As String
 		sblfFieldExists = False
 		objRs = CreateObject("ADODB.Recordset")
-		' This counts any object in sys.objects with this name, not only columns, in the
+		' This counts columns in sys.columns with this name, on any table, in the
 		' connection's current database.
-		stQuery = "Select count(*) as FldCount from sys.objects where name = " & Quotes(astr_FldName)
+		stQuery = "Select count(*) as FldCount from sys.columns where name = " & Quotes(astr_FldName)
 		objRs = ObjCon.Execute(stQuery)
         ' A nonzero State means the count query returned an open recordset. Otherwise the result
         ' stays False.
