@@ -96,7 +96,7 @@ ErrorHandler:
 
         Try
             If Not OpenDBConnectionEx(ACN, oldDB) Then Return
-            If Not ACN.State Then
+            If Not CBool(ACN.State) Then
                 Return
             End If
             sSQL = "Insert into " & tablename & "([Domain Name], [Host Name], [Report Name]"
@@ -130,6 +130,8 @@ ErrorHandler:
             ' The error is logged and not rethrown, so rows inserted before the failure remain.
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MoveDomainScanHostsListToNewTableSQL")
         Finally
+            If RS IsNot Nothing AndAlso RS.State <> 0 Then RS.Close()
+            If ACN IsNot Nothing AndAlso ACN.State <> 0 Then ACN.Close()
             RS = Nothing
             ACN = Nothing
         End Try
