@@ -58,8 +58,9 @@ Partial Public Class DataHandler
                 OpenRecordsetEx(CN, rstIn, "Select [TaskName], [STab] from [" & ADConnectionManager.GetSQLTablesName() & TablePrefix & "tblSchedules] where [Option] is null group by [STab], [TaskName] order by [TaskName]")
 
                 If rstIn.State Then
-                    ' Reuses the recordset object from the first loop, which ADO allows after
-                    ' Close; 0 and 2 are forward-only cursor and pessimistic locking.
+                    ' Reuses the recordset object from the first loop when there is one, which ADO
+                    ' allows after Close; 0 and 2 are forward-only cursor and pessimistic locking.
+                    If rstOut Is Nothing Then rstOut = CreateObject("ADODB.Recordset")
                     rstOut.Open("Select * from " & ToTable & " where 1=2", CN, 0, 2)
 
                     If rstOut.State Then
@@ -90,6 +91,9 @@ Partial Public Class DataHandler
             ' because no transaction wraps them.
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MoveScheduledReportsToNewTableSQL")
         Finally
+            CloseIfOpen(rstIn)
+            CloseIfOpen(rstOut)
+            CloseIfOpen(CN)
             rstIn = Nothing
             rstOut = Nothing
             CN = Nothing
