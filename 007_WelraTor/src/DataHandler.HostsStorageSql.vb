@@ -38,7 +38,10 @@ Partial Public Class DataHandler
 
             If Not (OpenDBConnectionEx(cn, SQLName)) Then Exit Sub
 
-            If Not (OpenDBConnectionEx(pcn, SingleSQLDbName("DomainList"))) Then Exit Sub
+            If Not (OpenDBConnectionEx(pcn, SingleSQLDbName("DomainList"))) Then
+                CloseIfOpen(cn)
+                Exit Sub
+            End If
 
             Call Gen.ZapSQLTable("[" & GetSQLTablesName & Mydomain & "tblServers]", SingleSQLDbName("ServerList"), "")
             Call Gen.ZapSQLTable("[" & GetSQLTablesName & Mydomain & "tblDomains]", SingleSQLDbName("ServerList"), "")
@@ -94,9 +97,9 @@ Partial Public Class DataHandler
                     Loop
 
                     rs.Close()
-                    pcn.Close()
 
                 End If
+                pcn.Close()
 
 
                 ' Reopened after the first pass, so it also reads the Selected rows inserted
@@ -111,7 +114,7 @@ Partial Public Class DataHandler
                         Newdomain = Nothing
                         domain = rs("Src Name").Value
                         TaskName = rs("TaskName").Value
-                        ParamType = CStr(rs("STab").Value)
+                        ParamType = If(IsDBNull(rs("STab").Value), "", CStr(rs("STab").Value))
 
                         Newdomain = Gen.Nvl(ParamType, "")
 
@@ -151,7 +154,7 @@ Partial Public Class DataHandler
 
                                 If rs2.State Then
 
-                                    Call OpenRecordsetEx(rs2, rsServers, "Select * from [" & Mydomain & "tblServers] where [Domain Name]= " & Gen.Quotes(MyparamType))
+                                    Call OpenRecordsetEx(rs2, rsServers, "Select * from [" & GetSQLTablesName & Mydomain & "tblServers] where [Domain Name]= " & Gen.Quotes(MyparamType))
 
                                     If rsServers.State Then
 
@@ -198,12 +201,27 @@ Partial Public Class DataHandler
             End If
 
         Catch ex As System.Exception
+            CloseIfOpen(rsServers)
+            CloseIfOpen(rs2)
+            CloseIfOpen(rsDomains)
+            CloseIfOpen(rs)
+            CloseIfOpen(pcn)
+            CloseIfOpen(cn)
             rs = Nothing
             rsServers = Nothing
             cn = Nothing
             rs2 = Nothing
         End Try
 
+    End Sub
+
+    Private Sub CloseIfOpen(ByVal obj As Object)
+        Try
+            If obj IsNot Nothing Then
+                If obj.State <> 0 Then obj.Close()
+            End If
+        Catch
+        End Try
     End Sub
 
 End Class
