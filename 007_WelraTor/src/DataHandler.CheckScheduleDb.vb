@@ -78,6 +78,9 @@ Partial Public Class DataHandler
                             ' DomainList, ServerList and Domains land here and fall through to
                             ' the create step below, even though the database already existed.
                             Case Else
+                                CleanUpDBConnection(adocn)
+                                adocn.Close()
+                                adocn = Nothing
                         End Select
                     End If
             End Select
@@ -623,7 +626,7 @@ Partial Public Class DataHandler
 
                         Case "DisplayConfigurations"
                             If ResourceTableExistsSQL(Mydb, ADConnectionManager.GetSQLTablesName & strTimeStampedName & mGlob.GetSQLWMIResourceName(AStr_Resource) & "tblMonitorInfo") = False Then
-                                Mydb.Execute("Create table [" & ADConnectionManager.GetSQLTablesName & strTimeStampedName & mGlob.GetSQLWMIResourceName(AStr_Resource) & "tblMonitorInfo] ([Domain Name] nvarchar(255), [Host Name] nvarchar(255), [Monitor Name] nvarchar(255), [DPI Setting] nvarchar(15), [Screen Resolution] nvarchar(55), [Manufacturer] nvarchar(255), [Screen Refresh Rate] nvarchar(55) )", 128S)
+                                Mydb.Execute("Create table [" & ADConnectionManager.GetSQLTablesName & strTimeStampedName & mGlob.GetSQLWMIResourceName(AStr_Resource) & "tblMonitorInfo] ([Domain Name] nvarchar(255), [Host Name] nvarchar(255), [Monitor Name] nvarchar(255), [DPI Setting] nvarchar(15), [Screen Resolution] nvarchar(55), [Manufacturer] nvarchar(255), [Screen Refresh Rate] nvarchar(55) )", , 128S)
                             End If
 
 
@@ -653,7 +656,7 @@ Partial Public Class DataHandler
 
                         Case "ComputerStatusInfos"
                             If ResourceTableExistsSQL(Mydb, ADConnectionManager.GetSQLTablesName & strTimeStampedName & mGlob.GetSQLWMIResourceName(AStr_Resource) & "tblCurrentStatus") = False Then
-                                Mydb.Execute("Create table [" & ADConnectionManager.GetSQLTablesName & strTimeStampedName & mGlob.GetSQLWMIResourceName(AStr_Resource) & "tblCurrentStatus] ([Domain Name] nvarchar(255), [Host Name] nvarchar(255), [Last Boot Up Time] DateTime, [System Uptime] nvarchar(55), [Currently Logged on User] nvarchar(255), [User Logged on Since] DateTime, [Time Elapsed Since Logon] nvarchar(55), [Current Local Time] DateTime, [Status Recorded as on] DateTime,  [Percentage of Memory Used] nvarchar(15), [CPU Busy (in percentage)] nvarchar(15),[Logon Server] nvarchar(200))", 128S)
+                                Mydb.Execute("Create table [" & ADConnectionManager.GetSQLTablesName & strTimeStampedName & mGlob.GetSQLWMIResourceName(AStr_Resource) & "tblCurrentStatus] ([Domain Name] nvarchar(255), [Host Name] nvarchar(255), [Last Boot Up Time] DateTime, [System Uptime] nvarchar(55), [Currently Logged on User] nvarchar(255), [User Logged on Since] DateTime, [Time Elapsed Since Logon] nvarchar(55), [Current Local Time] DateTime, [Status Recorded as on] DateTime,  [Percentage of Memory Used] nvarchar(15), [CPU Busy (in percentage)] nvarchar(15),[Logon Server] nvarchar(200))", , 128S)
                             End If
 
                             If ResourceTableExistsSQL(Mydb, ADConnectionManager.GetSQLTablesName & strTimeStampedName & mGlob.GetSQLWMIResourceName(AStr_Resource) & "tblServers") = False Then
@@ -749,7 +752,7 @@ Partial Public Class DataHandler
                             End If
 
                             If ResourceTableExistsSQL(Mydb, strTableName & "tblSecPolicy") = False Then
-                                Mydb.Execute("create table [" & strTableName & "tblSecPolicy] ([Host Name] nvarchar(255), [Policy Name] nvarchar(255), [Value] nvarchar(max))", 128S)
+                                Mydb.Execute("create table [" & strTableName & "tblSecPolicy] ([Host Name] nvarchar(255), [Policy Name] nvarchar(255), [Value] nvarchar(max))", , 128S)
                             End If
 
                             If ResourceTableExistsSQL(Mydb, strTableName & "tblProfileComputerList") = False Then
