@@ -24,6 +24,7 @@ Partial Public Class DataHandler
         Dim cnx As Object = Nothing
         Dim strNewPrinter As String = ""
 
+        Try
         cnx = CreateObject("ADODB.Connection")
         cnx.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strMDBName)
         If cnx.State Then
@@ -58,9 +59,9 @@ Partial Public Class DataHandler
                         rsNew("Display Name") = rs("Display Name").value
                         rsNew.Update()
 
-                        ' The first copied task's printer becomes the default printer for the
+                        ' The first copied task that names a printer sets the default printer for the
                         ' schedule rows below; if no task is copied it stays empty.
-                        If ISEmpty(strNewPrinter) Then strNewPrinter = rs("Printer").value
+                        If ISEmpty(strNewPrinter) Then strNewPrinter = Convert.ToString(rs("Printer").value)
 
                         rs.MoveNext()
                     Loop
@@ -99,6 +100,11 @@ Partial Public Class DataHandler
             End If
             cnx.Close()
         End If
+        Finally
+            If rsNew IsNot Nothing AndAlso rsNew.State Then rsNew.Close()
+            If rs IsNot Nothing AndAlso rs.State Then rs.Close()
+            If cnx IsNot Nothing AndAlso cnx.State Then cnx.Close()
+        End Try
 
         rs = Nothing
         rsNew = Nothing
