@@ -49,9 +49,9 @@ Partial Public Class DataHandler
                 Case "Filter", "CustomView", "CustomReport", "Favorites", "Schedule", "DomainList", "ServerList", "TempScheduleInfo", "Domains"
                     If CheckSQLDBTables Then
                         If Not SELLETOCommon.mGlob.OpenDBConnectionEx(objCon, sDBName) Then Exit Function
-                        ' This check uses the resource name without the GetSQLTablesName prefix,
-                        ' which the checks in the create path below add.
-                        If DoesTableExistEx(objCon, sResourceName) Then
+                        ' This check uses the same GetSQLTablesName prefix as the checks in the
+                        ' create path below.
+                        If DoesTableExistEx(objCon, ADConnectionManager.GetSQLTablesName & sResourceName) Then
                             ''Changes for modifiying the structure of the tables
                             ''this step is to make the existing database perfect by modifying the table structure if needed
                             TransitionSchedulerSchema(sDBName, AStr_Resource)
@@ -67,8 +67,7 @@ Partial Public Class DataHandler
                                         ' same table name. Email-related changes for new and
                                         ' existing stores therefore go through this one place.
                                         UpdateTableForEmailInfo(objCon, sResourceName)
-                                        ' objCon is closed only on this path; the Catch closes
-                                        ' objCon1 alone.
+                                        ' objCon is closed here before the early exit.
                                         objCon.Close()
                                         objCon = Nothing
                                         Exit Function
@@ -77,6 +76,7 @@ Partial Public Class DataHandler
                         End If
                     End If
             End Select
+            SELLETOCommon.mGlob.CloseDBConnectionEx(objCon)
 
             ' Creates the database only when the existence check found none. Whether or not
             ' creation succeeds, the code goes on to open a connection below.
@@ -490,6 +490,7 @@ Partial Public Class DataHandler
             ' the result: False once the reset above has run, otherwise the database-exists value
             ' if it had been set.
             SELLETOCommon.mGlob.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "CheckSQLDBTables")
+            SELLETOCommon.mGlob.CloseDBConnectionEx(objCon)
             SELLETOCommon.mGlob.CloseDBConnectionEx(objCon1)
         End Try
     End Function
