@@ -82,14 +82,22 @@ Partial Public Class DataHandler
 
 	End Function
 	Public Sub MakeDefaultSQLTablesWithRes(ByRef ObjSqlConnection As Object, stDBName As String, strResourceName As String)
-		' All three creates share one Try. If the first fails, for example because the table
-		' already exists, the other two are skipped and the error is only logged.
+		' Each create has its own Try. If one fails, for example because the table
+		' already exists, the error is only logged and the remaining creates still run.
 		Try
 
 			' Option 128 is adExecuteNoRecords. A table name is the prefix, then the resource,
 			' then the suffix, so resource "Users" gives "<prefix>UserstblError".
 			ObjSqlConnection.Execute("Create Table [" & ADConnectionManager.GetSQLTablesName() & strResourceName & "tblError]  (Src nvarchar(255), ReportName nvarchar(255), ErrorNumber bigint, ErrorItemName nvarchar(255), ErrorMessage nvarchar(max))", , CShort(128))
+		Catch ex As Exception
+			WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MakeDefaultSQLTablesWithRes")
+		End Try
+		Try
 			ObjSqlConnection.Execute("Create Table [" & ADConnectionManager.GetSQLTablesName() & strResourceName & "tblStatus] (Src nvarchar(255), ReportName nvarchar(255), ReportStatus nvarchar(2),[ReportDate] nvarchar(100))", , CShort(128))
+		Catch ex As Exception
+			WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MakeDefaultSQLTablesWithRes")
+		End Try
+		Try
 			ObjSqlConnection.Execute("Create Table [" & ADConnectionManager.GetSQLTablesName() & strResourceName & "tblComparison] (Category nvarchar(255), Property nvarchar(255), Value1 nvarchar(max), Value2 nvarchar(max), Value3 nvarchar(max), Value4 nvarchar(max), Value5 nvarchar(max), Value6 nvarchar(max), Sno Integer)", , CShort(128))
 
 		Catch ex As Exception
@@ -104,7 +112,7 @@ Partial Public Class DataHandler
 
 		If ADConnectionManager.BackEndDatabase = 0 Then
 			RTipSetting = CreateObject("ADODB.Recordset")
-			RTipSetting.Open("Select * from [" & strServer & "tblTipSetting]", stDbConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+			RTipSetting.Open("Select * from [" & ADConnectionManager.GetSQLTablesName() & strServer & "tblTipSetting]", stDbConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
 		Else
 			OpenRecordsetEx(stDbConnection, RTipSetting, "Select * from [" & ADConnectionManager.GetSQLTablesName() & strServer & "tblTipSetting]")
 		End If
@@ -204,6 +212,7 @@ Partial Public Class DataHandler
 				ElseIf Rst(("FldCount")).Value > 0 Then
 					ResourceTableExistsSQL = True
 				End If
+				Rst.Close()
 			End If
 		Catch ex As Exception
 			WriteToLog(Err.Number, Err.Description, MODULE_NAME, "ResourceTableExistsSQL")
