@@ -63,6 +63,8 @@ Partial Public Class DataHandler
                                 Exit Function
                             End If
                     End Select
+                    LoCn.Close()
+                    LoCn = Nothing
                 End If
         End Select
 
