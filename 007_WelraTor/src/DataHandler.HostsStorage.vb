@@ -202,11 +202,11 @@ ErrHandler:
             oInfo.rsSQLConnct = rsSQL
         End If
 
+        oInfo.GetComputersInDomain(sDomain, DbName("ServerList"))
         If ADConnectionManager.BackEndDatabase = 1 Then
             CloseRecordsetEx(rsSQL)
             CloseDBConnectionEx(cnSQL)
         End If
-        oInfo.GetComputersInDomain(sDomain, DbName("ServerList"))
         oInfo = Nothing
     End Sub
 
