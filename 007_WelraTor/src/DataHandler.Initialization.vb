@@ -12,7 +12,7 @@ Partial Public Class DataHandler
         ' skipped silently and the routine carries on.
         On Error GoTo ErrorGoTo
 
-        Dim LStr_DB As String = ""
+        Dim LStr_DB As String = IIf(SELLETOCommon.ADConnectionManager.BackEndDatabase = 0, "", "MainDB")
         Dim LArkSystemComp As Object
 
         If Reset Then
@@ -20,9 +20,9 @@ Partial Public Class DataHandler
                 SELLETOCommon.mGlob.Zap("tblDomains", DbName("DomainList"), "")
                 SELLETOCommon.mGlob.Zap("tblServers", DbName("DomainList"), "")
             Else
-                LStr_DB = "MAIN_DB"
-                ' The SQL Server table name is prefix, then "MAIN_DB", then the table name. For
-                ' example, prefix "X_" gives [X_MAIN_DBtblDomains].
+                LStr_DB = "MainDB"
+                ' The SQL Server table name is prefix, then "MainDB", then the table name. For
+                ' example, prefix "X_" gives [X_MainDBtblDomains].
                 SELLETOCommon.mGlob.ZapSQLTable("[" & SELLETOCommon.ADConnectionManager.GetSQLTablesName() & LStr_DB & "tblDomains" & "]", SingleSQLDbName("DomainList"), "")
                 SELLETOCommon.mGlob.ZapSQLTable("[" & SELLETOCommon.ADConnectionManager.GetSQLTablesName() & LStr_DB & "tblServers" & "]", SingleSQLDbName("DomainList"), "")
             End If
