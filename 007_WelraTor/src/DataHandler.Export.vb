@@ -52,7 +52,7 @@ Partial Public Class DataHandler
                 intFileNo = FreeFile()
                 FileOpen(intFileNo, strFilePath, OpenMode.Append)
                 If MblnDataCollected Then
-                    PrintLine(intFileNo, "   <br><br><font <font style='width:98%;background-color:#ffeee0;text-align:center'>End of report</font>")
+                    PrintLine(intFileNo, "   <br><br><font style='width:98%;background-color:#ffeee0;text-align:center'>End of report</font>")
                 Else
                     PrintLine(intFileNo, "   <br/><br/><Font Color='Red'>Error in collecting data for all selected items.</Font>")
                 End If
@@ -186,6 +186,7 @@ ErrHandler:
 
             FileOpen(intFileNo, strFile, OpenMode.Output)
         Else
+            ExportCSV = False
             Exit Function
         End If
         ' Print writes no line break, so the title, product name and timestamp all end up on a
