@@ -105,8 +105,8 @@ Friend Class CleanupProcessView
 
             'Launch the clean up process in a brand new thread
             Dim t As Threading.Thread = New Threading.Thread(AddressOf DoCleanup)
-            ' Start returns at once. The Catch below covers only the setup steps, and whatever
-            ' DoCleanup throws stays on the new thread.
+            ' Start returns at once. The Catch below covers only the setup steps, and DoCleanup
+            ' logs its own errors on the new thread.
             t.Start()
 
         Catch ex As Exception
@@ -138,7 +138,7 @@ Friend Class CleanupProcessView
                 CleanTaskEntries()
             End If
         Catch ae As Exception
-            Throw New ApplicationException("Could not complete the cleanup process", ae)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskCleaner.Startup", "DoCleanup", "Could not complete the cleanup process", ae.Message)
         Finally
             ' Finish is re-enabled and the wizard is closed even when a step threw.
             _canFinish = True
@@ -351,7 +351,7 @@ Friend Class CleanupProcessView
                         o += 1
                     End While
                     'Remove all the sub-directories.
-                    Dim AppPathDirectories() As String = Directory.GetDirectories(AppPath, "*", SearchOption.AllDirectories)
+                    Dim AppPathDirectories() As String = Directory.GetDirectories(AppPath, "*", SearchOption.TopDirectoryOnly)
                     Dim p As Integer
                     While p < AppPathDirectories.Length
                         delDirPath = CStr(AppPathDirectories(p))
@@ -408,6 +408,10 @@ Friend Class CleanupProcessView
     ''' <param name="e">ProcessStatusUpdateEventArgs class object.</param>
     ''' <remarks></remarks>
     Private Sub updatableObject_ProcessStatusUpdate(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
+        If Me.InvokeRequired Then
+            Me.Invoke(New IProcessStatusUpdatable.ProcessStatusUpdateEventHandler(AddressOf updatableObject_ProcessStatusUpdate), sender, e)
+            Return
+        End If
         CleanupProcessLabel.Text = e.StatusText
         CleanupProcessLabel.Refresh()
         ' In Marquee style the bar's drawing does not depend on Value.
