@@ -189,8 +189,8 @@ Public Class AccountSelection
     Public Function Collect(ByRef varServers As Dictionary(Of String, String), ByVal AppDatapath As String, ByVal ErrorLogFilePath As String) As Boolean
         ' Builds the list of selected servers not yet enumerated and enumerates each through the
         ' ARKSupport70.ARKInfo COM object. The dictionary values, not the keys, are the server
-        ' names. Collect is set to True up front and no path changes it, so it is True on every
-        ' return.
+        ' names. Collect is set to True up front and becomes False when creating the COM object
+        ' or enumerating any server fails.
         Dim strServer, strServerName As String
         Dim obj_ARK As Object
         Dim ServersToScan() As String = Nothing
@@ -222,11 +222,17 @@ Public Class AccountSelection
             ' the one under UserProfInfoObject.AppPath; the only caller here passes AppPath, so
             ' both name the same file.
             For i = 0 To UBound(ServersToScan)
-
-                obj_ARK.EnumerateObjects(ServersToScan(i), "Enumeration-UserGroups", Path.Combine(UserProfInfoObject.AppPath, "Enumeration.ark"))
+                Try
+                    obj_ARK.EnumerateObjects(ServersToScan(i), "Enumeration-UserGroups", Path.Combine(UserProfInfoObject.AppPath, "Enumeration.ark"))
+                Catch ex As Exception
+                    WriteToLogFile(UserProfInfoObject.ErrorLogFileName, Err.Number, Err.Description, "mfunctions-DomainScanner", "Collect", String.Empty)
+                    Collect = False
+                End Try
             Next
 
         Catch ex As Exception
+            WriteToLogFile(UserProfInfoObject.ErrorLogFileName, Err.Number, Err.Description, "mfunctions-DomainScanner", "Collect", String.Empty)
+            Collect = False
         Finally
             obj_ARK = Nothing
             ServersToScan = Nothing
@@ -735,9 +741,11 @@ L1:
             ' is locked, which is why Validate skips the duplicate-name check in that mode.
             If UserProfInfoObject.OperationMode = 1 Then
                 Me.InitializeItems()
-                ' The grid is filled before the check boxes are restored below, so its type filter
-                ' uses the check states the page has at this moment, not the saved IsGlobalGroup,
-                ' IsLocalGroup and IsUserAccount values.
+                ' The check boxes are restored before the grid is filled, so its type filter uses
+                ' the saved IsGlobalGroup, IsLocalGroup and IsUserAccount values.
+                Me.chkGlobalGroup.Checked = UserProfInfoObject.IsGlobalGroup
+                Me.chkLocalGroup.Checked = UserProfInfoObject.IsLocalGroup
+                Me.chkUserAccount.Checked = UserProfInfoObject.IsUserAccount
                 Me.LoadAllAccountsListToListView(dgAccounts, "", "", System.IO.Path.Combine(UserProfInfoObject.AppPath, "Enumeration.ark"))
                 lvwSelectedAccounts.Items.Clear()
                 Dim strAccountName As String
@@ -752,9 +760,6 @@ L1:
                 ' looking like the other inputs.
                 Me.txtProfileName.BackColor = Color.White
                 Me.txtProfileName.Text = UserProfInfoObject.ProfileName
-                Me.chkGlobalGroup.Checked = UserProfInfoObject.IsGlobalGroup
-                Me.chkLocalGroup.Checked = UserProfInfoObject.IsLocalGroup
-                Me.chkUserAccount.Checked = UserProfInfoObject.IsUserAccount
             End If
             MyBase.Load()
         Catch ex As Exception
