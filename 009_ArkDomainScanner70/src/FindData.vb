@@ -137,6 +137,7 @@ Public Class FindData
         Dim arrFindStrings As Object
         Dim arrStartPositions As Object
         Dim i As Int16, j As Int16
+        Dim intSearchStart As Integer = 1
 
         Dim blnFound As Boolean
 
@@ -167,7 +168,10 @@ Public Class FindData
 
             If arrFindStrings(i) <> "*" And Not IsNothing(arrFindStrings(i)) Then
                 ' Get the start position of the substring in the find string.
-                arrStartPositions(i) = InStr(strSourceString, CStr(arrFindStrings(i)))
+                arrStartPositions(i) = InStr(intSearchStart, strSourceString, CStr(arrFindStrings(i)))
+                If CInt(arrStartPositions(i)) > 0 Then
+                    intSearchStart = CInt(arrStartPositions(i)) + Len(CStr(arrFindStrings(i)))
+                End If
                 ' A pattern that does not start with an asterisk requires its first literal to be
                 ' a prefix of the cell text. -1 marks a failed prefix.
                 If i = 0 Then
