@@ -543,7 +543,7 @@ ErrHandler:
         End If
 
         '   validate profile name
-        If IsNothing(Trim(strProfileName)) Then
+        If ISEmpty(Trim(strProfileName)) Then
 
             strDesc = ERROR_DESC_INVALID_PROFILE_NAME
 
@@ -658,7 +658,7 @@ ErrHandler:
         End If
 
         '   validate profile name
-        If IsNothing(Trim(strProfileName)) Then
+        If ISEmpty(Trim(strProfileName)) Then
 
             strDesc = ERROR_DESC_INVALID_PROFILE_NAME
 
@@ -1064,7 +1064,7 @@ ErrHandler:
 
                         If profileType = ScanProfileTypeEnum.spTypeGenericOSFilterWithDomains Then
                             If retVal Then
-                                If Not "IsNothing" = varDomainList Then
+                                If Not (TypeOf varDomainList Is String AndAlso CStr(varDomainList) = "Nothing") Then
                                     retVal = GetProfileSelectedDomainList(strProfileName, varDomainList)
                                 End If
                             End If
@@ -2095,7 +2095,7 @@ ErrHandler:
         retVal = False
 
         '   clean up old data
-        If Not profileTypeValue = ScanProfileTypeEnum.spTypeImportedComputerList And Not profileTypeValue = ScanProfileTypeEnum.spTypeImportedIPAddressList Then
+        If Not profileTypeValue = ScanProfileTypeEnum.spTypeImportedComputerList And Not profileTypeValue = ScanProfileTypeEnum.spTypeImportedIPAddressList And Not profileTypeValue = ScanProfileTypeEnum.spTypeSelectedComputerList Then
 
             If OpenConnection(objCn, strDatbaseName, mstrErrorLogFileName) Then
 
@@ -2840,6 +2840,7 @@ ErrHandler:
         Dim objRs As Object = Nothing
         Dim retVal As Boolean
         Dim retVal1 As Boolean
+        Dim blnInTrans As Boolean = False
 
         retVal = False
         noOfItems = 0
@@ -2849,6 +2850,12 @@ ErrHandler:
             noOfItems = UBound(varComputersList)
 
             If OpenConnection(objCn, strDatabaseName, mstrErrorLogFileName) Then
+
+                ' The old detail rows are removed in the same transaction as the new ones are
+                ' written, so they are kept when nothing can be saved.
+                objCn.BeginTrans()
+                blnInTrans = True
+                objCn.Execute("DELETE * FROM [tblSavedProfileDetails] WHERE [Profile Name]=" & SqlLiteral(strProfileName))
 
                 If OpenRecordSet(objRs, _
                                 "SELECT * FROM [tblSavedProfileDetails] WHERE 1=2", _
@@ -2893,6 +2900,9 @@ ErrHandler:
 
                 End If
 
+                If retVal Then objCn.CommitTrans() Else objCn.RollbackTrans()
+                blnInTrans = False
+
                 CloseConnection(objCn, mstrErrorLogFileName)
 
             End If
@@ -2904,6 +2914,10 @@ Cleanup:
         retVal1 = retVal
 
         If Not objRs Is Nothing Then CloseRecordset(objRs)
+        If blnInTrans Then
+            blnInTrans = False
+            objCn.RollbackTrans()
+        End If
         If Not objCn Is Nothing Then CloseConnection(objCn, mstrErrorLogFileName)
 
         SaveSelectedComputerList = retVal1
@@ -3724,7 +3738,7 @@ ErrHandler:
         End If
 
         '   validate profile name
-        If IsNothing(Trim(strProfileName)) Then
+        If ISEmpty(Trim(strProfileName)) Then
 
             strDesc = ERROR_DESC_INVALID_PROFILE_NAME
 
