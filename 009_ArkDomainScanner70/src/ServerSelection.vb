@@ -843,7 +843,7 @@ ErrorHandler:
             Dim SelectedServerList As New Dictionary(Of String, String)
             Call GetSelectedServers(SelectedServerList)
             UserProfInfoObject.SelectedServers = SelectedServerList
-            UserProfInfoObject.SelectedScanProfileName = IIf(optServers.Checked = True, String.Empty, cboScanprofiles.SelectedItem.ToString())
+            UserProfInfoObject.SelectedScanProfileName = If(optServers.Checked = True, String.Empty, cboScanprofiles.SelectedItem.ToString())
             UserProfInfoObject.ScanProfileMode = IIf(optServers.Checked = True, UserProfileInfo.ProfileType.Server, UserProfileInfo.ProfileType.ScanProfile)
         Else
             Dim lstSelectedScanprofileComputers As New Dictionary(Of String, String)
@@ -1112,6 +1112,8 @@ ExitHandler:
                 ANodeDomain.Nodes(0).Remove()
             End If
         End If
+        mobjUtil.CloseRecordset(oRecordSet)
+        mobjUtil.CloseConnection(oDataBaseObj)
         GetComputersInDomainEX = bool_res
 
         Exit Function
