@@ -116,6 +116,7 @@ Public Class UserProfile
             ' database file.
             objfrmUserProfiles.ReLoadProfiles()
             objfrmUserProfiles.ShowDialog()
+            objfrmUserProfiles.Dispose()
 
         Catch objException As Exception
 
@@ -130,6 +131,7 @@ Public Class UserProfile
             InitializeUserProfileDB()
             Dim objfrmAccount As New frmAccountProfile()
             objfrmAccount.ShowDialog()
+            InvokeUserProfileManager = True
         Catch objException As Exception
             WriteToLogFile(mstrErrorLogFileName, Err.Number, Err.Description, MODULE_NAME, "InvokeUserProfileManager")
         End Try
@@ -182,6 +184,7 @@ Public Class UserProfile
             Else
                 blnIsNotPresent = True
             End If
+            blnReturnValue = blnIsNotPresent
 
             'then enumeration database
             If Len(Dir(CurrentPath(ENTERPRISE_ENUMERATOR), FileAttribute.Hidden Or FileAttribute.System Or FileAttribute.ReadOnly)) = 0 Then
@@ -193,6 +196,7 @@ Public Class UserProfile
             Else
                 blnIsNotPresent = True
             End If
+            blnReturnValue = blnReturnValue And blnIsNotPresent
 
         Catch objException As Exception
             WriteToLogFile(mstrErrorLogFileName, Err.Number, Err.Description, MODULE_NAME, blnReturnValue, String.Empty)
