@@ -194,7 +194,7 @@ ExitPoint:
             Call  CloseConnection(objConnection)
         End If
 
-        If objConnection Is Nothing = False Then
+        If objRecordset Is Nothing = False Then
             Call  CloseRecordset(objRecordset)
         End If
 
@@ -491,7 +491,9 @@ ErrorHandler:
 
         ' Enumeration runs only when the count is exactly 0, so a domain whose servers are already
         ' stored is not enumerated again.
-        If intRecCount = 0 Then
+        If intRecCount < 0 Then
+            blnSuccess = False
+        ElseIf intRecCount = 0 Then
 
             'Enumerate all of the computers in this domain
             blnSuccess = mobjScanProfile.EnumerateDomain(strDomainName, varComputerList, varComputerCount, 0)
@@ -833,6 +835,7 @@ ErrorHandler:
 
         Dim blnSuccess As Boolean
         Dim blnError As Boolean
+        Dim intPart As Integer
         Dim varIPaddress() As String
 
         'Set the default return value
@@ -849,6 +852,14 @@ ErrorHandler:
                     If Len(varIPaddress(0)) < 4 And Len(varIPaddress(1)) < 4 And Len(varIPaddress(2)) < 4 Then
 
                         'Validate components
+                        For intPart = 0 To 3
+                            If Not (varIPaddress(intPart) Like "#" Or varIPaddress(intPart) Like "##" Or varIPaddress(intPart) Like "###") Then
+                                blnError = True
+                            ElseIf CInt(varIPaddress(intPart)) > 255 Then
+                                blnError = True
+                            End If
+                        Next
+
                         If blnError = False Then
                             blnSuccess = True
                         End If
@@ -958,7 +969,9 @@ ErrorHandler:
 
         intRecCount = GetRecordCount("tblServers", strDatabaseName, strCondition)
 
-        If intRecCount = 0 Then
+        If intRecCount < 0 Then
+            blnSuccess = False
+        ElseIf intRecCount = 0 Then
 
             'Enumerate all of the computers in this domain
             blnSuccess = mobjUserProfile.EnumerateDomain(strDomainName, varComputerList, varComputerCount, 0)
