@@ -325,7 +325,7 @@ Friend Class frmBrowseComputers
                 ' one domain node.
                 GetTreeNode(LCase(lstrDomain), tvwHiddenSource, lServerNode)
                 If lServerNode Is Nothing Then
-                    lServerNode = tvwHiddenSource.Nodes.Find(lenterpriseNode.Name, True)(0).Nodes.Add(LCase(lstrDomain), UCase(lstrDomain))
+                    lServerNode = lenterpriseNode.Nodes.Add(LCase(lstrDomain), UCase(lstrDomain))
                 End If
                 If Not (lServerNode Is Nothing) Then
                     lNode = tvwHiddenSource.Nodes.Find(lServerNode.Name, True)(0).Nodes.Add(LCase(lstrServer), UCase(lstrComputer))
