@@ -310,13 +310,14 @@ ErrorHandler:
             End If
 
             ' NewIndex stays 0 when no name was returned, so the first row is selected.
-            If lstProfiles.Items.Count > 0 Then
+            If lstProfiles.Items.Count > 0 AndAlso Not mblnWarning Then
                 Call EnableButtons(True)
 
                 lstProfiles.SelectedIndex = NewIndex
 
             Else
                 Call EnableButtons(False)
+                lstProfiles.Items.Clear()
                 lstProfiles.Items.Add("No Profiles available. Please Click New to create a profile...")
                 lstProfiles.SelectedIndex = 0
                 mblnWarning = True
