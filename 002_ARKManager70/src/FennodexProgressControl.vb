@@ -54,8 +54,8 @@ Public Class FennodexProgressControl
                 iPreviousValue = iResumtantValue * 2
                 ProgBar.Refresh()
             End If
-            If iResumtantValue = 25 Then
-                ' At half, the middle cell is filled dark blue under its text.
+            If iResumtantValue > 25 Then
+                ' Past half, the middle cell is filled dark blue under its text.
                 ProgBar.Rows.Item(0).Cells(25).Style.ForeColor = Drawing.Color.White
             End If
             If iResumtantValue = 50 Then
