@@ -13,6 +13,9 @@ Partial Friend Class frmExporter
 		Dim mobjConnection As Object
 		Dim mobjRecordset As Object
 		Dim arrTemp() As String = Nothing
+		Dim lngErrNumber As Integer
+		Dim strErrSource As String
+		Dim strErrDescription As String
 		mobjConnection = CreateObject("ADODB.Connection") 
 		mobjRecordset = CreateObject("ADODB.Recordset") 
 		Grd.Parent.Refresh()
@@ -67,8 +70,11 @@ Partial Friend Class frmExporter
 			End While
 		End With
 ' The cleanup runs on success and on error, ignoring errors, so the connection is closed even if
-' the query failed.
+' the query failed; an earlier error is then raised to the caller.
 PROC_ERR: 
+		lngErrNumber = Err.Number
+		strErrSource = Err.Source
+		strErrDescription = Err.Description
 		On Error Resume Next
 		With Grd
 			If gobj_DataHandler.GStr_Resource = "Reports" Then
@@ -82,6 +88,10 @@ PROC_ERR:
 		mobjConnection.Close()
 		mobjRecordset = Nothing
 		mobjConnection = Nothing
+		If lngErrNumber <> 0 Then
+			On Error GoTo 0
+			Err.Raise(lngErrNumber, strErrSource, strErrDescription)
+		End If
 	End Sub
 	Private Sub LoadCriteria1()
 		Dim lObj_DB As Object
