@@ -23,14 +23,17 @@ Partial Friend Class frmExporter
 	''' </summary>
 	Private Sub LoadHostsListForDomain(strDomain As String, strResourceName As String)
 	
-		' Any error jumps to the cleanup below and is swallowed, so the caller never learns
-		' whether the copy succeeded.
+		' Any error jumps to the cleanup below and is raised again afterwards, so the caller
+		' learns that the copy did not succeed.
 		On Error GoTo LoadHostsListForDomain_Error
 
 
         Dim cnSrc As Object
         Dim cnDest As Object
         Dim rsHosts As Object
+        Dim lngErrNum As Integer
+        Dim strErrSrc As String = ""
+        Dim strErrDesc As String = ""
 
 
         cnSrc = Nothing
@@ -89,9 +92,17 @@ LoadHostsListForDomain_CleanExit:
 		rsHosts = Nothing
 		cnDest = Nothing
 		
+		If lngErrNum <> 0 Then
+			On Error GoTo 0
+			Err.Raise(lngErrNum, strErrSrc, strErrDesc)
+		End If
+		
 		Exit Sub
 LoadHostsListForDomain_Error: 
 		
+		lngErrNum = Err.Number
+		strErrSrc = Err.Source
+		strErrDesc = Err.Description
 		Resume LoadHostsListForDomain_CleanExit
 		
 	End Sub
