@@ -98,7 +98,7 @@ Partial Friend Class frmExporter
                                                    ByVal ISZip As String _
                                                    )
 
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim IsSharesListSelectionRequired As Boolean
         Dim IsUsersListSelectionRequired As Boolean
         Dim objReports As Object
@@ -210,6 +210,15 @@ Partial Friend Class frmExporter
         objFennodexProgressControl.Increment()
         objFennodexProgressControl.Increment()
         objReports = Nothing
+        Exit Sub
+ErrHandler:
+        Dim errNumber As Integer = Err.Number
+        Dim errSource As String = Err.Source
+        Dim errDescription As String = Err.Description
+        txtStatus.Text = "Report failed: " & errDescription
+        WriteToLogFile(ReportExportFolderPath("SELLETOErrorLog.Log"), errNumber, errDescription, "Schedule", "CollectBuiltinPermissionsReportData", Nothing)
+        objReports = Nothing
+        Err.Raise(errNumber, errSource, errDescription)
     End Sub
 #End Region '------------------------   end of report collection ------------------------
 
