@@ -30,6 +30,7 @@ Partial Friend Class frmExporter
         objADOConnSource = CreateObject("ADODB.Connection")
         objADORecordset = CreateObject("ADODB.Recordset")
 
+        Try
         ' Open the connection
         objADOConnection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentPath("ARKInfo.src", True))
         objADOConnSource.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & gobj_DataHandler.DBName("Reports"))
@@ -50,9 +51,13 @@ Partial Friend Class frmExporter
             objADOConnection.Close()
         End If
 
-        If objADOConnSource.State Then
-            objADOConnSource.Close()
-        End If
+        Finally
+            If objADORecordset.State Then objADORecordset.Close()
+            If objADOConnection.State Then objADOConnection.Close()
+            If objADOConnSource.State Then
+                objADOConnSource.Close()
+            End If
+        End Try
 
         'Releasing the objects
         objADOConnection = Nothing
