@@ -96,6 +96,7 @@ Partial Friend Class frmExporter
         Dim objConnection_1 As OleDbConnection = Nothing
         Dim objDataAdapter As OleDbDataAdapter = Nothing
         Dim ObjDataset As DataSet = Nothing
+        Dim blnArchived As Boolean = True
         Try
             ' Leaving the Try through GoTo still runs Finally, so an empty query returns the same
             ' result as any other exit.
@@ -144,11 +145,12 @@ Partial Friend Class frmExporter
                             If strExportFormat = "Archive" Then
                                 'CREATE ARCHIVE BASED ON EXPORT FORMAT
 
-                                If strReportTitle = "List of effective permissions for users and groups on folders" Or strReportTitle = "List of effective permissions for users and groups on files" Or strReportTitle = "List of effective permissions for specific users and groups on folders" Or strReportTitle = "List of effective permissions for users and groups on files" Then
+                                If strReportTitle = "List of effective permissions for users and groups on folders" Or strReportTitle = "List of effective permissions for users and groups on files" Or strReportTitle = "List of effective permissions for specific users and groups on folders" Or strReportTitle = "List of effective permissions for specific users and groups on files" Then
 
                                     ' These reports are read a second time over OLE DB into a
                                     ' DataTable and written by the local CSV writer instead of the
                                     ' viewer's export.
+                                    blnArchived = False
                                     If OpenOLEDBConnection(objConnection_1, strDBFullPath) = True Then
 
                                         objDataAdapter = New OleDbDataAdapter(StrQuery, objConnection_1)
@@ -156,7 +158,7 @@ Partial Friend Class frmExporter
                                         objDataAdapter.Fill(ObjDataset, "ResultTable")
 
 
-                                        ExportasCSVUsingdatatable(strReportTitle, strTimeStampFolderPath, ObjDataset.Tables.Item("ResultTable"))
+                                        blnArchived = ExportasCSVUsingdatatable(strReportTitle, strTimeStampFolderPath, ObjDataset.Tables.Item("ResultTable"))
 
                                         CloseOLEDBConnection(objConnection_1)
 
@@ -167,10 +169,13 @@ Partial Friend Class frmExporter
 
                                 End If
                                 ' A history row is added only for archives, after the export call.
-                                MaintainHistoryInMDB(strReportTitle, strTimeStampFolderPath, strReportTitle, mstr_SrcTaskType, GetArchive_FormatDetails(strTimeStampFolderPath), strDomainORServerName)
+                                If blnArchived = True Then
+                                    MaintainHistoryInMDB(strReportTitle, strTimeStampFolderPath, strReportTitle, mstr_SrcTaskType, GetArchive_FormatDetails(strTimeStampFolderPath), strDomainORServerName)
+                                End If
                             Else
                                 objReportviewermanager.Export(strTimeStampFolderPath, strReportTitle, strExportFormat, True, "")
                             End If
+                            blnCreateReport = blnArchived
                         End If
                         ' Printing depends only on the report being built, not on the viewer
                         ' loading.
@@ -265,6 +270,7 @@ LineCreateReportError:
                 End If
             End Try
             FileClose(FileName)
+            ExportasCSVUsingdatatable = True
         Catch ex As Exception
             WriteToLogFile(ApplicationPath("SELLETOErrorLog.Log"), Err.Number, Err.Description, "Schedule", "ExportasCSVUsingdatatable", "")
         End Try
@@ -307,6 +313,13 @@ LineCreateReportError:
             End If
         Catch ex As Exception
             WriteToLogFile(ApplicationPath("SELLETOErrorLog.Log"), Err.Number, Err.Description, "Schedule", "MaintainHistoryInMDB", "")
+        Finally
+            If objRecordset Is Nothing = False Then
+                CloseRecordset(objRecordset, True)
+            End If
+            If objConnection Is Nothing = False Then
+                CloseConnection(objConnection)
+            End If
         End Try
     End Sub
     ''' <summary>
@@ -369,6 +382,7 @@ LineCreateReportError:
                             Else
                                 objReportviewermanager.Export(strTimeStampFolderPath, strReportTitle, strExportFormat, True, "")
                             End If
+                            blnCreateReport = True
 
                         End If
                         If strPrintOption = "Y" Then
