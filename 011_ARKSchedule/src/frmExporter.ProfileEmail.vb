@@ -109,6 +109,7 @@ tt:
             strMessageBody = strReportPath & "-" & strReportTabName
             Call ShowReportViewer(strMessageBody, obj_Object.DefaultQuery, strReportDBName, gobj_DataHandler.GStr_ExportPath, strExportFormat, strReportPath, strPrintReport, strPrinterName, "")
         End If
+        GoTo Finish
 Status:
         If strExportReport = "Y" Then
             If InStr(strDomain, "\") = 0 Then
@@ -120,6 +121,7 @@ Status:
             Call ShowReportViewer(strMessageBody, obj_Object.DefaultQuery, strReportDBName, gobj_DataHandler.GStr_ExportPath, strExportFormat, strReportPath, strPrintReport, strPrinterName, "")
         End If
 
+Finish:
         strstart = Nothing
         obj_Object = Nothing
 
