@@ -183,7 +183,9 @@ Partial Friend Class frmExporter
                 rsCredentials.Open("Select Criteria2 from tblCriteria2 where TaskName =" & _
                                     Quotes(mstr_SrcTask) & " and ReportID = " & _
                                     Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+                Err.Clear()
                 Do While Not rsCredentials.EOF
+                    If Err.Number <> 0 Then Exit Do
                     ReDim varCriteria(0)
 
                     ' The first two characters of Criteria2 are kept as a prefix. A ".." value is
@@ -245,6 +247,7 @@ Partial Friend Class frmExporter
                     Call PrepareReport(objReports, True, varDomains, varServers, varCriteria)
 
                     rsCredentials.MoveNext()
+                    Err.Clear()
                 Loop
                 rsCredentials.Close()
                 rsCredentials = Nothing
