@@ -191,6 +191,7 @@ Partial Friend Class frmExporter
 
 						If objPelveraReportViewer.LoadReportViewer() = True Then
 							objPelveraReportViewer.Export(strTimeStampFolderPath, strReportTitle, strExportFormat, True, "")
+							ShowReportViewerForPermissionReports = True
 							' The export is recorded in the history, as ShowReportViewerEX does.
 							MaintainHistoryInMDB(strReportTitle, strTimeStampFolderPath, strReportTitle, mstr_SrcTaskType, GetArchive_FormatDetails(strTimeStampFolderPath), strDomainORServerName)
 						End If
