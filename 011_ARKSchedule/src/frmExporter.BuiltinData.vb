@@ -149,7 +149,7 @@ Partial Friend Class frmExporter
                         Else
                             iDomainCounter = 1
                             iServerCounter = 0
-                            ReDim arrDomain(iDomainCounter)
+                            ReDim arrDomain(iDomainCounter - 1)
                             arrDomain(0) = Mid(objRsReportConfig("Criteria2").value, 3, InStr(objRsReportConfig("Criteria2").value, "\") - 3)
 
                             ocn.Execute("Insert into tblReportConfig (TaskName,ReportID,Detail1) values(" & Quotes(mstr_SrcTask) & "," & Quotes(mobjScheduledReportsRs("Report Name").value) & "," & Quotes(arrDomain(0)) & ")")
