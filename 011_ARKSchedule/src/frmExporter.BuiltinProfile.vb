@@ -162,7 +162,9 @@ Partial Friend Class frmExporter
                             End If
                             mobjRsRobo.MoveNext()
                         End While
+                        mobjRsRobo.Close()
                     End If
+                    m_ARKRsRobo.Close()
                 End If
             End If
             ' PrepareReport and FillDGrid run under the "Reports-" tab key. The key is replaced by
@@ -222,7 +224,7 @@ Partial Friend Class frmExporter
                         Else
                             iDomainCounter = 1
                             iServerCounter = 0
-                            ReDim mDomainarr1(iDomainCounter)
+                            ReDim mDomainarr1(iDomainCounter - 1)
                             mDomainarr1(0) = Mid(mobjCriteriaRs("Criteria2").value, 3, InStr(mobjCriteriaRs("Criteria2").value, "\") - 3)
                             dbArkCollect.Execute("Insert into tblReportConfig (TaskName,ReportID,Detail1) values(" & Quotes(mstr_SrcTask) & "," & Quotes(mobjScheduledReportsRs("Report Name").value) & "," & Quotes(mDomainarr1(0)) & ")")
                         End If
