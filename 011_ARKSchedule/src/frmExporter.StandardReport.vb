@@ -20,6 +20,7 @@ Partial Friend Class frmExporter
         Dim strFileName As String
         Dim strReportPath As String = ""
         Dim strResource, strTab As String
+        Dim blnSplitOk As Boolean
         Dim GDb As Object
         GDb = gobj_DataHandler
         strSelectString = mobjScheduledReportsRs("Export Path").value & "\" & mstr_SrcTask
@@ -44,8 +45,10 @@ Partial Friend Class frmExporter
             strFileName = CStr(mobjScheduledReportsRs("Report Name").Value)
             ' Text before the first '-' is the resource and text after it is the tab, so
             ' "Users-Groups" gives "Users" and "Groups".
+            Err.Clear()
             strResource = Mid(strFileName, 1, InStr(strFileName, "-") - 1)
             strTab = Mid(strFileName, InStr(strFileName, "-") + 1)
+            blnSplitOk = (Err.Number = 0)
 
             'Special cases when it comes to resource-tab
             If strResource = "Users and Groups" Then
@@ -83,7 +86,8 @@ Partial Friend Class frmExporter
             End If
 
             'Get the impact level of the report selected
-            dblJobid = GetReportHostInputOption(CurrentPath("ARKInfo.src", True), mobjScheduledReportsRs("Report Name").value, mstr_SrcTask, strReportPath, profileType)
+            dblJobid = -1
+            If blnSplitOk Then dblJobid = GetReportHostInputOption(CurrentPath("ARKInfo.src", True), mobjScheduledReportsRs("Report Name").value, mstr_SrcTask, strReportPath, profileType)
 
             ' Zero recollects the data and one prepares it; any other value skips the report.
             If dblJobid = 0 Then 'Report is not available and use a UDF to recollect
