@@ -113,9 +113,8 @@ ErrorHandler:
                                                       ByRef iScanOption As Short, ByRef strProfileName As String, ByRef ProfileType As ProfileTypeEnum, _
                                                       ByRef strExportReport As String, ByRef strExportFormat As String, _
                                                       ByRef strPrintReport As String, ByRef strPrinterName As String, ByVal email As String, ByVal emailformat As String, ByVal toaddress As String, ByVal fromaddress As String, ByVal mailsubject As String, ByVal mailbody As String, ByVal mailserver As String, ByVal ISZip As String)
-        ' Errors here are neither raised nor logged. A failed collection or fill does not stop the
-        ' export and mail steps below.
-        On Error Resume Next
+        ' Any runtime error is logged and skips the export and mail steps below for this domain.
+        On Error GoTo ErrorHandler
         Dim objARKManager As Object
         Dim WeWork As Boolean
         Dim strComputerName As String = ""
@@ -224,6 +223,11 @@ ErrorHandler:
             SendPowerMail(gobj_DataHandler.GStr_ExportPath, toaddress, fromaddress, mailserver, mailsubject, mailbody, emailformat, FindOut, strTempDom, strReportName, objARKManager.DefaultQuery, strReportDBName, False, "", False, Nothing)
         End If
         strComputerName = Nothing
+        objARKManager = Nothing
+        Exit Sub
+
+ErrorHandler:
+        WriteToLogFile(ApplicationPath("SELLETOErrorLog.Log"), Err.Number, Err.Description, "Schedule", "CollectStandardDomainReportForProfile", strDomainName)
         objARKManager = Nothing
     End Sub
 
