@@ -786,7 +786,7 @@ Err_Handler:
                     ' Line breaks become spaces and commas become semicolons before quoting. For
                     ' example, "a,b" is written as "a;b" in quotes. Data rows end with a trailing
                     ' comma, and the header does not.
-                    cellValue = Replace(Dgrid.Rows(row).Cells(column).Value, vbNewLine, " ")
+                    cellValue = Replace(Convert.ToString(Dgrid.Rows(row).Cells(column).Value), vbNewLine, " ")
                     cellValue = Replace(cellValue, ",", ";")
                     Print(intFileNo, DoubleQuotes(cellValue) & ",")
                 Next
@@ -816,7 +816,7 @@ Err_Handler:
             Exit Function
         End If
         AStr_Output = ""
-        If Dgrid.Rows.Count = 1 Then
+        If Dgrid Is Nothing Then
         Else
             numb = Dgrid.Rows.Count
             For Each AFld_Cell In Dgrid.Columns
@@ -912,6 +912,9 @@ Err_Handler:
 
         Catch ex As Exception
 
+        Finally
+            CloseRecordset(mrst)
+            CloseConnection(mcn)
         End Try
     End Sub
     Public Function ShowReportViewer_Email(ByVal strReportTitle As String, ByVal StrQuery As String, ByVal strDBFullPath As String, ByVal strTimeStampFolderPath As String, ByVal strExportFormat As String, ByVal strDomainORServerName As String, ByVal strPrintOption As String, ByVal strPrinterName As String, ByVal ToAddress As String, ByVal senderaddress As String, ByVal smtpServerName As String, ByVal Subject As String, ByVal body As String, ByVal IsZipNeed As Boolean, Optional ByVal reportname As String = "") As Boolean
@@ -955,6 +958,7 @@ Err_Handler:
                 dbAdapter.Fill(dbDataSet, "ResultTable")
                 objMailer.AddReportHeader("Report Name", strReportTitle)
                 objMailer.SendMailInScheduleMode(dbDataSet.Tables("ResultTable"), ToAddress, Subject, body, strExportFormat, IsZipNeed)
+                ShowReportViewer_Email = True
 
                 Call CloseOLEDBConnection(mcn)
             End If
@@ -966,6 +970,7 @@ Err_Handler:
         Finally
             ShowReportViewer_Email = ShowReportViewer_Email
             objMailer = Nothing
+            Call CloseOLEDBConnection(mcn)
         End Try
 
     End Function
@@ -1105,6 +1110,7 @@ Err_Handler:
             objMailer = New Mailer(gCStrProductLongName, gCStrProductShortName, VersionNumber, strReportTitle, strTimeStampFolderPath, ReportExportFolderPath(ERROR_LOG_FILE_NAME), isEval, 10, smtpServerName, senderaddress)
             objMailer.AddReportHeader("Report Name", strReportTitle)
             objMailer.SendMailInScheduleMode(dtResultTable, ToAddress, Subject, body, strExportFormat, IsZipNeed)
+            ablnResult = True
         Catch ex As Exception
 
             Dim strErrorMessage As String = ERROR_LOG_FILE_NAME
@@ -1193,6 +1199,9 @@ Err_Handler:
                     SendEmail = False
                     strMailErrorMessage = strMailErrorMessage + ex.Message
                     WriteToLogFile(ReportExportFolderPath(ERROR_LOG_FILE_NAME), Err.Number, Err.Description, "Mglob", "SendEmail", "")
+                Finally
+                    attach.Dispose()
+                    objMessage.Dispose()
                 End Try
             Else
                 strMailErrorMessage = String.Concat(strMailErrorMessage, "SMTP Server name is not set. Go to Tools menu and click E-mail Settings to Enter SMTP Server name.")
@@ -1408,6 +1417,7 @@ Err_Handler:
                 objMailer = New Mailer(gCStrProductLongName, gCStrProductShortName, VersionNumber, strReportTitle, strTimeStampFolderPath, ReportExportFolderPath(ERROR_LOG_FILE_NAME), isEval, 10, smtpServerName, senderaddress)
                 objMailer.AddReportHeader("Report Name", ActualQuery)
                 objMailer.SendMailInScheduleMode(dataset.Tables("ResultTable"), ToAddress, Subject, body, strExportFormat, IsZipNeed)
+                ShowReportViewerEX_Email = True
 
             End If
 
@@ -1422,6 +1432,7 @@ Err_Handler:
         Finally
             objMailer = Nothing
             ShowReportViewerEX_Email = ShowReportViewerEX_Email
+            Call CloseOLEDBConnection(dbConnection)
         End Try
 
     End Function
