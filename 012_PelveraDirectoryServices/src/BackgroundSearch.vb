@@ -117,6 +117,9 @@ Friend Class BackgroundSearch
                 Exit For
             End If
         Next
+        ResultColl.Dispose()
+        ds.Dispose()
+        de.Dispose()
         ' Raised after a stop request too, so it cannot tell a full search from a stopped one.
         RaiseEvent SearchCompleted()
     End Sub
