@@ -67,13 +67,15 @@ Friend Class CheckNamesDialog
                     strText = DirectoryEntry.Properties("cn")(0).ToString & "[" & DirectoryEntry.Properties("mail")(0).ToString & "]"
                     ' The keys must match the ImageList key names. Any class other than user or
                     ' group gets the Contact icon.
-                    If DirectoryEntry.GetDirectoryEntry.SchemaClassName.ToLower = "user" Then
-                        key = "User"
-                    ElseIf DirectoryEntry.GetDirectoryEntry.SchemaClassName.ToLower = "group" Then
-                        key = "Group"
-                    Else
-                        key = "Contact"
-                    End If
+                    Using objEntry As System.DirectoryServices.DirectoryEntry = DirectoryEntry.GetDirectoryEntry
+                        If objEntry.SchemaClassName.ToLower = "user" Then
+                            key = "User"
+                        ElseIf objEntry.SchemaClassName.ToLower = "group" Then
+                            key = "Group"
+                        Else
+                            key = "Contact"
+                        End If
+                    End Using
                     ' The node name is the cn and the tag is the mail address; OK returns the name
                     ' and Properties uses both.
                     Dim Node As System.Windows.Forms.TreeNode = Me.tvwUser.Nodes.Add(DirectoryEntry.Properties("cn")(0).ToString, strText, key, key)
@@ -135,6 +137,7 @@ Friend Class CheckNamesDialog
                 objPropertiesWindow.DisplayName = Me.tvwUser.SelectedNode.Name
                 objPropertiesWindow.EMail = CStr(Me.tvwUser.SelectedNode.Tag)
                 objPropertiesWindow.ShowDialog()
+                objPropertiesWindow.Dispose()
                 objPropertiesWindow = Nothing
             End If
         Catch ex As Exception
