@@ -66,7 +66,7 @@ Module Common
 
     ''Procedure to write the details into log file
     Public Sub WriteToLogFile(ByVal strModuleName As String, ByVal strFunctionName As String, ByVal strErrorMessage As String, ByVal ErrLogFileName As String, Optional ByVal ErrorNumber As Long = 0)
-        Dim oStream As System.IO.StreamWriter
+        Dim oStream As System.IO.StreamWriter = Nothing
         Try
             oStream = System.IO.File.AppendText(ErrLogFileName)
             If ErrorNumber = 0 Then
@@ -83,6 +83,11 @@ Module Common
             ' Logging failures are never rethrown. A modal message box is shown instead, so
             ' callers never see an exception from logging.
             Windows.Forms.MessageBox.Show("Error occurred while writing to log file: " & vbCrLf & ex.Message, gProductShortName, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Exclamation)
+        Finally
+            Try
+                If oStream IsNot Nothing Then oStream.Dispose()
+            Catch
+            End Try
         End Try
     End Sub
     Private Function GetDefalutNamingContextEx(ByVal ServerName As String, ByVal UserName As String, ByVal Password As String) As String
@@ -114,6 +119,7 @@ Module Common
             ' Assigning the result in Finally means a failed lookup still returns a usable path:
             ' the rootDSE URL built above, never an empty string.
             GetDefalutNamingContextEx = strADSUrl
+            If objDEntry IsNot Nothing Then objDEntry.Close()
         End Try
     End Function
     ''Function to get the default name context
@@ -133,7 +139,7 @@ Module Common
     Public Function GetLDAPFilterString(ByVal RecipientObjectClassName As String) As String
         Dim strFilter As String = String.Empty
         Try
-            ' The first four names are matched case-insensitively. Any unrecognised name falls
+            ' All five names are matched case-insensitively. Any unrecognised name falls
             ' through to the combined filter below.
             If String.Compare(RecipientObjectClassName, "Mailbox-Enabled User", True) = 0 Then
                 strFilter = "(&(objectCategory=person)(objectClass=user)(|(homeMDB=*)(msExchHomeServerName=*)))"
@@ -143,7 +149,7 @@ Module Common
                 strFilter = "(&(mailnickname=*)(|(&(objectCategory=group)(!(homeMDB=*))(!(msExchHomeServerName=*)))))"
             ElseIf String.Compare(RecipientObjectClassName, "Contact", True) = 0 Then
                 strFilter = "(&(objectCategory=person)(objectClass=contact))"
-            ElseIf String.Compare(RecipientObjectClassName, "Public Folder") = 0 Then
+            ElseIf String.Compare(RecipientObjectClassName, "Public Folder", True) = 0 Then
                 strFilter = "(&(objectCategory=publicFolder)(objectClass=publicFolder)(|(homeMDB=*)(msExchHomeServerName=*)))"
             Else
                 ' This filter matches every recipient type listed above, and each one must also
@@ -201,6 +207,7 @@ Module Common
             If frmReportViewer.CreateReportUsingDataTable(mReportDTable) Then
                 If frmReportViewer.LoadReportViewer() Then
                     frmReportViewer.Export(strTimeStampFolderPath, strReportName, strExportFormat, True, "")
+                    ShowReportViewerInNonInteractiveMode = True
                 End If
             End If
         Catch oExp As Exception
@@ -217,14 +224,14 @@ Module Common
         Try
             If System.IO.Directory.Exists(itemToZip) Then
                 If System.IO.Directory.GetFiles(itemToZip).Length > 0 Then
-                    ' Only the file name is kept, not the relative folder, so the folder tree is
-                    ' flattened into one level of the package.
+                    ' The path relative to the root folder is kept, so the folder tree is
+                    ' preserved in the package.
                     For Each Filename As String In System.IO.Directory.GetFiles(itemToZip)
-                        FilePath = System.IO.Path.GetFileName(Filename)
+                        FilePath = Filename.Substring(rootPath.Length).TrimStart("\"c, "/"c).Replace("\", "/")
                         AddFileToZip(FilePath, Filename, zipFilePackage, strErrorLogFileName)
                     Next
                 End If
-                ' Each subfolder is zipped recursively with the same flattening of names.
+                ' Each subfolder is zipped recursively with the same relative naming.
                 If System.IO.Directory.GetDirectories(itemToZip).Length > 0 Then
                     For Each foldername As String In System.IO.Directory.GetDirectories(itemToZip)
                         AddFilesAndFolder(foldername, zipFilePackage, strErrorLogFileName)
@@ -283,14 +290,16 @@ Module Common
             ElseIf fileExt = ".pdf" Then
                 Extension = "application/pdf"
             ElseIf fileExt = ".doc" OrElse fileExt = ".docx" OrElse fileExt = ".ppt" OrElse fileExt = ".xls" Then
-                Extension = "text/richtext"
+                Extension = "application/octet-stream"
             Else
                 Extension = "application/octet-stream"
             End If
             newPackagePart = zipFilePackage.CreatePart(fileUri, Extension, System.IO.Packaging.CompressionOption.Normal)
             ' The whole file is read into memory before being written to the part.
             fileContent = System.IO.File.ReadAllBytes(sourceFilePath)
-            newPackagePart.GetStream().Write(fileContent, 0, fileContent.Length)
+            Using partStream As System.IO.Stream = newPackagePart.GetStream()
+                partStream.Write(fileContent, 0, fileContent.Length)
+            End Using
 
         Catch ex As Exception
             WriteToLogFile(MODULE_NAME, "AddFileToZip", ex.Message, strErrorLogFileName)
@@ -300,7 +309,7 @@ Module Common
     Public Function ZipFilesAndFolders(ByVal itemToZip As String, ByVal zipFilePath As String, ByVal strErrorLogFileName As String) As Boolean
         Dim Seperator As Char = ";"c
         Dim Fileinfo As System.IO.FileInfo
-        Dim ZipPackage As System.IO.Packaging.Package
+        Dim ZipPackage As System.IO.Packaging.Package = Nothing
         Try
             ZipFilesAndFolders = False
             'A new package is created each time
@@ -343,6 +352,12 @@ Module Common
         Catch ex As Exception
             ZipFilesAndFolders = False
             WriteToLogFile(MODULE_NAME, "ZipFilesAndFolders", ex.Message, strErrorLogFileName)
+        Finally
+            Try
+                If ZipPackage IsNot Nothing Then ZipPackage.Close()
+            Catch ex As Exception
+                WriteToLogFile(MODULE_NAME, "ZipFilesAndFolders", ex.Message, strErrorLogFileName)
+            End Try
         End Try
     End Function
 
