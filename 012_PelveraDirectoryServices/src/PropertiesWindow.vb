@@ -45,7 +45,7 @@ Friend Class PropertiesWindow
 
     Private Sub PropertiesWindow_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' Every failing statement is skipped. An attribute missing from a result makes its (0)
-        ' index throw, so that variable keeps its earlier value.
+        ' index throw, so that variable stays empty for that result.
         On Error Resume Next
 
         Dim strEmail As String
@@ -92,6 +92,7 @@ Friend Class PropertiesWindow
                         ' Each result overwrites all fields, so with several matches the last one
                         ' is shown. With none, the designer text "Test" stays.
                         For Each searchResult In searchResultCollection
+                            strGivenName = "" : strInitials = "" : strLastName = "" : strDisplayName = "" : strDepartment = "" : strCompany = "" : strTitle = "" : strAlias = "" : strMail = "" : strMobile = "" : strWebpage = ""
                             strGivenName = searchResult.Properties.Item("givenName")(0).ToString
                             strInitials = searchResult.Properties.Item("initials")(0).ToString
                             strLastName = searchResult.Properties.Item("sn")(0).ToString
@@ -118,6 +119,7 @@ Friend Class PropertiesWindow
                             Me.txtWebpage.Text = strWebpage
                         Next
                     End If
+                    searchResultCollection.Dispose()
                 End If
                 programImagesSearcher.Dispose()
             End If
