@@ -210,6 +210,11 @@ Friend Class RecipientPickerDialog
 
         Finally
 
+            If deRootDSE IsNot Nothing Then
+                deRootDSE.Close()
+                deRootDSE = Nothing
+            End If
+
         End Try
 
     End Sub
@@ -257,7 +262,13 @@ Friend Class RecipientPickerDialog
 
             ' ResultFound is handled on the search thread, so the row is added through Invoke on
             ' the UI thread. Invoke blocks the search thread until the row is buffered.
-            Me.Invoke(invocation, New Object() {ObjectName, ObjectPath})
+            Try
+                Me.Invoke(invocation, New Object() {ObjectName, ObjectPath})
+            Catch ex As ObjectDisposedException
+                ' The form has closed, so the row is dropped.
+            Catch ex As InvalidOperationException When Me.IsDisposed OrElse Me.Disposing OrElse Not Me.IsHandleCreated
+                ' The form has closed, so the row is dropped.
+            End Try
 
 
         End If
@@ -370,7 +381,13 @@ Friend Class RecipientPickerDialog
 
         ' Completion also arrives on the search thread and must be marshalled before the controls
         ' are touched.
-        Me.Invoke(invocation)
+        Try
+            Me.Invoke(invocation)
+        Catch ex As ObjectDisposedException
+            ' The form has closed, so there is nothing left to update.
+        Catch ex As InvalidOperationException When Me.IsDisposed OrElse Me.Disposing OrElse Not Me.IsHandleCreated
+            ' The form has closed, so there is nothing left to update.
+        End Try
 
 
     End Sub
