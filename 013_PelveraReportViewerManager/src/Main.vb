@@ -779,9 +779,13 @@ Public Class Main
                 Try
                     m_streams = New List(Of Stream)()
                     ' Render calls CreateStream once per page, and each call opens a file and adds
-                    ' it to m_streams. This uses _localReport, which ShowReport creates only when
-                    ' IsShowGUI is False.
-                    _localReport.Render("Image", deviceInfo, New CreateStreamCallback(AddressOf CreateStream), warnings)
+                    ' it to m_streams. This uses the viewer's report when IsShowGUI is True,
+                    ' otherwise the standalone _localReport from ShowReport.
+                    If _instRdlGenerator.IsShowGUI Then
+                        _instFrmMain.rvMain.LocalReport.Render("Image", deviceInfo, New CreateStreamCallback(AddressOf CreateStream), warnings)
+                    Else
+                        _localReport.Render("Image", deviceInfo, New CreateStreamCallback(AddressOf CreateStream), warnings)
+                    End If
                     ' setting the position of each stream item in the list to zero.
                     Dim stream As Stream
                     ' Each page stream is left at its end after rendering. It is rewound so
@@ -791,11 +795,11 @@ Public Class Main
                     Next
 
                 Catch ex As Exception
-                    ' Render failures carry their causes as inner exceptions; each inner message
-                    ' in the chain is logged.
+                    ' Render failures carry their causes as inner exceptions; each message in the
+                    ' chain is logged.
                     Dim exception As Exception
 
-                    exception = ex.InnerException
+                    exception = ex
 
                     While Not exception Is Nothing
                         WriteToLog(_myName, System.Reflection.MethodBase.GetCurrentMethod.Name & " - Render exception handler", Err.Number.ToString, exception.Message)
@@ -808,6 +812,7 @@ Public Class Main
                     ' print job.
                     m_currentPageIndex = 0
                     Print()
+                    bValidEntry = (m_streams.Count > 0 AndAlso m_currentPageIndex = m_streams.Count)
 
                     If Not m_streams Is Nothing Then
 
@@ -830,10 +835,8 @@ Public Class Main
                             Try
                                 If FileIO.FileSystem.FileExists(printExportFilePath) Then
                                     FileIO.FileSystem.DeleteFile(printExportFilePath)
-                                    bValidEntry = True
                                 End If
                             Catch ex As IOException
-                                bValidEntry = False
                                 WriteToLog(_myName, System.Reflection.MethodBase.GetCurrentMethod.Name, Err.Number.ToString, ex.Message)
                             End Try
                             pageIndex += 1
@@ -1685,6 +1688,14 @@ Public Class Main
             UpdateUserSpecificChartCategoryExpressions = False
 
             For i = 0 To ReportGenerator.lstUserSpecificChartCategoryProperties.Count - 1
+                skipExternalOnFieldExpression = False
+                skipExternalOnLabelExpression = False
+                skipInternalOnFieldExpression = False
+                skipInternalOnLabelExpression = False
+                groupExternalExpressionOnField = ""
+                groupExternalExpressionOnLabel = ""
+                groupInternalExpressionOnField = ""
+                groupInternalExpressionOnLabel = ""
                 For k = 0 To ReportGenerator.lstChartCategoryDataParameters.Count - 1
                     objUserSpecificChartCategoryProperties = ReportGenerator.lstUserSpecificChartCategoryProperties(i)
                     objChartDataParameters = ReportGenerator.lstChartCategoryDataParameters(k)
@@ -2036,8 +2047,9 @@ Public Class Main
     Private Sub PrintPage(ByVal sender As Object, ByVal ev As PrintPageEventArgs)
 
         Try
-            Dim pageImage As New Metafile(m_streams(m_currentPageIndex))
-            ev.Graphics.DrawImage(pageImage, ev.PageBounds)
+            Using pageImage As New Metafile(m_streams(m_currentPageIndex))
+                ev.Graphics.DrawImage(pageImage, ev.PageBounds)
+            End Using
             m_currentPageIndex = m_currentPageIndex + 1
             ev.HasMorePages = (m_currentPageIndex < m_streams.Count)
         Catch ex As Exception
