@@ -457,6 +457,8 @@ Namespace Schedule
                     ' before the case-insensitive comparison.
                     If strTaskName.Trim.ToLower.EndsWith(".job") = False Then
                         strScheduleTaskName = strTaskName + ".job"
+                    Else
+                        strScheduleTaskName = strTaskName
                     End If
 
                     For i = 0 To UBound(allTasks)
@@ -554,6 +556,9 @@ Namespace Schedule
                                 strFlags = Replace(CStr(strFlags), "DISABLE_JOB", "")
                                 If Mid$(Trim$(CStr(strFlags)), 1, 1) = "|" Then
                                     strFlags = Mid$(Trim$(CStr(strFlags)), 2)
+                                End If
+                                If Right$(Trim$(CStr(strFlags)), 1) = "|" Then
+                                    strFlags = Left$(Trim$(CStr(strFlags)), Len(Trim$(CStr(strFlags))) - 1)
                                 End If
                             End If
                         Else
