@@ -50,6 +50,32 @@ Namespace ADODB
             Return New Recordset()
         End Function
 
+        ''' <summary>A transaction on the file: CommitTrans keeps and RollbackTrans undoes what ran
+        ''' since. Returns the nesting level, 1.</summary>
+        Public Function BeginTrans() As Integer
+            RunTrans("BEGIN")
+            Return 1
+        End Function
+
+        Public Sub CommitTrans()
+            RunTrans("COMMIT")
+        End Sub
+
+        Public Sub RollbackTrans()
+            RunTrans("ROLLBACK")
+        End Sub
+
+        Private Sub RunTrans(ByVal sql As String)
+            If Db Is Nothing Then Throw AdoError(adErrObjectClosed, "Operation is not allowed when the object is closed.")
+            Try
+                Using cmd As SqliteCommand = NewCommand(Db, sql, Nothing)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Catch ex As Exception
+                Throw JetError(ex)
+            End Try
+        End Sub
+
         Public Sub Close()
             If Db Is Nothing Then Throw AdoError(adErrObjectClosed, "Operation is not allowed when the object is closed.")
             Db.Close()
