@@ -45,7 +45,7 @@ Partial Module mGlob
     ''' <summary>
     ''' Stores one row per call: mainitem, the count of subitems, then each subitem. When
     ''' IsPresentAlready is True, earlier rows for mainitem are dropped first. An empty subitems
-    ''' list writes nothing. Errors are swallowed, so a failed save leaves the file unchanged.
+    ''' list adds no row. Errors are swallowed, so a failed save leaves the file unchanged.
     ''' </summary>
     Public Sub SaveSelectedItems_Compared(ByVal mainitem As String, ByVal subitems As List(Of String), Optional ByVal IsPresentAlready As Boolean = False)
         Dim ExistingSelection As New DataSet("ComparedSelection")
@@ -102,6 +102,9 @@ Partial Module mGlob
                 For Each item As DataRow In searchResultsItems
                     ExistingSelection.Tables("Selecteddetails").Rows.Remove(item)
                 Next
+                If subitems.Count = 0 Then
+                    ExistingSelection.WriteXml(Path.Combine(My.Application.Info.DirectoryPath, "ComparedSelecteddetails.xml"))
+                End If
                 If subitems.Count <> 0 Then
                     CheckCreateTempFileForReference()
                     If MergeExistingSelection.Columns.Contains("mainitem") = False Then
