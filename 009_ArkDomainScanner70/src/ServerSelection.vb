@@ -1121,6 +1121,7 @@ ExitHandler:
 ErrorHandler:
 
         WriteToLogFile(UserProfInfoObject.ErrorLogFileName, Err.Number, Err.Description, "Server Selection", "GetComputersInDomainex", String.Empty)
+        bool_res = False
         Resume ExitHandler
 
     End Function
