@@ -454,6 +454,7 @@ Partial Friend Class frmArchiveExport
         objRSCompList = Nothing
 
         objConnLocal = CreateObject("ADODB.Connection")
+        Try
 
 
         ' If the TempScheduleInfo database cannot be opened, nothing is deleted or added, and the
@@ -491,6 +492,10 @@ Partial Friend Class frmArchiveExport
             End If
             CloseConnection(objConnLocal)
         End If
+        Finally
+            CloseRecordset(objRSCompList, True)
+            CloseConnection(objConnLocal)
+        End Try
     End Sub
 
     '' Added to accommodate Collection of Host names from Profiles
