@@ -286,7 +286,8 @@ Partial Class mdiARK
 #End Region
 
     Public Sub PreviewReport()
-        ' Errors never reach the caller. A failing statement is skipped and the next one runs.
+        ' Errors never reach the caller. Up to the choice of printer a failing statement is skipped;
+        ' from there a failure ends the preview and is shown to the user.
         On Error Resume Next
         If ActiveMdiChild Is Nothing Then
             Exit Sub
@@ -306,6 +307,7 @@ Partial Class mdiARK
         Else
             ObjPrinter = CreateObject("ARKPreview_MSH.IARKPrinter_MSH")
         End If
+        On Error GoTo PreviewError
         ObjPrinter.ProductName = "SELLETO"
         ObjPrinter.EvalMsg = gStr_EvalMesg & " Please purchase the product to activate all features. Thank you for evaluating SELLETO."
         ObjPrinter.Evalversion = False
@@ -339,6 +341,10 @@ Partial Class mdiARK
 
         ObjPrinter.ShowPreview()
         ObjPrinter = Nothing
+        Exit Sub
+PreviewError:
+        ObjPrinter = Nothing
+        MsgBox("Unable to show preview. " & Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "SELLETO")
     End Sub
 
 End Class
