@@ -61,6 +61,7 @@ Partial Friend Class MainForm
         Dim strServerName As String = String.Empty
         Dim AExportSettingsInfoObj As New SELLETOCommon.ExportSettingsInfo
         Me.Refresh()
+        If ActiveMdiChild Is Nothing Then Exit Sub
         Call ReportController.LockWindowUpdate(CObj(ActiveMdiChild).Handle.ToInt32)
         Try
         If ActiveMdiChild.Name = "frmBuiltinReport" Or ActiveMdiChild.Name = "frmPowerSearchReports" Then
