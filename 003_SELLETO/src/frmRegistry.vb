@@ -354,6 +354,7 @@ Friend Class frmRegistry
         ' The close is cancelled while Processing is set.
         If Processing Then Cancel = True
         eventArgs.Cancel = Cancel
+        If eventArgs.Cancel Then Exit Sub
 		'kill all the processes of registrykeyeneration
 		Dim RegistryKeyEnumeration() As Process = Process.GetProcessesByName("RegistryKeyEnumeration")
 		For Each P As Process In RegistryKeyEnumeration
