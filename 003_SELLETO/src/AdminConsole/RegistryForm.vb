@@ -343,8 +343,8 @@ Partial Friend Class RegistryForm
 		' Closing is cancelled while a report is still being processed.
 		If ReportController.Processing = True Then Cancel = True
 		eventArgs.Cancel = Cancel
-		' Every process with this name is killed on each close attempt, including one cancelled
-		' just above.
+		If eventArgs.Cancel Then Exit Sub
+		' Every process with this name is killed when the form closes.
 		Dim processes As Process() = Process.GetProcessesByName("RegistryKeyEnumeration")
 		Dim p As Process
 		For Each p In processes
