@@ -464,7 +464,7 @@ Friend Class frmResources
                     frmFilter = Nothing
                 Case "customize"
                     frmCustomView.ShowDialog()
-                    frmFilter = Nothing
+                    frmCustomView = Nothing
                 Case "email"
                     GetDomain_Host(tvwEnterprise, GObj_DataHandler.gstr_resource, strDomain, strComputer)
                     EmailReportViewerDataEX(Me, Me.ReportViewerSQLQuery, Me.ReportDBName, "", strDomain, strComputer, False)
@@ -475,7 +475,8 @@ Friend Class frmResources
 
         Exit Sub
 ErrHandler:
-        ' Errors are logged with the form and procedure names, then the handler exits.
+        ' Errors are logged with the form and procedure names, a failed refresh enables the toolbar
+        ' again, then the handler exits.
         WriteToLog(Err.Number, Err.Description, "frmResources", "tbrTools_ButtonClick")
         If Toolitem.Name = "refreshex" Then DisableToolBarIcons(GObj_DataHandler.gstr_resource, tbrTools, True)
         Resume ExitSub
