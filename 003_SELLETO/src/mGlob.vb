@@ -261,7 +261,7 @@ Partial Friend Module mGlob
                     Zap("tblADServers", CurrentPath("arkmain.lst"), "[Domain Name]=" & Quotes(strComputerName))
 
                     AddNodes(ATTreeView, ANodeDomain, ABWithSelectedPicture, AStr_SelPict, AStr_DomainName, ABWithRoot)
-                    If ANodeDomain.ImageKey = "domainerror" Then
+                    If Not ANodeDomain Is Nothing AndAlso ANodeDomain.ImageKey = "domainerror" Then
                         ANodeDomain.FirstNode.Text = "No Servers/Workstations found"
                         ANodeDomain.ImageKey = "domainerror"
                         ANodeDomain.FirstNode.ImageKey = "computererror"
@@ -270,7 +270,7 @@ Partial Friend Module mGlob
                 End If
             Else
                 AddNodes(ATTreeView, ANodeDomain, ABWithSelectedPicture, AStr_SelPict, AStr_DomainName, ABWithRoot)
-                If ANodeDomain.ImageKey = "domainerror" Then
+                If Not ANodeDomain Is Nothing AndAlso ANodeDomain.ImageKey = "domainerror" Then
                     ANodeDomain.FirstNode.Text = "No Servers/Workstations found"
                     ANodeDomain.ImageKey = "domainerror"
                     ANodeDomain.FirstNode.ImageKey = "computererror"
