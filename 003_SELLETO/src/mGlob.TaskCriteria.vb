@@ -5,7 +5,8 @@ Partial Friend Module mGlob
 
     ''' <summary>
     ''' Copies tblCriteria1 and tblCriteria2 rows between the schedule and temporary databases.
-    ''' Errors are only logged, so the caller cannot tell a partial copy from a full one.
+    ''' Errors are only logged; the deletes and copies on the destination run in one transaction,
+    ''' which an error rolls back.
     ''' </summary>
     Private Sub MoveCriteriaInfoOfReportsForTask(ByRef strMoveDataTo As String, ByRef strSourceDB As String, ByRef strDestDB As String, Optional ByRef strTaskName As String = "")
         On Error GoTo Error_Handler
@@ -13,6 +14,7 @@ Partial Friend Module mGlob
         Dim oSourceConn As Object
         Dim oDestConn As Object
         Dim oRs As Object = Nothing
+        Dim blnInTrans As Boolean
 
         oSourceConn = CreateObject("ADODB.Connection")
         oDestConn = CreateObject("ADODB.Connection")
@@ -20,6 +22,8 @@ Partial Friend Module mGlob
 
         If OpenConnection(oSourceConn, strSourceDB) Then
             If OpenConnection(oDestConn, strDestDB) Then
+                oDestConn.BeginTrans()
+                blnInTrans = True
                 Dim strTblCriteria1 As String
                 Dim strTblCriteria2 As String
                 Dim strEmptyCriteria1 As String
@@ -86,6 +90,8 @@ Partial Friend Module mGlob
                     Loop
                     CloseRecordset(oRs, True)
                 End If
+                oDestConn.CommitTrans()
+                blnInTrans = False
                 CloseConnection(oDestConn)
             End If
             CloseConnection(oSourceConn)
@@ -108,6 +114,10 @@ Error_Handler_Exit:
 
 Error_Handler:
         WriteToLog(Err.Number, Err.Description, "mGlob", "MoveCriteriaInfoOfReportsForTask")
+        If blnInTrans Then
+            blnInTrans = False
+            oDestConn.RollbackTrans()
+        End If
         Resume Error_Handler_Exit
     End Sub
     ''' <summary>
@@ -120,6 +130,7 @@ Error_Handler:
         Dim oSourceConn As Object
         Dim oDestConn As Object
         Dim oRs As Object = Nothing
+        Dim blnInTrans As Boolean
 
         oSourceConn = CreateObject("ADODB.Connection")
         oDestConn = CreateObject("ADODB.Connection")
@@ -127,6 +138,8 @@ Error_Handler:
 
         If OpenConnection(oSourceConn, strSourceDB) Then
             If OpenConnection(oDestConn, strDestDB) Then
+                oDestConn.BeginTrans()
+                blnInTrans = True
                 Dim strTbltCustomList As String
                 Dim strEmptyRecordset As String
 
@@ -162,6 +175,8 @@ Error_Handler:
                     Loop
                     CloseRecordset(oRs, True)
                 End If
+                oDestConn.CommitTrans()
+                blnInTrans = False
 
                 CloseConnection(oDestConn)
             End If
@@ -182,6 +197,10 @@ Error_Handler_Exit:
 
 Error_Handler:
         WriteToLog(Err.Number, Err.Description, "mGlob", "MoveCustomDataForTask")
+        If blnInTrans Then
+            blnInTrans = False
+            oDestConn.RollbackTrans()
+        End If
         Resume Error_Handler_Exit
     End Sub
     ''' <summary>
