@@ -1472,16 +1472,18 @@ Public Class Domains
             Dim tmpBuf As IntPtr
             Dim server As SERVER_INFO_101
             Dim Buffer As IntPtr
+            Dim ptrDomain As IntPtr = IntPtr.Zero
 
             ' Wrap the call in a Try block to catch errors.
             Try
                 bufPtr = Nothing
+                ptrDomain = Marshal.StringToHGlobalAuto(mstrDomainName)
                 ' Call the Win32  NetServerEnum API to obtain a list of 
                 ' servers in this domain.
                 intReturn =
                     Utilities.NetServerEnum(Buffer, intLevel, bufPtr, nPrefMaxLen, intEntriesRead,
                               intTotalEntries, 2,
-                              Marshal.StringToHGlobalAuto(mstrDomainName), IntPtr.Zero)
+                              ptrDomain, IntPtr.Zero)
                 ' If the API call succeeded, walk the returned server entries.
                 If (intReturn = 0) OrElse
                    (intReturn = 234) Then
@@ -1508,7 +1510,7 @@ Public Class Domains
                             ' Entries lie back to back in the buffer, so the next one starts one
                             ' struct size further on.
                             tmpBuf =
-                                CType(CType(tmpBuf, Integer) + Marshal.SizeOf(server), IntPtr)
+                                New IntPtr(tmpBuf.ToInt64() + Marshal.SizeOf(server))
 
                         Next nCount
 
@@ -1524,6 +1526,7 @@ Public Class Domains
             Finally
                 '  Ensure buffer is freed. 
                 If IntPtr.Zero <> bufPtr Then Utilities.NetApiBufferFree(bufPtr)
+                If IntPtr.Zero <> ptrDomain Then Marshal.FreeHGlobal(ptrDomain)
             End Try
         Catch ex As Exception
             ' Catch and inform of any errors.
