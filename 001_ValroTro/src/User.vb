@@ -587,6 +587,7 @@ ERROR_HANDLER:
             HasRights = False
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "Has Rights")
         Finally
+            If Not objDirEntry Is Nothing Then objDirEntry.Dispose()
             If Not objDirEntry Is Nothing Then objDirEntry = Nothing
         End Try
     End Function
