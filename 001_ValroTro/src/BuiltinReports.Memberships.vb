@@ -718,6 +718,7 @@ Partial Public Class BuiltinReports
             'local machine but donot have rights to read from DS
         Finally
             HasRights = blnHasRights
+            If objdomaingroupdire IsNot Nothing Then objdomaingroupdire.Dispose()
             objdomaingroupdire = Nothing
         End Try
     End Function
