@@ -366,8 +366,17 @@ ErrHandler:
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, cstrAppname, "GetUserGeneralDetails")
+            If Not rsDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
+            End If
+            If Not conDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
+            End If
 
         Finally
+            If results IsNot Nothing Then results.Dispose()
+            If srch IsNot Nothing Then srch.Dispose()
+            If pc IsNot Nothing Then pc.Dispose()
             pc = Nothing
             srch = Nothing
             results = Nothing
@@ -574,6 +583,7 @@ ErrHandler:
                 userGroupRecdSet.AddNew()
                 userGroupRecdSet("Host Name") = "\\" & mstrHostName
                 userGroupRecdSet("Display Name") = userEntry.Name
+                userGroupRecdSet.UpDate()
             End If
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, cstrAppname, "GetLocalUserGroupsDir")
@@ -610,9 +620,9 @@ ErrHandler:
                 objUserInfo3 = CType(Marshal.PtrToStructure(buffPtr, GetType(UserInfo.USER_INFO_3)), UserInfo.USER_INFO_3)
             End If
             If buffPtr = IntPtr.Zero Then
-                UserInfo.NetApiBufferFree(buffPtr)
                 Exit Sub
             End If
+            UserInfo.NetApiBufferFree(buffPtr)
             If apiErr = 0 Then
                 If BackEndDatabase = 0 Then
                     strQuery = "Select * from [tblUserMain] where 1=2"
@@ -686,12 +696,10 @@ ErrHandler:
                         Else
                             rsUserGroup("Account Disabled") = "No"
                         End If
-                        If objUserInfo3.usri3_workstations <> String.Empty Then
-                            If objUserInfo3.usri3_workstations = String.Empty Then
-                                rsUserGroup("Logon Machines") = "Any Workstation"
-                            Else
-                                rsUserGroup("Logon Machines") = objUserInfo3.usri3_workstations
-                            End If
+                        If objUserInfo3.usri3_workstations = String.Empty Then
+                            rsUserGroup("Logon Machines") = "Any Workstation"
+                        Else
+                            rsUserGroup("Logon Machines") = objUserInfo3.usri3_workstations
                         End If
                         ' 0 means no logon was recorded, and the column is then left unset.
                         If objUserInfo3.usri3_last_logon <> 0 Then
@@ -904,6 +912,12 @@ ErrHandler:
             End If
         Catch ex As Exception
             ReportStatus.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName, Err.Number, ex.Message, cstrAppname, "GetUserDetailsFromDC", "Users", Me.TimeStamp)
+            If Not rsDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
+            End If
+            If Not conDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
+            End If
         Finally
             If Not rsDB Is Nothing Then
                 rsDB = Nothing
@@ -911,6 +925,9 @@ ErrHandler:
             If Not conDB Is Nothing Then
                 conDB = Nothing
             End If
+            If results IsNot Nothing Then results.Dispose()
+            If srch IsNot Nothing Then srch.Dispose()
+            If pc IsNot Nothing Then pc.Dispose()
             pc = Nothing
             srch = Nothing
             results = Nothing
@@ -1052,8 +1069,17 @@ ErrHandler:
             End If
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, cstrAppname, "GetobjectDetailsFromDC")
+            If Not rsDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
+            End If
+            If Not conDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
+            End If
 
         Finally
+            If results IsNot Nothing Then results.Dispose()
+            If srch IsNot Nothing Then srch.Dispose()
+            If pc IsNot Nothing Then pc.Dispose()
             pc = Nothing
             srch = Nothing
             results = Nothing
@@ -1458,6 +1484,7 @@ ErrHandler:
             has = False
             WriteToLog(Err.Number, Err.Description, cstrAppname, "Has Rights")
         Finally
+            If root IsNot Nothing Then root.Dispose()
             root = Nothing
         End Try
         Return has
@@ -1563,6 +1590,7 @@ ErrHandler:
                     Using colResults As SearchResultCollection = objDirChild.FindAll
                     For Each Result In colResults
                         coll = Result.Properties
+                        strGroupDesc = String.Empty
 
                         For Each ispd In coll.PropertyNames
 
@@ -1975,14 +2003,9 @@ ErrHandler:
                                         GoTo NextPrivilege
                                     End If
                                     objException = New Win32Exception(LsaNtStatusToWinError(rc))
-                                    ' A failure for one right is written to the report only when
-                                    ' its system message reads "Access is denied". Any other
-                                    ' failure is dropped and the loop continues. The test compares
-                                    ' message text, so it matches only where Windows returns that
-                                    ' wording.
-                                    If String.Equals(objException.Message, "Access is denied", System.StringComparison.CurrentCultureIgnoreCase) Then
-                                        ReportStatus.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, "Privilege: " & item.Value(1), objException.ErrorCode, objException.Message, cstrAppname, "CollectPrivileges", "Users", Me.TimeStamp)
-                                    End If
+                                    ' A failure for one right is written to the report, and the
+                                    ' loop continues with the next right.
+                                    ReportStatus.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, "Privilege: " & item.Value(1), objException.ErrorCode, objException.Message, cstrAppname, "CollectPrivileges", "Users", Me.TimeStamp)
                                     objException = Nothing
                                 End If
 NextPrivilege:
@@ -2169,7 +2192,19 @@ NextPrivilege:
             End If
         Catch ex As Exception
             ReportStatus.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName, Err.Number, ex.Message, cstrAppname, "GetUsersFromDC", "Users", Me.TimeStamp)
+            If Not rsDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
+            End If
+            If Not rsUserGroup Is Nothing Then
+                If BackEndDatabase = 0 Then CloseRecordset(rsUserGroup, True) Else CloseRecordsetEx(rsUserGroup)
+            End If
+            If Not conDB Is Nothing Then
+                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
+            End If
         Finally
+            If results IsNot Nothing Then results.Dispose()
+            If srch IsNot Nothing Then srch.Dispose()
+            If pc IsNot Nothing Then pc.Dispose()
             If Not rsDB Is Nothing Then
                 rsDB = Nothing
             End If
