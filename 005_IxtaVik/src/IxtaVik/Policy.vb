@@ -788,12 +788,10 @@ ErrHandler:
                                 Else
                                     Dim objErr As Win32Exception
                                     objErr = New Win32Exception(CInt(LsaNtStatusToWinError(lngStatus)))
-                                    ' A failure is recorded only when its message equals "Access
-                                    ' is denied". Other statuses for this privilege write nothing.
-                                    If String.Equals(objErr.Message, "Access is denied", StringComparison.CurrentCultureIgnoreCase) Then
-                                        SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, "Privilege: " & privilege.Value(1), objErr.ErrorCode, _
-                                                     objErr.Message, strModule, "GetUserRightsAssignmentPolicy", "Policies", TimeStamp)
-                                    End If
+                                    ' A failure for this privilege is recorded, and the loop goes on
+                                    ' with the next privilege.
+                                    SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, "Privilege: " & privilege.Value(1), objErr.ErrorCode, _
+                                                 objErr.Message, strModule, "GetUserRightsAssignmentPolicy", "Policies", TimeStamp)
                                     objErr = Nothing
                                 End If
                                 ' Resetting the count keeps a failed call from reusing the
