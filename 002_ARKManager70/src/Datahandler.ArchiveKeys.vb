@@ -151,11 +151,13 @@ Partial Public Class DataHandler
             ' Inside a Catch block, VB sets the Err object from the caught exception, so
             ' Err.Number and Err.Description describe ex. No transaction is used here, so rows
             ' inserted before a failing statement stay in the table. A rerun passes through Zap
-            ' and the empty check again.
+            ' and the empty check again. An exception skips both close calls above, so they are
+            ' made here instead.
             WriteToLog(Err.Number, Err.Description, "DataHandler", "UpdateNewPrimaryKeys")
+            CloseRecordset(rst, True)
+            CloseConnection(cnn)
         Finally
-            ' Only the references are cleared here. If an exception skipped CloseRecordset or
-            ' CloseConnection, those close calls are not repeated.
+            ' Only the references are cleared here.
             If Not cnn Is Nothing Then cnn = Nothing
             If Not rst Is Nothing Then rst = Nothing
         End Try
