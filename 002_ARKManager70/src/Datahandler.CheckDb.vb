@@ -197,7 +197,7 @@ Partial Public Class DataHandler
                 LCon_MyCon.execute("Create Table [tblSecurityPolicy]([Host Name] Text(255), [Policy Name] Text(255), [Policy Value] Text(255))", , 128S)
                 LCon_MyCon.execute("Create Table [tblEncryptPolicy] ([Host Name] Text(255), [Issued To] Text(65), [Issued By] Text(65), [Expiration Date] Date, [Intended Purpose] Memo, [Friendly Name] Text(255), Status Text(10))", , 128S)
                 LCon_MyCon.execute("Create Table [tblIpPolicy]     ([Host Name] Text(255), [Policy Name] Text(255), [Description] Memo)", , 128S)
-                LCon_MyCon.Execute("create table [tblSecPolicy]          ([Host Name] TEXT(255), [Policy Name] Text(255), [Value] Memo)", 128S)
+                LCon_MyCon.Execute("create table [tblSecPolicy]          ([Host Name] TEXT(255), [Policy Name] Text(255), [Value] Memo)", , 128S)
                 LCon_MyCon.execute("Create Table [tblProfileComputerList] ([Profile Name] Text(150), [Profile Type] Number, [Domain Name] Text(255), [Host Name] Text(255))", , 128S)
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             Case "Events"
@@ -336,7 +336,7 @@ Partial Public Class DataHandler
                 LCon_MyCon.execute("Create Table [tblADServers]       ([Domain Name] Text(25), [Host Name] Text(65), [Server Type] Text(15))", , 128S)
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             Case "DisplayConfigurations"
-                LCon_MyCon.execute("Create table [tblMonitorInfo] ([Domain Name] Text(255), [Host Name] Text(255), [Monitor Name] Text(255), [DPI Setting] Text(15), [Screen Resolution] Text(55), [Manufacturer] Text(255), [Screen Refresh Rate] Text(55) )", 128S)
+                LCon_MyCon.execute("Create table [tblMonitorInfo] ([Domain Name] Text(255), [Host Name] Text(255), [Monitor Name] Text(255), [DPI Setting] Text(15), [Screen Resolution] Text(55), [Manufacturer] Text(255), [Screen Refresh Rate] Text(55) )", , 128S)
                 LCon_MyCon.execute("Create table [tblVideoAdapterInfo] ([Domain Name] Text(255), [Host Name] Text(255), [Adapter Name] Text(255), [Video Mode] Text(255), [Color Quality] Text(15), [DAC Type] Text(255), [Driver Date] Date, [Driver Version] Text(55), [Memory Size (MB)] Text(10) )", , 128S)
                 LCon_MyCon.execute("Create Table [tblServers]([Domain Name] Text(255), [Host Name] Text(255), [Server Type] Text(15))", , 128S)
                 LCon_MyCon.execute("Create table [tblDomainSummaryHostsList] ([Domain Name] Text(255), [Host Name] Text(255))", , 128S)
@@ -346,7 +346,7 @@ Partial Public Class DataHandler
                 LCon_MyCon.execute("Create Table [tblADServers]       ([Domain Name] Text(25), [Host Name] Text(65), [Server Type] Text(15))", , 128S)
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             Case "ComputerStatusInfos"
-                LCon_MyCon.execute("Create table [tblCurrentStatus] ([Domain Name] Text(255), [Host Name] Text(255), [Last Boot Up Time] Date, [System Uptime] Text(55), [Currently Logged on User] Text(255), [User Logged on Since] Date, [Time Elapsed Since Logon] Text(55), [Current Local Time] Date,[Status Recorded as on] Date,  [Percentage of Memory Used] Text(15), [CPU Busy (in percentage)] Text(15),[Logon Server] text(200))", 128S)
+                LCon_MyCon.execute("Create table [tblCurrentStatus] ([Domain Name] Text(255), [Host Name] Text(255), [Last Boot Up Time] Date, [System Uptime] Text(55), [Currently Logged on User] Text(255), [User Logged on Since] Date, [Time Elapsed Since Logon] Text(55), [Current Local Time] Date,[Status Recorded as on] Date,  [Percentage of Memory Used] Text(15), [CPU Busy (in percentage)] Text(15),[Logon Server] text(200))", , 128S)
                 LCon_MyCon.execute("Create Table [tblServers]([Domain Name] Text(255), [Host Name] Text(255), [Server Type] Text(15))", , 128S)
                 LCon_MyCon.execute("Create table [tblDomainSummaryHostsList] ([Domain Name] Text(255), [Host Name] Text(255))", , 128S)
                 LCon_MyCon.execute("Create Table [tblProfileComputerList] ([Profile Name] Text(150), [Profile Type] Number, [Domain Name] Text(255), [Host Name] Text(255))", , 128S)
