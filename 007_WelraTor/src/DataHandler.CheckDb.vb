@@ -344,7 +344,7 @@ Partial Public Class DataHandler
                 LObj_Con.execute("Create Table [tblADServers]       ([Domain Name] Text(25), [Host Name] Text(65), [Server Type] Text(15))", , 128)
 
             Case "DisplayConfigurations"
-                LObj_Con.execute("Create table [tblMonitorInfo] ([Domain Name] Text(255), [Host Name] Text(255), [Monitor Name] Text(255), [DPI Setting] Text(15), [Screen Resolution] Text(55), [Manufacturer] Text(255), [Screen Refresh Rate] Text(55) )", 128)
+                LObj_Con.execute("Create table [tblMonitorInfo] ([Domain Name] Text(255), [Host Name] Text(255), [Monitor Name] Text(255), [DPI Setting] Text(15), [Screen Resolution] Text(55), [Manufacturer] Text(255), [Screen Refresh Rate] Text(55) )", , 128)
                 LObj_Con.execute("Create table [tblVideoAdapterInfo] ([Domain Name] Text(255), [Host Name] Text(255), [Adapter Name] Text(255), [Video Mode] Text(255), [Color Quality] Text(15), [DAC Type] Text(255), [Driver Date] Date, [Driver Version] Text(55), [Memory Size (MB)] Text(10) )", , 128)
                 LObj_Con.execute("Create Table [tblServers]([Domain Name] Text(255), [Host Name] Text(255), [Server Type] Text(15))", , 128)
                 LObj_Con.execute("Create table [tblDomainSummaryHostsList] ([Domain Name] Text(255), [Host Name] Text(255))", , 128)
@@ -355,7 +355,7 @@ Partial Public Class DataHandler
                 LObj_Con.execute("Create Table [tblADServers]       ([Domain Name] Text(25), [Host Name] Text(65), [Server Type] Text(15))", , 128)
 
             Case "ComputerStatusInfos"
-                LObj_Con.execute("Create table [tblCurrentStatus] ([Domain Name] Text(255), [Host Name] Text(255), [Last Boot Up Time] Date, [System Uptime] Text(55), [Currently Logged on User] Text(255), [User Logged on Since] Date, [Time Elapsed Since Logon] Text(55), [Current Local Time] Date,[Status Recorded as on] Date,  [Percentage of Memory Used] Text(15), [CPU Busy (in percentage)] Text(15),[Logon Server] text(200))", 128)
+                LObj_Con.execute("Create table [tblCurrentStatus] ([Domain Name] Text(255), [Host Name] Text(255), [Last Boot Up Time] Date, [System Uptime] Text(55), [Currently Logged on User] Text(255), [User Logged on Since] Date, [Time Elapsed Since Logon] Text(55), [Current Local Time] Date,[Status Recorded as on] Date,  [Percentage of Memory Used] Text(15), [CPU Busy (in percentage)] Text(15),[Logon Server] text(200))", , 128)
                 LObj_Con.execute("Create Table [tblServers]([Domain Name] Text(255), [Host Name] Text(255), [Server Type] Text(15))", , 128)
                 LObj_Con.execute("Create table [tblDomainSummaryHostsList] ([Domain Name] Text(255), [Host Name] Text(255))", , 128)
                 LObj_Con.execute("Create Table [tblProfileComputerList] ([Profile Name] Text(150), [Profile Type] Number, [Domain Name] Text(255), [Host Name] Text(255))", , 128)
@@ -393,7 +393,7 @@ Partial Public Class DataHandler
                 LObj_Con.execute("Create Table [tblAuditPolicy]  ([Host Name] Text(255), [Policy Name] Text(255), [Log Success] Text(3), [Log Failure] Text(3))", , 128)
                 LObj_Con.execute("Create Table [tblPrivileges]   ([Host Name] Text(255), Privilege Text(255), [Account Name] Text(255))", , 128)
                 LObj_Con.execute("Create Table [tblIpPolicy]     ([Host Name] Text(255), [Policy Name] Text(255), [Description] Memo, [Policy Assigned] Text(4), [Last Modified] Text(40))", , 128)
-                LObj_Con.Execute("create table [tblSecPolicy]          ([Host Name] TEXT(255), [Policy Name] Text(255), [Value] Memo)", 128)
+                LObj_Con.Execute("create table [tblSecPolicy]          ([Host Name] TEXT(255), [Policy Name] Text(255), [Value] Memo)", , 128)
                 LObj_Con.execute("Create Table [tblProfileComputerList] ([Profile Name] Text(150), [Profile Type] Number, [Domain Name] Text(255), [Host Name] Text(255))", , 128)
 
             Case "Events"
