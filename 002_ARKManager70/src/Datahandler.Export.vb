@@ -51,7 +51,7 @@ Partial Public Class DataHandler
                 FileOpen(GInt_ExportFile, GStr_File, OpenMode.Append)
 
                 If MblnDataCollected = True Then
-                    PrintLine(GInt_ExportFile, "   <br><br><font <font style='width:98%;background-color:#ffeee0;text-align:center'>End of report</font>")
+                    PrintLine(GInt_ExportFile, "   <br><br><font style='width:98%;background-color:#ffeee0;text-align:center'>End of report</font>")
                 Else
                     PrintLine(GInt_ExportFile, "   <br/><br/><Font Color='Red'>Error in collecting data for all selected items.</Font>")
                 End If
@@ -233,11 +233,12 @@ Err_Renamed:
         ' Open the file
         '------------------------------------------------------
         GStr_File = Gstr_ExportPath & "\" & GStr_FileName & "." & Gstr_ExportFormat
-        ' The header is written only to a new file. An existing file is kept, the result stays
-        ' True, and later rows are appended after its old contents.
+        ' The header is written only to a new file. An existing file is kept and the result is
+        ' False, as for an existing MDB file.
         If Len(Dir(GStr_File, FileAttribute.Hidden Or FileAttribute.ReadOnly Or FileAttribute.System)) = 0 Then
             FileOpen(GInt_ExportFile, GStr_File, OpenMode.Output)
         Else
+            OpenCSV = False
             Exit Function
         End If
 
