@@ -25,6 +25,7 @@ Partial Public Class DataHandler
         'Open Database
         '******************************************************************
         cn = CreateObject("ADODB.Connection")
+        Try
         cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDBName)
         ' State is 0 when closed and nonzero when open, so the Boolean is True only for an open
         ' connection.
@@ -78,10 +79,10 @@ Partial Public Class DataHandler
                         rsNew("Display Name") = rs("Display Name").value
                         rsNew.Update()
 
-                        ' The printer from the copied rows is reused for every default entry
-                        ' below. It stays empty if no row was copied.
+                        ' The first printer named in the copied rows is reused for every default
+                        ' entry below. It stays empty if no row names one.
                         If ISEmpty(strNewPrinter) Then
-                            strNewPrinter = rs("Printer").value
+                            strNewPrinter = Convert.ToString(rs("Printer").value)
                         End If
 
                         rs.MoveNext()
@@ -124,6 +125,12 @@ Partial Public Class DataHandler
             cn.Close()
 
         End If
+        Finally
+            ' An exception skips the close calls above, so they are made here.
+            CloseRecordset(rsNew)
+            CloseRecordset(rs)
+            CloseConnection(cn)
+        End Try
 
         ' Clear the COM references whether or not the connection opened.
         rs = Nothing
