@@ -42,9 +42,9 @@ Partial Public Class DataHandler
                             rstOut("Is Zip") = rstIn("Is Zip").value
                             rstOut("Display Name") = rstIn("Display Name").value
                             rstOut.Update()
-                            ' Only the first printer value read is kept; later rows don't replace
-                            ' it. It becomes the printer for the default entries added below.
-                            If ISEmpty(Printer) Then Printer = rstIn("Printer").value
+                            ' Only the first printer named is kept; later rows don't replace it.
+                            ' It becomes the printer for the default entries added below.
+                            If ISEmpty(Printer) Then Printer = Convert.ToString(rstIn("Printer").value)
                             rstIn.MoveNext()
                         Loop
                         rstOut.Close()
