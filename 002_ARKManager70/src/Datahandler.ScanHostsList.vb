@@ -17,6 +17,7 @@ Partial Public Class DataHandler
 
         adoConn = CreateObject("ADODB.Connection")
 
+        Try
         adoConn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDBName)
         If adoConn.State Then
             adoRst = CreateObject("ADODB.Recordset")
@@ -50,6 +51,11 @@ Partial Public Class DataHandler
 
             adoConn.Close()
         End If
+        Finally
+            ' An exception skips the close calls above, so they are made here.
+            CloseRecordset(adoRst)
+            CloseConnection(adoConn)
+        End Try
         adoRst = Nothing
         adoConn = Nothing
 
