@@ -249,6 +249,7 @@ ErrHandler:
         Dim cn, rs As Object
         Dim strCom, strCommand As String
         cn = CreateObject("ADODB.Connection")
+        Try
         cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strFile)
 
         If cn.State Then
@@ -289,6 +290,10 @@ ErrHandler:
             cn.Close()
 
         End If
+        Finally
+            If rs IsNot Nothing AndAlso rs.State <> 0 Then rs.Close()
+            If cn.State <> 0 Then cn.Close()
+        End Try
 
         rs = Nothing
         cn = Nothing
