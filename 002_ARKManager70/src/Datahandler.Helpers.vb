@@ -176,8 +176,9 @@ Partial Public Class DataHandler
     '    Parameters  : Argument as Object to a Connection
 
     Public Sub MakeDefaultTables(ByRef AObj_Cn As Object)
-        ' 128 is adExecuteNoRecords. There is no error handler here, so if one statement fails,
-        ' the error reaches the caller and the tables after it are not created.
+        ' 128 is adExecuteNoRecords. A statement that fails, for example because its table
+        ' already exists, is skipped and the tables after it are still created.
+        On Error Resume Next
         AObj_Cn.execute("Create Table [tblError]  (Src Text(255), ReportName Text(255), " & _
                         "ErrorNumber Long, ErrorItemName Text(255), ErrorMessage Memo)", , 128S)
         AObj_Cn.execute("Create Table [tblStatus] (Src Text(255), ReportName Text(255), " & _
