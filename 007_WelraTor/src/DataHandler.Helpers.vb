@@ -206,6 +206,9 @@ Partial Public Class DataHandler
         End Select
     End Function
     Public Sub MakeDefaultTables(ByRef AObj_Cn As Object)
+        ' A create that fails, for example because its table already exists, is skipped and the
+        ' tables after it are still created.
+        On Error Resume Next
         'make default dbase if file not exist
         'error table
         AObj_Cn.execute("Create Table [tblError]  (Src Text(255), ReportName Text(255), ErrorNumber Long, ErrorItemName Text(255), ErrorMessage Memo)", , 128)
