@@ -83,16 +83,21 @@ Public Class JetStandInTests
         For Each table As String In {"[tblFilter] ([RLevel] Text(255), [Domain Name] Text(255), [Host Name] Text(255), [STab] Text(255), [Sno] Integer, [Conditions] Memo)",
                                      "[tblCustomView] ([RLevel] Text(255), [Domain Name] Text(255), [Host Name] Text(255), [STab] Text(255), [SFields] Memo)",
                                      "[tblSchedules] ([TaskName] Text(255), [Src Name] Text(255), [RLevel] Text(25), [STab] Text(50))",
-                                     "[tblScheduleMast] ([TaskName] Text(255), [Src Name] Text(255), [File Name] Text(255), [Report Title] Text(255))",
+                                     "[tblScheduleMast] ([TaskName] Text(255), [Src Name] Text(255), [Export] Text(1), [Export Path] Text(255), [Export Format] Text(25), [Print] Text(1), [Printer] Text(255), [File Name] Text(255), [Report Title] Text(255), [Email] Text(6), [Email Format] Text(6), [To Address] Memo, [From Address] Memo, [Mail Subject] Text(255), [Mail Body] Memo, [SMTP Server] Text(50), [Is Zip] Text(6), [Display Name] Memo)",
                                      "[tblScheduleMain] ([TaskName] Text(255))",
                                      "tblDomSummaryHostsList (TaskName Text(255), [Domain Name] Text(25), [Host Name] Text(25))",
                                      "tblDomScanOption (TaskName Text(255), [Domain Name] Text(25), [Option Number] Integer)"}
             catalog.ActiveConnection.Execute("Create Table " & table, , 128)
         Next
+        ' Its tasks print nothing, so they keep no printer.
+        For Each task As String In {"Monthly", "Weekly"}
+            catalog.ActiveConnection.Execute("Insert into tblScheduleMast ([TaskName], [Src Name], [Export], [Print], [File Name], [Report Title]) Values ('" & task & "', 'Services-General', 'Y', 'N', '" & task & "', '" & task & "')", , 128)
+        Next
         catalog.ActiveConnection.Close()
 
-        ' The first start after the update moves the old settings and still adds every newer table.
+        ' The first start after the update moves every task's settings and still adds every newer table.
         Assert.True(handler.CheckDb("Filter"))
+        Assert.Equal(New Object() {"Monthly", "Weekly"}, ReadColumn(file, "Select [TaskName] from tblScheduledReports order by [TaskName]").ToArray())
         Assert.Empty(ReadColumn(file, "Select [Criteria1] from tblCriteria1"))
         Assert.Empty(ReadColumn(file, "Select [Host Input Option] from tblReportHostInputSettings"))
     End Sub
