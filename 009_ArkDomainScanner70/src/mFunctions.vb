@@ -1320,7 +1320,7 @@ LogError:
     ''' Wildcard match where "*" stands for any run of characters. The pattern is split into literal
     ''' pieces. The first piece must be a prefix of the source unless the pattern starts with "*",
     ''' and the last piece must be a suffix unless the pattern ends with "*". Every literal piece
-    ''' must occur somewhere in the source. Comparison is case-sensitive.
+    ''' must occur in the source after the piece before it. Comparison is case-sensitive.
     ''' </summary>
     Private Function ParseString(ByVal strSourceString As String, ByVal strFindWhat As String) As Boolean
         'PURPOSE: This function parses the string for wildcard search
@@ -1344,6 +1344,7 @@ LogError:
         Dim shtCount As Short
         Dim shtCountMyself As Short
         Dim shtUbound As Short
+        Dim intSearchStart As Integer = 1
 
         'replace any occurances of "*" with "+*+"
         strFindWhat = Replace(strFindWhat, "*", "+*+")
@@ -1361,9 +1362,12 @@ LogError:
 
         For shtToCount = 0 To UBound(varFindArray)
             If (varFindArray(shtToCount) <> "*") And (Not IsNothing(varFindArray(shtToCount))) Then
-                ' InStr gives the 1-based position of the first occurrence, or 0 when the piece is
-                ' absent.
-                varLocationArray(shtToCount) = InStr(strSourceString, varFindArray(shtToCount))
+                ' InStr gives the 1-based position of the first occurrence after the previous
+                ' piece, or 0 when the piece is absent there.
+                varLocationArray(shtToCount) = InStr(intSearchStart, strSourceString, varFindArray(shtToCount))
+                If CInt(varLocationArray(shtToCount)) > 0 Then
+                    intSearchStart = CInt(varLocationArray(shtToCount)) + Len(varFindArray(shtToCount))
+                End If
                 ' The first piece is anchored at the start. With "ab*cd", the source "xabcd" gets
                 ' -1 here even though "ab" occurs in it.
                 If shtToCount = 0 Then
