@@ -207,6 +207,10 @@ Namespace UI
         End Sub
 
         Private Sub updatableObject_ProcessStatusUpdate(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
+            If Me.InvokeRequired Then
+                Me.Invoke(New IProcessStatusUpdatable.ProcessStatusUpdateEventHandler(AddressOf updatableObject_ProcessStatusUpdate), sender, e)
+                Return
+            End If
             ' Prevent flicker when the same text is assigned        
             If previousStatusText <> e.StatusText Then
                 lblStatus.Text = e.StatusText
