@@ -546,14 +546,16 @@ Outloop:
                 ' These extensions keep the initial "application/zip" type. Extensions are
                 ' compared lower-cased, so ".PDF" matches ".pdf".
                 Case ".doc", ".docx", ".ppt"
-                Case ".xls" : fileMIMEType = "text/richtext"
+                Case ".xls" : fileMIMEType = "application/octet-stream"
                 Case Else
                     fileMIMEType = "application/octet-stream"
             End Select
             ' Add the File to Package
             Dim zipPackagePart As System.IO.Packaging.PackagePart = zipFilePackage.CreatePart(partUri, fileMIMEType, System.IO.Packaging.CompressionOption.Normal)
             Dim fileBytes As Byte() = System.IO.File.ReadAllBytes(sourceFilePath)
-            zipPackagePart.GetStream().Write(fileBytes, 0, fileBytes.Length)
+            Using partStream As System.IO.Stream = zipPackagePart.GetStream()
+                partStream.Write(fileBytes, 0, fileBytes.Length)
+            End Using
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "AddFileToZip")
         End Try
@@ -567,6 +569,7 @@ Outloop:
     Public Function ZipFilesAndFolders(ByVal itemToZip As String, ByVal zipFilePath As String) As Boolean
         ZipFilesAndFolders = False
         Dim Seperator As Char = ";"
+        Dim zipFilePackage As System.IO.Packaging.Package = Nothing
 
         Try
             ' Delete ZipPath if it exists
@@ -583,7 +586,7 @@ Outloop:
                 End Try
 
             End If
-            Dim zipFilePackage As System.IO.Packaging.Package = System.IO.Packaging.Package.Open(zipFilePath, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+            zipFilePackage = System.IO.Packaging.Package.Open(zipFilePath, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
             For Each item As String In itemToZip.Split(Seperator)
                 If System.IO.Directory.Exists(item) Then
                     rootPath = item
@@ -602,6 +605,12 @@ Outloop:
         Catch ex As Exception
             ZipFilesAndFolders = False
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "ZipFilesAndFolders")
+        Finally
+            Try
+                If zipFilePackage IsNot Nothing Then zipFilePackage.Close()
+            Catch ex As Exception
+                WriteToLog(Err.Number, Err.Description, MODULE_NAME, "ZipFilesAndFolders")
+            End Try
         End Try
     End Function
     Private Sub CheckNameButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckNameButton.Click
