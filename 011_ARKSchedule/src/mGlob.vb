@@ -1295,14 +1295,16 @@ Err_Handler:
                 Case ".ppt"
                     [cType] = [cType]
                 Case ".xls"
-                    [cType] = "text/richtext"
+                    [cType] = "application/octet-stream"
                 Case Else
                     [cType] = "application/octet-stream"
             End Select
             Dim zipPackagePart As System.IO.Packaging.PackagePart = zipFilePackage.CreatePart(packageUri, [cType], System.IO.Packaging.CompressionOption.Normal)
             ' The whole source file is read into memory before it is written to the part.
             Dim bites As Byte() = System.IO.File.ReadAllBytes(sourceFilePath)
-            zipPackagePart.GetStream().Write(bites, 0, bites.Length)
+            Using partStream As System.IO.Stream = zipPackagePart.GetStream()
+                partStream.Write(bites, 0, bites.Length)
+            End Using
         Catch ex As Exception
             WriteToLogFile(ReportExportFolderPath(ERROR_LOG_FILE_NAME), Err.Number, Err.Description, "Mglob", "AddFileToZip", "")
         End Try
@@ -1312,6 +1314,7 @@ Err_Handler:
         Dim blnOpration As Boolean
         Dim filesanddatafolder() As String
         Dim semicolon As Char = CChar(";")
+        Dim zipFilePackage As System.IO.Packaging.Package = Nothing
         Try
             blnOpration = False
             If Not String.IsNullOrEmpty(zipFilePath) Then
@@ -1328,7 +1331,7 @@ Err_Handler:
 
             ' Package.Open writes an Open Packaging Conventions zip, so the archive also holds a
             ' "[Content_Types].xml" entry next to the report files.
-            Dim zipFilePackage As System.IO.Packaging.Package = System.IO.Packaging.Package.Open(zipFilePath, IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
+            zipFilePackage = System.IO.Packaging.Package.Open(zipFilePath, IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
             ' itemToZip is a semicolon-separated list. An entry that is neither an existing folder
             ' nor an existing file is skipped without a log line.
             filesanddatafolder = itemToZip.Split(semicolon)
@@ -1357,6 +1360,12 @@ Err_Handler:
         Catch ex As Exception
             blnOpration = False
             WriteToLogFile(ReportExportFolderPath(ERROR_LOG_FILE_NAME), Err.Number, Err.Description, "Mglob", "ZipFilesAndFolders", "")
+        Finally
+            Try
+                If zipFilePackage IsNot Nothing Then zipFilePackage.Close()
+            Catch ex As Exception
+                WriteToLogFile(ReportExportFolderPath(ERROR_LOG_FILE_NAME), Err.Number, Err.Description, "Mglob", "ZipFilesAndFolders", "")
+            End Try
         End Try
         Return blnOpration
     End Function
