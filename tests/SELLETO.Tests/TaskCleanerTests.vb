@@ -57,6 +57,8 @@ Public Class TaskCleanerTests
         Desktop.Run("mMain", "CheckMDAC")
         Desktop.Run("mMain", "Initialize")
         SaveTasks("CleanA", "CleanB")
+        ' A run of an archive task leaves its report in <data folder>\Export\<task>\<date time>.
+        Directory.CreateDirectory(Path.Combine(_data, "Export", "CleanA", "2026-01-05 10.00.00"))
         ' A profile as Tools > Scan Profiles Manager stores it.
         Assert.True(CBool(Desktop.Run("ProfileManagment", "AddProfile", "CleanProfile", "secret")))
         Assert.Equal(2, CType(CreateObject("VSSSCHEDULEMGR.JobScheduler").GetTasks(), Object()).Length)
