@@ -195,6 +195,7 @@ ErrHandler:
                         ' Below line is added for maintaining the information in mdb file about reports which is being exported *-ARK7-519*.
                         MaintainHistoryInMDB(strReportTitle, strTimeStampFolderPath, strReportTitle, mstr_SrcTaskType,
                             GetArchive_FormatDetails(strTimeStampFolderPath), strDomainORServerName)
+                        blnResult = True
                     End If
                     ' The check is case-sensitive and needs exactly "Y". Printing depends only on
                     ' the report being created, not on LoadReportViewer succeeding.
