@@ -112,7 +112,9 @@ Partial Friend Class frmExporter
                 objRsReportConfig = CreateObject("ADODB.Recordset")
 
                 objRsReportConfig.Open("Select Criteria2 from tblCriteria2 where TaskName =" & Quotes(mstr_SrcTask) & " and ReportID = " & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+                Err.Clear()
                 While Not objRsReportConfig.EOF
+                    If Err.Number <> 0 Then Exit While
                     ' Without Preserve, this leaves exactly one criterion per row. Each row is
                     ' prepared on its own with the same report object.
                     ReDim arrCriteria1(0)
@@ -168,6 +170,7 @@ Partial Friend Class frmExporter
                     End If
                     PrepareReport(mobj_ReportExp, True, arrDomain, arrServer, arrCriteria1)
                     objRsReportConfig.MoveNext()
+                    Err.Clear()
                 End While
                 objRsReportConfig.Close()
                 objRsReportConfig = Nothing
