@@ -186,7 +186,9 @@ Partial Friend Class frmExporter
                 Dim mstrcriteriacoll As String
                 Dim mstrcriteriaprefix As String
 
+                Err.Clear()
                 While Not mobjCriteriaRs.EOF
+                    If Err.Number <> 0 Then Exit While
 
                     ' ReDim without Preserve leaves exactly one criteria value per row.
                     ' PrepareReport then runs once for each criteria row.
@@ -242,6 +244,7 @@ Partial Friend Class frmExporter
 
                     PrepareReport(mRptObj, True, mDomainarr1, mServerArr, mCriteria11)
                     mobjCriteriaRs.MoveNext()
+                    Err.Clear()
                 End While
                 mobjCriteriaRs.Close()
                 mobjCriteriaRs = Nothing
