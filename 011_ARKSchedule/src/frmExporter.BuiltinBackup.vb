@@ -221,8 +221,7 @@ Partial Friend Class frmExporter
                         Else
                             iDomainCounter = 1
                             iServerCounter = 0
-                            ' ReDim to index 1 gives two elements, and only index 0 is filled.
-                            ReDim varDomains(iDomainCounter)
+                            ReDim varDomains(iDomainCounter - 1)
                             varDomains(0) = Mid(rsCredentials("Criteria2").value, 3, InStr(rsCredentials("Criteria2").value, "\") - 3)
                             Cn.Execute("Insert into tblReportConfig (TaskName,ReportID,Detail1) values(" & _
                                        Quotes(mstr_SrcTask) & "," & Quotes(mobjScheduledReportsRs("Report Name").value) & "," & _
