@@ -187,7 +187,9 @@ Partial Friend Class frmExporter
 
                 ' Each criteria row gets its own PrepareReport call, with the domain or server
                 ' arrays rebuilt for that row.
+                Err.Clear()
                 Do While Not lrs_TaskData.EOF
+                    If Err.Number <> 0 Then Exit Do
                     ReDim larr_TaskData(0)
                     ' The first two characters are a prefix. Unless the prefix is "..", it is
                     ' joined to the text after the first backslash. For example, "D:CORP\ALL"
@@ -224,8 +226,7 @@ Partial Friend Class frmExporter
                         Else
                             iDomainCounter = 1
                             iServerCounter = 0
-                            ' ReDim (1) gives two slots, and only slot 0 is filled.
-                            ReDim larr_Domain(iDomainCounter)
+                            ReDim larr_Domain(iDomainCounter - 1)
                             larr_Domain(0) = Mid(lrs_TaskData("Criteria2").value, 3, InStr(lrs_TaskData("Criteria2").value, "\") - 3)
                             lcon_temp.Execute("Insert into tblReportConfig (TaskName,ReportID,Detail1) values(" & Quotes(mstr_SrcTask) & "," & Quotes(mobjScheduledReportsRs("Report Name").value) & "," & Quotes(larr_Domain(0)) & ")")
                         End If
@@ -245,6 +246,7 @@ Partial Friend Class frmExporter
                     Me.PrepareReport(lobj_Rpt, True, larr_Domain, larr_Server, larr_TaskData)
 
                     lrs_TaskData.MoveNext()
+                    Err.Clear()
                 Loop
 
                 lrs_TaskData.Close()
