@@ -221,7 +221,7 @@ Partial Friend Class frmARKBuiltinReport
                                 'If NT 4.0 domain selected
                                 iDomainCounter = 1
                                 iServerCounter = 0 ' Dont delete this as its used further down in code
-                                ReDim MyDomain(iDomainCounter)
+                                ReDim MyDomain(iDomainCounter - 1)
                                 MyDomain(0) = Mid(tvwAccounts.Nodes.Item(intServerCounter).Text, 1, InStr(tvwAccounts.Nodes(intServerCounter).Text, "\") - 1)
                                 StoreCriteriaSelections(tvwInput.SelectedNode.Name, False, MyDomain)
                             End If
