@@ -183,7 +183,9 @@ Partial Friend Class frmExporter
                 rsCredentials.Open("Select Criteria2 from tblCriteria2 where TaskName =" & _
                                     Quotes(mstr_SrcTask) & " and ReportID = " & _
                                     Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+                Err.Clear()
                 Do While Not rsCredentials.EOF
+                    If Err.Number <> 0 Then Exit Do
                     ReDim varCriteria(0)
 
                     ' The first two characters of Criteria2 are kept as a prefix. A ".." value is
@@ -219,8 +221,7 @@ Partial Friend Class frmExporter
                         Else
                             iDomainCounter = 1
                             iServerCounter = 0
-                            ' ReDim to index 1 gives two elements, and only index 0 is filled.
-                            ReDim varDomains(iDomainCounter)
+                            ReDim varDomains(iDomainCounter - 1)
                             varDomains(0) = Mid(rsCredentials("Criteria2").value, 3, InStr(rsCredentials("Criteria2").value, "\") - 3)
                             Cn.Execute("Insert into tblReportConfig (TaskName,ReportID,Detail1) values(" & _
                                        Quotes(mstr_SrcTask) & "," & Quotes(mobjScheduledReportsRs("Report Name").value) & "," & _
@@ -245,6 +246,7 @@ Partial Friend Class frmExporter
                     Call PrepareReport(objReports, True, varDomains, varServers, varCriteria)
 
                     rsCredentials.MoveNext()
+                    Err.Clear()
                 Loop
                 rsCredentials.Close()
                 rsCredentials = Nothing
