@@ -479,12 +479,8 @@ Partial Friend Class frmPowerExport
             CloseConnection(cmdADODB)
         End If
         Finally
-            If rsObj IsNot Nothing AndAlso rsObj.State <> 0 Then
-                CloseRecordset(rsObj, True)
-            End If
-            If cmdADODB IsNot Nothing AndAlso cmdADODB.State <> 0 Then
-                CloseConnection(cmdADODB)
-            End If
+            CloseRecordset(rsObj, True)
+            CloseConnection(cmdADODB)
         End Try
     End Sub
 

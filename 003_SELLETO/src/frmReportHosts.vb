@@ -255,9 +255,9 @@ ErrHandler:
         Resume ErrCleanup
 ErrCleanup:
         On Error Resume Next
-        If Not varRS2 Is Nothing Then Call CloseRecordset(varRS2, True)
-        If Not varDB Is Nothing Then Call CloseRecordset(varDB, True)
-        If Not varRS Is Nothing Then Call CloseConnection(varRS)
+        Call CloseRecordset(varRS2, True)
+        Call CloseRecordset(varDB, True)
+        Call CloseConnection(varRS)
         Call LockWindowUpdate(0)
     End Sub
 

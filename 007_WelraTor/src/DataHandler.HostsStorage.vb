@@ -161,12 +161,12 @@ Partial Public Class DataHandler
         End If
 ExitSub:
         On Error Resume Next
-        If rsServers IsNot Nothing AndAlso rsServers.State <> 0 Then rsServers.Close()
-        If rsDomains IsNot Nothing AndAlso rsDomains.State <> 0 Then rsDomains.Close()
-        If rsSchedules IsNot Nothing AndAlso rsSchedules.State <> 0 Then rsSchedules.Close()
-        If cnServers IsNot Nothing AndAlso cnServers.State <> 0 Then cnServers.Close()
-        If cnDomains IsNot Nothing AndAlso cnDomains.State <> 0 Then cnDomains.Close()
-        If cnSchedules IsNot Nothing AndAlso cnSchedules.State <> 0 Then cnSchedules.Close()
+        CloseIfOpen(rsServers)
+        CloseIfOpen(rsDomains)
+        CloseIfOpen(rsSchedules)
+        CloseIfOpen(cnServers)
+        CloseIfOpen(cnDomains)
+        CloseIfOpen(cnSchedules)
 
         rsSchedules = Nothing
         rsServers = Nothing

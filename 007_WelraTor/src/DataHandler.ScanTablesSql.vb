@@ -130,8 +130,8 @@ ErrorHandler:
             ' The error is logged and not rethrown, so rows inserted before the failure remain.
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "MoveDomainScanHostsListToNewTableSQL")
         Finally
-            If RS IsNot Nothing AndAlso RS.State <> 0 Then RS.Close()
-            If ACN IsNot Nothing AndAlso ACN.State <> 0 Then ACN.Close()
+            CloseIfOpen(RS)
+            CloseIfOpen(ACN)
             RS = Nothing
             ACN = Nothing
         End Try

@@ -101,9 +101,9 @@ Partial Public Class DataHandler
             cnx.Close()
         End If
         Finally
-            If rsNew IsNot Nothing AndAlso rsNew.State Then rsNew.Close()
-            If rs IsNot Nothing AndAlso rs.State Then rs.Close()
-            If cnx IsNot Nothing AndAlso cnx.State Then cnx.Close()
+            CloseIfOpen(rsNew)
+            CloseIfOpen(rs)
+            CloseIfOpen(cnx)
         End Try
 
         rs = Nothing

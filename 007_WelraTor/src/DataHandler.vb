@@ -291,8 +291,8 @@ ErrHandler:
 
         End If
         Finally
-            If rs IsNot Nothing AndAlso rs.State <> 0 Then rs.Close()
-            If cn.State <> 0 Then cn.Close()
+            CloseIfOpen(rs)
+            CloseIfOpen(cn)
         End Try
 
         rs = Nothing

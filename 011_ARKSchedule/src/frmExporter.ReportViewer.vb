@@ -314,12 +314,8 @@ LineCreateReportError:
         Catch ex As Exception
             WriteToLogFile(ApplicationPath("SELLETOErrorLog.Log"), Err.Number, Err.Description, "Schedule", "MaintainHistoryInMDB", "")
         Finally
-            If objRecordset Is Nothing = False Then
-                CloseRecordset(objRecordset, True)
-            End If
-            If objConnection Is Nothing = False Then
-                CloseConnection(objConnection)
-            End If
+            CloseRecordset(objRecordset, True)
+            CloseConnection(objConnection)
         End Try
     End Sub
     ''' <summary>

@@ -272,12 +272,7 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateLocalUserAccounts")
-            If lrecOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(rs, True) Else CloseRecordsetEx(rs)
-            End If
-            If lblnOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(adc) Else CloseDBConnectionEx(adc)
-            End If
+            CloseOpenReportObjects(lrecOpen, rs, lblnOpen, adc)
         Finally
             If Not rs Is Nothing Then
                 rs = Nothing
@@ -380,12 +375,7 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateADUserAccounts")
-            If lrecOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(rs, True) Else CloseRecordsetEx(rs)
-            End If
-            If lblnOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(adc) Else CloseDBConnectionEx(adc)
-            End If
+            CloseOpenReportObjects(lrecOpen, rs, lblnOpen, adc)
         Finally
             If Not results Is Nothing Then results.Dispose()
             If Not srch Is Nothing Then srch.Dispose()
@@ -488,12 +478,7 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, strModuleName, "EnumerateADUserAccounts")
-            If lrecOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(rs, True) Else CloseRecordsetEx(rs)
-            End If
-            If lblnOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(adc) Else CloseDBConnectionEx(adc)
-            End If
+            CloseOpenReportObjects(lrecOpen, rs, lblnOpen, adc)
         Finally
             RemoveSession(mstrHostName, intEstablishedSession)
             If Not results Is Nothing Then results.Dispose()
@@ -602,12 +587,7 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateLocalGroupAccounts")
-            If lrecOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(adc, True) Else CloseRecordsetEx(adc)
-            End If
-            If lblnOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(rsd) Else CloseDBConnectionEx(rsd)
-            End If
+            CloseOpenReportObjects(lrecOpen, adc, lblnOpen, rsd)
         Finally
             If Not oServer Is Nothing Then oServer.Dispose()
             If Not adc Is Nothing Then adc = Nothing
@@ -713,12 +693,7 @@ ErrHandler1:
 
         Catch ex As Exception
             WriteToLog(Err.Number, mstrHostName & Space(3) & Err.Description, strModuleName, "EnumerateADGroupAccounts")
-            If lrecOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(adc1, True) Else CloseRecordsetEx(adc1)
-            End If
-            If lblnOpen Then
-                If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(rsd) Else CloseDBConnectionEx(rsd)
-            End If
+            CloseOpenReportObjects(lrecOpen, adc1, lblnOpen, rsd)
         Finally
             If Not results Is Nothing Then results.Dispose()
             If Not srch Is Nothing Then srch.Dispose()
@@ -850,6 +825,19 @@ ErrHandler1:
             If Not rsd Is Nothing Then rsd = Nothing
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Closes what a listing still holds open after an error: its recordset, then its connection,
+    ''' each only when its flag says that it is open.
+    ''' </summary>
+    Private Sub CloseOpenReportObjects(ByVal blnRecordsetOpen As Boolean, ByRef objRecordset As Object, ByVal blnConnectionOpen As Boolean, ByRef objConnection As Object)
+        If blnRecordsetOpen Then
+            If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseRecordset(objRecordset, True) Else CloseRecordsetEx(objRecordset)
+        End If
+        If blnConnectionOpen Then
+            If BackEndDatabase = ADConnectionManager.BackEndTypes.Access Then CloseConnection(objConnection) Else CloseDBConnectionEx(objConnection)
+        End If
     End Sub
 
 End Class

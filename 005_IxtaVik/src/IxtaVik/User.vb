@@ -366,12 +366,7 @@ ErrHandler:
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, cstrAppname, "GetUserGeneralDetails")
-            If Not rsDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
-            End If
-            If Not conDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
-            End If
+            CloseReportObjects(rsDB, conDB)
 
         Finally
             If results IsNot Nothing Then results.Dispose()
@@ -912,12 +907,7 @@ ErrHandler:
             End If
         Catch ex As Exception
             ReportStatus.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName, Err.Number, ex.Message, cstrAppname, "GetUserDetailsFromDC", "Users", Me.TimeStamp)
-            If Not rsDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
-            End If
-            If Not conDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
-            End If
+            CloseReportObjects(rsDB, conDB)
         Finally
             If Not rsDB Is Nothing Then
                 rsDB = Nothing
@@ -1069,12 +1059,7 @@ ErrHandler:
             End If
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, cstrAppname, "GetobjectDetailsFromDC")
-            If Not rsDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
-            End If
-            If Not conDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
-            End If
+            CloseReportObjects(rsDB, conDB)
 
         Finally
             If results IsNot Nothing Then results.Dispose()
@@ -2192,15 +2177,10 @@ NextPrivilege:
             End If
         Catch ex As Exception
             ReportStatus.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName, Err.Number, ex.Message, cstrAppname, "GetUsersFromDC", "Users", Me.TimeStamp)
-            If Not rsDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
-            End If
             If Not rsUserGroup Is Nothing Then
                 If BackEndDatabase = 0 Then CloseRecordset(rsUserGroup, True) Else CloseRecordsetEx(rsUserGroup)
             End If
-            If Not conDB Is Nothing Then
-                If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
-            End If
+            CloseReportObjects(rsDB, conDB)
         Finally
             If results IsNot Nothing Then results.Dispose()
             If srch IsNot Nothing Then srch.Dispose()
@@ -2304,6 +2284,18 @@ NextPrivilege:
             mem = Nothing
         End Try
     End Function
+
+    ''' <summary>
+    ''' Closes the recordset and then the connection that an error left open; either may be Nothing.
+    ''' </summary>
+    Private Sub CloseReportObjects(ByRef rsDB As Object, ByRef conDB As Object)
+        If Not rsDB Is Nothing Then
+            If BackEndDatabase = 0 Then CloseRecordset(rsDB, True) Else CloseRecordsetEx(rsDB)
+        End If
+        If Not conDB Is Nothing Then
+            If BackEndDatabase = 0 Then CloseConnection(conDB) Else CloseDBConnectionEx(conDB)
+        End If
+    End Sub
 
 End Class
 End Namespace
