@@ -26,6 +26,7 @@ Namespace UI
         Private _isDirty As Boolean
         Private _isCalledByInvalidateRequest As Boolean
         Private _isWelcomeViewAttached As Boolean
+        Private _isActivationFailed As Boolean
 
 
         Protected MustOverride Function CreateFormView(ByVal viewName As String) As FormView
@@ -39,6 +40,8 @@ Namespace UI
 
         Private Sub ActivateView(ByVal viewName As String) Implements INavigator.ActivateView
             Dim view As FormView
+            Dim previousView As FormView = CurrentView
+            Me._isActivationFailed = False
             Try
                 ' Suppresses redraw of the whole form while views are swapped. The Finally block
                 ' always releases it with IntPtr.Zero, even when activation throws; otherwise the
@@ -78,9 +81,16 @@ Namespace UI
 
 
             Catch ex As Exception
-                ' Errors are logged and not rethrown. Navigate has already changed the step count
-                ' by this point.
+                ' Errors are logged and not rethrown. The previous view is restored and Navigate
+                ' undoes its step change.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("NavigatorBase", "ActivateView", viewName, ex.Message)
+                Me._isActivationFailed = True
+                If previousView IsNot Nothing AndAlso Not Me.ContainerPanel.Controls.Contains(previousView) Then
+                    Me.ContainerPanel.Controls.Clear()
+                    AddFormView(previousView)
+                    previousView.Activate()
+                End If
+                CurrentView = previousView
             Finally
                 UIManagement.LockWindowUpdate(IntPtr.Zero)
             End Try
@@ -318,7 +328,11 @@ Namespace UI
                         ' reports the new step.
                         Me._currentStep += 1
                         ActivateView(newViewName)
-                        result = True
+                        If Me._isActivationFailed Then
+                            Me._currentStep -= 1
+                        Else
+                            result = True
+                        End If
                     End If
                 End If
             ElseIf navigateValue = NAVIGATE_BACK Then
@@ -337,7 +351,11 @@ Namespace UI
                     If newViewName <> String.Empty Then
                         Me._currentStep -= 1
                         ActivateView(newViewName)
-                        result = True
+                        If Me._isActivationFailed Then
+                            Me._currentStep += 1
+                        Else
+                            result = True
+                        End If
                     End If
                 End If
             ElseIf navigateValue = NAVIGATE_FINISH Then
