@@ -25,6 +25,7 @@ Public Class OfficeApplicationTests
 
         Public IsValid As Boolean = True
         Public Saves As Integer
+        Public FailsToActivate As Boolean
 
         Public Sub New(ByVal name As String)
             MyBase.New(name)
@@ -38,6 +39,11 @@ Public Class OfficeApplicationTests
         Public Overrides Sub Save()
             Saves += 1
             MyBase.Save()
+        End Sub
+
+        Public Overrides Sub Activate()
+            If FailsToActivate Then Throw New InvalidOperationException(ViewName)
+            MyBase.Activate()
         End Sub
 
         Public ReadOnly Property SupportsNext As Boolean = True Implements IWizardViewTransition.SupportsNext
@@ -91,6 +97,14 @@ Public Class OfficeApplicationTests
             Assert.Same(nav.Views("First"), panel.Controls(0))
             Assert.Equal(New String() {"First title", "Step 1 of 2: Second title", "First title"}, banners)
             Assert.False(File.Exists(_logFile))
+
+            ' A next view that fails to show leaves the wizard on the shown step.
+            nav.Views("Second").FailsToActivate = True
+            Assert.False(nav.Navigate(NavigatorBase.NAVIGATE_NEXT))
+            Assert.Same(nav.Views("First"), panel.Controls(0))
+            nav.Views("Second").FailsToActivate = False
+            Assert.True(nav.Navigate(NavigatorBase.NAVIGATE_NEXT))
+            Assert.Equal("Step 1 of 2: Second title", banners.Last())
         End Using
     End Sub
 
