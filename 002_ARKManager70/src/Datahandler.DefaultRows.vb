@@ -17,28 +17,28 @@ Partial Public Class DataHandler
         ARs.Open("Select * from tblTipSetting", AConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
         ' EOF and BOF both true only on an empty recordset.
         If ARs.EOF And ARs.bof Then
-            ' 128 is adExecuteNoRecords, so the insert returns no recordset.
-            AConnection.execute("insert into tblTipSetting values ('Y')", , 128S)
+            ' adExecuteNoRecords: the insert returns no recordset.
+            AConnection.execute("insert into tblTipSetting values ('Y')", , adExecuteNoRecords)
         End If
         ARs.Close()
 
         ARs.Open("Select * from tblCustomPropertySettings", AConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
         If ARs.EOF And ARs.bof Then
-            AConnection.execute("insert into tblCustomPropertySettings values ('ShowActionPane','Y')", , 128S)
+            AConnection.execute("insert into tblCustomPropertySettings values ('ShowActionPane','Y')", , adExecuteNoRecords)
         End If
         ' The recordset is not reread after each insert, so this stays true and all five rows go
         ' in whenever the table started empty.
         If ARs.EOF And ARs.bof Then
-            AConnection.execute("insert into tblCustomPropertySettings values ('AutoHideMode','Y')", , 128S)
+            AConnection.execute("insert into tblCustomPropertySettings values ('AutoHideMode','Y')", , adExecuteNoRecords)
         End If
         If ARs.EOF And ARs.bof Then
-            AConnection.execute("insert into tblCustomPropertySettings values ('ActionPaneAlertMSG','Y')", , 128S)
+            AConnection.execute("insert into tblCustomPropertySettings values ('ActionPaneAlertMSG','Y')", , adExecuteNoRecords)
         End If
         If ARs.EOF And ARs.bof Then
-            AConnection.execute("insert into tblCustomPropertySettings values ('ShowConfigPane','Y')", , 128S)
+            AConnection.execute("insert into tblCustomPropertySettings values ('ShowConfigPane','Y')", , adExecuteNoRecords)
         End If
         If ARs.EOF And ARs.bof Then
-            AConnection.execute("insert into tblCustomPropertySettings values ('EnumMode','B')", , 128S)
+            AConnection.execute("insert into tblCustomPropertySettings values ('EnumMode','B')", , adExecuteNoRecords)
         End If
         ARs.Close()
 
@@ -51,9 +51,9 @@ Partial Public Class DataHandler
         ARs.Open("Select * from tblUsefulKeys", AConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
         ' If even one key row exists, none of these three are added.
         If ARs.EOF And ARs.bof Then
-            AConnection.execute("insert into tblUsefulKeys values ('HKEY_LOCAL_MACHINE\Software\Microsoft\Windows\CurrentVersion\Run')", , 128S)
-            AConnection.execute("insert into tblUsefulKeys values ('HKEY_LOCAL_MACHINE\Software\Microsoft\Windows\CurrentVersion\RunOnce')", , 128S)
-            AConnection.execute("insert into tblUsefulKeys values ('HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Services\IISADMIN')", , 128S)
+            AConnection.execute("insert into tblUsefulKeys values ('HKEY_LOCAL_MACHINE\Software\Microsoft\Windows\CurrentVersion\Run')", , adExecuteNoRecords)
+            AConnection.execute("insert into tblUsefulKeys values ('HKEY_LOCAL_MACHINE\Software\Microsoft\Windows\CurrentVersion\RunOnce')", , adExecuteNoRecords)
+            AConnection.execute("insert into tblUsefulKeys values ('HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Services\IISADMIN')", , adExecuteNoRecords)
         End If
         ARs.Close()
         ARs = Nothing

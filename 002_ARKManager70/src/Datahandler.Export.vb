@@ -193,8 +193,8 @@ Err_Renamed:
             Conn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & GStr_File)
 
             If Conn.State Then
-                ' 128 is adExecuteNoRecords; the statement returns no rows.
-                Conn.execute(CR, , CShort(128))
+                ' adExecuteNoRecords: the statement returns no rows.
+                Conn.execute(CR, , adExecuteNoRecords)
             End If
 
 

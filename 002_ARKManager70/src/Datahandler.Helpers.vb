@@ -176,16 +176,16 @@ Partial Public Class DataHandler
     '    Parameters  : Argument as Object to a Connection
 
     Public Sub MakeDefaultTables(ByRef AObj_Cn As Object)
-        ' 128 is adExecuteNoRecords. A statement that fails, for example because its table
+        ' A statement that fails, for example because its table
         ' already exists, is skipped and the tables after it are still created.
         On Error Resume Next
         AObj_Cn.execute("Create Table [tblError]  (Src Text(255), ReportName Text(255), " & _
-                        "ErrorNumber Long, ErrorItemName Text(255), ErrorMessage Memo)", , 128S)
+                        "ErrorNumber Long, ErrorItemName Text(255), ErrorMessage Memo)", , adExecuteNoRecords)
         AObj_Cn.execute("Create Table [tblStatus] (Src Text(255), ReportName Text(255), " & _
-                        "ReportStatus Text(2))", , 128S)
+                        "ReportStatus Text(2))", , adExecuteNoRecords)
         AObj_Cn.execute("Create Table [tblComparison] (Category Text(255), Property Text(255), " & _
                         "Value1 Memo, Value2 Memo, Value3 Memo, Value4 Memo, Value5 Memo, " & _
-                        "Value6 Memo, Sno Integer)", , 128S)
+                        "Value6 Memo, Sno Integer)", , adExecuteNoRecords)
     End Sub
 
     Public Function GetOs(ByVal Astr_ServerName As String) As String

@@ -89,7 +89,7 @@ Partial Public Class DataHandler
                     End If
                     If Not ISEmpty(strSTab) Then
                         ' Rows that already have an STab only swap Src Name and STab.
-                        cnnDB.execute("Update tblSchedules Set [Src Name] = " & Quotes(strSTab) & ", [STab] = " & Quotes(strFolder) & " Where [TaskName] = " & Quotes(strTask) & " And [Src Name] = " & Quotes(strFolder) & "And [STab] = " & Quotes(strSTab), , 128S)
+                        cnnDB.execute("Update tblSchedules Set [Src Name] = " & Quotes(strSTab) & ", [STab] = " & Quotes(strFolder) & " Where [TaskName] = " & Quotes(strTask) & " And [Src Name] = " & Quotes(strFolder) & "And [STab] = " & Quotes(strSTab), , adExecuteNoRecords)
                     Else
                         blnAll = False
                         rep = New Reports
@@ -97,7 +97,7 @@ Partial Public Class DataHandler
                         If blnAll Then
                             ' Domain-only reports become a single row whose source is the
                             ' domain itself.
-                            cnnDB.execute("Update tblSchedules Set [Src Name] = " & Quotes(strDomain) & ", [STab] = " & Quotes(strFolder) & " Where [TaskName] = " & Quotes(strTask) & " And [Src Name] = " & Quotes(strFolder) & " And [RLevel] = " & Quotes(strDomain), , 128S)
+                            cnnDB.execute("Update tblSchedules Set [Src Name] = " & Quotes(strDomain) & ", [STab] = " & Quotes(strFolder) & " Where [TaskName] = " & Quotes(strTask) & " And [Src Name] = " & Quotes(strFolder) & " And [RLevel] = " & Quotes(strDomain), , adExecuteNoRecords)
                         Else
                             If Not HasData("Select * from tblServers where [Domain name]=" & Quotes(strDomain), DbName("ServerList")) Then
                                 GetComputersInDomain(strDomain)
@@ -131,9 +131,9 @@ Partial Public Class DataHandler
             End If
             ' Final pass: every row with an Option becomes Selected at Reports level, and rows
             ' without one get a "D" prefix unless they are Domains rows.
-            cnnDB.execute("Update tblSchedules set [Option] = " & Quotes("Selected") & " where [Option] is not null", , 128S)
-            cnnDB.execute("Update tblSchedules Set [Rlevel] = " & Quotes("Reports") & " Where [Option] is not null", , 128S)
-            cnnDB.execute("Update tblSchedules Set [Src Name] = 'D' & [Src Name] Where [Option] is null and [RLevel] <> 'Domains'", , 128S)
+            cnnDB.execute("Update tblSchedules set [Option] = " & Quotes("Selected") & " where [Option] is not null", , adExecuteNoRecords)
+            cnnDB.execute("Update tblSchedules Set [Rlevel] = " & Quotes("Reports") & " Where [Option] is not null", , adExecuteNoRecords)
+            cnnDB.execute("Update tblSchedules Set [Src Name] = 'D' & [Src Name] Where [Option] is null and [RLevel] <> 'Domains'", , adExecuteNoRecords)
             cnnDB.Close()
         End If
 Xit:

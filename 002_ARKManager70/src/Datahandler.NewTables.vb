@@ -32,8 +32,8 @@ Partial Public Class DataHandler
         If strResource = "DomainList" Or strResource = "ServerList" Then
             If TableExists(strDBName, "tblServers") Then
                 If Not FieldExists(strDBName, "tblServers", "[Server Type]") Then
-                    ' 128 is the ADO option for running a command without returning records.
-                    objConn.execute("alter table tblServers Add [Server Type] Text(15)", , 128S)
+                    ' adExecuteNoRecords runs the command without returning records.
+                    objConn.execute("alter table tblServers Add [Server Type] Text(15)", , adExecuteNoRecords)
                 End If
             End If
 
@@ -57,30 +57,30 @@ Partial Public Class DataHandler
 
             If Not TableExists(strDBName, "tbltCustomList") Then
 
-                objConn.execute("Create table tbltCustomList (TaskName Text(255), ReportID Text(50), [NodeText] Text (255), [NodeTag] Text(50))", , 128S)
+                objConn.execute("Create table tbltCustomList (TaskName Text(255), ReportID Text(50), [NodeText] Text (255), [NodeTag] Text(50))", , adExecuteNoRecords)
 
             End If
 
             If Not TableExists(strDBName, "tblHostsListForObjectEnum") Then
-                objConn.execute("Create Table [tblHostsListForObjectEnum]     ([TaskName] Text(255), [Host Name] Text(255), [Report Name] Text(50), [Enum Object Type] Text(40),[HostOption] Number,[ProfileName] text(255))", , 128S)
+                objConn.execute("Create Table [tblHostsListForObjectEnum]     ([TaskName] Text(255), [Host Name] Text(255), [Report Name] Text(50), [Enum Object Type] Text(40),[HostOption] Number,[ProfileName] text(255))", , adExecuteNoRecords)
             End If
 
             If Not TableExists(strDBName, "tblSharedFoldersList") Then
-                objConn.execute("Create Table [tblSharedFoldersList] ([TaskName] Text(255), ReportID Text(50), ServerName TEXT(255),  [Folder Path] TEXT(255), [Folder Level] Integer, [Include subFolders] YesNo,[DomainName] text(255))", , 128S)
+                objConn.execute("Create Table [tblSharedFoldersList] ([TaskName] Text(255), ReportID Text(50), ServerName TEXT(255),  [Folder Path] TEXT(255), [Folder Level] Integer, [Include subFolders] YesNo,[DomainName] text(255))", , adExecuteNoRecords)
             End If
 
             If Not TableExists(strDBName, "tblAccountsList") Then
-                objConn.execute("Create Table [tblAccountsList]        ([TaskName] Text(255), ReportID Text(50), ServerName TEXT(255),  [Account Name] TEXT(255))", , 128S)
+                objConn.execute("Create Table [tblAccountsList]        ([TaskName] Text(255), ReportID Text(50), ServerName TEXT(255),  [Account Name] TEXT(255))", , adExecuteNoRecords)
             End If
 
             If Not TableExists(strDBName, "tblFolderPermReportLevelOptions") Then
-                objConn.execute("Create Table [tblFolderPermReportLevelOptions] ([TaskName] Text(255), ReportID Text(50), [Hide Identical Permissions] Text(3))", , 128S)
+                objConn.execute("Create Table [tblFolderPermReportLevelOptions] ([TaskName] Text(255), ReportID Text(50), [Hide Identical Permissions] Text(3))", , adExecuteNoRecords)
             End If
 
             If TableExists(strDBName, "tblScheduleMain") Then
                 ' check for field 
                 If Not FieldExists(strDBName, "tblScheduleMain", "[TaskType]") Then
-                    objConn.execute("alter table tblScheduleMain Add [TaskType] Text(50)", , 128S)
+                    objConn.execute("alter table tblScheduleMain Add [TaskType] Text(50)", , adExecuteNoRecords)
                 End If
             End If
 
@@ -88,7 +88,7 @@ Partial Public Class DataHandler
             If TableExists(strDBName, "tblSchedules") Then
                 ' check for field 
                 If Not FieldExists(strDBName, "tblSchedules", "[Option]") Then
-                    objConn.execute("alter table tblSchedules Add [Option] Text(50)", , 128S)
+                    objConn.execute("alter table tblSchedules Add [Option] Text(50)", , adExecuteNoRecords)
                 End If
 
             End If
@@ -99,19 +99,19 @@ Partial Public Class DataHandler
             bTableMoved = False
             If Not TableExists(strDBName, "tblDomainSummaryHostsList") Then
                 bTableMoved = True
-                objConn.execute("Create table tblDomainSummaryHostsList ([TaskName] Text(255), [Report Name] Text(80), [Domain Name] Text(255), [Host Name] Text(255))", , 128S)
+                objConn.execute("Create table tblDomainSummaryHostsList ([TaskName] Text(255), [Report Name] Text(80), [Domain Name] Text(255), [Host Name] Text(255))", , adExecuteNoRecords)
 
             End If
 
             If Not TableExists(strDBName, "tblDomainScanOption") Then
                 bTableMoved = True
-                objConn.execute("Create table tblDomainScanOption ([TaskName] Text(255), [Report Name] Text(80), [Domain Name] Text(255), [Scan Option] Integer)", , 128S)
+                objConn.execute("Create table tblDomainScanOption ([TaskName] Text(255), [Report Name] Text(80), [Domain Name] Text(255), [Scan Option] Integer)", , adExecuteNoRecords)
 
             End If
 
             If Not TableExists(strDBName, "tblScheduledReports") Then
                 bTableMoved = True
-                objConn.execute("Create Table [tblScheduledReports]  ([TaskName] Text(255), [Report Name] Text(55), [Export] Text(1), [Export Path] Text(255), [Export Format] Text(25), [Print] Text(1), [Printer] Text(255), [File Name] Text(255), [Report Title] Text(255),[Email] text(6),[Email Format] text(6),[To Address] memo,[From Address] memo,[Mail Subject] Text(255),[Mail Body] memo,[SMTP Server] text(50),[Is Zip] text(6),[Display Name] memo)", , 128S)
+                objConn.execute("Create Table [tblScheduledReports]  ([TaskName] Text(255), [Report Name] Text(55), [Export] Text(1), [Export Path] Text(255), [Export Format] Text(25), [Print] Text(1), [Printer] Text(255), [File Name] Text(255), [Report Title] Text(255),[Email] text(6),[Email Format] text(6),[To Address] memo,[From Address] memo,[Mail Subject] Text(255),[Mail Body] memo,[SMTP Server] text(50),[Is Zip] text(6),[Display Name] memo)", , adExecuteNoRecords)
             End If
 
             ' The moves run after all three new tables exist, because each one writes into a table
@@ -132,8 +132,8 @@ Partial Public Class DataHandler
                 ' Saved criteria that use the old "ex:" wording are changed to "e.g.". Rows
                 ' already using the new wording do not match the where clause and are left alone.
                 If TableExists(strDBName, "tblCriteria1") Then
-                    objConn.execute("Update tblcriteria1 set criteria1 = " & Quotes("OS type (e.g. Windows 2000 Server)") & " where criteria1 = " & Quotes("OS type (ex: Windows 2000 Server)"), , 128S)
-                    objConn.execute("update tblcriteria1 set criteria1 = " & Quotes("Server type (e.g. Domain Controller, Member Server)") & " where criteria1 = " & Quotes("Server type (ex: Domain Controller, Member Server)"), , 128S)
+                    objConn.execute("Update tblcriteria1 set criteria1 = " & Quotes("OS type (e.g. Windows 2000 Server)") & " where criteria1 = " & Quotes("OS type (ex: Windows 2000 Server)"), , adExecuteNoRecords)
+                    objConn.execute("update tblcriteria1 set criteria1 = " & Quotes("Server type (e.g. Domain Controller, Member Server)") & " where criteria1 = " & Quotes("Server type (ex: Domain Controller, Member Server)"), , adExecuteNoRecords)
                 End If
 
             End If
@@ -154,48 +154,48 @@ Partial Public Class DataHandler
             'Added table tblRegKeyHistory: For identifying the recent keys viewed 
             If Not TableExists(strDBName, "tblRegKeyHistory") Then
 
-                objConn.execute("Create Table [tblRegKeyHistory] ([SNo] Number, [Key Root] Number, [Key Name] Memo)", , 128S)
+                objConn.execute("Create Table [tblRegKeyHistory] ([SNo] Number, [Key Root] Number, [Key Name] Memo)", , adExecuteNoRecords)
             End If
 
             'Added table tblTipSetting: For enabling or disabling the Tip of the day for ARK280
             If Not TableExists(strDBName, "tblTipSetting") Then
 
-                objConn.execute("Create Table [tblTipSetting]       ([ShowTips] Text(1))", , 128S)
+                objConn.execute("Create Table [tblTipSetting]       ([ShowTips] Text(1))", , adExecuteNoRecords)
             End If
 
             'Added table tblCustomPropertySettings: For defining the custom properties of ARK280.
             If Not TableExists(strDBName, "tblCustomPropertySettings") Then
 
-                objConn.execute("Create Table [tblCustomPropertySettings] ([Property Name] Text(50), [Property Value] Text(50))", , 128S)
+                objConn.execute("Create Table [tblCustomPropertySettings] ([Property Name] Text(50), [Property Value] Text(50))", , adExecuteNoRecords)
             End If
 
             'Create table tblUsefulKeys if it doesn't exist
             If Not TableExists(strDBName, "tblUsefulKeys") Then
 
-                objConn.execute("create table [tblUsefulKeys] ([Key Name] Text(255))", , 128S)
+                objConn.execute("create table [tblUsefulKeys] ([Key Name] Text(255))", , adExecuteNoRecords)
             End If
 
             'create tblCriteria1 if it doesn't exist
             If Not TableExists(strDBName, "tblCriteria1") Then
 
-                objConn.execute("Create table tblCriteria1 (TaskName Text(255), ReportID Text(50), [Criteria1] Text (255))", , 128S)
+                objConn.execute("Create table tblCriteria1 (TaskName Text(255), ReportID Text(50), [Criteria1] Text (255))", , adExecuteNoRecords)
             End If
 
             If Not TableExists(strDBName, "tblCriteria2") Then
 
-                objConn.execute("Create table tblCriteria2 (TaskName Text(255), ReportID Text(50), [Criteria2] Text (255))", , 128S)
+                objConn.execute("Create table tblCriteria2 (TaskName Text(255), ReportID Text(50), [Criteria2] Text (255))", , adExecuteNoRecords)
             End If
 
             If Not TableExists(strDBName, "tblReportHostInputSettings") Then
 
-                objConn.execute("Create table [tblReportHostInputSettings] ([Domain Name] Text(255), [TaskName] Text(255), [Report Name] Text(55), [Host Input Option] Number, [Profile Name] Text(150), [Profile Type] Number)", , 128S)
+                objConn.execute("Create table [tblReportHostInputSettings] ([Domain Name] Text(255), [TaskName] Text(255), [Report Name] Text(55), [Host Input Option] Number, [Profile Name] Text(150), [Profile Type] Number)", , adExecuteNoRecords)
             End If
 
             ' added the below code [Host Input Option] in tblSchedule thru 2.8.0
             If Not FieldExists(strDBName, "tblSchedules", "[Host Input Option]") Then
                 ' Added after the tblSchedules Option check above. Both columns are needed by
                 ' schedule rows that store a host input choice.
-                objConn.execute("ALTER TABLE tblSchedules ADD [Host Input Option] Number", , 128S)
+                objConn.execute("ALTER TABLE tblSchedules ADD [Host Input Option] Number", , adExecuteNoRecords)
             End If
 
             If TableExists(strDBName, "tblFilter") Then

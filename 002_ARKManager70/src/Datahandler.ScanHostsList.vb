@@ -28,7 +28,7 @@ Partial Public Class DataHandler
             If adoRst.State Then
                 Do While Not adoRst.EOF
                     strSQL = strInsert & ") Values(" & Quotes(adoRst.Fields("Domain Name").Value) & ", " & Quotes(adoRst.Fields("Host Name").Value) & ", " & Quotes("Domains-Summary") & ")"
-                    adoConn.Execute(strSQL, , CShort(128))
+                    adoConn.Execute(strSQL, , adExecuteNoRecords)
                     adoRst.MoveNext()
                 Loop
                 adoRst.Close()
@@ -42,7 +42,7 @@ Partial Public Class DataHandler
                     strSQL2 = "Select [TaskName] from tblScheduleMain where [TaskName] = " & Quotes(adoRst.Fields("TaskName").Value)
                     If HasData(strSQL2, strDBName) Then
                         strSQL = strInsert & ") Values(" & Quotes(adoRst.Fields("Domain Name").Value) & ", " & Quotes(adoRst.Fields("Host Name").Value) & ", " & Quotes("Domains-Summary") & ", " & Quotes(adoRst.Fields("TaskName").Value) & ")"
-                        adoConn.Execute(strSQL, , CShort(128))
+                        adoConn.Execute(strSQL, , adExecuteNoRecords)
                     End If
                     adoRst.MoveNext()
                 Loop

@@ -192,7 +192,7 @@ RoutineError:
             rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] = " & Quotes("summary") & " And [Option Number] = " & CStr(intOption), cnDomScanMap, 0, 1)
             Do Until rsDomScanMap.State = 0 OrElse rsDomScanMap.EOF
                 strSQL = strTableInsert & ") Values(" & Quotes(rsDomScanMap("Domain Name").Value) & ", " & CStr(intOption) & ", " & Quotes("Domains-Summary") & ")"
-                cnDomScanMap.execute(strSQL, , 128S) 'adExecuteNoRecords
+                cnDomScanMap.execute(strSQL, , adExecuteNoRecords) 'adExecuteNoRecords
                 rsDomScanMap.MoveNext()
             Loop
             rsDomScanMap.Close()
@@ -219,7 +219,7 @@ RoutineError:
                     strSQL = strTableInsert & ") Values(" & Quotes(rsDomScanMap("Domain Name").Value) & ", " & CStr(intOption) & ", " & Quotes("Domains-Summary") & ")"
                 End If
 				
-                If Len(strSQL) > 0 Then cnDomScanMap.execute(strSQL, , 128S) 'adExecuteNoRecords
+                If Len(strSQL) > 0 Then cnDomScanMap.execute(strSQL, , adExecuteNoRecords) 'adExecuteNoRecords
                 rsDomScanMap.MoveNext()
             Loop
             rsDomScanMap.Close()
@@ -231,7 +231,7 @@ RoutineError:
                     ' The option number goes in quoted here, while the summary inserts above write
                     ' it unquoted.
                     strSQL = strTableInsert & ", [TaskName]) Values(" & Quotes(rsDomScanMap("Domain Name").Value) & ", " & Quotes(rsDomScanMap("Option Number").Value) & ", " & Quotes("Domains-Summary") & ", " & Quotes(rsDomScanMap("TaskName").Value) & ")"
-                    cnDomScanMap.execute(strSQL, , 128S) 'adExecuteNoRecords
+                    cnDomScanMap.execute(strSQL, , adExecuteNoRecords) 'adExecuteNoRecords
                 End If
                 rsDomScanMap.MoveNext()
             Loop

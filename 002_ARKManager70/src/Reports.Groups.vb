@@ -223,9 +223,8 @@ Partial Public Class Reports
         DBDll = CreateObject("ADODB.Connection")
         DBDll.Open("Provider=" & "Microsoft.Jet.OLEDB.4.0" & ";Data Source=" & strDBFullPath)
         strRName = strReportID
-        ' Single quotes are doubled so names containing them still insert. 128 is
-        ' adExecuteNoRecords.
-        DBDll.Execute("insert into tblstatus ([Src], [ReportName], [ReportStatus]) " & "values('" & Replace(CStr(strSrcName), "'", "''") & "','" & Replace(strRName, "'", "''") & "','D')", , 128)
+        ' Single quotes are doubled so names containing them still insert.
+        DBDll.Execute("insert into tblstatus ([Src], [ReportName], [ReportStatus]) " & "values('" & Replace(CStr(strSrcName), "'", "''") & "','" & Replace(strRName, "'", "''") & "','D')", , adExecuteNoRecords)
         DBDll.Close()
         DBDll = Nothing
         Exit Sub

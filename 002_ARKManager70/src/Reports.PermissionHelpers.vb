@@ -272,9 +272,8 @@ ExitFunction:
 		
 		If OpenConnection(ADOCon, strDBFullPath) = True Then
 			' Every call inserts a new row rather than updating one, so repeated calls add more
-			' status rows for the same folder and report. 128 is adExecuteNoRecords, because no
-			' rows are returned.
-			ADOCon.Execute("insert into tblstatus ([Folder Path], [ReportName], [ReportStatus],[CurrentWindowHandle])  values('" & Replace(strSharedFolderPath, "'", "''") & "','" & Replace(strReportID, "'", "''") & "','" & Replace(status, "'", "''") & "','" & Replace(currenthandle, "'", "''") & "')", , 128S)
+			' status rows for the same folder and report.
+			ADOCon.Execute("insert into tblstatus ([Folder Path], [ReportName], [ReportStatus],[CurrentWindowHandle])  values('" & Replace(strSharedFolderPath, "'", "''") & "','" & Replace(strReportID, "'", "''") & "','" & Replace(status, "'", "''") & "','" & Replace(currenthandle, "'", "''") & "')", , adExecuteNoRecords)
 			CloseConnection(ADOCon)
 			
 		End If
