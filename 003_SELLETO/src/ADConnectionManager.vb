@@ -1989,7 +1989,7 @@ L1:
                             objMyServerCN.Execute("Insert into tblDomainSummaryHostsList ([Domain Name],[Host Name]) " & _
                                                   "values (" & Quotes(strDomainName) & _
                                                   "," & _
-                                                  Quotes(strServerName) & ")", , 128S)
+                                                  Quotes(strServerName) & ")", , adExecuteNoRecords)
                         End If
 
                     Next

@@ -124,7 +124,7 @@ Friend Class frmSelectHosts
                         lrsADO1.Update()
                         If Not mb_IsSchedule Then
                             If lcnADO2.state Then
-                                lcnADO2.Execute("Insert into tblDomainSummaryHostsList ([Domain Name],[Host Name]) values (" & Quotes(strDomainName) & "," & Quotes(strHostName) & ")", , 128)
+                                lcnADO2.Execute("Insert into tblDomainSummaryHostsList ([Domain Name],[Host Name]) values (" & Quotes(strDomainName) & "," & Quotes(strHostName) & ")", , adExecuteNoRecords)
                             End If
                         End If
                     Next I

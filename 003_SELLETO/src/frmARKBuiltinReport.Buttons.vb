@@ -117,8 +117,8 @@ Partial Friend Class frmARKBuiltinReport
                 oCmd.Parameters.Append(oCmd.CreateParameter("ReportID", 202, 1, Math.Max(1, Len(sReportID)), sReportID))
                 oCmd.Parameters.Append(oCmd.CreateParameter("NodeText", 202, 1, Math.Max(1, Len(sKey)), sKey))
                 oCmd.Parameters.Append(oCmd.CreateParameter("NodeTag", 202, 1, Math.Max(1, Len(sAcctType)), sAcctType))
-                ' 128 runs the insert without building a recordset.
-                oCmd.Execute(, , CShort(128))
+                ' adExecuteNoRecords runs the insert without building a recordset.
+                oCmd.Execute(, , adExecuteNoRecords)
                 oCmd = Nothing
                 CloseConnection(oConn)
             End If

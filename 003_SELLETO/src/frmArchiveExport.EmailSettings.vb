@@ -464,9 +464,8 @@ Partial Friend Class frmArchiveExport
 
 
             ' The old rows for this report and type are deleted first, so saving the same profile
-            ' again does not duplicate hosts. 128 is ADO's adExecuteNoRecords, since the delete
-            ' returns no rows.
-            objConnLocal.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strComp) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , 128S)
+            ' again does not duplicate hosts.
+            objConnLocal.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strComp) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , adExecuteNoRecords)
             '' Create a recordset and mark status = 2 to specify that host is from a profile
             objRSCompList = CreateObject("ADODB.Recordset")
             ' The 1=2 filter opens an empty, updatable recordset, used only to add new rows

@@ -11,8 +11,8 @@ Partial Friend Class frmArchiveExport
 
     ''' <summary>
     ''' Stores one report's filter criteria and custom groups, then keys its ReportSettings in
-    ''' colExportSettings by report name. On Error Resume Next skips any failing statement, and 128
-    ''' is ADO's adExecuteNoRecords, since none of these commands return rows.
+    ''' colExportSettings by report name. On Error Resume Next skips any failing statement, and none
+    ''' of these commands return rows (adExecuteNoRecords).
     ''' </summary>
     Private Sub SaveCriteriaSettingsInDB(ByRef objCn As Object, ByRef strReportName As String, ByRef varCriteria1 As Object, ByRef blnDefaultValue As Boolean, ByRef strCriteriaDesc As String, Optional ByRef varCriteria2 As Object = Nothing, Optional ByRef varCustomGroups As Object = Nothing)
 
@@ -39,8 +39,8 @@ Partial Friend Class frmArchiveExport
         Else
             intVar1UBound = UBound(varCriteria1)
             If IsNothing(varCriteria2) = False Then intVar2UBound = UBound(varCriteria2)
-            objCn.Execute("Delete from tblCriteria1 where [ReportID] = " & Quotes(strReportName), , 128)
-            objCn.Execute("Delete from tblCriteria2 where [ReportID] = " & Quotes(strReportName), , 128)
+            objCn.Execute("Delete from tblCriteria1 where [ReportID] = " & Quotes(strReportName), , adExecuteNoRecords)
+            objCn.Execute("Delete from tblCriteria2 where [ReportID] = " & Quotes(strReportName), , adExecuteNoRecords)
 
         End If
         Dim strTemp As String
@@ -50,7 +50,7 @@ Partial Friend Class frmArchiveExport
         ' criteria from being overwritten by defaults.
         If HasData(strTemp, GObj_DataHandler.DBName("TempScheduleInfo")) = False Then
             For intCount = 0 To intVar1UBound
-                objCn.Execute("Insert into tblCriteria1 ([ReportID], [Criteria1]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria1(intCount)) & ")", , 128)
+                objCn.Execute("Insert into tblCriteria1 ([ReportID], [Criteria1]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria1(intCount)) & ")", , adExecuteNoRecords)
             Next
         End If
 
@@ -62,7 +62,7 @@ Partial Friend Class frmArchiveExport
 
                 If HasData(strTemp2, GObj_DataHandler.DBName("TempScheduleInfo")) = False Then
                     For intCount = 0 To intVar2UBound
-                        objCn.Execute("Insert into tblCriteria2 ([ReportID],[Criteria2]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria2(intCount)) & ")", , 128)
+                        objCn.Execute("Insert into tblCriteria2 ([ReportID],[Criteria2]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria2(intCount)) & ")", , adExecuteNoRecords)
                     Next
                 End If
             End If
@@ -72,7 +72,7 @@ Partial Friend Class frmArchiveExport
             ' Custom groups are replaced only when a non-empty list is given. An empty list leaves
             ' the stored groups unchanged.
             If varCustomGroups(0) <> "" Then
-                objCn.Execute("Delete from tbltCustomList where ReportID = " & Quotes(strReportName), , 128)
+                objCn.Execute("Delete from tbltCustomList where ReportID = " & Quotes(strReportName), , adExecuteNoRecords)
 
                 For intCount = 0 To UBound(varCustomGroups)
                     ' Each entry has the form "text|tag" and is split at the first "|". For
@@ -80,7 +80,7 @@ Partial Friend Class frmArchiveExport
                     intCommaPos = InStr(varCustomGroups(intCount), "|")
                     strNodeText = Mid(varCustomGroups(intCount), 1, intCommaPos - 1)
                     strNodeTag = Mid$(varCustomGroups(intCount), intCommaPos + 1)
-                    objCn.Execute("Insert into tbltCustomList ([ReportID],[NodeText],[NodeTag]) values(" & Quotes(strReportName) & "," & Quotes(strNodeText) & "," & Quotes(strNodeTag) & " )", , 128)
+                    objCn.Execute("Insert into tbltCustomList ([ReportID],[NodeText],[NodeTag]) values(" & Quotes(strReportName) & "," & Quotes(strNodeText) & "," & Quotes(strNodeTag) & " )", , adExecuteNoRecords)
                 Next
             End If
         End If

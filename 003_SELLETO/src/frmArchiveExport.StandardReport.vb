@@ -320,8 +320,8 @@ Partial Friend Class frmArchiveExport
 			pobjCmd.CommandText = "Insert Into tblScheduleMain Values (?, ?)"
 			' The two ? markers bind in order to the task name and "Standard" or "Built-in". With
 			' no column list, the insert relies on tblScheduleMain having exactly these two
-			' columns in that order. Option 128 tells ADO not to return a recordset.
-			pobjCmd.Execute(, New Object() {strTaskName, strObjectType}, 128)
+			' columns in that order. adExecuteNoRecords tells ADO not to return a recordset.
+			pobjCmd.Execute(, New Object() {strTaskName, strObjectType}, adExecuteNoRecords)
 			Call CloseConnection(pobjConn)
 		End If
 		

@@ -133,30 +133,30 @@ Partial Friend Class frmArchiveExport
 		If ISEmpty(strTaskName) = False Then
 			' With a task name, only that task's rows are removed. Without one, the deletes below
 			' reach every task's rows whose report is not in the combo.
-			objConnect.Execute("Delete from tblScheduledReports where [TaskName] = " & Quotes(strTaskName) & " and  [Report Name] not in (" & strStandardReports & ")", , 128S)
-			objConnect.Execute("Delete from tblSchedules where [TaskName] = " & Quotes(strTaskName) & " and [STab] not in (" & strStandardReports & ")", , 128S)
+			objConnect.Execute("Delete from tblScheduledReports where [TaskName] = " & Quotes(strTaskName) & " and  [Report Name] not in (" & strStandardReports & ")", , adExecuteNoRecords)
+			objConnect.Execute("Delete from tblSchedules where [TaskName] = " & Quotes(strTaskName) & " and [STab] not in (" & strStandardReports & ")", , adExecuteNoRecords)
 		Else
-			objConnect.Execute("Delete from tblScheduledReports where [Report Name] not in (" & strStandardReports & ")", , 128S)
-			objConnect.Execute("Delete from tblSchedules where [STab] not in (" & strStandardReports & ")", , 128S)
+			objConnect.Execute("Delete from tblScheduledReports where [Report Name] not in (" & strStandardReports & ")", , adExecuteNoRecords)
+			objConnect.Execute("Delete from tblSchedules where [STab] not in (" & strStandardReports & ")", , adExecuteNoRecords)
 		End If
 		
 		' The same list is matched against [Report Name] for standard tasks and [ReportID]
 		' otherwise, so the combo items must be of the kind the branch compares against.
 		If blnStandardTask = True Then
 			If ISEmpty(strTaskName) = False Then
-				objConnect.Execute("Delete from tblDomainScanOption where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strStandardReports & ")", , 128S)
-				objConnect.Execute("Delete from tblDomainSummaryHostsList where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strStandardReports & ")", , 128S)
+				objConnect.Execute("Delete from tblDomainScanOption where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strStandardReports & ")", , adExecuteNoRecords)
+				objConnect.Execute("Delete from tblDomainSummaryHostsList where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strStandardReports & ")", , adExecuteNoRecords)
 			Else
-				objConnect.Execute("Delete from tblDomainScanOption where [Report Name] not in (" & strStandardReports & ")", , 128S)
-				objConnect.Execute("Delete from tblDomainSummaryHostsList where [Report Name] not in (" & strStandardReports & ")", , 128S)
+				objConnect.Execute("Delete from tblDomainScanOption where [Report Name] not in (" & strStandardReports & ")", , adExecuteNoRecords)
+				objConnect.Execute("Delete from tblDomainSummaryHostsList where [Report Name] not in (" & strStandardReports & ")", , adExecuteNoRecords)
 			End If
 		Else
 			If ISEmpty(strTaskName) = False Then
-				objConnect.Execute("Delete from tblCriteria1 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strStandardReports & ")", , 128S)
-				objConnect.Execute("Delete from tblCriteria2 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strStandardReports & ")", , 128S)
+				objConnect.Execute("Delete from tblCriteria1 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strStandardReports & ")", , adExecuteNoRecords)
+				objConnect.Execute("Delete from tblCriteria2 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strStandardReports & ")", , adExecuteNoRecords)
 			Else
-				objConnect.Execute("Delete from tblCriteria1 where [ReportID] not in (" & strStandardReports & ")", , 128S)
-				objConnect.Execute("Delete from tblCriteria2 where [ReportID] not in (" & strStandardReports & ")", , 128S)
+				objConnect.Execute("Delete from tblCriteria1 where [ReportID] not in (" & strStandardReports & ")", , adExecuteNoRecords)
+				objConnect.Execute("Delete from tblCriteria2 where [ReportID] not in (" & strStandardReports & ")", , adExecuteNoRecords)
 			End If
 		End If
 		

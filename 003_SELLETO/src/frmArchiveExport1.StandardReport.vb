@@ -288,8 +288,8 @@ Partial Class frmArchiveExport1
             ' 202 is adVarWChar and 1 is adParamInput, with a size of 255 characters.
             dbCommand.Parameters.Append(dbCommand.CreateParameter("TaskName", 202, 1, 255, strTaskName))
             dbCommand.Parameters.Append(dbCommand.CreateParameter("TaskType", 202, 1, 255, strType))
-            ' 128 is adExecuteNoRecords, because an insert returns no rows.
-            dbCommand.Execute(, , 128)
+            ' adExecuteNoRecords, because an insert returns no rows.
+            dbCommand.Execute(, , adExecuteNoRecords)
             dbCommand = Nothing
             CloseConnection(dbConnection)
         End If

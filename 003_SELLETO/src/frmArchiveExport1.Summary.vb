@@ -194,33 +194,33 @@ Partial Friend Class frmArchiveExport1
         End If
         Try
         If Not mGlob.ISEmpty(strTaskName) Then
-            ' 128 is the ADO adExecuteNoRecords option, since these deletes return no recordset.
-            objSourceDB.Execute("Delete from tblScheduledReports where [TaskName] = " & Quotes(strTaskName) & " and  [Report Name] not in (" & strTaskList & ")", , CShort(128))
-            objSourceDB.Execute("Delete from tblSchedules where [TaskName] = " & Quotes(strTaskName) & " and [STab] not in (" & strTaskList & ")", , CShort(128))
+            ' adExecuteNoRecords, since these deletes return no recordset.
+            objSourceDB.Execute("Delete from tblScheduledReports where [TaskName] = " & Quotes(strTaskName) & " and  [Report Name] not in (" & strTaskList & ")", , adExecuteNoRecords)
+            objSourceDB.Execute("Delete from tblSchedules where [TaskName] = " & Quotes(strTaskName) & " and [STab] not in (" & strTaskList & ")", , adExecuteNoRecords)
         Else
-            objSourceDB.Execute("Delete from tblScheduledReports where [Report Name] not in (" & strTaskList & ")", , CShort(128))
-            objSourceDB.Execute("Delete from tblSchedules where [STab] not in (" & strTaskList & ")", , CShort(128))
+            objSourceDB.Execute("Delete from tblScheduledReports where [Report Name] not in (" & strTaskList & ")", , adExecuteNoRecords)
+            objSourceDB.Execute("Delete from tblSchedules where [STab] not in (" & strTaskList & ")", , adExecuteNoRecords)
         End If
 
         ' Standard tasks keep their extra data in the domain scan tables, and other tasks keep
         ' theirs in the criteria tables keyed by ReportID.
         If blnStandardTask Then
             If Not mGlob.ISEmpty(strTaskName) Then
-                objSourceDB.Execute("Delete from tblDomainScanOption where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strTaskList & ")", , CShort(128))
-                objSourceDB.Execute("Delete from tblDomainSummaryHostsList where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strTaskList & ")", , CShort(128))
+                objSourceDB.Execute("Delete from tblDomainScanOption where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strTaskList & ")", , adExecuteNoRecords)
+                objSourceDB.Execute("Delete from tblDomainSummaryHostsList where [TaskName] = " & Quotes(strTaskName) & " and [Report Name] not in (" & strTaskList & ")", , adExecuteNoRecords)
             Else
-                objSourceDB.Execute("Delete from tblDomainScanOption where [Report Name] not in (" & strTaskList & ")", , CShort(128))
-                objSourceDB.Execute("Delete from tblDomainSummaryHostsList where [Report Name] not in (" & strTaskList & ")", , CShort(128))
+                objSourceDB.Execute("Delete from tblDomainScanOption where [Report Name] not in (" & strTaskList & ")", , adExecuteNoRecords)
+                objSourceDB.Execute("Delete from tblDomainSummaryHostsList where [Report Name] not in (" & strTaskList & ")", , adExecuteNoRecords)
             End If
             'If there are any other standard reports - known only by the programming team, you can add those
             'deletes below.
         Else
             If Not mGlob.ISEmpty(strTaskName) Then
-                objSourceDB.Execute("Delete from tblCriteria1 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strTaskList & ")", , CShort(128))
-                objSourceDB.Execute("Delete from tblCriteria2 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strTaskList & ")", , CShort(128))
+                objSourceDB.Execute("Delete from tblCriteria1 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strTaskList & ")", , adExecuteNoRecords)
+                objSourceDB.Execute("Delete from tblCriteria2 where [TaskName] = " & Quotes(strTaskName) & " and [ReportID] not in (" & strTaskList & ")", , adExecuteNoRecords)
             Else
-                objSourceDB.Execute("Delete from tblCriteria1 where [ReportID] not in (" & strTaskList & ")", , CShort(128))
-                objSourceDB.Execute("Delete from tblCriteria2 where [ReportID] not in (" & strTaskList & ")", , CShort(128))
+                objSourceDB.Execute("Delete from tblCriteria1 where [ReportID] not in (" & strTaskList & ")", , adExecuteNoRecords)
+                objSourceDB.Execute("Delete from tblCriteria2 where [ReportID] not in (" & strTaskList & ")", , adExecuteNoRecords)
             End If
             'If there are any other built-in reports - known only by the programming team, you can add those
             'deletes below.

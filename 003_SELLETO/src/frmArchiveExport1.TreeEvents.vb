@@ -530,10 +530,10 @@ Partial Friend Class frmArchiveExport1
             ' report are deleted first, so the inserts below are not blocked by HasData.
             If Not IsNothing(varCriteria2) Then iToIndex = UBound(varCriteria2)
 
-            ' 128 is the ADO adExecuteNoRecords option, so Execute returns no recordset. Under On
+            ' With adExecuteNoRecords, Execute returns no recordset. Under On
             ' Error Resume Next a failed delete or insert is skipped silently.
-            objCn.Execute("Delete from tblCriteria1 where [ReportID] = " & Quotes(strReportName), , CShort(128))
-            objCn.Execute("Delete from tblCriteria2 where [ReportID] = " & Quotes(strReportName), , CShort(128))
+            objCn.Execute("Delete from tblCriteria1 where [ReportID] = " & Quotes(strReportName), , adExecuteNoRecords)
+            objCn.Execute("Delete from tblCriteria2 where [ReportID] = " & Quotes(strReportName), , adExecuteNoRecords)
 
         End If
 
@@ -551,7 +551,7 @@ Partial Friend Class frmArchiveExport1
                 ' Insert s new table cell.
                 objCn.Execute("Insert into tblCriteria1 ([ReportID], [Criteria1]) values(" _
                               & Quotes(strReportName) & "," _
-                              & Quotes(varCriteria1(iIndex)) & ")", , CShort(128))
+                              & Quotes(varCriteria1(iIndex)) & ")", , adExecuteNoRecords)
             Next iIndex
 
         End If
@@ -572,7 +572,7 @@ Partial Friend Class frmArchiveExport1
                         ' Insert s new table cell.
                         objCn.Execute("Insert into tblCriteria2 ([ReportID],[Criteria2]) values(" _
                                    & Quotes(strReportName) & "," _
-                                   & Quotes(varCriteria2(iIndex)) & ")", , CShort(128))
+                                   & Quotes(varCriteria2(iIndex)) & ")", , adExecuteNoRecords)
                     Next iIndex
                 End If
 
@@ -589,7 +589,7 @@ Partial Friend Class frmArchiveExport1
             If varCustomGroups(0) <> "" Then
 
                 '' Delete the existing records.
-                objCn.Execute("Delete from tbltCustomList where ReportID = " & Quotes(strReportName), , CShort(128))
+                objCn.Execute("Delete from tbltCustomList where ReportID = " & Quotes(strReportName), , adExecuteNoRecords)
 
                 ' Insert the new records in the table.
                 For iIndex = 0 To UBound(varCustomGroups)
@@ -607,7 +607,7 @@ Partial Friend Class frmArchiveExport1
                     objCn.Execute("Insert into tbltCustomList ([ReportID],[NodeText],[NodeTag]) values(" _
                                 & Quotes(strReportName) & "," _
                                 & Quotes(sNodeText) & "," _
-                                & Quotes(sNodeTag) & " )", , CShort(128))
+                                & Quotes(sNodeTag) & " )", , adExecuteNoRecords)
                 Next iIndex
             End If
         End If

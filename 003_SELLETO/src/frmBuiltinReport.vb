@@ -194,7 +194,7 @@ ErrHandler:
             objConn = CreateObject("ADODB.Connection")
             objRS = CreateObject("ADODB.Recordset")
             If OpenConnection(objConn, strDBPath) Then
-                objConn.Execute("Create table [tblPermissions] (" & strColumns & ")", , 128S)
+                objConn.Execute("Create table [tblPermissions] (" & strColumns & ")", , adExecuteNoRecords)
                 If OpenRecordSet(objRS, "SELECT * FROM [tblPermissions] WHERE 1=2", objConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic) Then
                     For intRow = 0 To objGrid.RowCount - 1
                         objRS.AddNew()

@@ -78,7 +78,7 @@ Friend Class frmEnterprise
                 strReportName = ApplyToReportsTree.Nodes(iReportIdx).Name
 
                 'First delete all the records for this report
-                objConnection.Execute("Delete from tblSchedules where [STab] = " & Quotes(strReportName), , CShort(128))
+                objConnection.Execute("Delete from tblSchedules where [STab] = " & Quotes(strReportName), , adExecuteNoRecords)
 
                 Call SetReportHostInputOption(strReportName, Nothing, True, HostInputOption, strProfileName, ProfileType)
 
@@ -408,7 +408,7 @@ L1:
         If OpenConnection(objConnection, GObj_DataHandler.DBName("TempScheduleInfo")) Then
             ' The host list is keyed by domain only, not by report, so saving it replaces the list
             ' that every report shares for this domain.
-            objConnection.Execute("Delete from tblDomainSummaryHostsList where [Domain Name] = " & Quotes(strDomainName), , CShort(128))
+            objConnection.Execute("Delete from tblDomainSummaryHostsList where [Domain Name] = " & Quotes(strDomainName), , adExecuteNoRecords)
 
             objRS = CreateObject("ADODB.Recordset")
 
@@ -763,7 +763,7 @@ L1:
                     blnMakeEntry = blnValid
                 End If
                 If blnMakeEntry Then
-                    objConnection.Execute("Delete from tblSchedules where [STab] = " & Quotes(strReportName), , CShort(128))
+                    objConnection.Execute("Delete from tblSchedules where [STab] = " & Quotes(strReportName), , adExecuteNoRecords)
                 End If
                 Call SaveReportHostInputOption(strReportName, Nothing, True, HostInputOption, strProfileName, ProfileType)
 
@@ -828,7 +828,7 @@ L1:
             For iReportIdx = 0 To ApplyToReportsTree.Nodes.Count - 1
                 strReportName = ApplyToReportsTree.Nodes(iReportIdx).Name
 
-                objConnection.Execute("Delete from tblSchedules where [STab] = " & Quotes(strReportName), , CShort(128))
+                objConnection.Execute("Delete from tblSchedules where [STab] = " & Quotes(strReportName), , adExecuteNoRecords)
                 Call SaveReportHostInputOption(strReportName, Nothing, True, HostInputOption, strProfileName, ProfileType)
                 objRS = CreateObject("ADODB.Recordset")
 
@@ -1431,7 +1431,7 @@ L1:
                 strReportName = ApplyToReportsTree.Nodes(iReportIdx).name
                 ' Only rows of this report and object type are replaced; rows for other object
                 ' types of the report stay.
-                objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strReportName) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , CShort(128))
+                objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strReportName) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , adExecuteNoRecords)
 
                 objRS = CreateObject("ADODB.Recordset")
 
@@ -1474,7 +1474,7 @@ L1:
         If OpenConnection(objConnection, GObj_DataHandler.DBName("TempScheduleInfo")) Then
             For iReportIdx = 0 To ApplyToReportsTree.Nodes.Count - 1
                 strReportName = ApplyToReportsTree.Nodes(iReportIdx).name
-                objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strReportName) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , CShort(128))
+                objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strReportName) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , adExecuteNoRecords)
 
                 objRS = CreateObject("ADODB.Recordset")
 
@@ -1576,7 +1576,7 @@ L1:
         If OpenConnection(objConnection, GObj_DataHandler.DBName("Reports")) Then
 
             strParentNodeKey = reportname
-            objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strParentNodeKey) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , CShort(128))
+            objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strParentNodeKey) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , adExecuteNoRecords)
 
             objRS = CreateObject("ADODB.Recordset")
 
@@ -1619,7 +1619,7 @@ L1:
         If OpenConnection(objConnection, GObj_DataHandler.DBName("Reports")) Then
 
             strParentNodeKey = reportname
-            objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strParentNodeKey) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , CShort(128))
+            objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strParentNodeKey) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , adExecuteNoRecords)
 
             objRS = CreateObject("ADODB.Recordset")
 

@@ -436,11 +436,10 @@ Partial Friend Class frmPowerExport
         objConnection = CreateObject("ADODB.Connection")
         If OpenConnection(objConnection, GObj_DataHandler.DBName("TempScheduleInfo")) Then
             ' Every row for this report and object type is deleted before the insert, so only one
-            ' profile row remains per pair. The option 128 is the ADO flag for running a command
-            ' without returning records.
+            ' profile row remains per pair.
             strReportName = ReportName
             'First delete all the information corresponding to Enum objet type for the report selected
-            objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strReportName) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , 128S)
+            objConnection.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strReportName) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , adExecuteNoRecords)
             'Create a new recordset and add the accounts selected by the user
             objRs = CreateObject("ADODB.Recordset")
             ' The condition 1=2 returns no rows, which gives an empty recordset with the table's

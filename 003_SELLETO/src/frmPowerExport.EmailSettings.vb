@@ -451,9 +451,8 @@ Partial Friend Class frmPowerExport
         If OpenConnection(cmdADODB, GObj_DataHandler.DBName("TempScheduleInfo")) = True Then
             strNameShort = ReportName
             ' Clear this report's rows for this object type first, so the profile's hosts replace
-            ' the old list rather than add to it. Option 128 is ADO's adExecuteNoRecords, since a
-            ' delete returns no rows.
-            cmdADODB.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strNameShort) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , CShort(128))
+            ' the old list rather than add to it.
+            cmdADODB.Execute("Delete from tblHostsListForObjectEnum where [Report Name] = " & Quotes(strNameShort) & " and [Enum Object Type] = " & Quotes(strEnumObjectType), , adExecuteNoRecords)
             rsObj = CreateObject("ADODB.Recordset")
             ' The "1=2" filter opens an empty recordset used only for AddNew. The delete above has
             ' already run, so if this open fails, the report has no hosts of this type.

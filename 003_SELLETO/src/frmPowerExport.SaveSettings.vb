@@ -39,16 +39,16 @@ Partial Friend Class frmPowerExport
 				k = UBound(varCriteria2)
 			End If
 			
-			' Option 128 is adExecuteNoRecords. The report's old rows are removed here, so the
+			' The report's old rows are removed here, so the
 			' HasData check below then finds nothing and all new rows are inserted.
-			objCn.Execute("Delete from tblCriteria1 where [ReportID] = " & Quotes(strReportName), , 128S)
-			objCn.Execute("Delete from tblCriteria2 where [ReportID] = " & Quotes(strReportName), , 128S)
+			objCn.Execute("Delete from tblCriteria1 where [ReportID] = " & Quotes(strReportName), , adExecuteNoRecords)
+			objCn.Execute("Delete from tblCriteria2 where [ReportID] = " & Quotes(strReportName), , adExecuteNoRecords)
 		End If
 		strCriteria = "Select [Criteria1] from tblCriteria1 where ReportID = " & Quotes(strReportName)
 		
 		If HasData(strCriteria, GObj_DataHandler.DBName("TempScheduleInfo")) = False Then 'The record exists so no need to add again
 			For i = 0 To p
-				objCn.Execute("Insert into tblCriteria1 ([ReportID], [Criteria1]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria1(i)) & ")", , 128S) 'Write the record
+				objCn.Execute("Insert into tblCriteria1 ([ReportID], [Criteria1]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria1(i)) & ")", , adExecuteNoRecords) 'Write the record
 			Next 
 		End If
 		
@@ -60,7 +60,7 @@ Partial Friend Class frmPowerExport
 				strCriteria = "Select [Criteria2] from tblCriteria2 where ReportID = " & Quotes(strReportName)
 				If HasData(strCriteria, GObj_DataHandler.DBName("TempScheduleInfo")) = False Then 'The record exists so no need to add again
 					For i = 0 To k
-						objCn.Execute("Insert into tblCriteria2 ([ReportID],[Criteria2]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria2(i)) & ")", , 128S) 'Write the record
+						objCn.Execute("Insert into tblCriteria2 ([ReportID],[Criteria2]) values(" & Quotes(strReportName) & "," & Quotes(varCriteria2(i)) & ")", , adExecuteNoRecords) 'Write the record
 					Next 
 				End If
 			End If
@@ -69,14 +69,14 @@ Partial Friend Class frmPowerExport
 		If Not IsNothing(varCustomGroups) Then
 			' The custom list is replaced only when at least one group is given.
 			If varCustomGroups(0) <> "" Then
-				objCn.Execute("Delete from tbltCustomList where ReportID = " & Quotes(strReportName), , 128S)
+				objCn.Execute("Delete from tbltCustomList where ReportID = " & Quotes(strReportName), , adExecuteNoRecords)
 				For i = 0 To UBound(varCustomGroups)
 					' Each entry must hold "name|tag". For "Sales|12", count is 6, the name is
 					' "Sales" and the tag is "12".
 					count = InStr(varCustomGroups(i), "|")
 					strGroupName = Mid(varCustomGroups(i), 1, count - 1)
 					strCriteria = Mid(varCustomGroups(i), count + 1)
-					objCn.Execute("Insert into tbltCustomList ([ReportID],[NodeText],[NodeTag]) values(" & Quotes(strReportName) & "," & Quotes(strGroupName) & "," & Quotes(strCriteria) & " )", , 128S)
+					objCn.Execute("Insert into tbltCustomList ([ReportID],[NodeText],[NodeTag]) values(" & Quotes(strReportName) & "," & Quotes(strGroupName) & "," & Quotes(strCriteria) & " )", , adExecuteNoRecords)
 				Next 
 			End If
 		End If

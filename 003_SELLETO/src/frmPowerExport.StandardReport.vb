@@ -313,8 +313,8 @@ Partial Friend Class frmPowerExport
 			' plus one, so "Built-in" gets 9.
 			objCmd.Parameters.Append(objCmd.CreateParameter("TaskName", 202, 1, Len(strTaskName) + 1, strTaskName))
 			objCmd.Parameters.Append(objCmd.CreateParameter("TaskType", 202, 1, Len(strTaskType) + 1, strTaskType))
-			' Option 128 is adExecuteNoRecords, because the insert returns no rows.
-			objCmd.Execute(, , 128)
+			' adExecuteNoRecords, because the insert returns no rows.
+			objCmd.Execute(, , adExecuteNoRecords)
 		End If
 
 Cleanup:

@@ -630,9 +630,9 @@ ErrorHandler:
         ' This task's rows are cleared before the insert so the copy does not duplicate them.
         Call mGlob.Zap(strDataTable1, mGlob.CurrentPath("ARKInfo.src", True), "lcase(TaskName) = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)))
         Call mGlob.Zap(strDataTable2, mGlob.CurrentPath("ARKInfo.src", True), "lcase(TaskName) = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)))
-        ' 128 is adExecuteNoRecords, so the insert builds no recordset.
-        cn1.Execute("insert into " & strDataTable1 & " select * from " & strDestTable1 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
-        cn1.Execute("insert into " & strDataTable2 & " select * from " & strDestTable2 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
+        ' adExecuteNoRecords: the insert builds no recordset.
+        cn1.Execute("insert into " & strDataTable1 & " select * from " & strDestTable1 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , adExecuteNoRecords)
+        cn1.Execute("insert into " & strDataTable2 & " select * from " & strDestTable2 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , adExecuteNoRecords)
         'FOR STANDARD REPORT
         blnIfExists = tvwEnterprise.SelectedNode.Tag <> "S"
         If Not blnIfExists Then
@@ -653,8 +653,8 @@ ErrorHandler:
                 End If
                 Call mGlob.Zap(strDataTable1, mGlob.CurrentPath("ARKInfo.src", True), "lcase(TaskName) = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)))
                 Call mGlob.Zap(strDataTable2, mGlob.CurrentPath("ARKInfo.src", True), "lcase(TaskName) = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)))
-                cn1.Execute("insert into " & strDataTable1 & " select * from " & strDestTable1 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
-                cn1.Execute("insert into " & strDataTable2 & " select * from " & strDestTable2 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
+                cn1.Execute("insert into " & strDataTable1 & " select * from " & strDestTable1 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , adExecuteNoRecords)
+                cn1.Execute("insert into " & strDataTable2 & " select * from " & strDestTable2 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , adExecuteNoRecords)
             End If
         End If
         'FOR BUILT-IN REPORT
@@ -673,8 +673,8 @@ ErrorHandler:
             End If
             Call mGlob.Zap(strDataTable1, mGlob.CurrentPath("ARKInfo.src", True), "lcase(TaskName) = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)))
             Call mGlob.Zap(strDataTable2, mGlob.CurrentPath("ARKInfo.src", True), "lcase(TaskName) = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)))
-            cn1.Execute("insert into " & strDataTable1 & " select * from " & strDestTable1 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
-            cn1.Execute("insert into " & strDataTable2 & " select * from " & strDestTable2 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , 128S)
+            cn1.Execute("insert into " & strDataTable1 & " select * from " & strDestTable1 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , adExecuteNoRecords)
+            cn1.Execute("insert into " & strDataTable2 & " select * from " & strDestTable2 & " where [TaskName] = " & mGlob.Quotes(Trim(tvwEnterprise.SelectedNode.Text)), , adExecuteNoRecords)
         End If
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Call mGlob.CloseConnection(cn1)

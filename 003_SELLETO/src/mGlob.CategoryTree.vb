@@ -26,9 +26,9 @@ Partial Module mGlob
 		
 		lObj_Con = CreateObject("ADODB.Connection")
 		Call OpenConnection(lObj_Con, Astr_DbName)
-		' 128 is the ADO adExecuteNoRecords option, so no recordset is built for the delete. With
+		' adExecuteNoRecords: no recordset is built for the delete. With
 		' an empty condition no Where clause is added and every row of the table is deleted.
-		lObj_Con.Execute("Delete from " & Astr_TableName & VB.IIf(Len(astrCondition) > 0, " Where " & astrCondition, ""), , 128)
+		lObj_Con.Execute("Delete from " & Astr_TableName & VB.IIf(Len(astrCondition) > 0, " Where " & astrCondition, ""), , adExecuteNoRecords)
 		Call CloseConnection(lObj_Con)
 		Zap = True
 		Exit Function

@@ -280,7 +280,7 @@ Partial Module mGlob
             With cnDBConnection
                 ' This UPDATE changes only an existing row. If no ShowConfigPane row exists,
                 ' nothing is written.
-                .Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnActionPaneAlertSetting, "Y", "N") & "' WHERE [Property Name] = 'ShowConfigPane'", , 128S)
+                .Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnActionPaneAlertSetting, "Y", "N") & "' WHERE [Property Name] = 'ShowConfigPane'", , adExecuteNoRecords)
             End With
 
             CloseConnection(cnDBConnection)
@@ -311,7 +311,7 @@ Partial Module mGlob
             With cnDBConnection
                 ' A value of 0 is stored as "B" and any other value as "A". InitializeEnumSettings
                 ' reads "B" as NetBrowser and anything else as ADSearch.
-                .Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnActionPaneAlertSetting = 0, "B", "A") & "' WHERE [Property Name] = 'EnumMode'", , 128S)
+                .Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnActionPaneAlertSetting = 0, "B", "A") & "' WHERE [Property Name] = 'EnumMode'", , adExecuteNoRecords)
             End With
 
             CloseConnection(cnDBConnection)

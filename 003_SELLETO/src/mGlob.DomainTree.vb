@@ -69,9 +69,9 @@ Partial Module mGlob
             objADORecordSet = CreateObject("ADODB.Recordset")
 
             If OpenConnection(objADOConnection, GObj_DataHandler.DBName("Filter")) Then
-                ' Option 128 is adExecuteNoRecords. The value is stored as "Y" or "N", and only an
+                ' The value is stored as "Y" or "N", and only an
                 ' existing ActionPaneAlertMSG row is updated; nothing is inserted.
-                objADOConnection.Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnActionPaneAlertSetting, "Y", "N") & "' WHERE [Property Name] = 'ActionPaneAlertMSG'", , CShort(128))
+                objADOConnection.Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnActionPaneAlertSetting, "Y", "N") & "' WHERE [Property Name] = 'ActionPaneAlertMSG'", , adExecuteNoRecords)
                 CloseConnection(objADOConnection)
             End If
         Catch ex As Exception
@@ -94,7 +94,7 @@ Partial Module mGlob
 
             If OpenConnection(objADOConnection, GObj_DataHandler.DBName("Filter")) Then
                 ' Stores "Y" or "N"; if no ShowActionPane row exists, no row changes.
-                objADOConnection.Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnShowActionPaneSetting, "Y", "N") & "' WHERE [Property Name] = 'ShowActionPane'", , CShort(128))
+                objADOConnection.Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnShowActionPaneSetting, "Y", "N") & "' WHERE [Property Name] = 'ShowActionPane'", , adExecuteNoRecords)
                 CloseConnection(objADOConnection)
             End If
         Catch ex As Exception
@@ -115,7 +115,7 @@ Partial Module mGlob
 
             If OpenConnection(objADOConnection, GObj_DataHandler.DBName("Filter")) Then
                 ' Stores "Y" or "N"; if no AutoHideMode row exists, no row changes.
-                objADOConnection.Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnAutoHideModeSetting, "Y", "N") & "' WHERE [Property Name] = 'AutoHideMode'", , CShort(128))
+                objADOConnection.Execute("Update tblCustomPropertySettings set [Property Value] = '" & IIf(blnAutoHideModeSetting, "Y", "N") & "' WHERE [Property Name] = 'AutoHideMode'", , adExecuteNoRecords)
                 CloseConnection(objADOConnection)
             End If
         Catch ex As Exception
