@@ -96,7 +96,7 @@ Public Class AdditionalPasswordPolicy
             objCommand.Parameters.Append(objCommand.CreateParameter("Complexity", 202, 1, 25, strComplexity))
             objCommand.Parameters.Append(objCommand.CreateParameter("ClearText", 202, 1, 25, strClearText))
             objCommand.Parameters.Append(objCommand.CreateParameter("HostName", 202, 1, 255, mstrHostName))
-            objCommand.Execute(, , 128)
+            objCommand.Execute(, , adExecuteNoRecords)
             objCommand = Nothing
             CloseConnection(objConnection)
         End If

@@ -19,7 +19,7 @@ Partial Module mFunctions
 
         cnADO = CreateObject("ADODB.Connection")
         If OpenConnection(cnADO, strReportDBName) Then
-            cnADO.Execute("Insert into tblStatus ([Src], [ReportName], [ReportStatus]) Values(" & Quotes(strDomainName) & "," & Quotes(strReportName) & "," & Quotes(strStatus) & ")", , CShort(128))
+            cnADO.Execute("Insert into tblStatus ([Src], [ReportName], [ReportStatus]) Values(" & Quotes(strDomainName) & "," & Quotes(strReportName) & "," & Quotes(strStatus) & ")", , adExecuteNoRecords)
             Call CloseConnection(cnADO)
         End If
 
@@ -47,7 +47,7 @@ Err_:
 
         cnADO = CreateObject("ADODB.Connection")
         If OpenConnection(cnADO, strReportDBName) Then
-            cnADO.Execute("Insert into tblStatus ([Src], [ReportName], [ReportStatus]) Values(" & Quotes(strHostName) & "," & Quotes(strReportName) & "," & Quotes(strStatus) & ")", , CShort(128))
+            cnADO.Execute("Insert into tblStatus ([Src], [ReportName], [ReportStatus]) Values(" & Quotes(strHostName) & "," & Quotes(strReportName) & "," & Quotes(strStatus) & ")", , adExecuteNoRecords)
             Call CloseConnection(cnADO)
         End If
 
@@ -152,7 +152,7 @@ Err_:
 		If OpenConnection(cnADO, strDBName) Then
 			' strCondition is appended as raw SQL after " Where ", so it must be a complete
 			' expression; an empty condition deletes every row in the table.
-			Call cnADO.Execute("Delete from " & strTableName & IIf(Len(strCondition) > 0, " Where " & strCondition, ""), , CShort(128))
+			Call cnADO.Execute("Delete from " & strTableName & IIf(Len(strCondition) > 0, " Where " & strCondition, ""), , adExecuteNoRecords)
 			Call CloseConnection(cnADO)
 			Zap = True
 		End If

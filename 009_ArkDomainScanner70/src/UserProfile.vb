@@ -331,11 +331,11 @@ Public Class UserProfile
                         ' Creates the five tables for enumerated accounts, shares, errors, report
                         ' status and comparisons in a new file. It returns False if the file
                         ' already exists.
-                        oConn.execute("Create Table [tblAllAccounts] ([DomainName] Text(255),[ServerName] Text(255), [Account Name] Text(255), [Account Type] Text(25),[Account SID] Text(255))", , CShort(128))
-                        oConn.execute("Create Table [tblShares]      ([DomainName] Text(255), [ServerName] Text(255), [Share Name] Text(255), [Share Path] Text(255))", , CShort(128))
-                        oConn.execute("Create Table [tblError]  (Src Text(255), ReportName Text(255), ErrorNumber Long, ErrorItemName Text(255), ErrorMessage Memo)", , CShort(128))
-                        oConn.execute("Create Table [tblStatus] (Src Text(255), ReportName Text(255), ReportStatus Text(2))", , CShort(128))
-                        oConn.execute("Create Table [tblComparison] (Category Text(255), Property Text(255), Value1 Memo, Value2 Memo, Value3 Memo, Value4 Memo, Value5 Memo, Value6 Memo, Sno Integer)", , CShort(128))
+                        oConn.execute("Create Table [tblAllAccounts] ([DomainName] Text(255),[ServerName] Text(255), [Account Name] Text(255), [Account Type] Text(25),[Account SID] Text(255))", , adExecuteNoRecords)
+                        oConn.execute("Create Table [tblShares]      ([DomainName] Text(255), [ServerName] Text(255), [Share Name] Text(255), [Share Path] Text(255))", , adExecuteNoRecords)
+                        oConn.execute("Create Table [tblError]  (Src Text(255), ReportName Text(255), ErrorNumber Long, ErrorItemName Text(255), ErrorMessage Memo)", , adExecuteNoRecords)
+                        oConn.execute("Create Table [tblStatus] (Src Text(255), ReportName Text(255), ReportStatus Text(2))", , adExecuteNoRecords)
+                        oConn.execute("Create Table [tblComparison] (Category Text(255), Property Text(255), Value1 Memo, Value2 Memo, Value3 Memo, Value4 Memo, Value5 Memo, Value6 Memo, Sno Integer)", , adExecuteNoRecords)
 
                         CreateAccountEnumerationDatabase = True
 

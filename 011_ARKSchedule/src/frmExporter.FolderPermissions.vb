@@ -319,8 +319,8 @@ ErrHandler:
                 objConn = CreateObject("ADODB.Connection")
                 objRS = CreateObject("ADODB.RecordSet")
                 If OpenConnection(objConn, strDBPath) Then
-                    ' 128 is ADO adExecuteNoRecords, since CREATE TABLE returns no rows.
-                    objConn.execute(strCreateQuery, , 128S)
+                    ' adExecuteNoRecords, since CREATE TABLE returns no rows.
+                    objConn.execute(strCreateQuery, , adExecuteNoRecords)
                     ' WHERE 1=2 opens an empty recordset that is used only for AddNew, so no rows
                     ' are read.
                     If OpenRecordSet(objRS, "SELECT * FROM [tblPermissions] WHERE 1=2", objConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic, CursorLocationEnum.adUseServer) Then
@@ -397,7 +397,7 @@ ErrHandler:
         OpenConnection(objConn, Astr_DbName)
         ' The table name and condition are pasted into the SQL as given. For example, ("T", db,
         ' "ID=1") gives "Delete from T Where ID=1".
-        objConn.Execute("Delete from " & Astr_TableName & IIf(Len(astrCondition) > 0, " Where " & astrCondition, ""), , 128S)
+        objConn.Execute("Delete from " & Astr_TableName & IIf(Len(astrCondition) > 0, " Where " & astrCondition, ""), , adExecuteNoRecords)
         CloseConnection(objConn)
         Return True
 ErrHandler:
