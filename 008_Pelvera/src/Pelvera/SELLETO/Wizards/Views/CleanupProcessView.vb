@@ -159,7 +159,7 @@ Friend Class CleanupProcessView
         Dim objSchMg As Object
         Dim dTab As DataTable = Nothing
         Dim dRow As DataRow = Nothing
-        Dim ConnStr As String = ""
+        Dim strTaskName As String = ""
         Dim oCn As OleDbConnection = Nothing
         Dim oAdp As OleDbDataAdapter = Nothing
         Dim ds As DataSet = Nothing
@@ -187,20 +187,20 @@ Friend Class CleanupProcessView
                             ' Each row has its own Try, so one failing task marks the result False
                             ' but does not stop the remaining rows.
                             Try
-                                ConnStr = dRow.Item("TaskName").ToString() ' get the taskname
+                                strTaskName = dRow.Item("TaskName").ToString() ' get the taskname
                                 'Delete the task
-                                If String.IsNullOrEmpty(ConnStr) = False AndAlso ScheduleTaskSettings.IsTaskExists(ConnStr, False) Then
+                                If String.IsNullOrEmpty(strTaskName) = False AndAlso ScheduleTaskSettings.IsTaskExists(strTaskName, False) Then
                                     ' A running task is left in place and does not make the result
                                     ' False.
-                                    If ScheduleTaskSettings.IsTaskRunning(ConnStr) = False Then
-                                        OnProcessStatusUpdate(String.Format("Deleting scheduled task '{0}'", ConnStr))
-                                        objSchMg.DeleteTask(ConnStr) ' Delete the task from the TaskScheduler
+                                    If ScheduleTaskSettings.IsTaskRunning(strTaskName) = False Then
+                                        OnProcessStatusUpdate(String.Format("Deleting scheduled task '{0}'", strTaskName))
+                                        objSchMg.DeleteTask(strTaskName) ' Delete the task from the TaskScheduler
                                     End If
                                 End If
                             Catch ex As Exception
                                 CleanScheduledTasks = False
-                                ' ConnStr holds the task name of the failing row here.
-                                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskCleaner.Startup", "CleanScheduledTasks", ConnStr, ex.Message)
+                                ' strTaskName holds the task name of the failing row here.
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskCleaner.Startup", "CleanScheduledTasks", strTaskName, ex.Message)
                             End Try
                         Next
                     End If
