@@ -132,9 +132,9 @@ Friend Class CleanupProcessView
             ' CleanScheduledTasks reads the task names from ARKInfo.src and CleanTaskEntries
             ' deletes that file. If either step reports failure, the files are kept so the task
             ' list stays on disk.
-            Dim result1 As Boolean = CleanScheduledTasks()
-            Dim result3 As Boolean = CleanStoredUserProfiles()
-            If result1 AndAlso result3 Then
+            Dim tasksCleaned As Boolean = CleanScheduledTasks()
+            Dim profilesCleaned As Boolean = CleanStoredUserProfiles()
+            If tasksCleaned AndAlso profilesCleaned Then
                 CleanTaskEntries()
             End If
         Catch ae As Exception
