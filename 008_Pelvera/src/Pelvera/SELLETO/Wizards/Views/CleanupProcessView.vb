@@ -303,42 +303,42 @@ Friend Class CleanupProcessView
                     Dim delMDBFiles() As String = Directory.GetFiles(AppPath, "*.mdb")
                     Dim i As Integer
                     While i < delMDBFiles.Length
-                        delMDBpath = CStr(delMDBFiles(i))
+                        delMDBpath = delMDBFiles(i)
                         File.Delete(delMDBpath)
                         i += 1
                     End While
                     Dim delARKFiles() As String = Directory.GetFiles(AppPath, "*.ark")
                     Dim j As Integer
                     While j < delARKFiles.Length
-                        delARKpath = CStr(delARKFiles(j))
+                        delARKpath = delARKFiles(j)
                         File.Delete(delARKpath)
                         j += 1
                     End While
                     Dim delSRCFiles() As String = Directory.GetFiles(AppPath, "*.src")
                     Dim k As Integer
                     While k < delSRCFiles.Length
-                        delSRCpath = CStr(delSRCFiles(k))
+                        delSRCpath = delSRCFiles(k)
                         File.Delete(delSRCpath)
                         k += 1
                     End While
                     Dim delLSTFiles() As String = Directory.GetFiles(AppPath, "*.lst")
                     Dim l As Integer
                     While l < delLSTFiles.Length
-                        delLSTpath = CStr(delLSTFiles(l))
+                        delLSTpath = delLSTFiles(l)
                         File.Delete(delLSTpath)
                         l += 1
                     End While
                     Dim delDATFiles() As String = Directory.GetFiles(AppPath, "*.dat")
                     Dim m As Integer
                     While m < delDATFiles.Length
-                        delDATpath = CStr(delDATFiles(m))
+                        delDATpath = delDATFiles(m)
                         File.Delete(delDATpath)
                         m += 1
                     End While
                     Dim delCSVFiles() As String = Directory.GetFiles(AppPath, "*.csv")
                     Dim n As Integer
                     While n < delCSVFiles.Length
-                        delCSVpath = CStr(delCSVFiles(n))
+                        delCSVpath = delCSVFiles(n)
                         File.Delete(delCSVpath)
                         n += 1
                     End While
@@ -346,7 +346,7 @@ Friend Class CleanupProcessView
                     Dim delFiles() As String = Directory.GetFiles(AppPath, "*")
                     Dim o As Integer
                     While o < delFiles.Length
-                        delCSVpath = CStr(delFiles(o))
+                        delCSVpath = delFiles(o)
                         File.Delete(delCSVpath)
                         o += 1
                     End While
@@ -354,7 +354,7 @@ Friend Class CleanupProcessView
                     Dim AppPathDirectories() As String = Directory.GetDirectories(AppPath, "*", SearchOption.TopDirectoryOnly)
                     Dim p As Integer
                     While p < AppPathDirectories.Length
-                        delDirPath = CStr(AppPathDirectories(p))
+                        delDirPath = AppPathDirectories(p)
                         ' Passing True removes each folder together with its contents.
                         Directory.Delete(delDirPath, True)
                         p += 1
