@@ -108,9 +108,9 @@ Namespace Schedule
             Dim dDaysInterval As Object = Nothing
             Dim dOptionValue As Object = Nothing
 
-            Dim idleMinutes As Object = Nothing
-            Dim idleMaxRunTime As Object = Nothing
-            Dim idleMinBattery As Object = Nothing
+            Dim dMonths As Object = Nothing
+            Dim dWeekPart As Object = Nothing
+            Dim dWeekDays As Object = Nothing
             Dim dRepeatCount As Object = Nothing
             Dim dRepeatDuration As Object = Nothing
             Dim dStopType As Object = Nothing
@@ -155,20 +155,20 @@ Namespace Schedule
                             Me.WeeksInterval = dDaysInterval
                             Me.SelectedWeekDays = CStr(dOptionValue)
                         Case ScheduleTaskRunType.RunMonthly
-                            .GetMonthlyDateInfo(dDaysInterval, idleMinutes)
+                            .GetMonthlyDateInfo(dDaysInterval, dMonths)
                             Me.DayOfMonth = dDaysInterval
                             ' An empty month list from the scheduler keeps the current
                             ' SelectedMonths instead of clearing it.
-                            If idleMinutes.ToString.Trim() <> "" Then
-                                Me.SelectedMonths = idleMinutes.ToString()
+                            If dMonths.ToString.Trim() <> "" Then
+                                Me.SelectedMonths = dMonths.ToString()
                             End If
                         Case ScheduleTaskRunType.RunMonthlyDayOfWeek
-                            .GetMonthlyDOWInfo(idleMaxRunTime, idleMinBattery, idleMinutes)
-                            If idleMinutes.ToString.Trim() <> "" Then
-                                Me.SelectedMonths = idleMinutes.ToString()
+                            .GetMonthlyDOWInfo(dWeekPart, dWeekDays, dMonths)
+                            If dMonths.ToString.Trim() <> "" Then
+                                Me.SelectedMonths = dMonths.ToString()
                             End If
-                            Me.WeekPart = CInt(idleMaxRunTime)
-                            Me.WeekDays = CInt(idleMinBattery)
+                            Me.WeekPart = CInt(dWeekPart)
+                            Me.WeekDays = CInt(dWeekDays)
 
                         Case ScheduleTaskRunType.RunOnce
                             Me.StartDate = .StartDate
