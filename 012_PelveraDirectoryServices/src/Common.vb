@@ -255,46 +255,46 @@ Module Common
         Dim newPackagePart As System.IO.Packaging.PackagePart
         Dim fileUri As Uri
 
-        Dim ZipPath1 As String = ""
-        Dim Extension As String = ""
+        Dim partPath As String = ""
+        Dim contentType As String = ""
         Try
             If zipPath.Contains("") Then
                 ' Spaces become underscores, so "a b.txt" and "a_b.txt" map to the same part.
                 ' Whichever file is added later replaces the earlier one.
-                ZipPath1 = zipPath.Replace(" ", "_")
+                partPath = zipPath.Replace(" ", "_")
             Else
-                ZipPath1 = zipPath
+                partPath = zipPath
             End If
 
-            fileUri = System.IO.Packaging.PackUriHelper.CreatePartUri(New Uri(ZipPath1, UriKind.Relative))
+            fileUri = System.IO.Packaging.PackUriHelper.CreatePartUri(New Uri(partPath, UriKind.Relative))
 
             ' CreatePart throws if the URI already exists, so an existing part is removed first.
             ' This means the last file with a given name wins.
             If zipFilePackage.PartExists(fileUri) Then zipFilePackage.DeletePart(fileUri)
-            Extension = "application/zip"
+            contentType = "application/zip"
             Dim fileExt As String = System.IO.Path.GetExtension(sourceFilePath).ToLower()
             ' The extension comparison uses the lowercased value and only these exact extensions.
             ' For example, ".jpg" and ".tif" get application/octet-stream.
             If fileExt = ".xml" Then
-                Extension = "text/xml"
+                contentType = "text/xml"
             ElseIf fileExt = ".txt" Then
-                Extension = "text/plain"
+                contentType = "text/plain"
             ElseIf fileExt = ".rtf" Then
-                Extension = "application/rtf"
+                contentType = "application/rtf"
             ElseIf fileExt = ".gif" Then
-                Extension = "image/gif"
+                contentType = "image/gif"
             ElseIf fileExt = ".jpeg" Then
-                Extension = "image/jpeg"
+                contentType = "image/jpeg"
             ElseIf fileExt = ".tiff" Then
-                Extension = "image/tiff"
+                contentType = "image/tiff"
             ElseIf fileExt = ".pdf" Then
-                Extension = "application/pdf"
+                contentType = "application/pdf"
             ElseIf fileExt = ".doc" OrElse fileExt = ".docx" OrElse fileExt = ".ppt" OrElse fileExt = ".xls" Then
-                Extension = "application/octet-stream"
+                contentType = "application/octet-stream"
             Else
-                Extension = "application/octet-stream"
+                contentType = "application/octet-stream"
             End If
-            newPackagePart = zipFilePackage.CreatePart(fileUri, Extension, System.IO.Packaging.CompressionOption.Normal)
+            newPackagePart = zipFilePackage.CreatePart(fileUri, contentType, System.IO.Packaging.CompressionOption.Normal)
             ' The whole file is read into memory before being written to the part.
             fileContent = System.IO.File.ReadAllBytes(sourceFilePath)
             Using partStream As System.IO.Stream = newPackagePart.GetStream()
