@@ -62,7 +62,7 @@ Friend Class PropertiesWindow
         Dim contextPath As String = String.Empty
         Dim strSearch As String = String.Empty
         Dim directoryObj As System.DirectoryServices.DirectoryEntry = Nothing
-        Dim programImagesSearcher As System.DirectoryServices.DirectorySearcher = Nothing
+        Dim recipientSearcher As System.DirectoryServices.DirectorySearcher = Nothing
         Dim searchResult As System.DirectoryServices.SearchResult
         Dim searchResultCollection As System.DirectoryServices.SearchResultCollection
         Dim strWebpage As String
@@ -86,8 +86,8 @@ Friend Class PropertiesWindow
             If Common.OpenDirectoryEntryObject(contextPath, String.Empty, String.Empty, AuthenticationTypes.Secure, directoryObj) Then
                 ' Only the attributes listed here are loaded, so every name read below must appear
                 ' in this list.
-                If Common.OpenDirectorySearcher(directoryObj, SearchScope.Subtree, New String() {"cn", "mailNickName", "givenName", "initials", "sn", "displayName", "mail", "mobile", "company", "title", "department", "wWWHomePage"}, strSearch, programImagesSearcher) Then
-                    searchResultCollection = programImagesSearcher.FindAll
+                If Common.OpenDirectorySearcher(directoryObj, SearchScope.Subtree, New String() {"cn", "mailNickName", "givenName", "initials", "sn", "displayName", "mail", "mobile", "company", "title", "department", "wWWHomePage"}, strSearch, recipientSearcher) Then
+                    searchResultCollection = recipientSearcher.FindAll
                     If searchResultCollection.Count > 0 Then
                         ' Each result overwrites all fields, so with several matches the last one
                         ' is shown. With none, the designer text "Test" stays.
@@ -121,7 +121,7 @@ Friend Class PropertiesWindow
                     End If
                     searchResultCollection.Dispose()
                 End If
-                programImagesSearcher.Dispose()
+                recipientSearcher.Dispose()
             End If
             directoryObj.Close()
         End If
