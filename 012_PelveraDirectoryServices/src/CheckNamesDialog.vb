@@ -57,17 +57,17 @@ Friend Class CheckNamesDialog
             ' result nothing is listed and the load-time label stays.
             If Me.mSearchResultCollection.Count > 1 Then
 
-                Dim DirectoryEntry As System.DirectoryServices.SearchResult
-                DirectoryEntry = Nothing
+                Dim objSearchResult As System.DirectoryServices.SearchResult
+                objSearchResult = Nothing
                 Dim key As String
                 Dim strText As String
-                For Each DirectoryEntry In Me.mSearchResultCollection
+                For Each objSearchResult In Me.mSearchResultCollection
                     ' Each result must carry at least one cn and one mail value, since the first
                     ' value of each is read directly.
-                    strText = DirectoryEntry.Properties("cn")(0).ToString & "[" & DirectoryEntry.Properties("mail")(0).ToString & "]"
+                    strText = objSearchResult.Properties("cn")(0).ToString & "[" & objSearchResult.Properties("mail")(0).ToString & "]"
                     ' The keys must match the ImageList key names. Any class other than user or
                     ' group gets the Contact icon.
-                    Using objEntry As System.DirectoryServices.DirectoryEntry = DirectoryEntry.GetDirectoryEntry
+                    Using objEntry As System.DirectoryServices.DirectoryEntry = objSearchResult.GetDirectoryEntry
                         If objEntry.SchemaClassName.ToLower = "user" Then
                             key = "User"
                         ElseIf objEntry.SchemaClassName.ToLower = "group" Then
@@ -78,8 +78,8 @@ Friend Class CheckNamesDialog
                     End Using
                     ' The node name is the cn and the tag is the mail address; OK returns the name
                     ' and Properties uses both.
-                    Dim Node As System.Windows.Forms.TreeNode = Me.tvwUser.Nodes.Add(DirectoryEntry.Properties("cn")(0).ToString, strText, key, key)
-                    Node.Tag = DirectoryEntry.Properties("mail")(0).ToString
+                    Dim Node As System.Windows.Forms.TreeNode = Me.tvwUser.Nodes.Add(objSearchResult.Properties("cn")(0).ToString, strText, key, key)
+                    Node.Tag = objSearchResult.Properties("mail")(0).ToString
                 Next
                 Me.optChangeTo.Checked = True
             ElseIf (Me.mSearchResultCollection.Count = 0) Then
