@@ -197,7 +197,7 @@ Friend Class E_MailWindow
 
         Dim strReportAttachmentFilepath() As String = New String() {}
 
-        Dim strAttachmentPath As String
+        Dim strEmailBody As String
         Dim strAttachmentFormat As String
         Dim oADAccountManagement As ActiveDirectory
 
@@ -243,7 +243,7 @@ Friend Class E_MailWindow
             End If
 
             strReportSubject = txtEmailSubject.Text.Trim
-            strAttachmentPath = txtEmailBodyText.Text.Trim
+            strEmailBody = txtEmailBodyText.Text.Trim
             ' The format text, lowercased as the report viewer writes the extension (such as "pdf"),
             ' is used both as the file extension and in the search pattern for the exported file.
             strAttachmentFormat = LCase(cboExportFormat.SelectedItem.ToString)
@@ -260,13 +260,13 @@ Friend Class E_MailWindow
                     If (Not String.IsNullOrEmpty(strUserDefinedFromAddress) _
                         And Not String.IsNullOrEmpty(strUserDefinedToAddress)) Then
                         'creating subfolder name
-                        Dim f As String() = New String(10) {Now.ToString("MM"), "-", _
+                        Dim strSubFolderNameParts As String() = New String(10) {Now.ToString("MM"), "-", _
                                                         Now.ToString("dd"), "-", _
                                                         Now.ToString("yyyy"), "-", _
                                                         Now.ToString("HH"), "-", _
                                                         Now.ToString("mm"), "-", _
                                                         Now.ToString("ss")}
-                        strSubFolderName = String.Concat(f)
+                        strSubFolderName = String.Concat(strSubFolderNameParts)
 
                         'create filename
                         mstrReportName = mstrReportName.Replace(":", "-")
@@ -313,7 +313,7 @@ Friend Class E_MailWindow
 
                         End If
 
-                        blnResult = SendEmail(strUserDefinedFromAddress, strUserDefinedToAddress, strReportSubject, strAttachmentPath _
+                        blnResult = SendEmail(strUserDefinedFromAddress, strUserDefinedToAddress, strReportSubject, strEmailBody _
                                                                                           , strAttachmentFormat, strUserDefinedSMTPServerName, strFilePathName _
                                                                                          , blnIsZipNeeded, strZipFilePathName, , txtFromAddress.Text)
 
