@@ -741,13 +741,13 @@ Friend Class E_MailWindow
 
     Private Sub CheckNameButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckNameButton.Click
 
-        Dim oAddAccountManagement As ActiveDirectory
+        Dim oADAccountManagement As ActiveDirectory
 
         Try
 
-            oAddAccountManagement = New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
+            oADAccountManagement = New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
 
-            oAddAccountManagement.GetDisplayNames(txtToAddress)
+            oADAccountManagement.GetDisplayNames(txtToAddress)
 
         Catch ex As Exception
 
@@ -755,7 +755,7 @@ Friend Class E_MailWindow
 
         Finally
 
-            oAddAccountManagement = Nothing
+            oADAccountManagement = Nothing
 
         End Try
     End Sub
@@ -906,9 +906,9 @@ Friend Class E_MailWindow
 
 #End Region
     Private Sub cmdAddressBook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddressBook.Click
-        Dim oADPermemberOpration As New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
-        oADPermemberOpration.ShowAddressBookDialog(txtToAddress, Me)
-        oADPermemberOpration = Nothing
+        Dim oADAccountManagement As New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
+        oADAccountManagement.ShowAddressBookDialog(txtToAddress, Me)
+        oADAccountManagement = Nothing
     End Sub
 
     ''' <summary>
