@@ -662,27 +662,27 @@ Public Class Main
     ''' </summary>
     Public Function CleanupReportViewerTempFiles() As Boolean
 
-        Dim sMyAppConfigFilePath As String
-        Dim sMyAppConfigDirectoryPath As String
+        Dim sTempFilePath As String
+        Dim sTempDirectoryPath As String
         Dim mySpecialFolder As Environment.SpecialFolder
 
         Try
 
             mySpecialFolder = System.Environment.SpecialFolder.LocalApplicationData
-            sMyAppConfigDirectoryPath = Nothing
+            sTempDirectoryPath = Nothing
 
-            sMyAppConfigDirectoryPath = System.Environment.GetFolderPath(mySpecialFolder)
+            sTempDirectoryPath = System.Environment.GetFolderPath(mySpecialFolder)
 
-            If sMyAppConfigDirectoryPath <> "" Then
+            If sTempDirectoryPath <> "" Then
 
-                If Not sMyAppConfigDirectoryPath.EndsWith("\") Then
-                    sMyAppConfigDirectoryPath = sMyAppConfigDirectoryPath & "\"
+                If Not sTempDirectoryPath.EndsWith("\") Then
+                    sTempDirectoryPath = sTempDirectoryPath & "\"
                 End If
 
-                sMyAppConfigDirectoryPath = sMyAppConfigDirectoryPath & "IsolatedStorage"
+                sTempDirectoryPath = sTempDirectoryPath & "IsolatedStorage"
 
-                For Each sMyAppConfigFilePath In Directory.GetFiles(sMyAppConfigDirectoryPath, "ReportPageTempFile-*", SearchOption.AllDirectories)
-                    File.Delete(sMyAppConfigFilePath)
+                For Each sTempFilePath In Directory.GetFiles(sTempDirectoryPath, "ReportPageTempFile-*", SearchOption.AllDirectories)
+                    File.Delete(sTempFilePath)
                 Next
 
                 CleanupReportViewerTempFiles = True
