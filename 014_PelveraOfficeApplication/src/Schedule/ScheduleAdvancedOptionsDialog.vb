@@ -95,10 +95,10 @@ Public Class ScheduleAdvancedOptionsDialog
 
     Function ValidateAdvancedOptions() As Boolean
         Dim bSuccess As Boolean = True
-        Dim sngDateDiff As Long = DateDiff(DateInterval.Day, dtpStartDate.Value, dtpEndDate.Value)
+        Dim lngDateDiff As Long = DateDiff(DateInterval.Day, dtpStartDate.Value, dtpEndDate.Value)
 
         ' An earlier end day is rejected. A day that both pickers show with the same text passes.
-        If sngDateDiff <= 0 And dtpStartDate.Text <> dtpEndDate.Text And chkEndDate.Checked Then
+        If lngDateDiff <= 0 And dtpStartDate.Text <> dtpEndDate.Text And chkEndDate.Checked Then
             bSuccess = False
             MessageBox.Show("The end date must be later than the start date.", _advancedSettings.ScheduleTaskDescription, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
