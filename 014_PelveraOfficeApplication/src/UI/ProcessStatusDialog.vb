@@ -79,8 +79,7 @@ Namespace UI
         ''' </summary>
         Public WriteOnly Property CanCancel() As Boolean
             Set(ByVal Value As Boolean)
-                Dim Args() As Object = {Value}
-                Invoke(enableCancel, Args)
+                Invoke(enableCancel, New Object() {Value})
             End Set
         End Property
 
@@ -201,8 +200,7 @@ Namespace UI
                 Me.Invoke(New MethodInvoker(AddressOf RaiseProcessCancelEvent))
             Else
                 ' Both cancel dialog and Cancel event, could have changed the cancel property to false that existed in the Dialog 
-                Dim ee As New ProcessCancelEventArgs(processName, False)
-                RaiseEvent ProcessCancel(Me, ee)
+                RaiseEvent ProcessCancel(Me, New ProcessCancelEventArgs(processName, False))
             End If
         End Sub
 
