@@ -54,11 +54,8 @@ Public Class Cryptographer
         memoryStream.Close()
         cryptoStream.Close()
 
-        Dim cipherText As String
         ' The result is Base64 so it can be stored as text. RijndaelDecrypt expects this form.
-        cipherText = Convert.ToBase64String(cipherTextBytes)
-
-        Return cipherText
+        Return Convert.ToBase64String(cipherTextBytes)
     End Function
 #End Region
 
@@ -102,12 +99,9 @@ Public Class Cryptographer
         memoryStream.Close()
         cryptoStream.Close()
 
-        Dim plainText As String
         ' Only the bytes reported by Read are decoded. For example, 20 bytes of text encrypt to 32
         ' bytes, and 20 comes back here.
-        plainText = Encoding.UTF8.GetString(plainTextBytes, 0, decryptedByteCount)
-
-        Return plainText
+        Return Encoding.UTF8.GetString(plainTextBytes, 0, decryptedByteCount)
     End Function
 #End Region
 
