@@ -421,7 +421,7 @@ Friend Class RecipientPickerDialog
 
     Private Sub SearchTextbox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SearchTextbox.KeyPress
 
-        If e.KeyChar = Chr(13) Then 'Enter button pressed
+        If e.KeyChar = ControlChars.Cr Then 'Enter button pressed
             FindNowButton_Click(FindNowButton, New System.EventArgs)
         End If
 
