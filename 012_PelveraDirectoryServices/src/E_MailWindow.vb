@@ -563,7 +563,7 @@ Friend Class E_MailWindow
         Dim ConvertedBinaryData As Byte()
         Dim HtmlBodyText As String
         Dim objAlternateView As AlternateView
-        Dim strInputStream As IO.Stream
+        Dim objInputStream As IO.Stream
         Dim objMemoryStream As IO.MemoryStream
 
         Dim objPlainTextAlternateView As AlternateView
@@ -622,7 +622,7 @@ Friend Class E_MailWindow
 
                 ConvertedBinaryData = objMemoryStream.ToArray
 
-                strInputStream = New MemoryStream(ConvertedBinaryData)
+                objInputStream = New MemoryStream(ConvertedBinaryData)
 
                 m.AlternateViews.Add(objPlainTextAlternateView)
 
@@ -701,7 +701,7 @@ Friend Class E_MailWindow
 
                 End Try
 
-                strInputStream.Dispose()
+                objInputStream.Dispose()
                 objMemoryStream.Dispose()
 
             Else
