@@ -197,7 +197,7 @@ Friend Class E_MailWindow
 
         Dim strReportAttachmentFilepath() As String = New String() {}
 
-        Dim strAttachmentPath As String
+        Dim strEmailBody As String
         Dim strAttachmentFormat As String
         Dim oADAccountManagement As ActiveDirectory
 
@@ -243,7 +243,7 @@ Friend Class E_MailWindow
             End If
 
             strReportSubject = txtEmailSubject.Text.Trim
-            strAttachmentPath = txtEmailBodyText.Text.Trim
+            strEmailBody = txtEmailBodyText.Text.Trim
             ' The format text, lowercased as the report viewer writes the extension (such as "pdf"),
             ' is used both as the file extension and in the search pattern for the exported file.
             strAttachmentFormat = LCase(cboExportFormat.SelectedItem.ToString)
@@ -260,13 +260,13 @@ Friend Class E_MailWindow
                     If (Not String.IsNullOrEmpty(strUserDefinedFromAddress) _
                         And Not String.IsNullOrEmpty(strUserDefinedToAddress)) Then
                         'creating subfolder name
-                        Dim f As String() = New String(10) {Now.ToString("MM"), "-", _
+                        Dim strSubFolderNameParts As String() = New String(10) {Now.ToString("MM"), "-", _
                                                         Now.ToString("dd"), "-", _
                                                         Now.ToString("yyyy"), "-", _
                                                         Now.ToString("HH"), "-", _
                                                         Now.ToString("mm"), "-", _
                                                         Now.ToString("ss")}
-                        strSubFolderName = String.Concat(f)
+                        strSubFolderName = String.Concat(strSubFolderNameParts)
 
                         'create filename
                         mstrReportName = mstrReportName.Replace(":", "-")
@@ -313,7 +313,7 @@ Friend Class E_MailWindow
 
                         End If
 
-                        blnResult = SendEmail(strUserDefinedFromAddress, strUserDefinedToAddress, strReportSubject, strAttachmentPath _
+                        blnResult = SendEmail(strUserDefinedFromAddress, strUserDefinedToAddress, strReportSubject, strEmailBody _
                                                                                           , strAttachmentFormat, strUserDefinedSMTPServerName, strFilePathName _
                                                                                          , blnIsZipNeeded, strZipFilePathName, , txtFromAddress.Text)
 
@@ -563,7 +563,7 @@ Friend Class E_MailWindow
         Dim ConvertedBinaryData As Byte()
         Dim HtmlBodyText As String
         Dim objAlternateView As AlternateView
-        Dim strInputStream As IO.Stream
+        Dim objInputStream As IO.Stream
         Dim objMemoryStream As IO.MemoryStream
 
         Dim objPlainTextAlternateView As AlternateView
@@ -622,7 +622,7 @@ Friend Class E_MailWindow
 
                 ConvertedBinaryData = objMemoryStream.ToArray
 
-                strInputStream = New MemoryStream(ConvertedBinaryData)
+                objInputStream = New MemoryStream(ConvertedBinaryData)
 
                 m.AlternateViews.Add(objPlainTextAlternateView)
 
@@ -701,7 +701,7 @@ Friend Class E_MailWindow
 
                 End Try
 
-                strInputStream.Dispose()
+                objInputStream.Dispose()
                 objMemoryStream.Dispose()
 
             Else
@@ -741,13 +741,13 @@ Friend Class E_MailWindow
 
     Private Sub CheckNameButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckNameButton.Click
 
-        Dim oAddAccountManagement As ActiveDirectory
+        Dim oADAccountManagement As ActiveDirectory
 
         Try
 
-            oAddAccountManagement = New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
+            oADAccountManagement = New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
 
-            oAddAccountManagement.GetDisplayNames(txtToAddress)
+            oADAccountManagement.GetDisplayNames(txtToAddress)
 
         Catch ex As Exception
 
@@ -755,7 +755,7 @@ Friend Class E_MailWindow
 
         Finally
 
-            oAddAccountManagement = Nothing
+            oADAccountManagement = Nothing
 
         End Try
     End Sub
@@ -906,9 +906,9 @@ Friend Class E_MailWindow
 
 #End Region
     Private Sub cmdAddressBook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddressBook.Click
-        Dim oADPermemberOpration As New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
-        oADPermemberOpration.ShowAddressBookDialog(txtToAddress, Me)
-        oADPermemberOpration = Nothing
+        Dim oADAccountManagement As New ActiveDirectory(mstrProductLongName, mstrProductShortName, mstrErrorLogFileName)
+        oADAccountManagement.ShowAddressBookDialog(txtToAddress, Me)
+        oADAccountManagement = Nothing
     End Sub
 
     ''' <summary>

@@ -132,9 +132,9 @@ Friend Class CleanupProcessView
             ' CleanScheduledTasks reads the task names from ARKInfo.src and CleanTaskEntries
             ' deletes that file. If either step reports failure, the files are kept so the task
             ' list stays on disk.
-            Dim result1 As Boolean = CleanScheduledTasks()
-            Dim result3 As Boolean = CleanStoredUserProfiles()
-            If result1 AndAlso result3 Then
+            Dim tasksCleaned As Boolean = CleanScheduledTasks()
+            Dim profilesCleaned As Boolean = CleanStoredUserProfiles()
+            If tasksCleaned AndAlso profilesCleaned Then
                 CleanTaskEntries()
             End If
         Catch ae As Exception
@@ -159,7 +159,7 @@ Friend Class CleanupProcessView
         Dim objSchMg As Object
         Dim dTab As DataTable = Nothing
         Dim dRow As DataRow = Nothing
-        Dim ConnStr As String = ""
+        Dim strTaskName As String = ""
         Dim oCn As OleDbConnection = Nothing
         Dim oAdp As OleDbDataAdapter = Nothing
         Dim ds As DataSet = Nothing
@@ -187,20 +187,20 @@ Friend Class CleanupProcessView
                             ' Each row has its own Try, so one failing task marks the result False
                             ' but does not stop the remaining rows.
                             Try
-                                ConnStr = dRow.Item("TaskName").ToString() ' get the taskname
+                                strTaskName = dRow.Item("TaskName").ToString() ' get the taskname
                                 'Delete the task
-                                If String.IsNullOrEmpty(ConnStr) = False AndAlso ScheduleTaskSettings.IsTaskExists(ConnStr, False) Then
+                                If String.IsNullOrEmpty(strTaskName) = False AndAlso ScheduleTaskSettings.IsTaskExists(strTaskName, False) Then
                                     ' A running task is left in place and does not make the result
                                     ' False.
-                                    If ScheduleTaskSettings.IsTaskRunning(ConnStr) = False Then
-                                        OnProcessStatusUpdate(String.Format("Deleting scheduled task '{0}'", ConnStr))
-                                        objSchMg.DeleteTask(ConnStr) ' Delete the task from the TaskScheduler
+                                    If ScheduleTaskSettings.IsTaskRunning(strTaskName) = False Then
+                                        OnProcessStatusUpdate(String.Format("Deleting scheduled task '{0}'", strTaskName))
+                                        objSchMg.DeleteTask(strTaskName) ' Delete the task from the TaskScheduler
                                     End If
                                 End If
                             Catch ex As Exception
                                 CleanScheduledTasks = False
-                                ' ConnStr holds the task name of the failing row here.
-                                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskCleaner.Startup", "CleanScheduledTasks", ConnStr, ex.Message)
+                                ' strTaskName holds the task name of the failing row here.
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskCleaner.Startup", "CleanScheduledTasks", strTaskName, ex.Message)
                             End Try
                         Next
                     End If
@@ -303,42 +303,42 @@ Friend Class CleanupProcessView
                     Dim delMDBFiles() As String = Directory.GetFiles(AppPath, "*.mdb")
                     Dim i As Integer
                     While i < delMDBFiles.Length
-                        delMDBpath = CStr(delMDBFiles(i))
+                        delMDBpath = delMDBFiles(i)
                         File.Delete(delMDBpath)
                         i += 1
                     End While
                     Dim delARKFiles() As String = Directory.GetFiles(AppPath, "*.ark")
                     Dim j As Integer
                     While j < delARKFiles.Length
-                        delARKpath = CStr(delARKFiles(j))
+                        delARKpath = delARKFiles(j)
                         File.Delete(delARKpath)
                         j += 1
                     End While
                     Dim delSRCFiles() As String = Directory.GetFiles(AppPath, "*.src")
                     Dim k As Integer
                     While k < delSRCFiles.Length
-                        delSRCpath = CStr(delSRCFiles(k))
+                        delSRCpath = delSRCFiles(k)
                         File.Delete(delSRCpath)
                         k += 1
                     End While
                     Dim delLSTFiles() As String = Directory.GetFiles(AppPath, "*.lst")
                     Dim l As Integer
                     While l < delLSTFiles.Length
-                        delLSTpath = CStr(delLSTFiles(l))
+                        delLSTpath = delLSTFiles(l)
                         File.Delete(delLSTpath)
                         l += 1
                     End While
                     Dim delDATFiles() As String = Directory.GetFiles(AppPath, "*.dat")
                     Dim m As Integer
                     While m < delDATFiles.Length
-                        delDATpath = CStr(delDATFiles(m))
+                        delDATpath = delDATFiles(m)
                         File.Delete(delDATpath)
                         m += 1
                     End While
                     Dim delCSVFiles() As String = Directory.GetFiles(AppPath, "*.csv")
                     Dim n As Integer
                     While n < delCSVFiles.Length
-                        delCSVpath = CStr(delCSVFiles(n))
+                        delCSVpath = delCSVFiles(n)
                         File.Delete(delCSVpath)
                         n += 1
                     End While
@@ -346,7 +346,7 @@ Friend Class CleanupProcessView
                     Dim delFiles() As String = Directory.GetFiles(AppPath, "*")
                     Dim o As Integer
                     While o < delFiles.Length
-                        delCSVpath = CStr(delFiles(o))
+                        delCSVpath = delFiles(o)
                         File.Delete(delCSVpath)
                         o += 1
                     End While
@@ -354,7 +354,7 @@ Friend Class CleanupProcessView
                     Dim AppPathDirectories() As String = Directory.GetDirectories(AppPath, "*", SearchOption.TopDirectoryOnly)
                     Dim p As Integer
                     While p < AppPathDirectories.Length
-                        delDirPath = CStr(AppPathDirectories(p))
+                        delDirPath = AppPathDirectories(p)
                         ' Passing True removes each folder together with its contents.
                         Directory.Delete(delDirPath, True)
                         p += 1
