@@ -262,7 +262,7 @@ Partial Public Class DataHandler
         rs = CreateObject("ADODB.Recordset")
 
         oCn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDBName)
-        rs.Open("Select " & AStr_Field & " from " & AStr_Table, oCn, 3, 2)
+        rs.Open("Select " & AStr_Field & " from " & AStr_Table, oCn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockPessimistic)
 
         rs.Close()
         oCn.Close()

@@ -35,10 +35,10 @@ Partial Public Class DataHandler
             rsListDom = CreateObject("ADODB.Recordset")
             ' Client-side cursors load each result set up front, so the inserts and deletes
             ' made inside the loops do not change the rows being walked.
-            rsListDom.CursorLocation = 3
+            rsListDom.CursorLocation = CursorLocationEnum.adUseClient
             rsHysMain = CreateObject("ADODB.Recordset")
-            rsHysMain.CursorLocation = 3
-            rsListDom.Open("Select * from tblSchedules where [Option] = " & Quotes("All"), cnnDB, 0, 1)
+            rsHysMain.CursorLocation = CursorLocationEnum.adUseClient
+            rsListDom.Open("Select * from tblSchedules where [Option] = " & Quotes("All"), cnnDB, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             If rsListDom.State Then
                 If Not rsListDom.EOF Then
                     ' The domain list is only fetched when there are All rows to expand and
@@ -55,7 +55,7 @@ Partial Public Class DataHandler
                     strTask = rsListDom.Fields("TaskName").Value
                     ' The recordset is reopened for every task and closed at the end of it,
                     ' because it cannot be opened again while still open.
-                    rsHysMain.Open("Select * from tblDomains", cnnDM, 0, 1)
+                    rsHysMain.Open("Select * from tblDomains", cnnDM, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
                     If rsHysMain.State Then
                         Do While Not rsHysMain.EOF
                             cnnDB.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[Option]) Values (" & Quotes(strTask) & "," & Quotes(strFolder) & "," & Quotes(rsHysMain.Fields("Domain Name").Value) & "," & Quotes("Selected") & ")")
@@ -73,7 +73,7 @@ Partial Public Class DataHandler
             End If
             ' This pass also picks up the rows the first pass inserted as Selected. Rows whose
             ' Option is Null never match the <> test.
-            rsListDom.Open("Select * from tblSchedules where [Option] <> " & Quotes("All"), cnnDB, 0, 1)
+            rsListDom.Open("Select * from tblSchedules where [Option] <> " & Quotes("All"), cnnDB, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             If rsListDom.State Then
                 Do While Not rsListDom.EOF
                     strDomain = vbNullString
@@ -106,7 +106,7 @@ Partial Public Class DataHandler
                             cnnSrv.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source = " & DbName("ServerList"))
                             If cnnSrv.State Then
                                 objRSHyst = CreateObject("ADODB.Recordset")
-                                objRSHyst.Open("Select * from tblServers where [Domain Name]= " & Quotes(strDomain), cnnSrv, 0, 1)
+                                objRSHyst.Open("Select * from tblServers where [Domain Name]= " & Quotes(strDomain), cnnSrv, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
                                 If objRSHyst.State Then
                                     Do While Not objRSHyst.EOF
                                         ' Each host becomes its own row. For example, domain

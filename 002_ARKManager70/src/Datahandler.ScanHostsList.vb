@@ -24,7 +24,7 @@ Partial Public Class DataHandler
 
             strInsert = "Insert into " & strNewTableName & "([Domain Name], [Host Name], [Report Name]"
             '1. Domain Summary  scans
-            adoRst.Open("Select [TaskName], [Domain Name], [Host Name] from " & strExistingTableName & " where [TaskName] is null", adoConn, 0, 1)
+            adoRst.Open("Select [TaskName], [Domain Name], [Host Name] from " & strExistingTableName & " where [TaskName] is null", adoConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             If adoRst.State Then
                 Do While Not adoRst.EOF
                     strSQL = strInsert & ") Values(" & Quotes(adoRst.Fields("Domain Name").Value) & ", " & Quotes(adoRst.Fields("Host Name").Value) & ", " & Quotes("Domains-Summary") & ")"
@@ -35,7 +35,7 @@ Partial Public Class DataHandler
             End If
 
             '2. Domains-Full scans
-            adoRst.Open("Select [TaskName], [Domain Name], [Host Name] from " & strExistingTableName & " where [TaskName] is not null order by [TaskName]", adoConn, 0, 1)
+            adoRst.Open("Select [TaskName], [Domain Name], [Host Name] from " & strExistingTableName & " where [TaskName] is not null order by [TaskName]", adoConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             If adoRst.State Then
                 strInsert = strInsert & ", [TaskName]"
                 Do While Not adoRst.EOF

@@ -38,7 +38,7 @@ Partial Public Class DataHandler
             rs = CreateObject("ADODB.Recordset")
             ' Forward-only and read-only, because rows are read once in order. Rows lacking a File
             ' Name or Report Title are not copied.
-            rs.Open("Select * from " & strExistingTableName & " where [File Name] is not null and [Report Title] is not null", cn, 0, 1)
+            rs.Open("Select * from " & strExistingTableName & " where [File Name] is not null and [Report Title] is not null", cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             blnIsOpen = rs.State
             If blnIsOpen Then
 
@@ -48,7 +48,7 @@ Partial Public Class DataHandler
                 rsNew = CreateObject("ADODB.Recordset")
                 ' The condition 1=2 returns no rows, so this opens an empty, updatable recordset
                 ' used only to add rows.
-                rsNew.Open("Select * from " & strNewTableName & " where 1=2", cn, 0, 2)
+                rsNew.Open("Select * from " & strNewTableName & " where 1=2", cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockPessimistic)
                 blnIsOpen = rsNew.State
                 If blnIsOpen Then
 
@@ -95,10 +95,10 @@ Partial Public Class DataHandler
 
             ' Grouping gives one default entry per distinct TaskName and STab pair, even when
             ' several schedule rows share it.
-            rs.Open("Select [TaskName], [STab] from tblSchedules where [Option] is null group by [STab], [TaskName] order by [TaskName]", cn, 0, 1)
+            rs.Open("Select [TaskName], [STab] from tblSchedules where [Option] is null group by [STab], [TaskName] order by [TaskName]", cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             blnIsOpen = rs.State
             If blnIsOpen Then
-                rsNew.Open("Select * from " & strNewTableName & " where 1=2", cn, 0, 2)
+                rsNew.Open("Select * from " & strNewTableName & " where 1=2", cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockPessimistic)
                 blnIsOpen = rsNew.State
                 If blnIsOpen Then
                     Do While Not rs.EOF

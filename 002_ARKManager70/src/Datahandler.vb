@@ -183,13 +183,13 @@ RoutineError:
             ' * make the algorithm to do inserting into tblDomSummaryHostsList easier, because the property sheet scan da-
             ' * ta comes from tblDomSummaryHostsList  */
             rsDomScanMap = CreateObject("ADODB.Recordset")
-            rsDomScanMap.CursorLocation = 3 'adUseClient
+            rsDomScanMap.CursorLocation = CursorLocationEnum.adUseClient
 			
             intOption = 0
             ' Summary-task rows with option 0 are copied without a TaskName. The dummy task gets
             ' its row in the new table here, even though tblDomSummaryHostsList has no matching
             ' entry.
-            rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] = " & Quotes("summary") & " And [Option Number] = " & CStr(intOption), cnDomScanMap, 0, 1)
+            rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] = " & Quotes("summary") & " And [Option Number] = " & CStr(intOption), cnDomScanMap, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             Do Until rsDomScanMap.State = 0 OrElse rsDomScanMap.EOF
                 strSQL = strTableInsert & ") Values(" & Quotes(rsDomScanMap("Domain Name").Value) & ", " & CStr(intOption) & ", " & Quotes("Domains-Summary") & ")"
                 cnDomScanMap.execute(strSQL, , 128S) 'adExecuteNoRecords
@@ -205,7 +205,7 @@ RoutineError:
             ' Option 1 rows depend on two checks. A domain with a host-list entry for the summary
             ' task is copied with its TaskName, but only when tblScheduleMain holds a Standard
             ' summary task. A domain without such an entry is copied without a TaskName.
-            rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] = " & Quotes("summary") & " And [Option Number] = " & CStr(intOption), cnDomScanMap, 0, 1)
+            rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] = " & Quotes("summary") & " And [Option Number] = " & CStr(intOption), cnDomScanMap, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             Do Until rsDomScanMap.State = 0 OrElse rsDomScanMap.EOF
                 blnHasHostScan = HasData("Select [TaskName] from tblDomSummaryHostsList  where [TaskName] = " & Quotes("summary") & " and [Domain Name] = " & Quotes(rsDomScanMap("Domain Name").Value), strDBName)
                 ' Cleared on every row. A host-list domain with no Standard summary task then
@@ -225,7 +225,7 @@ RoutineError:
             rsDomScanMap.Close()
 			
             '/* Now copy everything else: scan option can be anything else  */
-            rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] <> " & Quotes("summary"), cnDomScanMap, 0, 1)
+            rsDomScanMap.Open("Select [TaskName], [Domain Name], [Option Number] from " & strExistingTableName & " Where [TaskName] <> " & Quotes("summary"), cnDomScanMap, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             Do Until rsDomScanMap.State = 0 OrElse rsDomScanMap.EOF
                 If HasData("Select [TaskName] from tblScheduleMain where [TaskName] = " & Quotes(rsDomScanMap("TaskName").Value), strDBName) Then
                     ' The option number goes in quoted here, while the summary inserts above write
