@@ -188,35 +188,35 @@ Partial Public Class Reports
 
         Select Case strReportID
             Case "Report1"
-                Dim ComSrvr14
+                Dim ComSrvr
                 ' Each collector is created late-bound by ProgID. It writes into the same database
                 ' file that tblStatus is read from and written to here.
-                ComSrvr14 = CreateObject("ARKRpt70.ARKStandardReports")
-                ComSrvr14.WndHandle = WndHandle
-                ComSrvr14.ErrorLogFileName = DataHandler.GStr_Path & "SELLETOErrorLog.Log"
-                ComSrvr14.DBFileName = DataHandler.DbName(".")
+                ComSrvr = CreateObject("ARKRpt70.ARKStandardReports")
+                ComSrvr.WndHandle = WndHandle
+                ComSrvr.ErrorLogFileName = DataHandler.GStr_Path & "SELLETOErrorLog.Log"
+                ComSrvr.DBFileName = DataHandler.DbName(".")
                 'This section is for the domains
                 If Not IsNothing(varDomains) And IsArray(varDomains) Then
                     ' DomainsToCollect holds only the domains with no status row, not the full
                     ' varDomains list. The IsArray test on varDomains only decides whether the
                     ' call is made.
-                    ComSrvr14.GetTrustDetails(DomainsToCollect)
+                    ComSrvr.GetTrustDetails(DomainsToCollect)
 
                 End If
-                ComSrvr14 = Nothing
+                ComSrvr = Nothing
             Case "Report2"
 
-                Dim ComSrvr12
-                ComSrvr12 = CreateObject("ARKRpt70.ARKStandardReports")
-                ComSrvr12.WndHandle = WndHandle
-                ComSrvr12.ErrorLogFileName = DataHandler.GStr_Path & "SELLETOErrorLog.Log"
-                ComSrvr12.DBFileName = DataHandler.DbName(".")
+                Dim ComSrvr
+                ComSrvr = CreateObject("ARKRpt70.ARKStandardReports")
+                ComSrvr.WndHandle = WndHandle
+                ComSrvr.ErrorLogFileName = DataHandler.GStr_Path & "SELLETOErrorLog.Log"
+                ComSrvr.DBFileName = DataHandler.DbName(".")
 
                 If EnumMode = 1 Then
                     If Not IsNothing(varServers) And IsArray(varServers) Then
                         ' Passes the paired domain and server arrays built above; they share
                         ' indexes.
-                        ComSrvr12.GetADHostInfo(SystemToCollect, ChildSystemToCollect, False)
+                        ComSrvr.GetADHostInfo(SystemToCollect, ChildSystemToCollect, False)
                     End If
                 End If
 
@@ -224,9 +224,9 @@ Partial Public Class Reports
                 If Not IsNothing(varDomains) And IsArray(varDomains) Then
                     ' In EnumMode 1 both the AD call and the domain call run when both lists were
                     ' supplied.
-                    ComSrvr12.GetHostsInfo(DomainsToCollect)
+                    ComSrvr.GetHostsInfo(DomainsToCollect)
                 End If
-                ComSrvr12 = Nothing
+                ComSrvr = Nothing
             Case "Report3"
                 Dim ComSrvr As Object
                 ComSrvr = CreateObject("ARKRpt70.ARKStandardReports")

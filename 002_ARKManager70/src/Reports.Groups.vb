@@ -17,7 +17,7 @@ Partial Public Class Reports
                               Optional ByRef varGroups As Object = Nothing)
         Dim lCounter As Short
         Dim ListCounter As Short
-        Dim sCopyrigts As Object
+        Dim ComSrvr As Object
         Dim CounterLocServ As Short
         Dim strInsertCondition As String
 
@@ -91,11 +91,11 @@ Partial Public Class Reports
         'Reset all parameters to start loop
         MysrvCount = 0
         MygrpCount = 0
-        sCopyrigts = CreateObject("ARKRpt70.UsersGroups")
-        sCopyrigts.WndHandle = WndHandle
-        sCopyrigts.ErrorLogFileName = MObj_DataHandler.GStr_Path & "SELLETOErrorLog.Log"
-        sCopyrigts.DBFileName = m_Dbname.DbName(".")
-        sCopyrigts.ReportID = strReportID
+        ComSrvr = CreateObject("ARKRpt70.UsersGroups")
+        ComSrvr.WndHandle = WndHandle
+        ComSrvr.ErrorLogFileName = MObj_DataHandler.GStr_Path & "SELLETOErrorLog.Log"
+        ComSrvr.DBFileName = m_Dbname.DbName(".")
+        ComSrvr.ReportID = strReportID
 
         If Not IsNothing(varServers) And IsArray(varServers) Then
             For ListCounter = 0 To UBound(varGroups)
@@ -126,7 +126,7 @@ Partial Public Class Reports
                         ' Strips the prefix from arrGrpNames in place and builds the matching type
                         ' array.
                         PrepareGroupsType(arrGrpNames, arrGrpType)
-                        sCopyrigts.GetGroupMembers(arrMembers, arrGrpNames, arrGrpType, False)
+                        ComSrvr.GetGroupMembers(arrMembers, arrGrpNames, arrGrpType, False)
                         ' Status rows are keyed by the group name with its two-character prefix
                         ' still on, as in the forced deletes. arrGrpNames(0) has already lost that
                         ' prefix in PrepareGroupsType, so it cannot be used here.
@@ -166,7 +166,7 @@ Partial Public Class Reports
                         ReDim arrGrpNames(1)
                         arrGrpNames(0) = varGroups(ListCounter)
                         PrepareGroupsType(arrGrpNames, arrGrpType)
-                        sCopyrigts.GetGroupMembers(arrMembers, arrGrpNames, arrGrpType, True)
+                        ComSrvr.GetGroupMembers(arrMembers, arrGrpNames, arrGrpType, True)
                         varTmp = strReportID & "-" & varGroups(ListCounter)
                         For varLoop = 0 To UBound(arrMembers)
                             If Trim(arrMembers(varLoop)) <> "" Then
@@ -181,7 +181,7 @@ Partial Public Class Reports
             Next
         End If
         m_Dbname = Nothing
-        sCopyrigts = Nothing
+        ComSrvr = Nothing
     End Sub
     ''' <summary>
     ''' Group names carry a two-character prefix. ".." marks a built-in group, which is typed Global

@@ -27,7 +27,7 @@ Partial Public Class Reports
         Dim ReportCntD As Short 'Counter for Variant Arrays of Domains
         Dim X As Short
         Dim ServerName As String
-        Dim WSA As Object
+        Dim ComSrvr As Object
 
 
         Dim ServerUbound As Short
@@ -53,12 +53,12 @@ Partial Public Class Reports
             End If
 
             'Create the Object
-            WSA = CreateObject("ARKRpt70.Resources")
+            ComSrvr = CreateObject("ARKRpt70.Resources")
 
             ' These must be set before any GetAllShares call below.
-            WSA.WndHandle = WndHandle
-            WSA.ErrorLogFileName = MObj_DataHandler.GStr_Path & "SELLETOErrorLog.Log"
-            WSA.DBFileName = .DbName(".")
+            ComSrvr.WndHandle = WndHandle
+            ComSrvr.ErrorLogFileName = MObj_DataHandler.GStr_Path & "SELLETOErrorLog.Log"
+            ComSrvr.DBFileName = .DbName(".")
 
             '**********************************************************************************************************************************************************
             'CollectReportD - See's IF The Report Contains Both Domain and Servers
@@ -89,7 +89,7 @@ Partial Public Class Reports
                         If ReportCnt > 0 Then
                             ' True only on the Report17 pass of a Report17 run.
                             CollectBoth = X = 1 And CollectReportD = True
-                            Call WSA.GetAllShares(varShares, CollectBoth, False)
+                            Call ComSrvr.GetAllShares(varShares, CollectBoth, False)
                             ' Lets the form process pending messages after the external call
                             ' returns.
                             System.Windows.Forms.Application.DoEvents()
@@ -135,7 +135,7 @@ Partial Public Class Reports
                             CollectBoth = X = 1 And CollectReportD = True
                             ' The last argument is True for domains, where the server pass passes
                             ' False.
-                            Call WSA.GetAllShares(varSharesD, CollectBoth, True)
+                            Call ComSrvr.GetAllShares(varSharesD, CollectBoth, True)
                             System.Windows.Forms.Application.DoEvents()
                             ServerName = ArrayServers(X)
 
@@ -152,7 +152,7 @@ Partial Public Class Reports
 
         'destroy object
         ArrayServers = Nothing
-        WSA = Nothing
+        ComSrvr = Nothing
 
     End Sub
 
