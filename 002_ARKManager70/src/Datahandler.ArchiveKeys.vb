@@ -21,12 +21,10 @@ Partial Public Class DataHandler
         rst = Nothing
 
         Try
-            Dim TableName As String
-            TableName = "tblPrimaryKeyList"
             ' Zap runs before the emptiness check below. The rows are only inserted if the table
             ' then reads back with no rows, so a table that still holds rows is left unchanged and
             ' no duplicate entries are added.
-            Zap(TableName, CurrentPath("Archive.src", True), "")
+            Zap("tblPrimaryKeyList", CurrentPath("Archive.src", True), "")
 
             ' The ADO objects are late-bound through CreateObject. Members such as execute, EOF
             ' and bof are resolved at run time, so a misspelt member fails only when that line is

@@ -360,7 +360,7 @@ Err_Renamed:
         ' Write out HEADER Section to file
         '------------------------------------------------------
         PrintLine(GInt_ExportFile, "<?xml version='1.0'?>")
-        PrintLine(GInt_ExportFile, "<SELLETO Version=" & Quotes("7.4.1") & " ReportDate=" & Quotes(CDate(VB.DateAndTime.Now)) & " ReportName=" & Quotes(GStr_ReportName) & ">")
+        PrintLine(GInt_ExportFile, "<SELLETO Version=" & Quotes("7.4.1") & " ReportDate=" & Quotes(VB.DateAndTime.Now) & " ReportName=" & Quotes(GStr_ReportName) & ">")
 
         'Close the file
         FileClose(GInt_ExportFile)

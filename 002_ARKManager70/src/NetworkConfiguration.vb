@@ -289,7 +289,7 @@ Err_Renamed:
 
                     ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the Yes/No/Cancel button set,
                     ' which matches the cases below.
-                    iMsgReturn = MsgBox("The previous data collection was canceled." & vbNewLine & "Do you want to refresh data ?", CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, MsgBoxStyle), gCStrProductShortName)
+                    iMsgReturn = MsgBox("The previous data collection was canceled." & vbNewLine & "Do you want to refresh data ?", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, gCStrProductShortName)
 
                     Select Case iMsgReturn
                         Case MsgBoxResult.Cancel
