@@ -11,8 +11,8 @@ Partial Public Class DataHandler
         Dim cnnDM As Object
         Dim cnnSrv As Object
         Dim rsListDom As Object
-        Dim rsHysMain As Object
-        Dim objRSHyst As Object
+        Dim rsDomains As Object
+        Dim rsServers As Object
         Dim strFolder As String
         Dim strDomain As String
         Dim strTask As String
@@ -36,8 +36,8 @@ Partial Public Class DataHandler
             ' Client-side cursors load each result set up front, so the inserts and deletes
             ' made inside the loops do not change the rows being walked.
             rsListDom.CursorLocation = CursorLocationEnum.adUseClient
-            rsHysMain = CreateObject("ADODB.Recordset")
-            rsHysMain.CursorLocation = CursorLocationEnum.adUseClient
+            rsDomains = CreateObject("ADODB.Recordset")
+            rsDomains.CursorLocation = CursorLocationEnum.adUseClient
             rsListDom.Open("Select * from tblSchedules where [Option] = " & Quotes("All"), cnnDB, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             If rsListDom.State Then
                 If Not rsListDom.EOF Then
@@ -55,13 +55,13 @@ Partial Public Class DataHandler
                     strTask = rsListDom.Fields("TaskName").Value
                     ' The recordset is reopened for every task and closed at the end of it,
                     ' because it cannot be opened again while still open.
-                    rsHysMain.Open("Select * from tblDomains", cnnDM, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
-                    If rsHysMain.State Then
-                        Do While Not rsHysMain.EOF
-                            cnnDB.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[Option]) Values (" & Quotes(strTask) & "," & Quotes(strFolder) & "," & Quotes(rsHysMain.Fields("Domain Name").Value) & "," & Quotes("Selected") & ")")
-                            rsHysMain.MoveNext()
+                    rsDomains.Open("Select * from tblDomains", cnnDM, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
+                    If rsDomains.State Then
+                        Do While Not rsDomains.EOF
+                            cnnDB.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[Option]) Values (" & Quotes(strTask) & "," & Quotes(strFolder) & "," & Quotes(rsDomains.Fields("Domain Name").Value) & "," & Quotes("Selected") & ")")
+                            rsDomains.MoveNext()
                         Loop
-                        rsHysMain.Close()
+                        rsDomains.Close()
                     End If
                     ' The All row is removed even when tblDomains is empty, which leaves that
                     ' task with no entries.
@@ -105,17 +105,17 @@ Partial Public Class DataHandler
                             cnnSrv = CreateObject("ADODB.Connection")
                             cnnSrv.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source = " & DbName("ServerList"))
                             If cnnSrv.State Then
-                                objRSHyst = CreateObject("ADODB.Recordset")
-                                objRSHyst.Open("Select * from tblServers where [Domain Name]= " & Quotes(strDomain), cnnSrv, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
-                                If objRSHyst.State Then
-                                    Do While Not objRSHyst.EOF
+                                rsServers = CreateObject("ADODB.Recordset")
+                                rsServers.Open("Select * from tblServers where [Domain Name]= " & Quotes(strDomain), cnnSrv, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
+                                If rsServers.State Then
+                                    Do While Not rsServers.EOF
                                         ' Each host becomes its own row. For example, domain
                                         ' CORP and host PC1 give a Src Name of "DCORP\PC1",
                                         ' and the original folder moves to STab.
-                                        cnnDB.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[STab],[Option]) Values (" & Quotes(strTask) & "," & Quotes("D" & objRSHyst.Fields("Domain Name").Value & "\" & objRSHyst.Fields("Host Name").Value) & "," & Quotes("Reports") & "," & Quotes(strFolder) & "," & Quotes("Selected") & ")")
-                                        objRSHyst.MoveNext()
+                                        cnnDB.execute("Insert into tblSchedules ([TaskName],[Src Name],[RLevel],[STab],[Option]) Values (" & Quotes(strTask) & "," & Quotes("D" & rsServers.Fields("Domain Name").Value & "\" & rsServers.Fields("Host Name").Value) & "," & Quotes("Reports") & "," & Quotes(strFolder) & "," & Quotes("Selected") & ")")
+                                        rsServers.MoveNext()
                                     Loop
-                                    objRSHyst.Close()
+                                    rsServers.Close()
                                 End If
                                 ' The domain-level row is deleted only after the server
                                 ' connection has opened.
@@ -138,14 +138,14 @@ Partial Public Class DataHandler
         End If
 Xit:
         On Error Resume Next
-        If objRSHyst IsNot Nothing AndAlso objRSHyst.State <> 0 Then objRSHyst.Close()
-        If rsHysMain IsNot Nothing AndAlso rsHysMain.State <> 0 Then rsHysMain.Close()
+        If rsServers IsNot Nothing AndAlso rsServers.State <> 0 Then rsServers.Close()
+        If rsDomains IsNot Nothing AndAlso rsDomains.State <> 0 Then rsDomains.Close()
         If rsListDom IsNot Nothing AndAlso rsListDom.State <> 0 Then rsListDom.Close()
         If cnnSrv IsNot Nothing AndAlso cnnSrv.State <> 0 Then cnnSrv.Close()
         If cnnDM IsNot Nothing AndAlso cnnDM.State <> 0 Then cnnDM.Close()
         If cnnDB IsNot Nothing AndAlso cnnDB.State <> 0 Then cnnDB.Close()
         rsListDom = Nothing
-        objRSHyst = Nothing
+        rsServers = Nothing
         cnnDB = Nothing
         cnnSrv = Nothing
         Exit Sub
