@@ -20,7 +20,7 @@ Partial Public Class DataHandler
 		Dim lintLoopCount As Integer
 		Dim lrsDb As Object
 		Dim lcndb As Object
-        Dim lstrConnString As String
+        Dim lstrFileName As String
         Dim lstrSQl As String
         Dim lstrIType As String
         Dim lstrI As String
@@ -30,7 +30,7 @@ Partial Public Class DataHandler
         lstrSQl = ""
 		
 		ExportAsMDB = False
-        lstrConnString = Gstr_ExportPath & "\" & GStr_FileName & "." & Gstr_ExportFormat
+        lstrFileName = Gstr_ExportPath & "\" & GStr_FileName & "." & Gstr_ExportFormat
 		
 		lcndb = CreateObject("ADODB.Connection")
 		lrsDb = CreateObject("ADODB.Recordset")
@@ -39,7 +39,7 @@ Partial Public Class DataHandler
         Err.Clear()
 
 
-        lcndb.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & lstrConnString)
+        lcndb.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & lstrFileName)
         If Err.Number Then
             MsgBox(Err.Description)
             Exit Function
@@ -161,16 +161,16 @@ Partial Public Class DataHandler
 		ExportAsHTML = False
 		Dim lintFileNo As Short
         Dim llngLoopCount As Integer
-        Dim strConnString As String
+        Dim strFileName As String
 
         lintFileNo = FreeFile()
 
-        strConnString = Gstr_ExportPath & "\" & GStr_FileName & "." & Gstr_ExportFormat
+        strFileName = Gstr_ExportPath & "\" & GStr_FileName & "." & Gstr_ExportFormat
 
 		Err.Clear()
 		' Append mode lets several grids build up one report file; if the open fails, False is
 		' returned with no message.
-		FileOpen(lintFileNo, strConnString, OpenMode.Append)
+		FileOpen(lintFileNo, strFileName, OpenMode.Append)
 		
 		If Err.Number Then
 			Exit Function

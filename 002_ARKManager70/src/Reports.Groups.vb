@@ -26,10 +26,10 @@ Partial Public Class Reports
         Dim arrGrpType() As Object = Nothing
         Dim varLoop As Short
         Dim varTmp As String
-        Dim m_Dbname As DataHandler
+        Dim objDataHandler As DataHandler
 
 
-        m_Dbname = MObj_DataHandler
+        objDataHandler = MObj_DataHandler
 
         Dim MysrvCount As Short
         Dim MygrpCount As Short
@@ -49,13 +49,13 @@ Partial Public Class Reports
                                     ' stores it that way.
                                     strInsertCondition = "DomainName = ' ' And GroupName = " & Quotes(Mid(varGroups(ListCounter), 3)) _
                                                        & " And ServerName = " & Quotes(Replace(varServers(lCounter), "\", "")) & GetDelCondition(strReportID)
-                                    Zap(Tables(CounterLocServ), m_Dbname.DbName("."), strInsertCondition)
+                                    Zap(Tables(CounterLocServ), objDataHandler.DbName("."), strInsertCondition)
                                     'Delete all status rows under the report name
                                     'this is in order to enable repeat of several reports with 
                                     'same Id within the same date (under different name), otherwise
                                     'they would think that it is allreaddy done since the Status table
                                     'is set with the report ID.
-                                    Zap("tblStatus", m_Dbname.DbName("."), "Src=" & Quotes(varServers(lCounter)) _
+                                    Zap("tblStatus", objDataHandler.DbName("."), "Src=" & Quotes(varServers(lCounter)) _
                                         & " And ReportName = " & Quotes(strReportID & "-" & varGroups(ListCounter)))
                                 Next
                             End If
@@ -71,13 +71,13 @@ Partial Public Class Reports
                                 For CounterLocServ = 0 To UBound(Tables)
                                     strInsertCondition = "DomainName = " & Quotes(varDomains(lCounter)) _
                                                        & " And GroupName = " & Quotes(Mid(varGroups(ListCounter), 3)) & GetDelCondition(strReportID)
-                                    Zap(Tables(CounterLocServ), m_Dbname.DbName("."), strInsertCondition)
+                                    Zap(Tables(CounterLocServ), objDataHandler.DbName("."), strInsertCondition)
                                     'Delete all status rows under the report name
                                     'this is in order to enable repeat of several reports with 
                                     'same Id within the same date (under different name), otherwise
                                     'they would think that it is allreaddy done since the Status table
                                     'is set with the report ID.
-                                    Zap("tblStatus", m_Dbname.DbName("."), "Src=" & Quotes(varDomains(lCounter)) _
+                                    Zap("tblStatus", objDataHandler.DbName("."), "Src=" & Quotes(varDomains(lCounter)) _
                                         & " And ReportName = " & Quotes(strReportID & "-" & varGroups(ListCounter)))
                                 Next
                             End If
@@ -87,14 +87,14 @@ Partial Public Class Reports
             End If
         End If
 
-        m_Dbname.GGrid.ColumnCount = 0
+        objDataHandler.GGrid.ColumnCount = 0
         'Reset all parameters to start loop
         MysrvCount = 0
         MygrpCount = 0
         ComSrvr = CreateObject("ARKRpt70.UsersGroups")
         ComSrvr.WndHandle = WndHandle
         ComSrvr.ErrorLogFileName = MObj_DataHandler.GStr_Path & "SELLETOErrorLog.Log"
-        ComSrvr.DBFileName = m_Dbname.DbName(".")
+        ComSrvr.DBFileName = objDataHandler.DbName(".")
         ComSrvr.ReportID = strReportID
 
         If Not IsNothing(varServers) And IsArray(varServers) Then
@@ -109,7 +109,7 @@ Partial Public Class Reports
                               Quotes(varServers(lCounter)) & _
                               " And ReportName = " & Quotes(strReportID & "-" & _
                                 varGroups(ListCounter))
-                            If Not HasData(varSQL, m_Dbname.DbName(".")) Then
+                            If Not HasData(varSQL, objDataHandler.DbName(".")) Then
                                 MysrvCount = MysrvCount + 1
                                 ' The array always gets one slot more than it fills. For example,
                                 ' two pending servers give indices 0 to 2, with index 2 left
@@ -133,7 +133,7 @@ Partial Public Class Reports
                         varTmp = strReportID & "-" & varGroups(ListCounter)
                         For varLoop = 0 To UBound(arrMembers)
                             If Trim(arrMembers(varLoop)) <> "" Then
-                                SetStatus(arrMembers(varLoop), varTmp, m_Dbname.DbName("."), "")
+                                SetStatus(arrMembers(varLoop), varTmp, objDataHandler.DbName("."), "")
                             End If
                         Next
                     End If
@@ -155,7 +155,7 @@ Partial Public Class Reports
                             varSQL = "Select ReportStatus from tblStatus" & " Where Src=" & _
                               Quotes(varDomains(lCounter)) & _
                               " And ReportName = " & Quotes(strReportID & "-" & varGroups(ListCounter))
-                            If Not HasData(varSQL, m_Dbname.DbName(".")) Then
+                            If Not HasData(varSQL, objDataHandler.DbName(".")) Then
                                 MygrpCount = MygrpCount + 1
                                 ReDim Preserve arrMembers(MygrpCount)
                                 arrMembers(MygrpCount - 1) = varDomains(lCounter)
@@ -170,7 +170,7 @@ Partial Public Class Reports
                         varTmp = strReportID & "-" & varGroups(ListCounter)
                         For varLoop = 0 To UBound(arrMembers)
                             If Trim(arrMembers(varLoop)) <> "" Then
-                                SetStatus(arrMembers(varLoop), varTmp, m_Dbname.DbName("."), "")
+                                SetStatus(arrMembers(varLoop), varTmp, objDataHandler.DbName("."), "")
                             End If
                         Next
                     End If
@@ -180,7 +180,7 @@ Partial Public Class Reports
                 arrGrpType = Nothing
             Next
         End If
-        m_Dbname = Nothing
+        objDataHandler = Nothing
         ComSrvr = Nothing
     End Sub
     ''' <summary>
