@@ -117,7 +117,7 @@ Friend Class RegistryBrowseForm
 
         OpenConnection(hConn, AppState.GObj_DataHandler.DbName("Filter"))
 
-        rs.CursorLocation = 3
+        rs.CursorLocation = CursorLocationEnum.adUseClient
         OpenRecordSet(rs, "Select * from tblUsefulKeys", hConn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic, CursorLocationEnum.adUseClient)
         Do Until rs.EOF = True
             tvwUsefulKeys.Nodes.Add(rs("Key Name").value)
@@ -232,7 +232,7 @@ Friend Class RegistryBrowseForm
         hConn = CreateObject("ADODB.Connection")
         rs = CreateObject("ADODB.Recordset")
         OpenConnection(hConn, AppState.GObj_DataHandler.DbName("ServerList"))
-        rs.CursorLocation = 3
+        rs.CursorLocation = CursorLocationEnum.adUseClient
         OpenRecordSet(rs, "Select * from tblServers where [Domain Name]='" & Replace(Domain, "'", "''") & "'", hConn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic, CursorLocationEnum.adUseClient)
         i = 0
         Cmbobj.Items.Clear()
@@ -313,7 +313,7 @@ Friend Class RegistryBrowseForm
         OpenConnection(hConn, Source)
         ' 3 is the client-side cursor, which gives a usable recordcount for sizing the progress
         ' bar.
-        rs.CursorLocation = 3
+        rs.CursorLocation = CursorLocationEnum.adUseClient
         OpenRecordSet(rs, Query, hConn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic, CursorLocationEnum.adUseClient)
         rs.requery()
         My.Forms.mdiARK.ShowPbar()
