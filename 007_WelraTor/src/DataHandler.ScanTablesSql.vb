@@ -8,7 +8,7 @@ Partial Public Class DataHandler
     ''' Copies domain scan options from DBLoc in oldDB into tablename under the "Domains-Summary"
     ''' report name. Options 0 and 1 for "summary" are copied first, then rows for other tasks.
     ''' </summary>
-    Private Sub MoveDomainScanSettingsToNewTable(ByRef oldDB As String, ByRef DBLoc As String, ByRef tablename As String, ByVal servtabletel As String)
+    Private Sub MoveDomainScanSettingsToNewTable(ByRef oldDB As String, ByRef DBLoc As String, ByRef tablename As String, ByVal sTablePrefix As String)
         ' Any failing statement is logged and execution resumes at the next one, so one bad insert
         ' does not stop the copy.
         On Error GoTo ErrorHandler
@@ -34,12 +34,12 @@ Partial Public Class DataHandler
                 LSRS.Close()
                 ' Checked once, before the option 1 loop, because the answer is the same for every
                 ' summary row.
-                sTestSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & servtabletel & "tblScheduleMain] where [TaskName] = " & DBHelper.Quotes("summary") & " And [TaskType] = " & DBHelper.Quotes("Standard")
+                sTestSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & sTablePrefix & "tblScheduleMain] where [TaskName] = " & DBHelper.Quotes("summary") & " And [TaskType] = " & DBHelper.Quotes("Standard")
                 bExists = DBHelper.HasData(sTestSQL, oldDB)
                 optionIndex = 1
                 Call OpenRecordsetEx(ACN, LSRS, "Select [TaskName], [Domain Name], [Option Number] from " & DBLoc & " Where [TaskName] = " & DBHelper.Quotes("summary") & " And [Option Number] = " & CStr(optionIndex))
                 While Not LSRS.EOF
-                    sTestSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & servtabletel & "tblDomSummaryHostsList]  where [TaskName] = " & DBHelper.Quotes("summary") & " and [Domain Name] = " & DBHelper.Quotes(LSRS("Domain Name").Value)
+                    sTestSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & sTablePrefix & "tblDomSummaryHostsList]  where [TaskName] = " & DBHelper.Quotes("summary") & " and [Domain Name] = " & DBHelper.Quotes(LSRS("Domain Name").Value)
                     bExistsNameOnly = DBHelper.HasData(sTestSQL, oldDB)
                     ' Cleared for each row so that a skipped row never re-runs the previous row's
                     ' insert.
@@ -63,7 +63,7 @@ Partial Public Class DataHandler
                 Call OpenRecordsetEx(ACN, LSRS, "Select [TaskName], [Domain Name], [Option Number] from " & DBLoc & " Where [TaskName] <> " & DBHelper.Quotes("summary"))
                 'now add each of the tasks here.
                 While Not LSRS.EOF
-                    sTestSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & servtabletel & "tblScheduleMain] where [TaskName] = " & DBHelper.Quotes(LSRS("TaskName").Value)
+                    sTestSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & sTablePrefix & "tblScheduleMain] where [TaskName] = " & DBHelper.Quotes(LSRS("TaskName").Value)
                     ' Rows for other tasks are copied only while their task still exists in
                     ' tblScheduleMain.
                     If DBHelper.HasData(sTestSQL, oldDB) Then
@@ -88,7 +88,7 @@ ErrorHandler:
     ''' Copies per-domain host lists. Rows with no TaskName go in without one, and rows with a
     ''' TaskName go in only if that task still exists.
     ''' </summary>
-    Private Sub MoveDomainScanHostsListToNewTableSQL(ByRef oldDB As String, ByRef DBLoc As String, ByRef tablename As String, ByVal servtabletel As String)
+    Private Sub MoveDomainScanHostsListToNewTableSQL(ByRef oldDB As String, ByRef DBLoc As String, ByRef tablename As String, ByVal sTablePrefix As String)
         Dim ACN As Object, RS As Object, sSQL As String
         Dim checkSQL As String, sInsertsql As String
         ACN = Nothing
@@ -115,7 +115,7 @@ ErrorHandler:
             If RS.State Then
                 While Not RS.EOF
                     'now see if the task name exists in tblScheduleMain.
-                    checkSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & servtabletel & "tblScheduleMain] where [TaskName] = " & DBHelper.Quotes(RS("TaskName").Value)
+                    checkSQL = "Select [TaskName] from [" & ADConnectionManager.GetSQLTablesName() & sTablePrefix & "tblScheduleMain] where [TaskName] = " & DBHelper.Quotes(RS("TaskName").Value)
                     If DBHelper.HasData(checkSQL, oldDB) Then
                         sInsertsql = sSQL & ") Values(" & DBHelper.Quotes(RS("Domain Name").Value) & ", " & DBHelper.Quotes(RS("Host Name").Value) & ", " & DBHelper.Quotes("Domains-Summary") & ", " & DBHelper.Quotes(RS("TaskName").Value) & ")"
                         ACN.execute(sInsertsql, System.Reflection.Missing.Value, CShort(128))

@@ -23,13 +23,13 @@ Partial Public Class DataHandler
 
     Public Const MODULE_NAME As String = "SELLETO-Manager-DataHandler"
 
-    Private ieDam As Integer
+    Private iEnumMode As Integer
     Public Property EnumMode() As Integer
         Get
-            EnumMode = ieDam
+            EnumMode = iEnumMode
         End Get
         Set(ByVal value As Integer)
-            ieDam = value
+            iEnumMode = value
         End Set
     End Property
 
