@@ -20,7 +20,7 @@ Partial Friend Class MainForm
         ' returns.
         If SELLETOCommon.ADConnectionManager.BackEndDatabase = 1 Then
             tagValue = sender.tag
-            If CBool(CBool(tagValue = "builtinuserreports") OrElse CBool(tagValue = "builtindomainreports")) Then
+            If CBool(tagValue = "builtinuserreports") OrElse CBool(tagValue = "builtindomainreports") Then
                 SELLETOCommon.ADConnectionManager.BackEndDatabaseBackUp = SELLETOCommon.ADConnectionManager.BackEndDatabase
                 SELLETOCommon.ADConnectionManager.BackEndDatabase = 0
             End If
@@ -98,7 +98,7 @@ Partial Friend Class MainForm
             End If
         Else
             'this is for find next
-            If CBool(Me._foundIndex = Me._foundNodes.Length) Then
+            If Me._foundIndex = Me._foundNodes.Length Then
                 'past the last matching node, start again with the first one
                 'first clear all backcolors and colors
                 Me._foundIndex = 0

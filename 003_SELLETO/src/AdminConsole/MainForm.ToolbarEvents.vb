@@ -71,7 +71,7 @@ Partial Friend Class MainForm
                 'To export the permission reports
                 AExportSettingsInfoObj.ReportName = CObj(ActiveMdiChild).BRSelectionInfoObject.ReportName
                 AExportSettingsInfoObj.Grd = CObj(ActiveMdiChild).Grd1
-                AExportSettingsInfoObj.ParentForm = CType(Me, Form)
+                AExportSettingsInfoObj.ParentForm = Me
                 AExportSettingsInfoObj.ReportGenerateDate = CObj(ActiveMdiChild).ReportDate
                 AExportSettingsInfoObj.ApplicationDirectoryPath = CurrentPath("", True)
                 AExportSettingsInfoObj.IsSQLExportSupported = False
@@ -112,7 +112,7 @@ Partial Friend Class MainForm
                     ADConnectionManager.BackEndDatabase = EnumBackEndType.XML
                 End If
                 AExportSettingsInfoObj.Grd = CObj(ActiveMdiChild).Grd1
-                AExportSettingsInfoObj.ParentForm = CType(Me, Form)
+                AExportSettingsInfoObj.ParentForm = Me
                 AExportSettingsInfoObj.ReportGenerateDate = CObj(ActiveMdiChild).ReportDate
                 AExportSettingsInfoObj.ApplicationDirectoryPath = CurrentPath("", True)
                 ReportController.ExportReportUsingReportServices(AExportSettingsInfoObj, CObj(ActiveMdiChild).ReportDBName, CObj(ActiveMdiChild).ReportViewerSQLQuery)
@@ -127,7 +127,7 @@ Partial Friend Class MainForm
             AExportSettingsInfoObj.ServerName = strServerName
             AExportSettingsInfoObj.ReportName = CObj(ActiveMdiChild).ReportHeaderName()
             AExportSettingsInfoObj.Grd = CObj(ActiveMdiChild).Grd1
-            AExportSettingsInfoObj.ParentForm = CType(Me, Form)
+            AExportSettingsInfoObj.ParentForm = Me
             AExportSettingsInfoObj.ReportGenerateDate = CObj(ActiveMdiChild).ReportDate
             AExportSettingsInfoObj.ApplicationDirectoryPath = CurrentPath("", True)
             ' Policies and Services windows are the only custom-export reports that offer SQL
