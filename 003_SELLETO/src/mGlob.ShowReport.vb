@@ -16,7 +16,7 @@ Partial Module mGlob
         Dim Str_Host As String = ""
         Dim ObjConnectionMGR As Object = Nothing
         Dim ConnectionManagerKey As String = ""
-        Dim DummyCount As Integer
+        Dim intFormHandle As Integer
         Dim TblIndex As Integer
         Dim ValueForCapture As String
         Dim ScanProfileName As String = ""
@@ -36,7 +36,7 @@ Partial Module mGlob
             .gfrm.Grd1.Refresh()
             ' The window handle is kept as an integer and passed to Collect in the WMI and
             ' Policies branches.
-            DummyCount = .gfrm.Handle.ToInt32
+            intFormHandle = .gfrm.Handle.ToInt32
             ' When no dialog was requested for these tabs, a dialog is still shown if tblStatus
             ' has no report row for the host or domain.
             If ShowDialog = False And (.GStr_Tab = "Resources-Folders" Or .GStr_Tab = "Resources-Files" Or .GStr_Tab = "Domains-Summary" Or .GStr_Tab = "Domains-Shares" Or .GStr_Tab = "Domains-Applications" Or .gstr_resource = "NetworkConfigurations" Or .gstr_resource = "OSInfos" Or .gstr_resource = "PrinterInfos" Or .gstr_resource = "HardwareInfos" Or .gstr_resource = "IEConfigurations" Or .gstr_resource = "DisplayConfigurations" Or .gstr_resource = "ComputerStatusInfos" Or .gstr_resource = "EnvironmentInfos") Then
@@ -280,8 +280,7 @@ Partial Module mGlob
 
                     ARKResults = True
                     If Proceed Then
-                        ' The form handle is passed to Collect here as DummyCount.
-                        ARKResults = ArkManagerObj.Collect(strPath, ABForced, DummyCount, ScanOption, ScanProfileName)
+                        ARKResults = ArkManagerObj.Collect(strPath, ABForced, intFormHandle, ScanOption, ScanProfileName)
                     End If
 
 
@@ -313,7 +312,7 @@ Partial Module mGlob
                         ArkManagerObj.ConnectAsUserPassword = String.Empty
                     End If
 
-                    ARKResults = ArkManagerObj.Collect(strPath, ABForced, DummyCount)
+                    ARKResults = ArkManagerObj.Collect(strPath, ABForced, intFormHandle)
                 Else
                     ARKResults = ArkManagerObj.Collect(strPath, ABForced)
                 End If
