@@ -173,7 +173,7 @@ Partial Friend Class mdiARK
             Else ' Reports
                 ' This is typed Object so one variable can hold either wizard form and set the
                 ' same properties on both through late binding.
-                Dim MybFrmbr As Object = Nothing
+                Dim objWizardForm As Object = Nothing
 
                 ' Only leaf nodes are reports. A node with any descendants is a category, so
                 ' opening it does nothing.
@@ -196,13 +196,13 @@ Partial Friend Class mdiARK
                 If Me.TvwActionStandard.SelectedNode.Parent.Name = "permissions" Then 'For permission Reports
                     'to show interface for selecting domains, users, mixed etc.
                     bReport.IspermissionReport = True
-                    MybFrmbr = New frmBRWizardForPermission()
-                    MybFrmbr.BRSelectionInfoObject = bReport
+                    objWizardForm = New frmBRWizardForPermission()
+                    objWizardForm.BRSelectionInfoObject = bReport
                     ' True tells the wizard that ReportName, ReportKey and ReportCategory are
                     ' already filled from the tree.
-                    MybFrmbr.IsInputFromActionPane = True
-                    MybFrmbr.ShowDialog()
-                    MybFrmbr = Nothing
+                    objWizardForm.IsInputFromActionPane = True
+                    objWizardForm.ShowDialog()
+                    objWizardForm = Nothing
                     If bReport.IsDialogCancelled = False Then
                         bfrmReport = New frmBuiltinReport()
                         bfrmReport.BRSelectionInfoObject = bReport
@@ -218,11 +218,11 @@ Partial Friend Class mdiARK
 
                 Else ' For non-permission Reports
                     bReport.IspermissionReport = False
-                    MybFrmbr = New frmBRWizard()
-                    MybFrmbr.BRSelectionInfoObject = bReport
-                    MybFrmbr.IsInputFromActionPane = True
-                    MybFrmbr.ShowDialog()
-                    MybFrmbr = Nothing
+                    objWizardForm = New frmBRWizard()
+                    objWizardForm.BRSelectionInfoObject = bReport
+                    objWizardForm.IsInputFromActionPane = True
+                    objWizardForm.ShowDialog()
+                    objWizardForm = Nothing
                     If bReport.IsDialogCancelled = False Then
 
                         bfrmReport = New frmBuiltinReport()
@@ -237,7 +237,7 @@ Partial Friend Class mdiARK
                 End If
                 bReport = Nothing
                 bfrmReport = Nothing
-                MybFrmbr = Nothing
+                objWizardForm = Nothing
 
                 '----------------------------------------------------------------------------------------------
 
@@ -369,7 +369,7 @@ Partial Friend Class mdiARK
 
     Private Sub PermissionReportsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tblBuiltinResource.Click, tblBuiltinUser.Click, tblBuiltinDomain.Click, tblBuiltinPermission.Click
         Dim bReport As BuiltinReportSelectionInfo
-        Dim MybFrmbrPermission As Object = Nothing
+        Dim objWizardForm As Object = Nothing
         Dim bfrmReport As frmBuiltinReport
         bfrmReport = Nothing
         bReport = Nothing
@@ -381,19 +381,19 @@ Partial Friend Class mdiARK
             Case "permission"
                 bReport.ReportCategory = "Permissions"
                 bReport.IspermissionReport = True
-                MybFrmbrPermission = New frmBRWizardForPermission()
+                objWizardForm = New frmBRWizardForPermission()
             Case "resource"
                 bReport.ReportCategory = "Shares and Resources"
                 bReport.IspermissionReport = False
-                MybFrmbrPermission = New frmBRWizard()
+                objWizardForm = New frmBRWizard()
             Case "user"
                 bReport.ReportCategory = "Users and Groups"
                 bReport.IspermissionReport = False
-                MybFrmbrPermission = New frmBRWizard()
+                objWizardForm = New frmBRWizard()
             Case "domain"
                 bReport.ReportCategory = "Domains"
                 bReport.IspermissionReport = False
-                MybFrmbrPermission = New frmBRWizard()
+                objWizardForm = New frmBRWizard()
             Case Else
                 bReport = Nothing
         End Select
@@ -401,13 +401,13 @@ Partial Friend Class mdiARK
         bReport.IsDialogCancelled = True
         'To showing the Dialog
 
-        MybFrmbrPermission.BRSelectionInfoObject = bReport
+        objWizardForm.BRSelectionInfoObject = bReport
         ' False tells the wizard that only the category is known, unlike the tree path, which also
         ' supplies the report name and key.
-        MybFrmbrPermission.IsInputFromActionPane = False
-        MybFrmbrPermission.ShowDialog()
+        objWizardForm.IsInputFromActionPane = False
+        objWizardForm.ShowDialog()
 
-        MybFrmbrPermission = Nothing
+        objWizardForm = Nothing
         If bReport.IsDialogCancelled = False Then
 
             bfrmReport = New frmBuiltinReport()
@@ -421,7 +421,7 @@ Partial Friend Class mdiARK
         End If
         bReport = Nothing
         bfrmReport = Nothing
-        MybFrmbrPermission = Nothing
+        objWizardForm = Nothing
     End Sub
 
     Private Sub mnuBuiltinPermission_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBuiltinPermission.Click, mnuBuiltinResource.Click, mnuBuiltinUser.Click, mnuBuiltinDomain.Click
