@@ -228,11 +228,11 @@ PrintError:
 
     Private Sub pbClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbClose.Click
         Dim strALert As String = String.Empty
-        Dim STR As String = ""
-        Dim str1 As String = ""
+        Dim strShowActionPane As String = ""
+        Dim strAutoHideMode As String = ""
         ' The alert dialog appears only when the stored alert flag is "Y" and the setting could be
         ' read.
-        If GetActionPaneSetting(STR, str1, strALert) Then
+        If GetActionPaneSetting(strShowActionPane, strAutoHideMode, strALert) Then
             If IIf(strALert = "Y", True, False) Then frmAlertMSG.ShowDialog()
         End If
         ' Unchecking the menu raises CheckStateChanged, which hides the splitter, pane and
