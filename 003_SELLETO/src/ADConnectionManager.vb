@@ -758,7 +758,7 @@ L0:
     Public Sub SaveInTempTable(ByVal DomainName As String, ByVal Username As String, ByVal strpassword As String, ByVal IsLocal As Boolean)
         Dim dttemprow As DataRow
         Dim blnIns As Boolean
-        Dim dsROwA As DataRow
+        Dim drDomainRow As DataRow
         Try
 
             If TempProfileTable.Rows.Count <= 0 Then
@@ -788,10 +788,10 @@ L0:
                 ' Replacing rather than updating keeps one row per domain, as the primary key
                 ' requires.
                 If TempProfileTable.Rows.Contains(DomainName) = True Then
-                    Dim objParamsA() As DataRow = Nothing
-                    objParamsA = TempProfileTable.Select("[Domain Name]=" & Quotes(DomainName))
-                    For Each dsROwA In objParamsA
-                        TempProfileTable.Rows.Remove(dsROwA)
+                    Dim drDomainRows() As DataRow = Nothing
+                    drDomainRows = TempProfileTable.Select("[Domain Name]=" & Quotes(DomainName))
+                    For Each drDomainRow In drDomainRows
+                        TempProfileTable.Rows.Remove(drDomainRow)
                     Next
 
                 End If
@@ -2141,7 +2141,7 @@ L1:
     ''' </summary>
     Public Sub SetPassWordChar(ByVal strProfileName As String, ByRef Password As String, ByVal StrDomainName As String)
         Dim strProwFilename As String = String.Empty
-        Dim ps As String = String.Empty
+        Dim strMaskedPassword As String = String.Empty
         Dim strPwd As String = String.Empty
         Dim ch As Char
         Dim dtrow As DataRow
@@ -2156,7 +2156,7 @@ L1:
 
                     strPwd = ProfileManagment.GetPasswordForProfile(strProwFilename)
                     For Each ch In strPwd
-                        ps = ps & "*"
+                        strMaskedPassword = strMaskedPassword & "*"
                     Next
 
                 Else
@@ -2166,7 +2166,7 @@ L1:
                             If Not dtrow Is Nothing Then
                                 strPwd = dtrow(2).ToString
                                 For Each chS In strPwd
-                                    ps = ps & "*"
+                                    strMaskedPassword = strMaskedPassword & "*"
 
                                 Next
 
@@ -2179,7 +2179,7 @@ L1:
             End If
 
 
-            Password = ps
+            Password = strMaskedPassword
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SetPassWordChar")
