@@ -490,14 +490,14 @@ err:
     Public Sub SelectPreviousItems(ByVal items As List(Of String), ByVal displayarea As ListView)
         Try
 
-            For Each m As String In items
+            For Each strItemText As String In items
 
-                For Each m1 As ListViewItem In displayarea.Items
+                For Each objListItem As ListViewItem In displayarea.Items
 
 
-                    If String.Equals(m, m1.Text) Then
+                    If String.Equals(strItemText, objListItem.Text) Then
 
-                        m1.Checked = True
+                        objListItem.Checked = True
                     End If
 
                 Next
@@ -512,14 +512,14 @@ err:
     Public Sub SelectPreviousItemsbygroup(ByVal items As List(Of String), ByVal displayarea As ListView, ByVal groupname As ListViewGroup)
         Try
 
-            For Each m As String In items
+            For Each strItemText As String In items
 
-                For Each m1 As ListViewItem In displayarea.Items
+                For Each objListItem As ListViewItem In displayarea.Items
 
 
-                    If String.Equals(m, m1.Text) AndAlso m1.Group Is groupname Then
+                    If String.Equals(strItemText, objListItem.Text) AndAlso objListItem.Group Is groupname Then
 
-                        m1.Checked = True
+                        objListItem.Checked = True
                     End If
 
                 Next
