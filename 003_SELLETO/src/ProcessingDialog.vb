@@ -338,9 +338,9 @@ PROC_ERR:
                 If (blnDialogLoaded) Then
 
 
-                    objProgressDlg.pbrProgress.Minimum = CInt(0)
-                    objProgressDlg.pbrProgress.Maximum = CInt(lngValue)
-                    objProgressDlg.pbrProgress.Value = CInt(0)
+                    objProgressDlg.pbrProgress.Minimum = 0
+                    objProgressDlg.pbrProgress.Maximum = lngValue
+                    objProgressDlg.pbrProgress.Value = 0
 
                 End If
             End If

@@ -591,7 +591,7 @@ Friend Class ScheduledTask
 
     Public Property Mode() As String
         Get
-            Mode = CStr(strMode)
+            Mode = strMode
         End Get
         Set(ByVal Value As String)
             strMode = Value

@@ -56,13 +56,13 @@ Partial Friend Class mdiARK
 
         ' A non-empty domain takes precedence over the host, e.g. "Domain : D     Resource : R",
         ' or "Server : H     Resource : R" when the domain is "".
-        If CType(GObj_DataHandler, Object).GStr_Domain <> "" Then
+        If GObj_DataHandler.GStr_Domain <> "" Then
             str = "Domain : " & GObj_DataHandler.GStr_Domain
         Else
-            str = "Server : " & CType(GObj_DataHandler, Object).gstr_host
+            str = "Server : " & GObj_DataHandler.gstr_host
         End If
         str = str & _
-        "     Resource : " & CType(GObj_DataHandler, Object).DisplayTab
+        "     Resource : " & GObj_DataHandler.DisplayTab
 
 
         mobjPrinter.Title2(str, , , 10)

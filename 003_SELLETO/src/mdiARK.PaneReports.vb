@@ -261,7 +261,7 @@ Partial Friend Class mdiARK
     Private Sub TvwActionStandard_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TvwActionStandard.NodeMouseClick
         ' Setting the selection on every button press means a right-click also selects the node,
         ' which the context menu's Open then acts on.
-        Me.TvwActionStandard.SelectedNode = CType(e.Node, TreeNode)
+        Me.TvwActionStandard.SelectedNode = e.Node
         ' Any click clears the Find highlighting.
         CallRecursive(Me.TvwActionStandard, "Color")
 
