@@ -92,23 +92,23 @@ ErrHandler:
 				' handler.
 				lobj_Tmp = CreateObjectForARKManager(ItemList(lint_cnt1).Substring(0, Len(ItemList(lint_cnt1)) - 1))
 				lstrTmp = ItemList(lint_cnt1)
-				If CBool(ItemList(lint_cnt1) = "SystemInfos") Then
+				If ItemList(lint_cnt1) = "SystemInfos" Then
 					lstrTmp = "System Info"
-				ElseIf CBool(ItemList(lint_cnt1) = "NetworkConfigurations") Then 
+				ElseIf ItemList(lint_cnt1) = "NetworkConfigurations" Then 
 					lstrTmp = "Network Configuration"
-				ElseIf CBool(ItemList(lint_cnt1) = "OSInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "OSInfos" Then 
 					lstrTmp = "Operating System & Hot Fixes"
-				ElseIf CBool(ItemList(lint_cnt1) = "PrinterInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "PrinterInfos" Then 
 					lstrTmp = "Printer Info"
-				ElseIf CBool(ItemList(lint_cnt1) = "HardwareInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "HardwareInfos" Then 
 					lstrTmp = "Hardware Info"
-				ElseIf CBool(ItemList(lint_cnt1) = "IEConfigurations") Then 
+				ElseIf ItemList(lint_cnt1) = "IEConfigurations" Then 
 					lstrTmp = "Internet Explorer Configuration"
-				ElseIf CBool(ItemList(lint_cnt1) = "DisplayConfigurations") Then 
+				ElseIf ItemList(lint_cnt1) = "DisplayConfigurations" Then 
 					lstrTmp = "Display Configuration"
-				ElseIf CBool(ItemList(lint_cnt1) = "ComputerStatusInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "ComputerStatusInfos" Then 
 					lstrTmp = "Current Status"
-				ElseIf CBool(ItemList(lint_cnt1) = "EnvironmentInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "EnvironmentInfos" Then 
 					lstrTmp = "Environment Info"
 				End If
 				
@@ -180,23 +180,23 @@ ErrHandler:
 				End If
 				
 				lstrTmp = ItemList(lint_cnt1)
-				If CBool(ItemList(lint_cnt1) = "SystemInfos") Then
+				If ItemList(lint_cnt1) = "SystemInfos" Then
 					lstrTmp = "System Info"
-				ElseIf CBool(ItemList(lint_cnt1) = "NetworkConfigurations") Then 
+				ElseIf ItemList(lint_cnt1) = "NetworkConfigurations" Then 
 					lstrTmp = "Network Configuration"
-				ElseIf CBool(ItemList(lint_cnt1) = "OSInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "OSInfos" Then 
 					lstrTmp = "Operating System & Hot Fixes"
-				ElseIf CBool(ItemList(lint_cnt1) = "PrinterInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "PrinterInfos" Then 
 					lstrTmp = "Printer Info"
-				ElseIf CBool(ItemList(lint_cnt1) = "HardwareInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "HardwareInfos" Then 
 					lstrTmp = "Hardware Info"
-				ElseIf CBool(ItemList(lint_cnt1) = "IEConfigurations") Then 
+				ElseIf ItemList(lint_cnt1) = "IEConfigurations" Then 
 					lstrTmp = "Internet Explorer Configuration"
-				ElseIf CBool(ItemList(lint_cnt1) = "DisplayConfigurations") Then 
+				ElseIf ItemList(lint_cnt1) = "DisplayConfigurations" Then 
 					lstrTmp = "Display Configuration"
-				ElseIf CBool(ItemList(lint_cnt1) = "ComputerStatusInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "ComputerStatusInfos" Then 
 					lstrTmp = "Current Status"
-				ElseIf CBool(ItemList(lint_cnt1) = "EnvironmentInfos") Then 
+				ElseIf ItemList(lint_cnt1) = "EnvironmentInfos" Then 
 					lstrTmp = "Environment Info"
 				End If
 				
@@ -306,13 +306,13 @@ ErrHandler:
 				lB_EnableCustomFilter = CBool(CObj(.ActiveMdiChild).Grd1.ColumnCount > 0)
 			End If
 			
-			.MnuPopupRefresh.Visible = Not CBool(AStr_Type = "Main") 'Visibility
+			.MnuPopupRefresh.Visible = Not (AStr_Type = "Main") 'Visibility
 			' From a tree view Refresh is always enabled. Elsewhere it needs a grid with columns.
 			.MnuPopupRefresh.Enabled = CBool(VB.IIf(AStr_Type = "Tv", True, lB_EnableCustomFilter))
-			.MnuPopupSep1.Visible = Not CBool(AStr_Type = "Main")
-			.MnuPopupPreview.Visible = CBool(AStr_Type = "Grid") 'Visibility
+			.MnuPopupSep1.Visible = Not (AStr_Type = "Main")
+			.MnuPopupPreview.Visible = (AStr_Type = "Grid") 'Visibility
 			.MnuPopupPreview.Enabled = lB_EnableAllExceptExport
-			.MnuPopupSep2.Visible = CBool(AStr_Type = "Grid")
+			.MnuPopupSep2.Visible = (AStr_Type = "Grid")
 			
 			' Built-in reports never offer Customize or Filter, and the registry form hides only
 			' Filter.
@@ -323,22 +323,22 @@ ErrHandler:
 				.MnuPopupFilter.Enabled = False
 				.MnuPopupSep3.Visible = False
 			Else
-				.MnuPopupCustomize.Visible = CBool(AStr_Type = "Grid") 
+				.MnuPopupCustomize.Visible = (AStr_Type = "Grid") 
 				.MnuPopupCustomize.Enabled = lB_EnableCustomFilter
 				
 				If .ActiveMdiChild.Name = "frmRegistry" Then
 					.MnuPopupFilter.Visible = False
 					.MnuPopupFilter.Enabled = False
 				Else
-					.MnuPopupFilter.Visible = CBool(AStr_Type = "Grid")
+					.MnuPopupFilter.Visible = (AStr_Type = "Grid")
 					.MnuPopupFilter.Enabled = lB_EnableCustomFilter
 				End If
-				.MnuPopupSep3.Visible = CBool(AStr_Type = "Grid")
+				.MnuPopupSep3.Visible = (AStr_Type = "Grid")
 			End If
 			
-			.MnuPopupExport.Visible = CBool(AStr_Type = "Grid")
+			.MnuPopupExport.Visible = (AStr_Type = "Grid")
 			.MnuPopupExport.Enabled = lB_EnableAllExceptExport
-			.MnuPopupSep4.Visible = CBool(AStr_Type = "Grid")
+			.MnuPopupSep4.Visible = (AStr_Type = "Grid")
 		End With
 	End Sub
 
