@@ -433,10 +433,8 @@ ErrorTrap:
         Dim objListAccountProfiles As New List(Of String)
         Dim strAccountProfName As String
         Dim lngIndex As Integer
-        Dim lng As Long
 
         lngIndex = 0
-        lng = 0
         ' Get the saved list of Account Profiles
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 

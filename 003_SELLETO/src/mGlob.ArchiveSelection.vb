@@ -74,7 +74,6 @@ err:
         sTableName = "[tblReportHostInputSettings]"
 
         sql = "[Report Name] = " & Quotes(strReportName)
-        sql = sql
         ' The third argument is the condition limiting the delete to this report's rows.
         Zap(sTableName, sDBName, sql)
 

@@ -351,7 +351,7 @@ Partial Module mGlob
     Sub MoveDataForTaskEx(ByVal strMoveDataTo As String, ByRef ScheduledTaskInfo As ScheduledTask)
         ' moving scheduled tasks information
         Dim pSourceDBName, pDestinationDBName, pTaskName As String
-        Dim blnIsCustomData, blnIsStandardTaskType, blnIsPermissionsReport, blnIsUsersResourceReport, blnIsAllReports As Boolean
+        Dim blnIsCustomData, blnIsPermissionsReport, blnIsUsersResourceReport, blnIsAllReports As Boolean
         Dim objReportsInfo As Object = Nothing
         Cursor.Current = Cursors.WaitCursor
 
