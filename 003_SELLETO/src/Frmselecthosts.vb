@@ -19,7 +19,7 @@ Friend Class frmSelectHosts
     Dim mstrProfileName As String
     Dim mProfileType As ScanProfileTypeEnum
     Dim mstrReportName As String
-    Dim mstrReportRootName As String = String.Empty ' bug fix skip report-filter dlg when task is edited.
+    Dim mstrReportRootName As String = String.Empty
 
     Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
@@ -349,7 +349,7 @@ L0:
         If GStrSrcTaskName = "" Then
             CObj(mdiARK.ActiveMdiChild).ScanOption = miScanOption
             CObj(mdiARK.ActiveMdiChild).IsCancelled = False
-            CObj(mdiARK.ActiveMdiChild).ScanProfileName = strScanProfile ' v7.4 patch 2
+            CObj(mdiARK.ActiveMdiChild).ScanProfileName = strScanProfile
         End If
 
         Me.Close()
