@@ -496,10 +496,6 @@ L1:
     Public Function GetADComputersInDomain(ByVal UserName As String, ByVal Password As String, ByVal LocalBinding As Boolean, ByRef ATree As TreeView, ByRef ANodeDomain As TreeNode, ByRef ABWithSelectedPicture As Boolean, ByRef AStr_SelPict As String, Optional ByRef AStr_DomainName As String = "", Optional ByRef ABWithRoot As Boolean = True) As Boolean
 
         Dim dcComputerItems As Dictionary(Of String, String)
-        Dim objMyBaseEntry As Object = Nothing
-        Dim objMyDomainEntry As Object = Nothing
-        Dim objMyServerEntry As New TreeNode
-        Dim objMyChildEntry As Object = Nothing
         Dim strDomainName As String
 
 
@@ -543,7 +539,6 @@ L1:
     Public Function EnumerateComputersTreeNode(ByVal strDomainName As String, ByVal UserName As String, ByVal Password As String, ByVal IsLocalBinding As Boolean) As Dictionary(Of String, String)
         Dim sdCntxt As DirectoryServices.ActiveDirectory.DirectoryContext
         Dim strServerName As String = String.Empty
-        Dim strServerType As String = String.Empty
         Dim dcServerItems As New Dictionary(Of String, String)
         Dim objDomain As Domain
         Dim objDirectorySearcher As DirectorySearcher
@@ -1771,7 +1766,6 @@ L1:
 
             dgStore.Rows.Clear()
             dtrows = ConnectionTable.Select("[Domain Name]<>" & Quotes(""))
-            Dim ipos As Integer = 0
             Dim pwd As String
 
             Dim shrow As DataRow

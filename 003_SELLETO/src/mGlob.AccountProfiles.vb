@@ -470,7 +470,6 @@ ErrorTrap:
         'Purpose: Displays 'Create Account Profile' dialog box
         '
         '&&&&&&&&&&&&&&&&&&&&&
-        Dim bSelectIndex As Boolean = False
         Dim objUserProfile As ArkDomainScanner70.UserProfile
         Dim strNewProfile As String
         Dim lngIndex As Long

@@ -537,7 +537,6 @@ err:
     ''' </summary>
     Public Sub GetArchiveRootCategory(ByRef grp As List(Of String))
         Dim varset As New DataSet("Test")
-        Dim varfilter As String = String.Empty
         Dim rows() As DataRow
         Try
             grp.Clear()
@@ -568,7 +567,6 @@ err:
     ''' </summary>
     Public Sub GetArchiveReports(ByRef grp As List(Of String))
         Dim varset As New DataSet("Test")
-        Dim varfilter As String = String.Empty
         Dim rows() As DataRow
         Try
             grp.Clear()
@@ -576,8 +574,6 @@ err:
             varset.ReadXml(CurrentPath("ARKWEEXPORTSETTINGS.XML", True))
             rows = varset.Tables(0).Select()
             For Each dr As DataRow In rows
-
-                Dim rootcategory As String = String.Empty
 
 
                 If Not grp.Contains(dr(1).ToString) Then

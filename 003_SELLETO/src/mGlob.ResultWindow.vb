@@ -142,10 +142,7 @@ Partial Module mGlob
         Dim con As New Object
         Dim rs As New Object
         Dim sql As String = String.Empty
-        Dim tmp As String
-        Dim UID As String = String.Empty
 
-        tmp = String.Empty
         Try
 
             con = CreateObject("ADODB.Connection")

@@ -352,7 +352,6 @@ Partial Module mGlob
         ' moving scheduled tasks information
         Dim pSourceDBName, pDestinationDBName, pTaskName As String
         Dim blnIsCustomData, blnIsPermissionsReport, blnIsUsersResourceReport, blnIsAllReports As Boolean
-        Dim objReportsInfo As Object = Nothing
         Cursor.Current = Cursors.WaitCursor
 
         If strMoveDataTo = "Temp" Then

@@ -9,8 +9,6 @@ Partial Module mGlob
 
         On Error GoTo Err_Renamed
 
-        Dim Anode1 As TreeNode
-
         ' Check whether the Node is Nothing
         If ATree Is Nothing Then
             Exit Sub

@@ -223,8 +223,6 @@ Partial Friend Class mdiARK
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
         Dim blnResult As Boolean
         Dim dialogResult As mVariables.ScanProfileDialogResultEnum
-        Dim defaultScaneprofile As String = ""
-        Dim sender1 As String = ""
         blnResult = mGlob.InvokeScanProfileMgr(mVariables.ScanProfileDialogStyleEnum.spDialogStyleClose, dialogResult)
 
     End Sub

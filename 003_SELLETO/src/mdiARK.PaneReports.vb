@@ -466,8 +466,6 @@ Partial Friend Class mdiARK
     'to open the Scan manager
     Private Sub ScanProfileManager_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanProfileManager111.Click
         Dim bRet As Boolean
-        Dim strTempCategory As String = ""
-        Dim strTempProfile As String = ""
         Dim eScanDlgRes As ScanProfileDialogResultEnum
         Dim objSender As System.Windows.Forms.ComboBox = Nothing
         ' This opens the scan profile manager in manage style, with no combo box to update
