@@ -368,7 +368,7 @@ Partial Module mGlob
         End With
     End Sub
 
-    Private Sub GetPrimayKeyList111(ByVal reportname As String, ByRef keylist As List(Of String))
+    Private Sub GetPrimaryKeyList(ByVal reportname As String, ByRef keylist As List(Of String))
         Dim adoCn As Object = New Object
         Dim adoRst As Object = New Object
         Dim strSql As String = String.Empty
