@@ -164,7 +164,7 @@ Partial Module mGlob
                         rs("Server Name") = ""
 
                     Else
-                        rs("Server Name") = SmtpServerName.ToString()
+                        rs("Server Name") = SmtpServerName
                     End If
                     ' A Nothing emailaddress throws here; the exception is caught and logged, and
                     ' Update is not reached, so no row is added.
