@@ -496,10 +496,6 @@ L1:
     Public Function GetADComputersInDomain(ByVal UserName As String, ByVal Password As String, ByVal LocalBinding As Boolean, ByRef ATree As TreeView, ByRef ANodeDomain As TreeNode, ByRef ABWithSelectedPicture As Boolean, ByRef AStr_SelPict As String, Optional ByRef AStr_DomainName As String = "", Optional ByRef ABWithRoot As Boolean = True) As Boolean
 
         Dim dcComputerItems As Dictionary(Of String, String)
-        Dim objMyBaseEntry As Object = Nothing
-        Dim objMyDomainEntry As Object = Nothing
-        Dim objMyServerEntry As New TreeNode
-        Dim objMyChildEntry As Object = Nothing
         Dim strDomainName As String
 
 
@@ -543,7 +539,6 @@ L1:
     Public Function EnumerateComputersTreeNode(ByVal strDomainName As String, ByVal UserName As String, ByVal Password As String, ByVal IsLocalBinding As Boolean) As Dictionary(Of String, String)
         Dim sdCntxt As DirectoryServices.ActiveDirectory.DirectoryContext
         Dim strServerName As String = String.Empty
-        Dim strServerType As String = String.Empty
         Dim dcServerItems As New Dictionary(Of String, String)
         Dim objDomain As Domain
         Dim objDirectorySearcher As DirectorySearcher
@@ -758,7 +753,7 @@ L0:
     Public Sub SaveInTempTable(ByVal DomainName As String, ByVal Username As String, ByVal strpassword As String, ByVal IsLocal As Boolean)
         Dim dttemprow As DataRow
         Dim blnIns As Boolean
-        Dim dsROwA As DataRow
+        Dim drDomainRow As DataRow
         Try
 
             If TempProfileTable.Rows.Count <= 0 Then
@@ -788,10 +783,10 @@ L0:
                 ' Replacing rather than updating keeps one row per domain, as the primary key
                 ' requires.
                 If TempProfileTable.Rows.Contains(DomainName) = True Then
-                    Dim objParamsA() As DataRow = Nothing
-                    objParamsA = TempProfileTable.Select("[Domain Name]=" & Quotes(DomainName))
-                    For Each dsROwA In objParamsA
-                        TempProfileTable.Rows.Remove(dsROwA)
+                    Dim drDomainRows() As DataRow = Nothing
+                    drDomainRows = TempProfileTable.Select("[Domain Name]=" & Quotes(DomainName))
+                    For Each drDomainRow In drDomainRows
+                        TempProfileTable.Rows.Remove(drDomainRow)
                     Next
 
                 End If
@@ -1771,7 +1766,6 @@ L1:
 
             dgStore.Rows.Clear()
             dtrows = ConnectionTable.Select("[Domain Name]<>" & Quotes(""))
-            Dim ipos As Integer = 0
             Dim pwd As String
 
             Dim shrow As DataRow
@@ -2141,7 +2135,7 @@ L1:
     ''' </summary>
     Public Sub SetPassWordChar(ByVal strProfileName As String, ByRef Password As String, ByVal StrDomainName As String)
         Dim strProwFilename As String = String.Empty
-        Dim ps As String = String.Empty
+        Dim strMaskedPassword As String = String.Empty
         Dim strPwd As String = String.Empty
         Dim ch As Char
         Dim dtrow As DataRow
@@ -2156,7 +2150,7 @@ L1:
 
                     strPwd = ProfileManagment.GetPasswordForProfile(strProwFilename)
                     For Each ch In strPwd
-                        ps = ps & "*"
+                        strMaskedPassword = strMaskedPassword & "*"
                     Next
 
                 Else
@@ -2166,7 +2160,7 @@ L1:
                             If Not dtrow Is Nothing Then
                                 strPwd = dtrow(2).ToString
                                 For Each chS In strPwd
-                                    ps = ps & "*"
+                                    strMaskedPassword = strMaskedPassword & "*"
 
                                 Next
 
@@ -2179,7 +2173,7 @@ L1:
             End If
 
 
-            Password = ps
+            Password = strMaskedPassword
 
         Catch ex As Exception
             WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SetPassWordChar")

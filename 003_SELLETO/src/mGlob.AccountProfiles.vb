@@ -433,10 +433,8 @@ ErrorTrap:
         Dim objListAccountProfiles As New List(Of String)
         Dim strAccountProfName As String
         Dim lngIndex As Integer
-        Dim lng As Long
 
         lngIndex = 0
-        lng = 0
         ' Get the saved list of Account Profiles
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 
@@ -472,7 +470,6 @@ ErrorTrap:
         'Purpose: Displays 'Create Account Profile' dialog box
         '
         '&&&&&&&&&&&&&&&&&&&&&
-        Dim bSelectIndex As Boolean = False
         Dim objUserProfile As ArkDomainScanner70.UserProfile
         Dim strNewProfile As String
         Dim lngIndex As Long

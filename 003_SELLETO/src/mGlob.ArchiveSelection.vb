@@ -74,7 +74,6 @@ err:
         sTableName = "[tblReportHostInputSettings]"
 
         sql = "[Report Name] = " & Quotes(strReportName)
-        sql = sql
         ' The third argument is the condition limiting the delete to this report's rows.
         Zap(sTableName, sDBName, sql)
 
@@ -490,14 +489,14 @@ err:
     Public Sub SelectPreviousItems(ByVal items As List(Of String), ByVal displayarea As ListView)
         Try
 
-            For Each m As String In items
+            For Each strItemText As String In items
 
-                For Each m1 As ListViewItem In displayarea.Items
+                For Each objListItem As ListViewItem In displayarea.Items
 
 
-                    If String.Equals(m, m1.Text) Then
+                    If String.Equals(strItemText, objListItem.Text) Then
 
-                        m1.Checked = True
+                        objListItem.Checked = True
                     End If
 
                 Next
@@ -512,14 +511,14 @@ err:
     Public Sub SelectPreviousItemsbygroup(ByVal items As List(Of String), ByVal displayarea As ListView, ByVal groupname As ListViewGroup)
         Try
 
-            For Each m As String In items
+            For Each strItemText As String In items
 
-                For Each m1 As ListViewItem In displayarea.Items
+                For Each objListItem As ListViewItem In displayarea.Items
 
 
-                    If String.Equals(m, m1.Text) AndAlso m1.Group Is groupname Then
+                    If String.Equals(strItemText, objListItem.Text) AndAlso objListItem.Group Is groupname Then
 
-                        m1.Checked = True
+                        objListItem.Checked = True
                     End If
 
                 Next
@@ -538,7 +537,6 @@ err:
     ''' </summary>
     Public Sub GetArchiveRootCategory(ByRef grp As List(Of String))
         Dim varset As New DataSet("Test")
-        Dim varfilter As String = String.Empty
         Dim rows() As DataRow
         Try
             grp.Clear()
@@ -569,7 +567,6 @@ err:
     ''' </summary>
     Public Sub GetArchiveReports(ByRef grp As List(Of String))
         Dim varset As New DataSet("Test")
-        Dim varfilter As String = String.Empty
         Dim rows() As DataRow
         Try
             grp.Clear()
@@ -577,8 +574,6 @@ err:
             varset.ReadXml(CurrentPath("ARKWEEXPORTSETTINGS.XML", True))
             rows = varset.Tables(0).Select()
             For Each dr As DataRow In rows
-
-                Dim rootcategory As String = String.Empty
 
 
                 If Not grp.Contains(dr(1).ToString) Then

@@ -142,10 +142,7 @@ Partial Module mGlob
         Dim con As New Object
         Dim rs As New Object
         Dim sql As String = String.Empty
-        Dim tmp As String
-        Dim UID As String = String.Empty
 
-        tmp = String.Empty
         Try
 
             con = CreateObject("ADODB.Connection")
@@ -167,7 +164,7 @@ Partial Module mGlob
                         rs("Server Name") = ""
 
                     Else
-                        rs("Server Name") = SmtpServerName.ToString()
+                        rs("Server Name") = SmtpServerName
                     End If
                     ' A Nothing emailaddress throws here; the exception is caught and logged, and
                     ' Update is not reached, so no row is added.

@@ -56,13 +56,13 @@ Partial Friend Class mdiARK
 
         ' A non-empty domain takes precedence over the host, e.g. "Domain : D     Resource : R",
         ' or "Server : H     Resource : R" when the domain is "".
-        If CType(GObj_DataHandler, Object).GStr_Domain <> "" Then
+        If GObj_DataHandler.GStr_Domain <> "" Then
             str = "Domain : " & GObj_DataHandler.GStr_Domain
         Else
-            str = "Server : " & CType(GObj_DataHandler, Object).gstr_host
+            str = "Server : " & GObj_DataHandler.gstr_host
         End If
         str = str & _
-        "     Resource : " & CType(GObj_DataHandler, Object).DisplayTab
+        "     Resource : " & GObj_DataHandler.DisplayTab
 
 
         mobjPrinter.Title2(str, , , 10)
@@ -228,11 +228,11 @@ PrintError:
 
     Private Sub pbClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbClose.Click
         Dim strALert As String = String.Empty
-        Dim STR As String = ""
-        Dim str1 As String = ""
+        Dim strShowActionPane As String = ""
+        Dim strAutoHideMode As String = ""
         ' The alert dialog appears only when the stored alert flag is "Y" and the setting could be
         ' read.
-        If GetActionPaneSetting(STR, str1, strALert) Then
+        If GetActionPaneSetting(strShowActionPane, strAutoHideMode, strALert) Then
             If IIf(strALert = "Y", True, False) Then frmAlertMSG.ShowDialog()
         End If
         ' Unchecking the menu raises CheckStateChanged, which hides the splitter, pane and
