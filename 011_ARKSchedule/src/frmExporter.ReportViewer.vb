@@ -24,7 +24,7 @@ Partial Friend Class frmExporter
         Dim objDatatable As New DataTable("exportdetails")
         Dim objNewrow As DataRow
         Dim RootCategory As String = String.Empty
-        Dim ReportCatnamewobeanie As String = String.Empty
+        Dim ReportCategoryName As String = String.Empty
         Try
             ' This makes sure the file exists before ReadXml below, which would throw on a missing
             ' file.
@@ -55,8 +55,8 @@ Partial Friend Class frmExporter
             ' fill it; the category lookup then depends on it.
             GetRootCategory_For_StandardReports(FormattedReportName.ToString(), RootCategory)
             objNewrow(3) = RootCategory.ToString()
-            GetCategoryForReports(RootCategory.ToString(), ReportCatnamewobeanie)
-            objNewrow(4) = ReportCatnamewobeanie.ToString()
+            GetCategoryForReports(RootCategory.ToString(), ReportCategoryName)
+            objNewrow(4) = ReportCategoryName.ToString()
             objDatatable.Rows.Add(objNewrow)
             objNewrow = Nothing
             ' Rows already in the file are loaded first, so the write below keeps them and adds
