@@ -116,12 +116,12 @@ ErrorHandler:
         ' Any runtime error is logged and skips the export and mail steps below for this domain.
         On Error GoTo ErrorHandler
         Dim objARKManager As Object
-        Dim WeWork As Boolean
+        Dim blnCollected As Boolean
         Dim strComputerName As String = ""
         Dim strReportName As String = String.Empty
         Dim strDomainForReportName As String
         Dim objSelTask As Object
-        Dim FindOut As Boolean
+        Dim blnZip As Boolean
         Dim IsPresent As Boolean
         ' If a printer is named but is not installed, the method returns before collecting.
         ' Nothing is exported or mailed for this domain.
@@ -165,7 +165,7 @@ ErrorHandler:
         ' Relies on GStr_Tab already held by the data handler, since this method does not set it.
         ' The three branches call Collect with different argument lists.
         If gobj_DataHandler.GStr_Resource = "Domains" And (gobj_DataHandler.GStr_Tab = "Domains-Summary" Or gobj_DataHandler.GStr_Tab = "Domains-Shares" Or gobj_DataHandler.GStr_Tab = "Domains-Applications") Then
-            WeWork = objARKManager.Collect(strComputerName, False, iScanOption, strProfileName)
+            blnCollected = objARKManager.Collect(strComputerName, False, iScanOption, strProfileName)
         Else
             If gobj_DataHandler.GStr_Resource = "NetworkConfigurations" Or gobj_DataHandler.GStr_Resource = "OSInfos" Or gobj_DataHandler.GStr_Resource = "PrinterInfos" Or gobj_DataHandler.GStr_Resource = "HardwareInfos" Or gobj_DataHandler.GStr_Resource = "IEConfigurations" Or gobj_DataHandler.GStr_Resource = "DisplayConfigurations" Or gobj_DataHandler.GStr_Resource = "ComputerStatusInfos" Or gobj_DataHandler.GStr_Resource = "EnvironmentInfos" Then
                 ' Connection manager and credentials are cleared before this Collect overload is
@@ -173,16 +173,16 @@ ErrorHandler:
                 objARKManager.ConnectionMGRObject = Nothing
                 objARKManager.ConnectAsUserName = Nothing
                 objARKManager.ConnectAsUserPassword = Nothing
-                WeWork = objARKManager.Collect(strComputerName, False, 0, iScanOption, strProfileName)
+                blnCollected = objARKManager.Collect(strComputerName, False, 0, iScanOption, strProfileName)
             Else
-                WeWork = objARKManager.Collect(strComputerName, False)
+                blnCollected = objARKManager.Collect(strComputerName, False)
             End If
         End If
 
         LblStatus.Text = "Exporting..."
         ' The grid is filled only after a successful collection. Export and mail still run and use
         ' DefaultQuery directly.
-        If WeWork Then
+        If blnCollected Then
             FillDGrid(Grd1, objARKManager.DefaultQuery, strReportDBName, "", False, True)
         End If
         ' The flags are compared with "=" against an uppercase "Y", so any other value, including
@@ -212,15 +212,15 @@ ErrorHandler:
             strReportName = strTempDom & "-" & strReportTabName
             ' Only the exact value "Y" zips the mailed report.
             If ISZip = "Y" Then
-                FindOut = True
+                blnZip = True
             Else
-                FindOut = False
+                blnZip = False
             End If
 
 
 
 
-            SendPowerMail(gobj_DataHandler.GStr_ExportPath, toaddress, fromaddress, mailserver, mailsubject, mailbody, emailformat, FindOut, strTempDom, strReportName, objARKManager.DefaultQuery, strReportDBName, False, "", False, Nothing)
+            SendPowerMail(gobj_DataHandler.GStr_ExportPath, toaddress, fromaddress, mailserver, mailsubject, mailbody, emailformat, blnZip, strTempDom, strReportName, objARKManager.DefaultQuery, strReportDBName, False, "", False, Nothing)
         End If
         strComputerName = Nothing
         objARKManager = Nothing
