@@ -17,26 +17,26 @@ Partial Friend Class frmExporter
 
         Dim objRsReportConfig, ocn, mobj_ReportExp, objRsCriterion2 As Object
 
-        Dim vobj As Object
+        Dim objPrinter As Object
         ' The arrays start empty, so a task with no schedule rows passes empty domain and server
         ' lists.
         Dim arrDomain(-1) As Object
         Dim arrServer(-1) As Object
         Dim arrCriteria1() As Object
 
-        Dim strFieldDisplayName, strDisplayName, strResourceFile, strTagField, STR_NETWORKID, stralarm, strMine, strMine1 As String
+        Dim strFieldDisplayName, strDisplayName, strResourceFile, strTagField, STR_NETWORKID, stralarm, strPrinterName, strMine1 As String
 
         STR_NETWORKID = ""
-        strMine = ""
+        strPrinterName = ""
         stralarm = ""
         Dim iPrResult As Boolean
-        ' An empty printer name skips this check and leaves strMine empty. A name that is set but
-        ' not installed ends the whole run silently, before anything is written.
+        ' An empty printer name skips this check and leaves strPrinterName empty. A name that is set
+        ' but not installed ends the whole run silently, before anything is written.
         If gstr_PrinterName <> "" Then
             iPrResult = False
-            For Each vobj In PrinterSettings.InstalledPrinters()
-                If vobj = gstr_PrinterName Then
-                    strMine = vobj
+            For Each objPrinter In PrinterSettings.InstalledPrinters()
+                If objPrinter = gstr_PrinterName Then
+                    strPrinterName = objPrinter
                     iPrResult = True
                     Exit For
                 End If
@@ -199,7 +199,7 @@ Partial Friend Class frmExporter
                 Else
                     strTagField = Mid(STR_NETWORKID, InStr(STR_NETWORKID, "\") + 1)
                 End If
-                ShowReportViewerEX(.GStr_Tab, strFieldDisplayName, .DBName("."), .GStr_ExportPath, .Gstr_ExportFormat, strTagField, mobjScheduledReportsRs("Print").value, strMine, mstrFieldDisplayName, .GStr_Tab)
+                ShowReportViewerEX(.GStr_Tab, strFieldDisplayName, .DBName("."), .GStr_ExportPath, .Gstr_ExportFormat, strTagField, mobjScheduledReportsRs("Print").value, strPrinterName, mstrFieldDisplayName, .GStr_Tab)
             End If
 
 

@@ -120,16 +120,16 @@ ErrorHandler:
         Dim strComputerName As String = ""
         Dim strReportName As String = String.Empty
         Dim strDomainForReportName As String
-        Dim objSelTask As Object
+        Dim objPrinter As Object
         Dim blnZip As Boolean
         Dim IsPresent As Boolean
         ' If a printer is named but is not installed, the method returns before collecting.
         ' Nothing is exported or mailed for this domain.
         If strPrinterName <> "" Then
             IsPresent = False
-            For Each objSelTask In System.Drawing.Printing.PrinterSettings.InstalledPrinters
-                If objSelTask = strPrinterName Then
-                    strPrinterName = objSelTask
+            For Each objPrinter In System.Drawing.Printing.PrinterSettings.InstalledPrinters
+                If objPrinter = strPrinterName Then
+                    strPrinterName = objPrinter
                     IsPresent = True
                     Exit For
                 End If
