@@ -8,8 +8,6 @@ Imports ADODB.OleDb
 Partial Friend Class frmExporter
     Inherits System.Windows.Forms.Form
 
-    '---- ADDED FOR FLICKS ISSUE
-
     ''' <summary>
     ''' PrepareFolderPermissionsReport used in Exporter to collect data for FolderPermissions report
     ''' </summary>
@@ -89,7 +87,6 @@ ErrHandler:
         End If
     End Sub
     Private Sub txtStatus_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtStatus.TextChanged
-        '---- ADDED FOR FLICKS ISSUE
         If blnfrmLoaded Then
             txtStatus.Refresh()
             System.Windows.Forms.Application.DoEvents()

@@ -126,7 +126,7 @@ Partial Friend Class frmExporter
                     objReportviewermanager = New Pelvera.ReportViewer.Manager.Main("Admin Report Kit for Windows Enterprise", _
                             "7.4.1", "SELLETO", Application.StartupPath, ApplicationPath("SELLETOErrorLog.log"), IsDemo, "", 10, False, False, True, False)
 
-                    'Shown in CSV file to fix the bug-NEW-Add 2 columns header
+                    'Shown in CSV file: the 2 headers, Report Name and Source
                     If strExportFormat <> "Archive" Then
                         objReportviewermanager.AddReportHeader("Report Name", strReportTitle)
                         If ISEmpty(strDomainORServerName) = False Then
@@ -359,7 +359,7 @@ LineCreateReportError:
                     objReportviewermanager = New Pelvera.ReportViewer.Manager.Main("Admin Report Kit for Windows Enterprise", _
                             "7.4.1", "SELLETO", Application.StartupPath, ApplicationPath("SELLETOErrorLog.log"), False, "", 0, False, False, True, False)
 
-                    'Shown in CSV file to fix the bug-NEW-Add 2 columns header
+                    'Shown in CSV file: the 2 headers, Report Name and Source
                     If strExportFormat <> "Archive" Then
                         objReportviewermanager.AddReportHeader("Report Name", strReportTitle)
                         If ISEmpty(strDomainORServerName) = False Then
