@@ -100,7 +100,7 @@ Partial Friend Class frmExporter
 
                     rsDomains = CreateObject("ADODB.Recordset")
                     rsDomains.CursorLocation = CursorLocationEnum.adUseClient
-                    rsDomains.Open("Select * from tblDomains", Cn, 2, 3)
+                    rsDomains.Open("Select * from tblDomains", Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                     rsDomains.Requery()
 
                     Do While Not rsDomains.EOF

@@ -66,7 +66,7 @@ Partial Friend Class frmExporter
             objRsCriterion2 = CreateObject("ADODB.RecordSet")
 
             objRsCriterion2.CursorLocation = CursorLocationEnum.adUseClient
-            objRsCriterion2.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+            objRsCriterion2.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
             mobj_ReportExp = New ARKManager70.Reports
             mobj_ReportExp.gobj_DataHandler = gobj_DataHandler
@@ -111,7 +111,7 @@ Partial Friend Class frmExporter
 
                 objRsReportConfig = CreateObject("ADODB.Recordset")
 
-                objRsReportConfig.Open("Select Criteria2 from tblCriteria2 where TaskName =" & Quotes(mstr_SrcTask) & " and ReportID = " & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+                objRsReportConfig.Open("Select Criteria2 from tblCriteria2 where TaskName =" & Quotes(mstr_SrcTask) & " and ReportID = " & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                 Err.Clear()
                 While Not objRsReportConfig.EOF
                     If Err.Number <> 0 Then Exit While

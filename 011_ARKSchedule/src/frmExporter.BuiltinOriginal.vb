@@ -76,7 +76,7 @@ Partial Friend Class frmExporter
             lrs_TaskInfo.CursorLocation = CursorLocationEnum.adUseClient
 
             ' LCase on both sides makes the task name match case-insensitive.
-            lrs_TaskInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+            lrs_TaskInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
             lobj_Rpt = New ARKManager70.Reports
 
@@ -104,7 +104,7 @@ Partial Friend Class frmExporter
                     Application.DoEvents()
                     lrs_temp = CreateObject("ADODB.Recordset")
                     lrs_temp.CursorLocation = CursorLocationEnum.adUseClient
-                    lrs_temp.Open("Select * from tblDomains", lcon_temp, 2, 3)
+                    lrs_temp.Open("Select * from tblDomains", lcon_temp, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                     lrs_temp.Requery()
                     Do While Not lrs_temp.EOF
                         iDomainCounter = iDomainCounter + 1
@@ -183,7 +183,7 @@ Partial Friend Class frmExporter
 
                 iCounter = 0
                 lrs_TaskData = CreateObject("ADODB.Recordset")
-                lrs_TaskData.Open("Select Criteria2 from tblCriteria2 where TaskName =" & Quotes(mstr_SrcTask) & " and ReportID = " & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+                lrs_TaskData.Open("Select Criteria2 from tblCriteria2 where TaskName =" & Quotes(mstr_SrcTask) & " and ReportID = " & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
                 ' Each criteria row gets its own PrepareReport call, with the domain or server
                 ' arrays rebuilt for that row.

@@ -101,7 +101,7 @@ Partial Friend Class frmExporter
             ' Both sides are lower-cased, so the task name matches regardless of case.
             ' CursorLocation 3 is adUseClient; cursor type 2 and lock type 3 are adOpenDynamic and
             ' adLockOptimistic.
-            mObjADORs.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+            mObjADORs.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(mstr_SrcTask)) & " And  [STab]=" & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
             mRptObj = New ARKManager70.Reports()
             mRptObj.gobj_DataHandler = gobj_DataHandler
@@ -182,7 +182,7 @@ Partial Friend Class frmExporter
                 '*******************************************************************************
                 mintErr = 0
                 mobjCriteriaRs = CreateObject("ADODB.Recordset")
-                mobjCriteriaRs.Open("Select Criteria2 from tblCriteria2 where TaskName =" & Quotes(mstr_SrcTask) & " and ReportID = " & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, 2, 3)
+                mobjCriteriaRs.Open("Select Criteria2 from tblCriteria2 where TaskName =" & Quotes(mstr_SrcTask) & " and ReportID = " & Quotes(mobjScheduledReportsRs("Report Name").value), mobj_Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                 Dim mstrcriteriacoll As String
                 Dim mstrcriteriaprefix As String
 

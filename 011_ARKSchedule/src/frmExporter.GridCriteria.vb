@@ -22,7 +22,7 @@ Partial Friend Class frmExporter
 		mobjConnection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AStr_DbFullPath)
 		' A client-side cursor gives a usable RecordCount.
 		mobjRecordset.CursorLocation = CursorLocationEnum.adUseClient
-		mobjRecordset.Open(AStr_Query, mobjConnection, 2, 3)
+		mobjRecordset.Open(AStr_Query, mobjConnection, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 		mobjRecordset.Requery()
 		If mobjRecordset.recordcount > 0 Then
 		End If
@@ -110,7 +110,7 @@ PROC_ERR:
 		' If the information database did not open, nothing is copied, but the Reports connection
 		' is still closed.
 		If lObj_DB.State Then
-			lObj_Rs.Open("Select * from tblCriteria1 where TaskName = " & mGlob.Quotes(mstr_SrcTask) & " and ReportID = " & mGlob.Quotes(mobjScheduledReportsRs("Report Name").Value), lObj_DB, 0, 1)
+			lObj_Rs.Open("Select * from tblCriteria1 where TaskName = " & mGlob.Quotes(mstr_SrcTask) & " and ReportID = " & mGlob.Quotes(mobjScheduledReportsRs("Report Name").Value), lObj_DB, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
 			If lObj_Rs.State Then
 				Do While Not lObj_Rs.EOF
 					lObj_Connection1.Execute("Insert into tblReportConfig (TaskName,ReportID,Name) values (" & mGlob.Quotes(mstr_SrcTask) & "," & mGlob.Quotes(lObj_Rs("ReportID").Value) & "," & mGlob.Quotes(lObj_Rs("Criteria1").Value) & ")")
@@ -145,7 +145,7 @@ PROC_ERR:
 			' The numeric ID is the report name without "Report", so "Report150" gives 150; any
 			' other remainder raises an error, and this method has no handler.
 			lngReportId = Replace(mobjScheduledReportsRs("Report Name").Value, "Report", "")
-			lObj_Rs.Open("Select * from tblCriteria2 where TaskName = " & mGlob.Quotes(mstr_SrcTask) & " and ReportID = " & mGlob.Quotes(mobjScheduledReportsRs("Report Name").Value), lObj_DB, 0, 1)
+			lObj_Rs.Open("Select * from tblCriteria2 where TaskName = " & mGlob.Quotes(mstr_SrcTask) & " and ReportID = " & mGlob.Quotes(mobjScheduledReportsRs("Report Name").Value), lObj_DB, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
 			If lObj_Rs.State Then
 				Do While Not lObj_Rs.EOF
 					' IDs of exactly 100, or of 300 and above, do not assign strCriteria2, so the

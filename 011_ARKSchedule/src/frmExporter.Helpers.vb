@@ -95,7 +95,7 @@ Exit_Proc:
         Dim l_Obj_Rs As Object = CreateObject("ADODB.Recordset")
         l_Obj_Conn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AStr_DbFullName)
         ' The recordset is opened forward-only and read-only. Only EOF is checked.
-        l_Obj_Rs.Open(AStr_Query, l_Obj_Conn, 0, 1)
+        l_Obj_Rs.Open(AStr_Query, l_Obj_Conn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
         L_Bool_Out = Not (l_Obj_Rs.EOF)
 Exit_Proc:
         Call CloseRecordset(l_Obj_Rs, True)
@@ -142,7 +142,7 @@ Exit_Proc:
         Conn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentPath("ARKMain.lst", True))
         ' The result stays "" when the connection is not open or no DC row exists.
         If Conn.State Then
-            Rs.Open("Select * from tblServers where [Domain Name]='" & Replace(strDomainName, "'", "''") & "' and [Server Type] = 'DC'", Conn, 0, 1)
+            Rs.Open("Select * from tblServers where [Domain Name]='" & Replace(strDomainName, "'", "''") & "' and [Server Type] = 'DC'", Conn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             If Rs.State Then
                 If Not Rs.EOF Then
                     l_Str_Out = Rs("Host Name").value

@@ -40,7 +40,7 @@ Partial Friend Class frmExporter
 
             ' Parameter order must match the SQL: task name first, then the report name used as
             ' ReportID. Cursor 0 and lock 1 give a forward-only, read-only pass.
-            objADORecordset.Open(CreateTextCommand(objADOConnection, "Select * from [tblAccountsList] where TaskName = ? and ReportID = ?", mstr_SrcTask, mobjScheduledReportsRs("Report Name").value), Type.Missing, 0, 1)
+            objADORecordset.Open(CreateTextCommand(objADOConnection, "Select * from [tblAccountsList] where TaskName = ? and ReportID = ?", mstr_SrcTask, mobjScheduledReportsRs("Report Name").value), Type.Missing, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             If objADORecordset.State Then
                 Do While Not objADORecordset.EOF
                     CreateTextCommand(objADOConnSource, "Insert into [tblAccountsList] ([TaskName],[ReportID],[ServerName],[Account Name]) " & "values (?,?,?,?)", mstr_SrcTask, objADORecordset("ReportID").value, objADORecordset("ServerName").value, objADORecordset("Account Name").value).Execute()

@@ -44,7 +44,7 @@ Partial Friend Class frmExporter
             objRSet = CreateObject("ADODB.RecordSet")
             objRSet.CursorLocation = CursorLocationEnum.adUseClient
             ' The task name is matched case-insensitively; the tab name must match exactly.
-            objRSet.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(VB.LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, 0, 1)
+            objRSet.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(VB.LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             Do While Not objRSet.EOF
                 LblStatus.Text = "Collecting..."
                 .GStr_Resource = strResourceName

@@ -54,7 +54,7 @@ Partial Friend Class frmExporter
             ' rows are only read in order.
             lrsDomainInfo.CursorLocation = CursorLocationEnum.adUseClient
             ' Task names are matched without regard to case. The tab name is compared as stored.
-            lrsDomainInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, 0, 1)
+            lrsDomainInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             Do Until lrsDomainInfo.EOF
                 LblStatus.Text = "Collecting..."
 
