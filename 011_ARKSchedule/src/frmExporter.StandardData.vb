@@ -14,8 +14,8 @@ Partial Friend Class frmExporter
         ' Any failing step is skipped and the run goes on with the next statement, so one bad
         ' source does not stop the others.
         On Error Resume Next
-        Dim strFraseValue As String = ""
-        Dim intCursorLocation As Short
+        Dim strStatus As String = ""
+        Dim iScanOption As Short
         Dim blnCollect As Boolean
         Dim gobj_Resource As Object
         Dim objRSet As Object
@@ -80,30 +80,30 @@ Partial Friend Class frmExporter
                 End If
                 gobj_Resource.gobj_DataHandler = gobj_DataHandler
                 If .GStr_Resource = "Events" Then
-                    blnCollect = gobj_Resource.Collect(strFraseValue, False, "")
+                    blnCollect = gobj_Resource.Collect(strStatus, False, "")
                 ElseIf .GStr_Resource = "Domains" And (.GStr_Tab = "Domains-Summary" Or .GStr_Tab = "Domains-Shares" Or .GStr_Tab = "Domains-Applications") Then
-                    intCursorLocation = 0
+                    iScanOption = 0
                     ' Option 1 rebuilds this domain's host list; the old rows are cleared first so
                     ' stale hosts are not kept alongside the reloaded ones.
-                    intCursorLocation = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
-                    If intCursorLocation = 1 Then
+                    iScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
+                    If iScanOption = 1 Then
                         Call Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If
-                    blnCollect = gobj_Resource.Collect(strFraseValue, False, intCursorLocation)
+                    blnCollect = gobj_Resource.Collect(strStatus, False, iScanOption)
                 ElseIf .GStr_Resource = "NetworkConfigurations" Or .GStr_Resource = "OSInfos" Or .GStr_Resource = "PrinterInfos" Or .GStr_Resource = "HardwareInfos" Or .GStr_Resource = "IEConfigurations" Or .GStr_Resource = "DisplayConfigurations" Or .GStr_Resource = "ComputerStatusInfos" Or .GStr_Resource = "EnvironmentInfos" Then
-                    intCursorLocation = 0
-                    intCursorLocation = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
-                    If intCursorLocation = 1 Then
+                    iScanOption = 0
+                    iScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
+                    If iScanOption = 1 Then
                         Call Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If
                     gobj_Resource.ConnectionMGRObject = Nothing
                     gobj_Resource.ConnectAsUserName = Nothing
                     gobj_Resource.ConnectAsUserPassword = Nothing
-                    blnCollect = gobj_Resource.Collect(strFraseValue, False, 0, intCursorLocation)
+                    blnCollect = gobj_Resource.Collect(strStatus, False, 0, iScanOption)
                 Else
-                    blnCollect = gobj_Resource.Collect(strFraseValue, False)
+                    blnCollect = gobj_Resource.Collect(strStatus, False)
                 End If
                 ' Progress moves twice per source: once after collecting, once after exporting and
                 ' emailing.
@@ -167,7 +167,7 @@ Partial Friend Class frmExporter
                 End If
 
                 ' Cleared so the next source's collection starts with an empty value.
-                strFraseValue = ""
+                strStatus = ""
                 objFennodexProgressControl.Increment()
                 gobj_Resource = Nothing
 
