@@ -112,22 +112,22 @@ LoadHostsListForDomain_Error:
 	''' </summary>
 	Private Function GetDomainScanOption(ByRef strDomainName As String, ByRef strReport As String, strTaskName As String) As Short
 		Dim tmpResult As Short
-		Dim Rec As Object
+		Dim objConnection As Object
 		Dim rs As Object
 		
-		Rec = Nothing
+		objConnection = Nothing
 		rs = Nothing
 
 		'1. Make a DB connection and get a recordset for the tblDomainScanOption table for the given report, domain name and task name.
 		'2. If the task exists then return the scan option that was used for the scan.
 		
-		Rec = CreateObject("ADODB.Connection")
+		objConnection = CreateObject("ADODB.Connection")
 		
-		Rec.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentPath("ARKInfo.src"))
+		objConnection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentPath("ARKInfo.src"))
 		
-		If Rec.State Then
+		If objConnection.State Then
 			
-			rs = CreateTextCommand(Rec, "Select * from tblDomainScanOption Where lcase(TaskName) = ? and lcase([Domain Name]) = ? and lcase([Report Name]) = ?", LCase(mstr_SrcTask), LCase(strDomainName), LCase(strReport)).Execute()
+			rs = CreateTextCommand(objConnection, "Select * from tblDomainScanOption Where lcase(TaskName) = ? and lcase([Domain Name]) = ? and lcase([Report Name]) = ?", LCase(mstr_SrcTask), LCase(strDomainName), LCase(strReport)).Execute()
 			
 			If rs.State Then
 				If Not rs.EOF Then
@@ -136,13 +136,13 @@ LoadHostsListForDomain_Error:
 				rs.Close()
 			End If
 			
-			Rec.Close()
+			objConnection.Close()
 		End If
 		
 		GetDomainScanOption = tmpResult
 		
 		rs = Nothing
-		Rec = Nothing
+		objConnection = Nothing
 		
 	End Function
     ''' <summary>
