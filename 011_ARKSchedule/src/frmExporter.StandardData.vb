@@ -86,7 +86,7 @@ Partial Friend Class frmExporter
                     ' Option 1 rebuilds this domain's host list; the old rows are cleared first so
                     ' stale hosts are not kept alongside the reloaded ones.
                     iScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
-                    If iScanOption = 1 Then
+                    If iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                         Call Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If
@@ -94,7 +94,7 @@ Partial Friend Class frmExporter
                 ElseIf .GStr_Resource = "NetworkConfigurations" Or .GStr_Resource = "OSInfos" Or .GStr_Resource = "PrinterInfos" Or .GStr_Resource = "HardwareInfos" Or .GStr_Resource = "IEConfigurations" Or .GStr_Resource = "DisplayConfigurations" Or .GStr_Resource = "ComputerStatusInfos" Or .GStr_Resource = "EnvironmentInfos" Then
                     iScanOption = 0
                     iScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
-                    If iScanOption = 1 Then
+                    If iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                         Call Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If

@@ -99,7 +99,7 @@ Partial Friend Class frmExporter
                     lshtDomainScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
                     ' Scan option 1 rebuilds this domain's cached host list before collecting, so
                     ' the collector sees current hosts.
-                    If lshtDomainScanOption = 1 Then
+                    If lshtDomainScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                         Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If
@@ -116,7 +116,7 @@ Partial Friend Class frmExporter
                     lshtDomainScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
                     ' Scan option 1 rebuilds this domain's cached host list before collecting, so
                     ' the collector sees current hosts.
-                    If lshtDomainScanOption = 1 Then
+                    If lshtDomainScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                         Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If
