@@ -771,9 +771,9 @@ Err_Handler:
         AStr_Output = ""
         ' A row count of exactly one writes nothing and returns True. Zero rows writes the header
         ' only.
-        If CInt(Dgrid.Rows.Count) = 1 Then
+        If Dgrid.Rows.Count = 1 Then
         Else
-            numb = CInt(Dgrid.Rows.Count)
+            numb = Dgrid.Rows.Count
             For Each AFld_Cell In Dgrid.Columns
                 AStr_Output = AStr_Output & DoubleQuotes(AFld_Cell.HeaderText) & ","
             Next
@@ -781,7 +781,7 @@ Err_Handler:
                 AStr_Output = AStr_Output.Remove(AStr_Output.Length - 1, 1)
             End If
             Print(intFileNo, AStr_Output & vbNewLine)
-            For row = 0 To CInt(numb - 1)
+            For row = 0 To numb - 1
                 For column = 0 To Dgrid.Columns.Count - 1
                     ' Line breaks become spaces and commas become semicolons before quoting. For
                     ' example, "a,b" is written as "a;b" in quotes. Data rows end with a trailing
