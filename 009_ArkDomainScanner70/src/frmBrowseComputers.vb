@@ -246,7 +246,7 @@ Friend Class frmBrowseComputers
     ''' </summary>
     Private Sub tvwEnterprise_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvwEnterprise.NodeMouseClick
         Dim nodNode As System.Windows.Forms.TreeNode
-        nodNode = CType(eventArgs.Node, System.Windows.Forms.TreeNode)
+        nodNode = eventArgs.Node
         If mblnIgnoreKeyBoardInput = False Then
             If nodNode.ImageKey = "unchecked" Then
                 nodNode.ImageKey = "checked"
