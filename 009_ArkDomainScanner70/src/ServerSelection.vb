@@ -673,19 +673,19 @@ ErrorHandler:
     ''' </summary>
     Private Function IsNodeSelectedInTree(ByRef TreeView) As Boolean
 
-        Dim tr As Boolean = False
+        Dim blnNodeSelected As Boolean = False
         For Each cNode As TreeNode In TreeView.nodes
             If cNode.Checked And cNode.Parent IsNot Nothing Then
-                tr = True
+                blnNodeSelected = True
                 Exit For
             Else
-                SearchInSubNodes(cNode, tr)
-                If tr Then
+                SearchInSubNodes(cNode, blnNodeSelected)
+                If blnNodeSelected Then
                     Exit For
                 End If
             End If
         Next cNode
-        Return tr
+        Return blnNodeSelected
     End Function
 
     ''' <summary>
