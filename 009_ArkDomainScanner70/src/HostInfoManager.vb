@@ -223,7 +223,7 @@ ContinueRemoving:
 	''' key, which decodes to index 0, so the first GetNextHostInfoItem call returns item 1.
 	''' </summary>
 	Public Function OpenHostInfoEnum(ByRef iHandle As Short) As Boolean
-		iHandle = -1
+		iHandle = INVALID_HOSTINFO_HANDLE_VALUE
 		OpenHostInfoEnum = False
 		
 		If Not mcolHostInfo Is Nothing Then
@@ -253,7 +253,7 @@ ContinueRemoving:
 		
 		If Not mcolHostInfo Is Nothing Then
 			If mcolHostInfo.Count > 0 Then
-				If (iHandle <> -1) And (miHostInfoHandleEncryptionKey > 0) Then
+				If (iHandle <> INVALID_HOSTINFO_HANDLE_VALUE) And (miHostInfoHandleEncryptionKey > 0) Then
 					lngIndex = DecryptHandle(iHandle, miHostInfoHandleEncryptionKey)
 					lngIndex = lngIndex + 1
 					
@@ -266,7 +266,7 @@ ContinueRemoving:
 						' Short.
 						iHandle = EncryptHandle(lngIndex, miHostInfoHandleEncryptionKey)
 					Else
-						iHandle = -1
+						iHandle = INVALID_HOSTINFO_HANDLE_VALUE
 						miHostInfoHandleEncryptionKey = 0
 					End If
 				End If

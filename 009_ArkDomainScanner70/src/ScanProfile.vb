@@ -3850,7 +3850,7 @@ ErrHandler:
                         Do
                             udtHostInfo = objHostInfoMgr.GetNextHostInfoItem(lngPosInfo)
 
-                            If Not lngPosInfo = -1 Then
+                            If Not lngPosInfo = INVALID_HOSTINFO_HANDLE_VALUE Then
 
                                 ' Only hosts imported without an error are stored. Entries the
                                 ' import flagged, such as a domain mismatch or a failed lookup,
@@ -3874,7 +3874,7 @@ ErrHandler:
 
                             udtHostInfo = Nothing
 
-                        Loop While Not lngPosInfo = -1
+                        Loop While Not lngPosInfo = INVALID_HOSTINFO_HANDLE_VALUE
 
                         ' This is set as soon as enumeration opens, even when every host carried
                         ' an error and no row was written.

@@ -200,7 +200,7 @@ ErrorHandler:
 
                     ' After the last item the result is Nothing, so this test must come before
                     ' reading it.
-                    If iHandle = -1 Then
+                    If iHandle = INVALID_HOSTINFO_HANDLE_VALUE Then
                         Exit Do
                     End If
 
@@ -247,7 +247,7 @@ ErrorHandler:
                             End If
                         End If
                     End If
-                Loop While iHandle <> -1
+                Loop While iHandle <> INVALID_HOSTINFO_HANDLE_VALUE
             End If
 
         End If
