@@ -1133,9 +1133,9 @@ Err_Handler:
         Dim strMailErrorMessage As String = String.Empty
         Dim attach As System.Net.Mail.Attachment
         Dim smtp As System.Net.Mail.SmtpClient
-        Dim isZipreqired As Boolean
+        Dim blnZipped As Boolean
         Try
-            isZipreqired = False
+            blnZipped = False
             If String.IsNullOrEmpty(smtpServerName) Then
                 ' An empty server name is replaced by the host name "Default" and passed to
                 ' SmtpClient as is.
@@ -1163,11 +1163,11 @@ Err_Handler:
                 objMessage.Subject = subject
                 objMessage.Body = body
                 If IsZipNeeded = True Then
-                    isZipreqired = mGlob.ZipFilesAndFolders(attachmentPath, ZipfilePathName)
+                    blnZipped = mGlob.ZipFilesAndFolders(attachmentPath, ZipfilePathName)
                 End If
                 ' The zip is attached only when it was requested and ZipFilesAndFolders returned
                 ' True. Otherwise attachmentPath is attached directly, so it has to name one file.
-                If isZipreqired Then
+                If blnZipped Then
 
                     attach = New System.Net.Mail.Attachment(ZipfilePathName)
                 Else
