@@ -34,21 +34,21 @@ Partial Friend Class frmExporter
         Dim emailreportname As String = String.Empty
 
         Dim Prnt As Object
-        Dim i As Boolean
+        Dim IsPresent As Boolean
 
         'For Checking Requested Printer in InstalledPrinters
         If strPrinterName <> "" Then
             ' If a printer is named but not installed, the whole routine exits before anything is
             ' collected, exported or mailed.
-            i = False
+            IsPresent = False
             For Each Prnt In PrinterSettings.InstalledPrinters
                 If Prnt = strPrinterName Then
                     strPrinterName = Prnt
-                    i = True
+                    IsPresent = True
                     Exit For
                 End If
             Next Prnt
-            If i = False Then
+            If IsPresent = False Then
                 Exit Sub
             End If
         End If
