@@ -48,7 +48,7 @@ Partial Friend Class frmExporter
                 ' Any value other than 0 or 1 builds nothing, but the work files are still deleted
                 ' and the loop moves on.
                 Select Case lint_RetVal
-                    Case 0
+                    Case ReportHostInputOptionEnum.HostInputOptionFromNetwork
                         CollectBuiltinReportData(mobjScheduledReportsRs("Email").value, _
                                                  mobjScheduledReportsRs("Email Format").value, _
                                                  mobjScheduledReportsRs("To Address").value, _
@@ -57,7 +57,7 @@ Partial Friend Class frmExporter
                                                  mobjScheduledReportsRs("Mail Body").value, _
                                                  mobjScheduledReportsRs("SMTP Server").value, _
                                                  mobjScheduledReportsRs("Is Zip").value)
-                    Case 1
+                    Case ReportHostInputOptionEnum.HostInputOptionFromScanProfile
                         CollectBuiltinReportDataForScanProfile(mobjScheduledReportsRs("Email").value, _
                                                                mobjScheduledReportsRs("Email Format").value, _
                                                                mobjScheduledReportsRs("To Address").value, _

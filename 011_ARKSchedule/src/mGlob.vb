@@ -343,7 +343,7 @@ Err_Handler:
         mcn = CreateObject("ADODB.Connection")
         ' The default of 0 is HostInputOptionFromNetwork. It is returned when no row is found or
         ' the query fails.
-        lngHostInputFrom = 0
+        lngHostInputFrom = ReportHostInputOptionEnum.HostInputOptionFromNetwork
         If OpenConnection(mcn, strDatabaseName) Then
 
             mrst = CreateObject("ADODB.Recordset")
