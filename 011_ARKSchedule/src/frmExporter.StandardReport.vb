@@ -14,7 +14,7 @@ Partial Friend Class frmExporter
         ' Under Resume Next a failing statement is skipped and processing continues with the next
         ' one, so one bad report row does not stop the run.
         On Error Resume Next
-        Dim dblJobid As Short
+        Dim iHostInputOption As Short
         Dim profileType As ProfileTypeEnum
         Dim strSelectString As String
         Dim strFileName As String
@@ -86,14 +86,14 @@ Partial Friend Class frmExporter
             End If
 
             'Get the impact level of the report selected
-            dblJobid = -1
-            If blnSplitOk Then dblJobid = GetReportHostInputOption(CurrentPath("ARKInfo.src", True), mobjScheduledReportsRs("Report Name").value, mstr_SrcTask, strReportPath, profileType)
+            iHostInputOption = -1
+            If blnSplitOk Then iHostInputOption = GetReportHostInputOption(CurrentPath("ARKInfo.src", True), mobjScheduledReportsRs("Report Name").value, mstr_SrcTask, strReportPath, profileType)
 
             ' Zero recollects the data and one prepares it; any other value skips the report.
-            If dblJobid = 0 Then 'Report is not available and use a UDF to recollect
+            If iHostInputOption = 0 Then 'Report is not available and use a UDF to recollect
                 Call CollectStandardReportData(mstr_SrcTask, mobjScheduledReportsRs("Report Name").value, mobjScheduledReportsRs("Export").value, mobjScheduledReportsRs("Export Format").value, mobjScheduledReportsRs("Print").value, gstr_PrinterName, strResource, vbNullString, gobj_DataHandler.DBName(strResource), mobjScheduledReportsRs("Email").value, mobjScheduledReportsRs("Email Format").value, mobjScheduledReportsRs("To Address").value, mobjScheduledReportsRs("From Address").value, mobjScheduledReportsRs("Mail Subject").value, mobjScheduledReportsRs("Mail Body").value, mobjScheduledReportsRs("SMTP Server").value, mobjScheduledReportsRs("Is Zip").value)
-            ElseIf dblJobid = 1 Then
-                Call PrepareStandardReportData(gobj_DataHandler.DBName(strResource), strResource, mobjScheduledReportsRs("Report Name").value, strFileName, dblJobid, strReportPath, profileType, vbNullString, mobjScheduledReportsRs("Export").value, mobjScheduledReportsRs("Export Format").value, mobjScheduledReportsRs("Print").value, gstr_PrinterName, mobjScheduledReportsRs("Email").value, mobjScheduledReportsRs("Email Format").value, mobjScheduledReportsRs("To Address").value, mobjScheduledReportsRs("From Address").value, mobjScheduledReportsRs("Mail Subject").value, mobjScheduledReportsRs("Mail Body").value, mobjScheduledReportsRs("SMTP Server").value, mobjScheduledReportsRs("Is Zip").value)
+            ElseIf iHostInputOption = 1 Then
+                Call PrepareStandardReportData(gobj_DataHandler.DBName(strResource), strResource, mobjScheduledReportsRs("Report Name").value, strFileName, iHostInputOption, strReportPath, profileType, vbNullString, mobjScheduledReportsRs("Export").value, mobjScheduledReportsRs("Export Format").value, mobjScheduledReportsRs("Print").value, gstr_PrinterName, mobjScheduledReportsRs("Email").value, mobjScheduledReportsRs("Email Format").value, mobjScheduledReportsRs("To Address").value, mobjScheduledReportsRs("From Address").value, mobjScheduledReportsRs("Mail Subject").value, mobjScheduledReportsRs("Mail Body").value, mobjScheduledReportsRs("SMTP Server").value, mobjScheduledReportsRs("Is Zip").value)
             End If
 
             ' Without this the loop never reaches EOF.
