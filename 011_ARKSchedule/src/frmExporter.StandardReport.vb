@@ -90,9 +90,9 @@ Partial Friend Class frmExporter
             If blnSplitOk Then iHostInputOption = GetReportHostInputOption(CurrentPath("ARKInfo.src", True), mobjScheduledReportsRs("Report Name").value, mstr_SrcTask, strReportPath, profileType)
 
             ' Zero recollects the data and one prepares it; any other value skips the report.
-            If iHostInputOption = 0 Then 'Report is not available and use a UDF to recollect
+            If iHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromNetwork Then 'Report is not available and use a UDF to recollect
                 Call CollectStandardReportData(mstr_SrcTask, mobjScheduledReportsRs("Report Name").value, mobjScheduledReportsRs("Export").value, mobjScheduledReportsRs("Export Format").value, mobjScheduledReportsRs("Print").value, gstr_PrinterName, strResource, vbNullString, gobj_DataHandler.DBName(strResource), mobjScheduledReportsRs("Email").value, mobjScheduledReportsRs("Email Format").value, mobjScheduledReportsRs("To Address").value, mobjScheduledReportsRs("From Address").value, mobjScheduledReportsRs("Mail Subject").value, mobjScheduledReportsRs("Mail Body").value, mobjScheduledReportsRs("SMTP Server").value, mobjScheduledReportsRs("Is Zip").value)
-            ElseIf iHostInputOption = 1 Then
+            ElseIf iHostInputOption = ReportHostInputOptionEnum.HostInputOptionFromScanProfile Then
                 Call PrepareStandardReportData(gobj_DataHandler.DBName(strResource), strResource, mobjScheduledReportsRs("Report Name").value, strFileName, iHostInputOption, strReportPath, profileType, vbNullString, mobjScheduledReportsRs("Export").value, mobjScheduledReportsRs("Export Format").value, mobjScheduledReportsRs("Print").value, gstr_PrinterName, mobjScheduledReportsRs("Email").value, mobjScheduledReportsRs("Email Format").value, mobjScheduledReportsRs("To Address").value, mobjScheduledReportsRs("From Address").value, mobjScheduledReportsRs("Mail Subject").value, mobjScheduledReportsRs("Mail Body").value, mobjScheduledReportsRs("SMTP Server").value, mobjScheduledReportsRs("Is Zip").value)
             End If
 
