@@ -24,7 +24,7 @@ Partial Friend Class frmExporter
         Dim lshtDomainScanOption As Short
         Dim lrsDomainInfo As Object
         Dim lstrSrcName As String
-        Dim Tname As String
+        Dim strReportTitle As String
         Dim lblnFound As Boolean
         Dim lvarPrinterName As Object
 
@@ -147,19 +147,19 @@ Partial Friend Class frmExporter
                         strHostNameOnly = .Gstr_Host
                     End If
 
-                    Tname = ""
+                    strReportTitle = ""
                     strDomainNameOnly = ""
                     ' Server sources give "PC1 (DOM)-" plus the file name. Domain sources give
                     ' "DOM-" plus the file name.
                     If Not ISEmpty(mstrDomainNameForServerReportFileName) Then
                         strDomainNameOnly = mstrDomainNameForServerReportFileName
-                        Tname = strHostNameOnly & " (" & mstrDomainNameForServerReportFileName & ")-" & gobj_DataHandler.Gstr_FileName
+                        strReportTitle = strHostNameOnly & " (" & mstrDomainNameForServerReportFileName & ")-" & gobj_DataHandler.Gstr_FileName
                     Else
-                        Tname = strHostNameOnly & "-" & gobj_DataHandler.Gstr_FileName
+                        strReportTitle = strHostNameOnly & "-" & gobj_DataHandler.Gstr_FileName
                         strDomainNameOnly = strHostNameOnly
                     End If
 
-                    ShowReportViewerEX(Tname, mParamObject.DefaultQuery, strReportDBName, .GStr_ExportPath, strExportFormat, strHostNameOnly, strPrintReport, strPrinterName, "", gobj_DataHandler.Gstr_FileName)
+                    ShowReportViewerEX(strReportTitle, mParamObject.DefaultQuery, strReportDBName, .GStr_ExportPath, strExportFormat, strHostNameOnly, strPrintReport, strPrinterName, "", gobj_DataHandler.Gstr_FileName)
                 End If
                 ' The parameter string is reset so the next source entry starts empty.
                 lstrParamString = ""
