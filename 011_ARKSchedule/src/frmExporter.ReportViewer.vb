@@ -24,7 +24,7 @@ Partial Friend Class frmExporter
         Dim objDatatable As New DataTable("exportdetails")
         Dim objNewrow As DataRow
         Dim RootCategory As String = String.Empty
-        Dim ReportCatnamewobeanie As String = String.Empty
+        Dim ReportCategoryName As String = String.Empty
         Try
             ' This makes sure the file exists before ReadXml below, which would throw on a missing
             ' file.
@@ -55,8 +55,8 @@ Partial Friend Class frmExporter
             ' fill it; the category lookup then depends on it.
             GetRootCategory_For_StandardReports(FormattedReportName.ToString(), RootCategory)
             objNewrow(3) = RootCategory.ToString()
-            GetCategoryForReports(RootCategory.ToString(), ReportCatnamewobeanie)
-            objNewrow(4) = ReportCatnamewobeanie.ToString()
+            GetCategoryForReports(RootCategory.ToString(), ReportCategoryName)
+            objNewrow(4) = ReportCategoryName.ToString()
             objDatatable.Rows.Add(objNewrow)
             objNewrow = Nothing
             ' Rows already in the file are loaded first, so the write below keeps them and adds
@@ -126,7 +126,7 @@ Partial Friend Class frmExporter
                     objReportviewermanager = New Pelvera.ReportViewer.Manager.Main("Admin Report Kit for Windows Enterprise", _
                             "7.4.1", "SELLETO", Application.StartupPath, ApplicationPath("SELLETOErrorLog.log"), IsDemo, "", 10, False, False, True, False)
 
-                    'Shown in CSV file to fix the bug-NEW-Add 2 columns header
+                    'Shown in CSV file: the 2 headers, Report Name and Source
                     If strExportFormat <> "Archive" Then
                         objReportviewermanager.AddReportHeader("Report Name", strReportTitle)
                         If ISEmpty(strDomainORServerName) = False Then
@@ -359,7 +359,7 @@ LineCreateReportError:
                     objReportviewermanager = New Pelvera.ReportViewer.Manager.Main("Admin Report Kit for Windows Enterprise", _
                             "7.4.1", "SELLETO", Application.StartupPath, ApplicationPath("SELLETOErrorLog.log"), False, "", 0, False, False, True, False)
 
-                    'Shown in CSV file to fix the bug-NEW-Add 2 columns header
+                    'Shown in CSV file: the 2 headers, Report Name and Source
                     If strExportFormat <> "Archive" Then
                         objReportviewermanager.AddReportHeader("Report Name", strReportTitle)
                         If ISEmpty(strDomainORServerName) = False Then

@@ -24,7 +24,7 @@ Partial Friend Class frmExporter
         Dim lshtDomainScanOption As Short
         Dim lrsDomainInfo As Object
         Dim lstrSrcName As String
-        Dim Tname As String
+        Dim strReportTitle As String
         Dim lblnFound As Boolean
         Dim lvarPrinterName As Object
 
@@ -54,7 +54,7 @@ Partial Friend Class frmExporter
             ' rows are only read in order.
             lrsDomainInfo.CursorLocation = CursorLocationEnum.adUseClient
             ' Task names are matched without regard to case. The tab name is compared as stored.
-            lrsDomainInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, 0, 1)
+            lrsDomainInfo.Open("Select * from tblSchedules Where lcase(TaskName)=" & Quotes(LCase(strTaskName)) & " And  [STab]=" & Quotes(strReportTabName), mobj_Cn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
             Do Until lrsDomainInfo.EOF
                 LblStatus.Text = "Collecting..."
 
@@ -99,7 +99,7 @@ Partial Friend Class frmExporter
                     lshtDomainScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
                     ' Scan option 1 rebuilds this domain's cached host list before collecting, so
                     ' the collector sees current hosts.
-                    If lshtDomainScanOption = 1 Then
+                    If lshtDomainScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                         Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If
@@ -116,7 +116,7 @@ Partial Friend Class frmExporter
                     lshtDomainScanOption = GetDomainScanOption(.GStr_Domain, .GStr_Tab, mstr_SrcTask)
                     ' Scan option 1 rebuilds this domain's cached host list before collecting, so
                     ' the collector sees current hosts.
-                    If lshtDomainScanOption = 1 Then
+                    If lshtDomainScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                         Zap("tblDomainSummaryHostsList", .DBName(.GStr_Resource), "lcase([Domain Name]) = " & Quotes(LCase(.GStr_Domain)))
                         LoadHostsListForDomain(.GStr_Domain, .GStr_Resource)
                     End If
@@ -147,19 +147,19 @@ Partial Friend Class frmExporter
                         strHostNameOnly = .Gstr_Host
                     End If
 
-                    Tname = ""
+                    strReportTitle = ""
                     strDomainNameOnly = ""
                     ' Server sources give "PC1 (DOM)-" plus the file name. Domain sources give
                     ' "DOM-" plus the file name.
                     If Not ISEmpty(mstrDomainNameForServerReportFileName) Then
                         strDomainNameOnly = mstrDomainNameForServerReportFileName
-                        Tname = strHostNameOnly & " (" & mstrDomainNameForServerReportFileName & ")-" & gobj_DataHandler.Gstr_FileName
+                        strReportTitle = strHostNameOnly & " (" & mstrDomainNameForServerReportFileName & ")-" & gobj_DataHandler.Gstr_FileName
                     Else
-                        Tname = strHostNameOnly & "-" & gobj_DataHandler.Gstr_FileName
+                        strReportTitle = strHostNameOnly & "-" & gobj_DataHandler.Gstr_FileName
                         strDomainNameOnly = strHostNameOnly
                     End If
 
-                    ShowReportViewerEX(Tname, mParamObject.DefaultQuery, strReportDBName, .GStr_ExportPath, strExportFormat, strHostNameOnly, strPrintReport, strPrinterName, "", gobj_DataHandler.Gstr_FileName)
+                    ShowReportViewerEX(strReportTitle, mParamObject.DefaultQuery, strReportDBName, .GStr_ExportPath, strExportFormat, strHostNameOnly, strPrintReport, strPrinterName, "", gobj_DataHandler.Gstr_FileName)
                 End If
                 ' The parameter string is reset so the next source entry starts empty.
                 lstrParamString = ""

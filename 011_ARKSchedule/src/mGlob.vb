@@ -343,7 +343,7 @@ Err_Handler:
         mcn = CreateObject("ADODB.Connection")
         ' The default of 0 is HostInputOptionFromNetwork. It is returned when no row is found or
         ' the query fails.
-        lngHostInputFrom = 0
+        lngHostInputFrom = ReportHostInputOptionEnum.HostInputOptionFromNetwork
         If OpenConnection(mcn, strDatabaseName) Then
 
             mrst = CreateObject("ADODB.Recordset")
@@ -771,9 +771,9 @@ Err_Handler:
         AStr_Output = ""
         ' A row count of exactly one writes nothing and returns True. Zero rows writes the header
         ' only.
-        If CInt(Dgrid.Rows.Count) = 1 Then
+        If Dgrid.Rows.Count = 1 Then
         Else
-            numb = CInt(Dgrid.Rows.Count)
+            numb = Dgrid.Rows.Count
             For Each AFld_Cell In Dgrid.Columns
                 AStr_Output = AStr_Output & DoubleQuotes(AFld_Cell.HeaderText) & ","
             Next
@@ -781,7 +781,7 @@ Err_Handler:
                 AStr_Output = AStr_Output.Remove(AStr_Output.Length - 1, 1)
             End If
             Print(intFileNo, AStr_Output & vbNewLine)
-            For row = 0 To CInt(numb - 1)
+            For row = 0 To numb - 1
                 For column = 0 To Dgrid.Columns.Count - 1
                     ' Line breaks become spaces and commas become semicolons before quoting. For
                     ' example, "a,b" is written as "a;b" in quotes. Data rows end with a trailing
@@ -1133,9 +1133,9 @@ Err_Handler:
         Dim strMailErrorMessage As String = String.Empty
         Dim attach As System.Net.Mail.Attachment
         Dim smtp As System.Net.Mail.SmtpClient
-        Dim isZipreqired As Boolean
+        Dim blnZipped As Boolean
         Try
-            isZipreqired = False
+            blnZipped = False
             If String.IsNullOrEmpty(smtpServerName) Then
                 ' An empty server name is replaced by the host name "Default" and passed to
                 ' SmtpClient as is.
@@ -1163,11 +1163,11 @@ Err_Handler:
                 objMessage.Subject = subject
                 objMessage.Body = body
                 If IsZipNeeded = True Then
-                    isZipreqired = mGlob.ZipFilesAndFolders(attachmentPath, ZipfilePathName)
+                    blnZipped = mGlob.ZipFilesAndFolders(attachmentPath, ZipfilePathName)
                 End If
                 ' The zip is attached only when it was requested and ZipFilesAndFolders returned
                 ' True. Otherwise attachmentPath is attached directly, so it has to name one file.
-                If isZipreqired Then
+                If blnZipped Then
 
                     attach = New System.Net.Mail.Attachment(ZipfilePathName)
                 Else
