@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports Pelvera.Office.Application.Logging
 
-' The program's start behind the licence check (JOBS.md): the test sets the state that a passed
+' The program's start behind the licence check: the test sets the state that a passed
 ' check leaves (mMain.CheckEval's globals for a full licence), then runs the startup's own steps
 ' after the check (MyApplication_Startup: CheckMDAC, Initialize, the error log writer,
 ' ReadExistingConnection) and shows the main window, mdiARK's default instance. SELLETO.exe is

@@ -1,6 +1,6 @@
 Imports System.IO
 
-' Scan profiles of computers (JOBS.md 14) and scheduled tasks (JOBS.md 18), started from mdiARK
+' Scan profiles of computers and scheduled tasks, started from mdiARK
 ' behind the licence check (Desktop.Start) and driven through its menus and the windows' own
 ' buttons on this machine.
 <Collection("ErrorLog")>

@@ -1,6 +1,7 @@
 Imports System.IO
 
-' The main window's own jobs around the reports (JOBS.md 9, 11, 19, 20, 21, 23), started from
+' The main window's own jobs around the reports (System Info, Filter and Customize, Configuration
+' Settings, the Help, View and Window menus, Archive Manager's History and Compare), started from
 ' mdiARK behind the licence check (Desktop.Start) and driven through its menus and buttons on
 ' this machine.
 <Collection("ErrorLog")>
