@@ -19,7 +19,7 @@ Friend Module ThisMachine
     End Function
 
     Public Function IsThisMachine(ByVal strHost As String) As Boolean
-        Dim strName As String = LCase(Trim(Replace(CStr(strHost & ""), "\\", "")))
+        Dim strName As String = LCase(Trim(Replace(strHost & "", "\\", "")))
         If strName = "" OrElse strName = "." OrElse strName = "localhost" OrElse strName = "127.0.0.1" OrElse strName = "::1" Then Return True
         If strName = LCase(HostName()) OrElse strName = LCase(System.Net.Dns.GetHostName()) Then Return True
         For Each objAddress As System.Net.IPAddress In LocalAddresses()
@@ -29,7 +29,7 @@ Friend Module ThisMachine
     End Function
 
     Public Function IsThisDomain(ByVal strDomain As String) As Boolean
-        Return UCase(Trim(CStr(strDomain & ""))) = WORKGROUP
+        Return UCase(Trim(strDomain & "")) = WORKGROUP
     End Function
 
     ' The addresses of this machine's network interfaces that are up.
