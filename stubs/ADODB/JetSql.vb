@@ -327,8 +327,7 @@ Namespace ADODB
             If value Is Nothing OrElse TypeOf value Is DBNull OrElse TypeOf value Is Reflection.Missing Then Return DBNull.Value
             Dim target As Type = ClrType(declType)
             If TypeOf value Is String AndAlso target IsNot Nothing AndAlso target IsNot GetType(String) Then
-                Dim converted As Object = FromDb(value, declType)
-                If converted IsNot value Then value = converted
+                value = FromDb(value, declType)
             End If
             If TypeOf value Is Date Then Return DirectCast(value, Date).ToString(DateFormat, CultureInfo.InvariantCulture)
             If TypeOf value Is Boolean Then Return If(CBool(value), -1, 0)

@@ -57,8 +57,7 @@ Public Class LocalReport
     ''' </summary>
     Public Sub Render(ByVal format As String, ByVal deviceInfo As String, ByVal createStream As CreateStreamCallback, ByRef warnings() As Warning)
         Dim bytes() As Byte = System.Text.Encoding.UTF8.GetBytes(RenderText())
-        Dim pageStream As Stream = createStream("Page1", "txt", System.Text.Encoding.UTF8, "text/plain", True)
-        pageStream.Write(bytes, 0, bytes.Length)
+        createStream("Page1", "txt", System.Text.Encoding.UTF8, "text/plain", True).Write(bytes, 0, bytes.Length)
         warnings = New Warning() {}
     End Sub
 

@@ -202,8 +202,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         End Function
 
         Private Function FontChangeStyle(ByVal CurrentFont As Font, ByVal Style As FontStyle, ByVal Value As Boolean) As Font
-            Dim NewStyle As FontStyle = If(Value, CurrentFont.Style Or Style, CurrentFont.Style And Not Style)
-            Return New Font(CurrentFont, NewStyle)
+            Return New Font(CurrentFont, If(Value, CurrentFont.Style Or Style, CurrentFont.Style And Not Style))
         End Function
 
     End Module
