@@ -12,9 +12,9 @@ Namespace ARKRpt70
             ForEachServer(varList, blnDomains, _
                 Sub(d, s)
                     For Each colPackage As Dictionary(Of String, String) In InstalledPackages()
-                        objDb.Add("tblInstalledApps", "DomainName", d, "ServerName", s, "ApplicationName", colPackage("Package"), "Version", PackageField(colPackage, "Version"), _
+                        objDb.Add("tblInstalledApps", "DomainName", d, "ServerName", s, "ApplicationName", colPackage("Package"), "Version", FieldOf(colPackage, "Version"), _
                                   "Path", "/usr", "InstalledDate", PackageDate(colPackage), _
-                                  "Publisher", PackageField(colPackage, "Maintainer"), "Size", CLng(Val(PackageField(colPackage, "Installed-Size"))))
+                                  "Publisher", FieldOf(colPackage, "Maintainer"), "Size", CLng(Val(FieldOf(colPackage, "Installed-Size"))))
                     Next
                 End Sub, _
                 Sub(d, s) objDb.Add("tblInstalledApps", "DomainName", d, "ServerName", If(s = "", NOT_REACHABLE, s), "ApplicationName", NOT_REACHABLE))

@@ -363,7 +363,7 @@ Namespace ARKSupport70
             If Not colSections.ContainsKey("global") Then colSections("global") = New Dictionary(Of String, String)
             For Each objSection As KeyValuePair(Of String, Dictionary(Of String, String)) In colSections
                 If LCase(objSection.Key) <> "global" AndAlso IsPrintable(objSection.Value) Then
-                    colOthers.Add(New String() {objSection.Key, MaximumUses(objSection.Value, colSections("global")), PackageField(objSection.Value, "path")})
+                    colOthers.Add(New String() {objSection.Key, MaximumUses(objSection.Value, colSections("global")), FieldOf(objSection.Value, "path")})
                 End If
             Next
             colOthers.Add(New String() {"IPC$", MaximumUses(colSections("global"), colSections("global")), ""})
@@ -379,13 +379,13 @@ Namespace ARKSupport70
             Dim colTcons As Dictionary(Of String, Object) = SambaStatus()("tcons")
             For Each varShare As String() In Shares()
                 Dim strShare As String = varShare(0)
-                colDisks.Add(New String() {strShare, varShare(1), PackageField(colSections(strShare), "comment"), CStr(colTcons.Values.Where(Function(t) LCase(t("service")) = LCase(strShare)).Count()), MaximumUses(colSections(strShare), colSections("global"))})
+                colDisks.Add(New String() {strShare, varShare(1), FieldOf(colSections(strShare), "comment"), CStr(colTcons.Values.Where(Function(t) LCase(t("service")) = LCase(strShare)).Count()), MaximumUses(colSections(strShare), colSections("global"))})
             Next
             Return colDisks
         End Function
 
         Private Function MaximumUses(ByVal colShare As Dictionary(Of String, String), ByVal colGlobal As Dictionary(Of String, String)) As String
-            Dim intMax As Integer = CInt(Val(If(colShare.ContainsKey("maxconnections"), colShare("maxconnections"), PackageField(colGlobal, "maxconnections"))))
+            Dim intMax As Integer = CInt(Val(If(colShare.ContainsKey("maxconnections"), colShare("maxconnections"), FieldOf(colGlobal, "maxconnections"))))
             Return If(intMax = 0, "Unlimited", CStr(intMax))
         End Function
 
@@ -473,17 +473,17 @@ Namespace ARKSupport70
             Dim colDrivers As Dictionary(Of String, Dictionary(Of String, String)) = IniSections("/etc/odbcinst.ini")
             For Each objSource As KeyValuePair(Of String, Dictionary(Of String, String)) In IniSections("/etc/odbc.ini")
                 If objSource.Key = "ODBC Data Sources" OrElse objSource.Key = "ODBC" Then Continue For
-                Dim strDriver As String = PackageField(objSource.Value, "driver")
-                objDb.Add("tblDSN", "Host Name", strSrc, "DSN Type", "System", "DSN Name", objSource.Key, "Description", PackageField(objSource.Value, "description"), "Driver Name", strDriver, _
-                          "Driver Version", PackageVersionOf(If(colDrivers.ContainsKey(strDriver), PackageField(colDrivers(strDriver), "driver"), strDriver)))
+                Dim strDriver As String = FieldOf(objSource.Value, "driver")
+                objDb.Add("tblDSN", "Host Name", strSrc, "DSN Type", "System", "DSN Name", objSource.Key, "Description", FieldOf(objSource.Value, "description"), "Driver Name", strDriver, _
+                          "Driver Version", PackageVersionOf(If(colDrivers.ContainsKey(strDriver), FieldOf(colDrivers(strDriver), "driver"), strDriver)))
             Next
         End Sub
 
         ' The version of the installed package whose file list holds a file ("" when none does).
         Private Function PackageVersionOf(ByVal strFile As String) As String
             For Each colPackage As Dictionary(Of String, String) In InstalledPackages()
-                For Each strList As String In New String() {colPackage("Package"), colPackage("Package") & ":" & PackageField(colPackage, "Architecture")}
-                    If ReadLines("/var/lib/dpkg/info/" & strList & ".list").Contains(strFile) Then Return PackageField(colPackage, "Version")
+                For Each strList As String In New String() {colPackage("Package"), colPackage("Package") & ":" & FieldOf(colPackage, "Architecture")}
+                    If ReadLines("/var/lib/dpkg/info/" & strList & ".list").Contains(strFile) Then Return FieldOf(colPackage, "Version")
                 Next
             Next
             Return ""
@@ -540,9 +540,9 @@ Namespace ARKSupport70
                     If Not blnThisMachine Then Exit Select
                     For Each colPackage As Dictionary(Of String, String) In InstalledPackages()
                         Dim objDate As Object = PackageDate(colPackage)
-                        objDb.Add("tblApplicationSummary", "Domain Name", strDomain, "Host Name", HostName(), "Application Name", colPackage("Package"), "Version", PackageField(colPackage, "Version"), _
-                                  "Path", "/usr", "Installed Date", If(IsDBNull(objDate), "", Format(objDate, "MM/dd/yyyy")), "Publisher", PackageField(colPackage, "Maintainer"), _
-                                  "Readme", PackageField(colPackage, "Homepage"), "Size (KB)", PackageField(colPackage, "Installed-Size"))
+                        objDb.Add("tblApplicationSummary", "Domain Name", strDomain, "Host Name", HostName(), "Application Name", colPackage("Package"), "Version", FieldOf(colPackage, "Version"), _
+                                  "Path", "/usr", "Installed Date", If(IsDBNull(objDate), "", Format(objDate, "MM/dd/yyyy")), "Publisher", FieldOf(colPackage, "Maintainer"), _
+                                  "Readme", FieldOf(colPackage, "Homepage"), "Size (KB)", FieldOf(colPackage, "Installed-Size"))
                     Next
             End Select
             objDb.Remove("tblStatus", "Src", strDomain, "ReportName", strKey)

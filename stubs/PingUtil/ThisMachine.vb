@@ -158,7 +158,7 @@ Friend Module ThisMachine
 
     ' A share of smb.conf that is a print queue ("printable" or "print ok" set).
     Public Function IsPrintable(ByVal colShare As Dictionary(Of String, String)) As Boolean
-        Return IsYes(PackageField(colShare, "printable")) OrElse IsYes(PackageField(colShare, "printok"))
+        Return IsYes(FieldOf(colShare, "printable")) OrElse IsYes(FieldOf(colShare, "printok"))
     End Function
 
     Public Function IsYes(ByVal strValue As String) As Boolean
@@ -189,7 +189,7 @@ Friend Module ThisMachine
         Dim colFields As New Dictionary(Of String, String)
         For Each strLine As String In ReadLines("/var/lib/dpkg/status").Concat(New String() {""})
             If strLine = "" Then
-                If colFields.ContainsKey("Package") AndAlso PackageField(colFields, "Status").EndsWith(" installed") Then colPackages.Add(colFields)
+                If colFields.ContainsKey("Package") AndAlso FieldOf(colFields, "Status").EndsWith(" installed") Then colPackages.Add(colFields)
                 colFields = New Dictionary(Of String, String)
             ElseIf Not strLine.StartsWith(" ") AndAlso InStr(strLine, ":") > 0 Then
                 colFields(Left(strLine, InStr(strLine, ":") - 1)) = Trim(Mid(strLine, InStr(strLine, ":") + 1))
@@ -199,14 +199,14 @@ Friend Module ThisMachine
     End Function
 
     ' A field of a package (or a setting of an ini section); "" when it has none.
-    Public Function PackageField(ByVal colFields As Dictionary(Of String, String), ByVal strName As String) As String
+    Public Function FieldOf(ByVal colFields As Dictionary(Of String, String), ByVal strName As String) As String
         Return If(colFields.ContainsKey(strName), colFields(strName), "")
     End Function
 
     ' When a package was installed: the time of its file list (DBNull when it has none).
     Public Function PackageDate(ByVal colPackage As Dictionary(Of String, String)) As Object
         Dim strList As String = "/var/lib/dpkg/info/" & colPackage("Package") & ".list"
-        If Not System.IO.File.Exists(strList) Then strList = "/var/lib/dpkg/info/" & colPackage("Package") & ":" & PackageField(colPackage, "Architecture") & ".list"
+        If Not System.IO.File.Exists(strList) Then strList = "/var/lib/dpkg/info/" & colPackage("Package") & ":" & FieldOf(colPackage, "Architecture") & ".list"
         Return If(System.IO.File.Exists(strList), CObj(System.IO.File.GetLastWriteTime(strList)), DBNull.Value)
     End Function
 
