@@ -14,7 +14,7 @@ Partial Friend Class frmARKBuiltinReport
         Dim iResponse As Short
         Dim iFrameCount As Short
         Dim iLocalReportID As Short
-        Dim Axe As Object
+        Dim objReports As Object
         Dim strDomName As String = ""
         Dim strEnumRegString As String = ""
         Dim strFilterString As String = ""
@@ -233,11 +233,11 @@ Partial Friend Class frmARKBuiltinReport
                     End If
                     lvwFolders.Items.Clear()
                     If tvwDomServers.Nodes.Count = 0 Or (tvwDomServers.Nodes.Count <> 0 And blnIsFromNodeClick = True) Then
-                        ' Axe is late bound and is used only to ask whether the report is
+                        ' objReports is late bound and is used only to ask whether the report is
                         ' domain-only. It is set to Nothing once the tree is filled.
-                        Axe = New ARKManager70.Reports
+                        objReports = New ARKManager70.Reports
 
-                        blnOnlyDomainReport = Axe.IsOnlyDomainReport(tvwInput.SelectedNode.Name)
+                        blnOnlyDomainReport = objReports.IsOnlyDomainReport(tvwInput.SelectedNode.Name)
                         FillTreeWithDomains(tvwDomServers, blnOnlyDomainReport, False, "unchecked", False)
                         If blnOnlyDomainReport = True Then
                             optDomServers1.Text = "&Select Domain"
@@ -253,7 +253,7 @@ Partial Friend Class frmARKBuiltinReport
                         lblReportTip.Text = ReportTip1 + strTip1 + " by selecting the Select Domain" + strTip2 + " option." + strTip3
 
                         optDomServers0.Checked = True
-                        Axe = Nothing
+                        objReports = Nothing
 
                         Call SetVisible(blnOnlyDomainReport)
 
