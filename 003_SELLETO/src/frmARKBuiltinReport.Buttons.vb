@@ -362,7 +362,7 @@ L0:
 	Private Sub SetActionCaption()
 		Dim iSelectedReportNo As Short
 		Dim sSelectedReportSht As String
-		Dim bcases2_1 As Boolean
+		Dim blnIsAccountReport As Boolean
 		' The report number comes from the node name with "Report" removed. For example,
 		' "Report221" gives 221. Before step 2 the number stays 0.
 		If iCurrentStep > 1 Then
@@ -380,8 +380,8 @@ L0:
 				' shares-list servers, then folders. All other reports use domains/servers, then
 				' criteria.
 				If iSelectedReportNo > 200 And iSelectedReportNo < 300 Then
-					bcases2_1 = (iSelectedReportNo > 220)
-					If bcases2_1 Then
+					blnIsAccountReport = (iSelectedReportNo > 220)
+					If blnIsAccountReport Then
 						lblAction.Text = ":  Select a server for Users-list"
 					Else
 						lblAction.Text = ":  Select server(s) for Shared Folders-list"
@@ -391,8 +391,8 @@ L0:
 				End If
 			Case 3
 				If iSelectedReportNo > 200 And iSelectedReportNo < 300 Then
-					bcases2_1 = (iSelectedReportNo > 220)
-					If (bcases2_1) Then
+					blnIsAccountReport = (iSelectedReportNo > 220)
+					If (blnIsAccountReport) Then
 						lblAction.Text = ":  Select User/Group Account(s)"
 					Else
 						lblAction.Text = ": Select Shared Folder(s)"
@@ -402,13 +402,13 @@ L0:
 				End If
 			Case 4
 				If iSelectedReportNo > 200 And iSelectedReportNo < 300 Then
-					bcases2_1 = (iSelectedReportNo > 220)
-					If (bcases2_1) Then lblAction.Text = ":  Select server(s) for Shared Folders-list"
+					blnIsAccountReport = (iSelectedReportNo > 220)
+					If (blnIsAccountReport) Then lblAction.Text = ":  Select server(s) for Shared Folders-list"
 				End If
 			Case 5
 				If iSelectedReportNo > 200 And iSelectedReportNo < 300 Then
-					bcases2_1 = (iSelectedReportNo > 220)
-					If (bcases2_1) Then lblAction.Text = ":  Select Shared Folder(s)"
+					blnIsAccountReport = (iSelectedReportNo > 220)
+					If (blnIsAccountReport) Then lblAction.Text = ":  Select Shared Folder(s)"
 				End If
 		End Select
 	End Sub
