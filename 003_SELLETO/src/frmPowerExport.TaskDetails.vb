@@ -39,7 +39,7 @@ Partial Friend Class frmPowerExport
 		
 		Dim vnInterval As Object
 		Dim vmsMax As Object
-		Dim vlBootOptions As Object
+		Dim vlRunWeek As Object
 		
 		'Initialize variables
 		ScheduleObj = Nothing
@@ -55,7 +55,7 @@ Partial Friend Class frmPowerExport
 		
 		vnInterval = Nothing
 		vmsMax = Nothing
-		vlBootOptions = Nothing
+		vlRunWeek = Nothing
 		
 		GetTaskDetails = True
 		
@@ -103,8 +103,8 @@ Partial Friend Class frmPowerExport
 				ATaskInfo.m_varMonthsSel = MonthsSel
 				
 			Case 3 ' Monthly DOW
-				TaskSchedule.GetMonthlyDOWInfo(vlBootOptions, WeeksSel, MonthsSel)
-				ATaskInfo.m_lRunWeek = vlBootOptions
+				TaskSchedule.GetMonthlyDOWInfo(vlRunWeek, WeeksSel, MonthsSel)
+				ATaskInfo.m_lRunWeek = vlRunWeek
 				ATaskInfo.m_lWeekDays = WeeksSel
 				ATaskInfo.m_varMonthsSel = MonthsSel
 				
