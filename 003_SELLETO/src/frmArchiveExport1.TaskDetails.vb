@@ -127,11 +127,11 @@ Partial Friend Class frmArchiveExport1
         Dim oInterval As Object = Nothing
         Dim oWeekDays As Object = Nothing
         Dim oSelection As Object = Nothing
-        Dim s As Object = Nothing
-        Dim m As Object = Nothing
-        Dim d As Object = Nothing
-        Dim ddow As Object
-        Dim monthnames As Object = Nothing
+        Dim oRepeatDuration As Object = Nothing
+        Dim oRepeatCount As Object = Nothing
+        Dim oRepeatEnd As Object = Nothing
+        Dim oRunWeek As Object
+        Dim oDaysOfWeek As Object = Nothing
         GetTaskDetails = True
 
         ' Returns False before any scheduler call when there is nothing to fill.
@@ -172,9 +172,9 @@ Partial Friend Class frmArchiveExport1
                 ATaskInfo.m_varvnInterval = oInterval
                 ATaskInfo.m_varMonthsSel = oSelection
             Case 3
-                aJobSchedule.GetMonthlyDOWInfo(ddow, monthnames, oSelection)
-                ATaskInfo.m_lRunWeek = ddow
-                ATaskInfo.m_lWeekDays = monthnames
+                aJobSchedule.GetMonthlyDOWInfo(oRunWeek, oDaysOfWeek, oSelection)
+                ATaskInfo.m_lRunWeek = oRunWeek
+                ATaskInfo.m_lWeekDays = oDaysOfWeek
                 ATaskInfo.m_varMonthsSel = oSelection
             Case 4
                 ATaskInfo.m_strStartDate = GetFormattedDate(aJobSchedule.StartDate)
@@ -192,9 +192,9 @@ Partial Friend Class frmArchiveExport1
                 ATaskInfo.m_strStartTime = aJobSchedule.StartTime
                 ' An empty end date from the scheduler means the task has no end date.
                 ATaskInfo.m_blnEndDate = aJobSchedule.EndDate <> ""
-                aJobSchedule.GetRepeatTask(m, s, d)
-                ATaskInfo.m_varRepeatCnt = CInt(m)
-                ATaskInfo.m_varRepeatDur = CInt(s)
+                aJobSchedule.GetRepeatTask(oRepeatCount, oRepeatDuration, oRepeatEnd)
+                ATaskInfo.m_varRepeatCnt = CInt(oRepeatCount)
+                ATaskInfo.m_varRepeatDur = CInt(oRepeatDuration)
                 ' Repeat counts as on only when both the count and the duration are nonzero.
                 ATaskInfo.m_blnRepeat = ((ATaskInfo.m_varRepeatCnt <> 0) And (ATaskInfo.m_varRepeatDur <> 0))
             Case Else
