@@ -66,7 +66,7 @@ Partial Friend Class frmArchiveExport
 		Dim blnSelectedScheduleTask As Boolean
 		Dim blnDestinationTask As Boolean
 		Dim iReportCategory As Short
-		Dim tvwWhichTreeViewTobter As System.Windows.Forms.TreeView
+		Dim tvwCurrentTreeView As System.Windows.Forms.TreeView
 		
 		' The wait cursor is set only for Finish. That path closes the form instead of restoring
 		' the cursor.
@@ -187,23 +187,23 @@ Partial Friend Class frmArchiveExport
 					If blnDomainReportSelected Then
 						fraDomainReport.Visible = True
 						tvwDomainReports.Focus()
-						tvwWhichTreeViewTobter = tvwDomainReports
+						tvwCurrentTreeView = tvwDomainReports
 						iReportCategory = ReportCategoryEnum.ReportDomain
 					Else
 						fraServerReport.Visible = True
 						tvwServerReports.Focus()
-						tvwWhichTreeViewTobter = tvwServerReports
+						tvwCurrentTreeView = tvwServerReports
 						iReportCategory = ReportCategoryEnum.ReportServer
 					End If
 					' The host grid is loaded only while some report still lacks a host. This
 					' reads SelectedNode, so the report tree must already have a selected node
 					' here.
-					If Not IsHostAssignedForAllReports(tvwWhichTreeViewTobter, blnIsStandardReport) Then
+					If Not IsHostAssignedForAllReports(tvwCurrentTreeView, blnIsStandardReport) Then
 						If blnDomainReportSelected Then
-							Call LoadSelectedDomainsForReport(grdDomains, tvwWhichTreeViewTobter.SelectedNode.Name, blnIsStandardReport)
+							Call LoadSelectedDomainsForReport(grdDomains, tvwCurrentTreeView.SelectedNode.Name, blnIsStandardReport)
 						Else
 							' Display the servers for to which user are requesting for the selected reports.
-							Call LoadSelectedServersForReport(grdServers, tvwWhichTreeViewTobter.SelectedNode.Name, blnIsStandardReport)
+							Call LoadSelectedServersForReport(grdServers, tvwCurrentTreeView.SelectedNode.Name, blnIsStandardReport)
 						End If
 					End If
 					' The flag is cleared only after the trees are rebuilt, so the next visit to
@@ -215,11 +215,11 @@ Partial Friend Class frmArchiveExport
 					If blnDomainReportSelected And blnServerReportSelected Then
 						fraServerReport.Visible = True
 						tvwServerReports.Focus()
-						tvwWhichTreeViewTobter = tvwServerReports
+						tvwCurrentTreeView = tvwServerReports
 						iReportCategory = ReportCategoryEnum.ReportServer
 						If blnServerReportSelChanged Then
-							If Not IsHostAssignedForAllReports(tvwWhichTreeViewTobter, blnIsStandardReport) Then
-								Call LoadSelectedServersForReport(grdServers, tvwWhichTreeViewTobter.SelectedNode.Name, blnIsStandardReport)
+							If Not IsHostAssignedForAllReports(tvwCurrentTreeView, blnIsStandardReport) Then
+								Call LoadSelectedServersForReport(grdServers, tvwCurrentTreeView.SelectedNode.Name, blnIsStandardReport)
 							End If
 							blnServerReportSelChanged = False
 						End If
