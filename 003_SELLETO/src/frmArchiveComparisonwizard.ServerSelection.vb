@@ -52,11 +52,11 @@ Partial Public Class frmArchiveComparisonwizard
 
                 If dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex - 1).Value = "" = False Then
                     Dim _SelectedList As New List(Of String)
-                    Dim islts As String = String.Empty
-                    islts = CType(dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex - 1).Value, String)
+                    Dim strCellText As String = String.Empty
+                    strCellText = CType(dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex - 1).Value, String)
                     ' The stored cell text is split back into names so the dialog can pre-check
                     ' the current compared items.
-                    Dim ValueList As String() = Split(islts, vbCrLf)
+                    Dim ValueList As String() = Split(strCellText, vbCrLf)
                     For index As Integer = 0 To ValueList.Length - 1
                         If ValueList(index) = "" = False Then
 
@@ -116,9 +116,9 @@ Partial Public Class frmArchiveComparisonwizard
 
                 If dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex - 1).Value = "" = False Then
                     Dim _SelectedList As New List(Of String)
-                    Dim islts As String = String.Empty
-                    islts = CType(dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex - 1).Value, String)
-                    Dim ValueList As String() = Split(islts, vbCrLf)
+                    Dim strCellText As String = String.Empty
+                    strCellText = CType(dgServerSelByreports.Rows(e.RowIndex).Cells(e.ColumnIndex - 1).Value, String)
+                    Dim ValueList As String() = Split(strCellText, vbCrLf)
                     For index As Integer = 0 To ValueList.Length - 1
                         If ValueList(index) = "" = False Then
 
