@@ -312,8 +312,8 @@ Partial Public Class frmArchiveComparisonwizard
         End If
     End Sub
     Private Sub AddLinkColumn(ByVal name As String, ByVal text As String)
-        Dim art As New DataGridViewLinkColumn
-        With art
+        Dim col As New DataGridViewLinkColumn
+        With col
             .HeaderText = name
             .ActiveLinkColor = Color.White
             .LinkBehavior = LinkBehavior.NeverUnderline
@@ -323,7 +323,7 @@ Partial Public Class frmArchiveComparisonwizard
             .Text = text
             .Name = name
         End With
-        dgServerSelByreports.Columns.Add(art)
+        dgServerSelByreports.Columns.Add(col)
     End Sub
     ''' <summary>
     ''' The single objProgressDlg is reused for all four column kinds. IsReference, its nodes, the
