@@ -318,11 +318,11 @@ Partial Friend Class frmArchiveExport
         iUserInputRepIdx = -1
         cboReports.Items.Clear()
         For Each c In Me.tvwReports.Nodes
-            IsNodeCheckedRecursive(c)
+            AddCheckedReportsToCombo(c)
         Next
     End Sub
 
-    Private Sub IsNodeCheckedRecursive(ByRef treeNode As System.Windows.Forms.TreeNode)
+    Private Sub AddCheckedReportsToCombo(ByRef treeNode As System.Windows.Forms.TreeNode)
         Dim iTemp As Short
         Dim iIndex As Integer
         Dim objNode As System.Windows.Forms.TreeNode
@@ -339,7 +339,7 @@ Partial Friend Class frmArchiveExport
             End If
         End If
         For Each objNode In treeNode.Nodes
-            IsNodeCheckedRecursive(objNode)
+            AddCheckedReportsToCombo(objNode)
         Next
     End Sub
 End Class

@@ -89,11 +89,11 @@ Partial Friend Class frmArchiveExport1
         iUserInputRepIdx = -1
         cboReports.Items.Clear()
         For Each oTreeNode In tvwReports.Nodes
-            IsNodeCheckedRecursive(oTreeNode)
+            AddCheckedReportsToCombo(oTreeNode)
         Next
     End Sub
 
-    Private Sub IsNodeCheckedRecursive(ByRef treeNode As System.Windows.Forms.TreeNode)
+    Private Sub AddCheckedReportsToCombo(ByRef treeNode As System.Windows.Forms.TreeNode)
         Dim iIdx As Integer
         Dim iReportIdx As Short
         Dim childTreeNode As System.Windows.Forms.TreeNode
@@ -109,7 +109,7 @@ Partial Friend Class frmArchiveExport1
             End If
         End If
         For Each childTreeNode In treeNode.Nodes
-            IsNodeCheckedRecursive(childTreeNode)
+            AddCheckedReportsToCombo(childTreeNode)
         Next
     End Sub
 

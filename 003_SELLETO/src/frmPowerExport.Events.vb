@@ -790,7 +790,7 @@ Partial Friend Class frmPowerExport
 
     End Sub
 
-    Private Sub IsNodeCheckedRecursive(ByRef treeNode As System.Windows.Forms.TreeNode)
+    Private Sub AddCheckedReportsToCombo(ByRef treeNode As System.Windows.Forms.TreeNode)
         Dim iIdx As Integer
         Dim iReportIdx As Short
         Dim childTreeNode As System.Windows.Forms.TreeNode
@@ -806,7 +806,7 @@ Partial Friend Class frmPowerExport
             End If
         End If
         For Each childTreeNode In treeNode.Nodes
-            IsNodeCheckedRecursive(childTreeNode)
+            AddCheckedReportsToCombo(childTreeNode)
         Next
     End Sub
 

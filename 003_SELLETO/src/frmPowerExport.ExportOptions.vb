@@ -573,7 +573,7 @@ Partial Friend Class frmPowerExport
 
         'Select all the report nodes and add the reports to combo
         For Each oTreeNode In tvwReports.Nodes
-            IsNodeCheckedRecursive(oTreeNode)
+            AddCheckedReportsToCombo(oTreeNode)
         Next
 
     End Sub
