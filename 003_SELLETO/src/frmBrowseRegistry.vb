@@ -10,7 +10,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Friend Class frmBrowseRegistry
 	Inherits System.Windows.Forms.Form
 	Dim blnProcessing As Boolean
-	Dim strPrevtext__1 As String
+	Dim strPrevText As String
 	
 	Private Sub cbnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cbnCancel.Click
 		Me.Close()
@@ -47,10 +47,10 @@ Friend Class frmBrowseRegistry
 	Private Sub cmbServer_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbServer.SelectedIndexChanged
 		' The first selection only remembers the server, because Load fills the tree itself. Later
 		' server changes rebuild the roots.
-		If Len(Trim(strPrevtext__1)) = 0 Then
-			strPrevtext__1 = cmbServer.Text
-		ElseIf strPrevtext__1 <> cmbServer.Text Then
-			strPrevtext__1 = cmbServer.Text
+		If Len(Trim(strPrevText)) = 0 Then
+			strPrevText = cmbServer.Text
+		ElseIf strPrevText <> cmbServer.Text Then
+			strPrevText = cmbServer.Text
 			Call FillTreeWithDefKeys()
 		End If
 	End Sub

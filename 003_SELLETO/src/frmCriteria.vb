@@ -257,14 +257,13 @@ Friend Class frmCriteria
 		Dim i As Short
 		Dim j As Short
 		
-		'UPGRADE_NOTE: smCount1 was upgraded to smCount1_Renamed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-		Dim smCount1_Renamed As Short
+		Dim smCount1 As Short
 		
 		'~ Check if there's at least one item is selected in the criteria 1 treeview.
-		smCount1_Renamed = 0
+		smCount1 = 0
 		For i = 0 To tvwCriteria1.Nodes.Count - 1
 			If tvwCriteria1.Nodes(i).Checked = True Then
-				smCount1_Renamed = smCount1_Renamed + 1
+				smCount1 = smCount1 + 1
 				' Counting stops at the first checked item, so the count is only 0 or 1.
 				Exit For
 			End If
@@ -293,7 +292,7 @@ Friend Class frmCriteria
 		End If
 		
 		'~ TV1 is empty...
-		blnReturn = smCount1_Renamed > 0
+		blnReturn = smCount1 > 0
 		If blnReturn = False Then
 			' The message uses the caption without its last character.
 			MsgBox("The selected criteria is invalid for " & VB.Left(lblCriteria1.Text, Len(lblCriteria1.Text) - 1), MsgBoxStyle.Exclamation, "SELLETO")
@@ -304,7 +303,7 @@ Friend Class frmCriteria
 					' The second list is required only while it is visible.
 					If objTreeView.Visible = True Then
 						'~ Check if TV-2 has selection.
-						blnReturn = smCount1_Renamed > 0 And smCount2 > 0
+						blnReturn = smCount1 > 0 And smCount2 > 0
 						If blnReturn = False Then
 							MsgBox("The selected criteria is invalid for " & VB.Left(lblCriteria2.Text, Len(lblCriteria2.Text) - 1), MsgBoxStyle.Exclamation, "SELLETO")
 						End If
