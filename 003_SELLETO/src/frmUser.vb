@@ -227,9 +227,7 @@ Friend Class frmUser
     End Sub
 
 	Private Sub Grd1_DragDrop(ByRef Source As System.Windows.Forms.Control, ByRef x As Single, ByRef y As Single)
-		Dim ab As Single
-		ab = VB6.PixelsToTwipsX(FraBack.Left) + x
-		SetWidth(Me, ab)
+		SetWidth(Me, VB6.PixelsToTwipsX(FraBack.Left) + x)
 		PannelRes.SendToBack()
 	End Sub
 
@@ -244,10 +242,7 @@ Friend Class frmUser
 	End Sub
 
 	Private Sub tabMode_DragDrop(ByRef Source As System.Windows.Forms.Control, ByRef x As Single, ByRef y As Single)
-		Dim ab As Single
-
-		ab = VB6.PixelsToTwipsX(FraBack.Left) + x
-		SetWidth(Me, ab)
+		SetWidth(Me, VB6.PixelsToTwipsX(FraBack.Left) + x)
 		PannelRes.SendToBack()
 	End Sub
 
@@ -259,9 +254,7 @@ Friend Class frmUser
 	End Sub
 
 	Private Sub tvwEnterprise_DragDrop(ByRef Source As System.Windows.Forms.Control, ByRef x As Single, ByRef y As Single)
-		Dim ab As Single
-		ab = VB6.PixelsToTwipsX(tvwEnterprise.Left) + x
-		SetWidth(Me, ab)
+		SetWidth(Me, VB6.PixelsToTwipsX(tvwEnterprise.Left) + x)
 		PannelRes.SendToBack()
 	End Sub
 
