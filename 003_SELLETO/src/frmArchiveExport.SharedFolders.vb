@@ -308,7 +308,7 @@ ErrHandler:
 					'Create Object for accessing Eumulator to enumerate the shares.
 					objGetShares = New ARKManager70.Enumerator
 					objGetShares.GObj_DataHandler = GObj_DataHandler
-					GObj_DataHandler.CheckDB(CStr("Enumerator"))
+					GObj_DataHandler.CheckDB("Enumerator")
 
 					' One slot per host row for this report.
 					ReDim strShareArray(objADORecordset.recordcount - 1)
