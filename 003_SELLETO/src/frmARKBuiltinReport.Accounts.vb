@@ -183,7 +183,7 @@ Partial Friend Class frmARKBuiltinReport
 		objDB = CreateObject("ADODB.Connection")
 		rsDCs = CreateObject("ADODB.Recordset")
 		If OpenConnection(objDB, GObj_DataHandler.DBName("ServerList")) Then
-			rsDCs.CursorLocation = 3 ' adUseClient
+			rsDCs.CursorLocation = CursorLocationEnum.adUseClient
 
 			If OpenRecordSet(rsDCs, "Select * from tblServers where [Domain Name]='" & Replace(strDomainName, "'", "''") & "' and [Server Type] = 'DC'", objDB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic) Then
 				' Only the first DC row is used. The result stays "" when the list cannot be

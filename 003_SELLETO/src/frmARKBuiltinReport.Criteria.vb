@@ -385,8 +385,7 @@ Partial Friend Class frmARKBuiltinReport
 
         rsData = CreateObject("ADODB.Recordset")
         Call mGlob.OpenConnection(cnData, mMain.GObj_DataHandler.DBName("Schedule"))
-        ' A value of 3 is ADO's client-side cursor location.
-        rsData.CursorLocation = 3
+        rsData.CursorLocation = CursorLocationEnum.adUseClient
         ' Only saved rows for this report that have no TaskName are added to the list.
         Call mGlob.OpenRecordSet(rsData, "Select * from tbltCustomList where " & "[ReportID] = " & mGlob.Quotes(tvwInput.SelectedNode.Name) & " and  [TaskName] is null", cnData, mGlob.CursorTypeEnum.adOpenDynamic, mGlob.LockTypeEnum.adLockPessimistic)
         Do While Not rsData.EOF

@@ -69,9 +69,9 @@ Partial Friend Class frmArchiveExport
         If (OpenConnection(objCon, GObj_DataHandler.DBName("TempScheduleInfo"))) Then
             objRSSrc = CreateObject("ADODB.Recordset")
 
-            ' 3 is adUseClient; a client cursor gives a real RecordCount, which the ReDim below
+            ' A client cursor gives a real RecordCount, which the ReDim below
             ' needs, where a forward-only server cursor may report -1.
-            objRSSrc.CursorLocation = 3
+            objRSSrc.CursorLocation = CursorLocationEnum.adUseClient
             If (OpenRecordSet(objRSSrc, "Select * from [tblHostsListForObjectEnum] where [Report Name] = " & Quotes(strReportID) & " And [Enum Object Type] = " & Quotes(strEnumObjectType), objCon, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)) Then
                 hasNoData = objRSSrc.EOF
 

@@ -293,9 +293,9 @@ ErrHandler:
 		' If the connection or recordset fails to open, blnterminate stays True.
 		If OpenConnection(objADOConnection, GObj_DataHandler.DBName("TempScheduleInfo")) Then
 			objADORecordset = CreateObject("ADODB.Recordset")
-			' 3 is adUseClient. A client-side cursor reports a real RecordCount, which sizes
+			' A client-side cursor reports a real RecordCount, which sizes
 			' strShareArray below.
-			objADORecordset.CursorLocation = 3
+			objADORecordset.CursorLocation = CursorLocationEnum.adUseClient
 
 			If OpenRecordSet(objADORecordset, "Select * from " & "[tblHostsListForObjectEnum] where [Report Name] = " & Quotes(strReportID) & " And [Enum Object Type] = " & Quotes("Reports-Enumeration-Shares"), objADOConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
 				blnterminate = objADORecordset.EOF

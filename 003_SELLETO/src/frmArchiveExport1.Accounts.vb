@@ -107,7 +107,7 @@ Partial Friend Class frmArchiveExport1
 			objTempRS = CreateObject("ADODB.Recordset")
 			' Client-side cursor (adUseClient) so that RecordCount at the ReDim below gives the
 			' real row count. A forward-only server cursor reports -1 there.
-			objTempRS.CursorLocation = 3
+			objTempRS.CursorLocation = CursorLocationEnum.adUseClient
 
 			blnCorrect = OpenRecordSet(objTempRS, "Select * from [tblHostsListForObjectEnum] where [Report Name] = " & Quotes(strReportID) & " And [Enum Object Type] = " & Quotes(strEnumObjectType), objConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
 

@@ -231,9 +231,9 @@ ErrHandl:
 		cusTempScheduleCnn = CreateObject("ADODB.Connection")
 		If OpenConnection(cusTempScheduleCnn, GObj_DataHandler.DBName("TempScheduleInfo")) Then
 			objRs = CreateObject("ADODB.Recordset")
-			' 3 is adUseClient. A client-side cursor makes RecordCount return the real row count,
+			' A client-side cursor makes RecordCount return the real row count,
 			' which the ReDim below needs. A server-side forward-only cursor can report -1.
-			objRs.CursorLocation = 3
+			objRs.CursorLocation = CursorLocationEnum.adUseClient
 			If OpenRecordSet(objRs, "Select * from [tblHostsListForObjectEnum] where [Report Name] = " & Quotes(strReportID) & " And [Enum Object Type] = " & Quotes("Reports-Enumeration-Shares"), cusTempScheduleCnn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
 				blnEOF = objRs.EOF
 				If Not blnEOF Then

@@ -115,7 +115,7 @@ Friend Class frmBrowseRegistry
 		rs = CreateObject("ADODB.Recordset")
 
 		Call OpenConnection(connect, mMain.GObj_DataHandler.DBName("Filter"))
-		rs.CursorLocation = 3    'CursorLocationEnum.adUseClient
+		rs.CursorLocation = CursorLocationEnum.adUseClient
 		Call OpenRecordSet(rs, "Select * from tblUsefulKeys", connect, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
 		While Not rs.EOF
 			tvwUsefulKeys.Nodes.Add(rs("Key Name").value)
@@ -225,7 +225,7 @@ Friend Class frmBrowseRegistry
 		rs = CreateObject("ADODB.Recordset")
 
 		Call OpenConnection(connect, mMain.GObj_DataHandler.DBName("ServerList"))
-		rs.cursorlocation = 3 'CursorLocationEnum.adUseClient
+		rs.cursorlocation = CursorLocationEnum.adUseClient
 		Call OpenRecordSet(rs, "Select * from tblServers where [Domain Name]='" & Replace(strDomain, "'", "''") & "'", connect, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
 		i = 0
 		ACombo.Items.Clear()
@@ -302,7 +302,7 @@ Friend Class frmBrowseRegistry
 		recordset = CreateObject("ADODB.Recordset")
 
 		Call OpenConnection(connection, Astr_DbName)
-		recordset.CursorLocation = 3 'CursorLocationEnum.adUseClient
+		recordset.CursorLocation = CursorLocationEnum.adUseClient
 		Call OpenRecordSet(recordset, AStr_Query, connection, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
 		recordset.requery()
 		mdiARK.ShowPbar()

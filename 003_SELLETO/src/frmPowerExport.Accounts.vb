@@ -82,9 +82,9 @@ Partial Friend Class frmPowerExport
         If OpenConnection(objUsersListConn, mMain.GObj_DataHandler.DBName("TempScheduleInfo")) = True Then
 
             objUsersListRS = CreateObject("ADODB.Recordset")
-            ' Value 3 is adUseClient. A client-side cursor reports a real RecordCount, which the
+            ' A client-side cursor reports a real RecordCount, which the
             ' ReDim below relies on to size strAllHosts.
-            objUsersListRS.CursorLocation = 3
+            objUsersListRS.CursorLocation = CursorLocationEnum.adUseClient
             If OpenRecordSet(objUsersListRS, "Select * from [tblHostsListForObjectEnum] where [Report Name] = " & Quotes(strReportID) & " And [Enum Object Type] = " & Quotes(strEnumObjectType), objUsersListConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) = True Then
 
                 ' An empty host list leaves the Enumerator uncreated and the array unsized. The

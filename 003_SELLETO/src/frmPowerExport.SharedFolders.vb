@@ -288,7 +288,7 @@ ErrHandler:
             objRecordSet = CreateObject("ADODB.Recordset")
             ' A client-side cursor makes RecordCount return the real row count, which the ReDim
             ' below needs. A forward-only server cursor would report -1 instead.
-            objRecordSet.CursorLocation = 3
+            objRecordSet.CursorLocation = CursorLocationEnum.adUseClient
             If OpenRecordSet(objRecordSet, "Select * from [tblHostsListForObjectEnum] where [Report Name] = " & Quotes(strReportID) & " And [Enum Object Type] = " & Quotes("Reports-Enumeration-Shares"), dbTemp, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
                 blnEof = objRecordSet.EOF
                 If Not blnEof Then
