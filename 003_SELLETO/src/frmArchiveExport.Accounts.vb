@@ -125,15 +125,15 @@ Partial Friend Class frmArchiveExport
         objCon = Nothing
         rs = Nothing
 
-        ' CheckState 1 is Checked; each ticked type adds a quoted, comma-terminated entry, e.g.
+        ' Each ticked type adds a quoted, comma-terminated entry, e.g.
         ' "'User',".
-        If (chkUser.CheckState = 1) Then
+        If (chkUser.CheckState = System.Windows.Forms.CheckState.Checked) Then
             strPredicate = strPredicate + "'User',"
         End If
-        If (chkGlobalGroup.CheckState = 1) Then
+        If (chkGlobalGroup.CheckState = System.Windows.Forms.CheckState.Checked) Then
             strPredicate = strPredicate + "'" + chkGlobalGroup.Text + "',"
         End If
-        If (chkLocalGroup.CheckState = 1) Then
+        If (chkLocalGroup.CheckState = System.Windows.Forms.CheckState.Checked) Then
             strPredicate = strPredicate + "'" + chkLocalGroup.Text + "',"
         End If
         ' Drops the trailing comma, so User plus one group gives "'User','<group text>'"; with

@@ -41,10 +41,10 @@ Partial Friend Class frmArchiveExport
         strDefaultPrinter = ""
         LoadPrinters()
 
-        ' CheckState 1 is Checked; the printer label and list are usable only while printing is
+        ' The printer label and list are usable only while printing is
         ' on.
-        lblPrinter.Enabled = ChkPrint.CheckState = 1
-        cboPrinters.Enabled = ChkPrint.CheckState = 1
+        lblPrinter.Enabled = ChkPrint.CheckState = System.Windows.Forms.CheckState.Checked
+        cboPrinters.Enabled = ChkPrint.CheckState = System.Windows.Forms.CheckState.Checked
         ' Switches the list background between the Window and Control colors, so it looks disabled
         ' when printing is off.
         cboPrinters.BackColor = System.Drawing.ColorTranslator.FromOle(IIf(cboPrinters.Enabled, System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window), System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)))

@@ -23,8 +23,8 @@ Partial Friend Class frmArchiveExport
     End Sub
 
     Private Sub cmdShowAccounts_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdShowAccounts.Click
-        ' A CheckState of 0 is Unchecked; at least one account type is needed before loading.
-        If chkUser.CheckState = 0 And chkGlobalGroup.CheckState = 0 And chkLocalGroup.CheckState = 0 Then
+        ' At least one account type is needed before loading.
+        If chkUser.CheckState = System.Windows.Forms.CheckState.Unchecked And chkGlobalGroup.CheckState = System.Windows.Forms.CheckState.Unchecked And chkLocalGroup.CheckState = System.Windows.Forms.CheckState.Unchecked Then
             MsgBox("Select an account type", 48, "SELLETO")
         Else
             ' Needs a selected report node, whose Name is used as the report key.

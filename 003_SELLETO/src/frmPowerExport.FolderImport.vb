@@ -244,14 +244,13 @@ ErrHandler:
     End Function
 
     Private Sub UnCheckAllDaysCheckBox()
-        ' A CheckState of 0 is Unchecked.
-        chkday0.CheckState = 0
-        chkday1.CheckState = 0
-        chkday2.CheckState = 0
-        chkday3.CheckState = 0
-        chkday4.CheckState = 0
-        chkday5.CheckState = 0
-        chkday6.CheckState = 0
+        chkday0.CheckState = System.Windows.Forms.CheckState.Unchecked
+        chkday1.CheckState = System.Windows.Forms.CheckState.Unchecked
+        chkday2.CheckState = System.Windows.Forms.CheckState.Unchecked
+        chkday3.CheckState = System.Windows.Forms.CheckState.Unchecked
+        chkday4.CheckState = System.Windows.Forms.CheckState.Unchecked
+        chkday5.CheckState = System.Windows.Forms.CheckState.Unchecked
+        chkday6.CheckState = System.Windows.Forms.CheckState.Unchecked
     End Sub
 
 #End Region

@@ -124,9 +124,9 @@ Partial Friend Class frmPowerExport
                 Exit Sub
             End If
 
-            ' Mail checks apply on steps 3 to 6 only, and CheckState 1 means the box is checked.
+            ' Mail checks apply on steps 3 to 6 only.
             If iCurrentStep >= 3 And iCurrentStep <= 6 Then
-                If chkemail.CheckState = 1 Then
+                If chkemail.CheckState = System.Windows.Forms.CheckState.Checked Then
                     If txttoaddress.Text = "" Then
                         ShowTip(ToolTip1, "Enter a value for To address.", Me.txttoaddress, "E-mail Feature", ToolTipIcon.Info)
                         ShowTip(ToolTip1, "Enter a value for To address.", Me.txttoaddress, "E-mail Feature", ToolTipIcon.Info)
@@ -182,7 +182,7 @@ Partial Friend Class frmPowerExport
             If iCurrentStep >= 3 And iCurrentStep <= 6 Then
                 'Check print feature
                 If Not blnPrintOptionAlertShown Then
-                    If ChkPrint.CheckState = 1 Then
+                    If ChkPrint.CheckState = System.Windows.Forms.CheckState.Checked Then
                         blnPrintOptionAlertShown = True
                         iResult = MsgBox("Selecting the Print option will send all pages of the reports directly to the printer using default print settings." & VB.vbCrLf & VB.vbCrLf & "Continue?", CType((MsgBoxStyle.Question + MsgBoxStyle.YesNo), MsgBoxStyle), "SELLETO")
                         If iResult = MsgBoxResult.No Then
