@@ -25,7 +25,7 @@ Partial Friend Class frmArchiveExport
     Private Sub cmdShowAccounts_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdShowAccounts.Click
         ' At least one account type is needed before loading.
         If chkUser.CheckState = System.Windows.Forms.CheckState.Unchecked And chkGlobalGroup.CheckState = System.Windows.Forms.CheckState.Unchecked And chkLocalGroup.CheckState = System.Windows.Forms.CheckState.Unchecked Then
-            MsgBox("Select an account type", 48, "SELLETO")
+            MsgBox("Select an account type", MsgBoxStyle.Exclamation, "SELLETO")
         Else
             ' Needs a selected report node, whose Name is used as the report key.
             LoadAvailableAccountsToListView(Me.lvwAccountsList, Me.tvwReports.SelectedNode.Name, GObj_DataHandler.DBName("Enumerator"))

@@ -123,9 +123,9 @@ Partial Friend Class frmArchiveExport1
 
                     If ChkPrint.CheckState = CheckState.Checked Then
                         blnPrintOptionAlertShown = True
-                        ' 36 is vbYesNo plus vbQuestion. Answering No keeps the wizard on this
+                        ' Answering No keeps the wizard on this
                         ' step, but the export options have already been saved by then.
-                        If (MsgBox("Selecting the Print option will send all pages of the reports directly to the printer using default print settings." & vbNewLine & vbNewLine & "Continue?", 36, "SELLETO") = vbNo) Then
+                        If (MsgBox("Selecting the Print option will send all pages of the reports directly to the printer using default print settings." & vbNewLine & vbNewLine & "Continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "SELLETO") = vbNo) Then
                             ' No -> Exit
                             Exit Sub
                         End If
