@@ -342,7 +342,6 @@ Partial Friend Class frmARKBuiltinReport
                             End If
                         End If
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.WaitCursor
 
                         ' Accounts are collected again only when this returns True. Otherwise the
@@ -358,7 +357,6 @@ Partial Friend Class frmARKBuiltinReport
 
                         Call LoadAvailableAccountsToListView(lvwAccountsList, strDomName, GObj_DataHandler.DBName("Enumerator"))
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.Default
 
                         ' Next is allowed only once at least one account has been chosen.
@@ -368,7 +366,6 @@ Partial Friend Class frmARKBuiltinReport
                             cmdCancel.Enabled = False
                         End If
                     Else
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.WaitCursor
 
                         ' Shares are enumerated again only when the selected servers changed.
@@ -384,7 +381,6 @@ Partial Friend Class frmARKBuiltinReport
                         ' list.
                         cmdCancel.Enabled = IsAnySharedFolderSelectedInListview(lvwFolders)
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.Default
                     End If
                 End If
@@ -444,7 +440,6 @@ Partial Friend Class frmARKBuiltinReport
                     '---- to load the listboxes with relevant information
                     '----
                     If (iLocalReportID > 220) Then
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.WaitCursor
 
                         ' Step 5 exists only for account-based reports. It loads shares for the
@@ -458,7 +453,6 @@ Partial Friend Class frmARKBuiltinReport
                         Call EnableFolderOptionsButtions()
                         cmdCancel.Enabled = IsAnySharedFolderSelectedInListview(lvwFolders)
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.Default
 
                         frInput.Visible = False
