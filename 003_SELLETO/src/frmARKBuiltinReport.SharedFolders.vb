@@ -12,7 +12,7 @@ Partial Friend Class frmARKBuiltinReport
     'Responsibility: declaration and value initialization of a variable
     'Event: variable definition
     'Usage: define once at the top of a form with value intialized at the beginning of the report
-    'VID 22: Definition of variables
+    'Definition of variables
 
     '---------------------------------------------------------------------------------------
     ' Name          : CollectAllUserAndGroupAccounts
@@ -48,21 +48,21 @@ Partial Friend Class frmARKBuiltinReport
             'Responsibility: 88.1.6.a(5) Setup Timer
             'Event: setup timer
             'Usage: set until required parameters have been selected
-            'VID 4740: 88.1.6.a(5)	Setup Timer
+            'Setup Timer
 
             'Actor: User Information
             'Subject: UserClassEnumeration
             'Responsibility: 2.63.7.a(1) Collect User Accounts at Root of roots selected in Input ADUC Snap-in
             'Event: Collect at root
             'Usage: collect once roots are selected
-            'VID 8528: 2.63.7.a(1)	Collect User Accounts at Root of roots selected in Input ADUC Snap-in
+            'Collect User Accounts at Root of roots selected in Input ADUC Snap-in
 
             'Actor: User Information
             'Subject: UserClassEnumeration
             'Responsibility: 2.14.7.a(1) Collect Group Accounts at Root of roots selected in Input ADUC Snap-in
             'Event: Collect at root
             'Usage: collect once roots are selected
-            'VID 5204: 2.14.7.a(1)	Collect Group Accounts at Root of roots selected in Input ADUC Snap-in
+            'Collect Group Accounts at Root of roots selected in Input ADUC Snap-in
             '+++VID+++
 
             If (objSelectedNode.GetNodeCount(False) > 0) Then
@@ -110,7 +110,7 @@ Partial Friend Class frmARKBuiltinReport
     'Responsibility: 2.63.2.c(4) Collect Information about selected users
     'Event: Collect selected
     'Usage: collect once selected
-    'VID 408: 2.63.2.c(4)	Collect Information about selected users
+    'Collect Information about selected users
     '+++VID+++
 
     '+++ VID+++
@@ -119,7 +119,7 @@ Partial Friend Class frmARKBuiltinReport
     'Responsibility: 2.14.2.c(4) Collect Information about selected group accounts
     'Event: Collect selected
     'Usage: collect once selected
-    'VID 353: 2.14.2.c(4)	Collect Information about selected group accounts
+    'Collect Information about selected group accounts
     '+++VID+++
 
     '+++ VID+++
@@ -128,7 +128,7 @@ Partial Friend Class frmARKBuiltinReport
     'Responsibility: 2.63.6.g(4) Specify sort order of user root
     'Event: user accounts branch selected
     'Usage: show once selected
-    'VID 1939: 2.63.6.g(4)	Specify sort order of user root
+    'Specify sort order of user root
     '+++VID+++
 
     Private Sub CleanUpCollection(ByRef objCollection As Collection)
@@ -382,7 +382,7 @@ ErrorHandler:
                     'Responsibility: 18.1.12.c(2)(a) Set Option "Include All Subfolders" for Reports with Folder Paths
                     'Event: Radio row selection (number of folder levels)
                     'Usage: set so when a level is selected, the Subfolder Level checkbox will actively select all numbers up to the selected value
-                    'VID 4261: 18.1.12.c(2)(a) Set Option "Include All Subfolders" for Reports with Folder Paths
+                    'Set Option "Include All Subfolders" for Reports with Folder Paths
                     '+++ VID+++
 
                     '+++ VID+++
@@ -391,7 +391,7 @@ ErrorHandler:
                     'Responsibility: 18.1.12.d(1) Set Subfolder Options Jointly
                     'Event: Radio row selection (Include All Subfolders)
                     'Usage: set so selecting one option results in the deselection of the other
-                    'VID 7270: 18.1.12.d(1)	Set Subfolder Options Jointly
+                    'Set Subfolder Options Jointly
                     '+++ VID+++
                     If objSharedFolderListItem.SubItems.Count > 2 Then
                         objSharedFolderListItem.SubItems(2).Text = CStr(iFolderLevel)
@@ -415,7 +415,7 @@ ErrorHandler:
                 'Responsibility: 18.1.12.c(3) Disable "Include Subfolders Option" for Reports without Folder Path
                 'Event: Not blnIncludeSubFoldersOption
                 'Usage: disable.
-                'VID 7269: 18.1.12.c(3) Disable Option "Include All Subfolders" for Reports without Folder Paths
+                'Disable Option "Include All Subfolders" for Reports without Folder Paths
                 '+++ VID+++
                 If Not (blnIncludeSubFoldersOption) Then
                     If objSharedFolderListItem.SubItems.Count > 2 Then
@@ -568,7 +568,7 @@ ErrorHandler:
         'Responsibility: 1.5.25.d(1) Import UNC folder path list from file
         'Event: done processing data file (online help)
         'Usage: Display a help message (in the form of a msg box)
-        'VID 19097: 1.5.25.d(1) Import UNC folder path list from file
+        'Import UNC folder path list from file
         '+++ VID+++
 
         On Error GoTo ErrorHandler
@@ -648,7 +648,7 @@ ErrorHandler:
         'Responsibility: 3.21.r(2)(a) Merge similar data fields within each row
         'Event: DataGridView.CellPainting occurs
         'Usage: call MergeSelectedRow function
-        'VID 19203:3.21.r(2)(a) Merge similar data fields within each row
+        'Merge similar data fields within each row
         '+++ VID +++
         Call MergeSelectedRow(sender, 0, e)
 
@@ -658,7 +658,7 @@ ErrorHandler:
         'Responsibility: 3.21.r(3)(a) Merge similar data fields.
         'Event: DataGridView.CellPainting occurs
         'Usage: call MergeSelectedRow function
-        'VID 4240:3.21.r(3)(b) Merge similiar data fields breaking only for checents
+        'Merge similiar data fields breaking only for checents
         '+++ VID +++
         If gblnSortColumn2 Then
             ' Column 0 is always merged; column 1 is merged only while gblnSortColumn2 is set.
