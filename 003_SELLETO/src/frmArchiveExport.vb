@@ -205,7 +205,7 @@ Partial Friend Class frmArchiveExport
     Private blnIsReportLoaded As Boolean
     Private blnDomainReportSelected As Boolean
     Private blnServerReportSelected As Boolean
-    ' ARK 13701713 - Limit more reports to servers
+    ' Limit more reports to servers
     Private blnReportSelChanged As Boolean
     Private blnServerReportSelChanged As Boolean
     ''' <summary>
@@ -234,9 +234,9 @@ Partial Friend Class frmArchiveExport
     Private objadditonalsettings As New frmAdditionalMailSettings
     'Variable used to store permissions report object type
     Private PermReportObjectType As mVariables.ObjectTypeEnum
-    ' ARK 900 - Variable to keep track of check/uncheck of printer option
+    ' Variable to keep track of check/uncheck of printer option
     Private blnIsPrintCheckAutomatic As Boolean
-    Private mstrFolderUNCPathFileName As String 'ARK-786
+    Private mstrFolderUNCPathFileName As String
     ''' <summary>
     ''' Dim at class level is Private. WithEvents ties any Handles mobjProcessingDialog handlers to
     ''' whatever object is assigned here. Assigning Nothing detaches them, and replacing the object
