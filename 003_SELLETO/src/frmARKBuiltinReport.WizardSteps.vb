@@ -14,7 +14,7 @@ Partial Friend Class frmARKBuiltinReport
         Dim iResponse As Short
         Dim iFrameCount As Short
         Dim iLocalReportID As Short
-        Dim Axe As Object
+        Dim objReports As Object
         Dim strDomName As String = ""
         Dim strEnumRegString As String = ""
         Dim strFilterString As String = ""
@@ -233,11 +233,11 @@ Partial Friend Class frmARKBuiltinReport
                     End If
                     lvwFolders.Items.Clear()
                     If tvwDomServers.Nodes.Count = 0 Or (tvwDomServers.Nodes.Count <> 0 And blnIsFromNodeClick = True) Then
-                        ' Axe is late bound and is used only to ask whether the report is
+                        ' objReports is late bound and is used only to ask whether the report is
                         ' domain-only. It is set to Nothing once the tree is filled.
-                        Axe = New ARKManager70.Reports
+                        objReports = New ARKManager70.Reports
 
-                        blnOnlyDomainReport = Axe.IsOnlyDomainReport(tvwInput.SelectedNode.Name)
+                        blnOnlyDomainReport = objReports.IsOnlyDomainReport(tvwInput.SelectedNode.Name)
                         FillTreeWithDomains(tvwDomServers, blnOnlyDomainReport, False, "unchecked", False)
                         If blnOnlyDomainReport = True Then
                             optDomServers1.Text = "&Select Domain"
@@ -253,7 +253,7 @@ Partial Friend Class frmARKBuiltinReport
                         lblReportTip.Text = ReportTip1 + strTip1 + " by selecting the Select Domain" + strTip2 + " option." + strTip3
 
                         optDomServers0.Checked = True
-                        Axe = Nothing
+                        objReports = Nothing
 
                         Call SetVisible(blnOnlyDomainReport)
 
@@ -342,7 +342,6 @@ Partial Friend Class frmARKBuiltinReport
                             End If
                         End If
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.WaitCursor
 
                         ' Accounts are collected again only when this returns True. Otherwise the
@@ -358,7 +357,6 @@ Partial Friend Class frmARKBuiltinReport
 
                         Call LoadAvailableAccountsToListView(lvwAccountsList, strDomName, GObj_DataHandler.DBName("Enumerator"))
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.Default
 
                         ' Next is allowed only once at least one account has been chosen.
@@ -368,7 +366,6 @@ Partial Friend Class frmARKBuiltinReport
                             cmdCancel.Enabled = False
                         End If
                     Else
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.WaitCursor
 
                         ' Shares are enumerated again only when the selected servers changed.
@@ -384,7 +381,6 @@ Partial Friend Class frmARKBuiltinReport
                         ' list.
                         cmdCancel.Enabled = IsAnySharedFolderSelectedInListview(lvwFolders)
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.Default
                     End If
                 End If
@@ -444,7 +440,6 @@ Partial Friend Class frmARKBuiltinReport
                     '---- to load the listboxes with relevant information
                     '----
                     If (iLocalReportID > 220) Then
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.WaitCursor
 
                         ' Step 5 exists only for account-based reports. It loads shares for the
@@ -458,7 +453,6 @@ Partial Friend Class frmARKBuiltinReport
                         Call EnableFolderOptionsButtions()
                         cmdCancel.Enabled = IsAnySharedFolderSelectedInListview(lvwFolders)
 
-                        'Fix for PLM 19567: Deja Vu: Cursor becomes registration like pointer in Get Built-in Reports interface.
                         Cursor.Current = Cursors.Default
 
                         frInput.Visible = False

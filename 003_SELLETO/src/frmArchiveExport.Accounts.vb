@@ -69,9 +69,9 @@ Partial Friend Class frmArchiveExport
         If (OpenConnection(objCon, GObj_DataHandler.DBName("TempScheduleInfo"))) Then
             objRSSrc = CreateObject("ADODB.Recordset")
 
-            ' 3 is adUseClient; a client cursor gives a real RecordCount, which the ReDim below
+            ' A client cursor gives a real RecordCount, which the ReDim below
             ' needs, where a forward-only server cursor may report -1.
-            objRSSrc.CursorLocation = 3
+            objRSSrc.CursorLocation = CursorLocationEnum.adUseClient
             If (OpenRecordSet(objRSSrc, "Select * from [tblHostsListForObjectEnum] where [Report Name] = " & Quotes(strReportID) & " And [Enum Object Type] = " & Quotes(strEnumObjectType), objCon, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)) Then
                 hasNoData = objRSSrc.EOF
 
@@ -125,15 +125,15 @@ Partial Friend Class frmArchiveExport
         objCon = Nothing
         rs = Nothing
 
-        ' CheckState 1 is Checked; each ticked type adds a quoted, comma-terminated entry, e.g.
+        ' Each ticked type adds a quoted, comma-terminated entry, e.g.
         ' "'User',".
-        If (chkUser.CheckState = 1) Then
+        If (chkUser.CheckState = System.Windows.Forms.CheckState.Checked) Then
             strPredicate = strPredicate + "'User',"
         End If
-        If (chkGlobalGroup.CheckState = 1) Then
+        If (chkGlobalGroup.CheckState = System.Windows.Forms.CheckState.Checked) Then
             strPredicate = strPredicate + "'" + chkGlobalGroup.Text + "',"
         End If
-        If (chkLocalGroup.CheckState = 1) Then
+        If (chkLocalGroup.CheckState = System.Windows.Forms.CheckState.Checked) Then
             strPredicate = strPredicate + "'" + chkLocalGroup.Text + "',"
         End If
         ' Drops the trailing comma, so User plus one group gives "'User','<group text>'"; with

@@ -23,9 +23,9 @@ Partial Friend Class frmArchiveExport
     End Sub
 
     Private Sub cmdShowAccounts_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdShowAccounts.Click
-        ' A CheckState of 0 is Unchecked; at least one account type is needed before loading.
-        If chkUser.CheckState = 0 And chkGlobalGroup.CheckState = 0 And chkLocalGroup.CheckState = 0 Then
-            MsgBox("Select an account type", 48, "SELLETO")
+        ' At least one account type is needed before loading.
+        If chkUser.CheckState = System.Windows.Forms.CheckState.Unchecked And chkGlobalGroup.CheckState = System.Windows.Forms.CheckState.Unchecked And chkLocalGroup.CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            MsgBox("Select an account type", MsgBoxStyle.Exclamation, "SELLETO")
         Else
             ' Needs a selected report node, whose Name is used as the report key.
             LoadAvailableAccountsToListView(Me.lvwAccountsList, Me.tvwReports.SelectedNode.Name, GObj_DataHandler.DBName("Enumerator"))
@@ -318,11 +318,11 @@ Partial Friend Class frmArchiveExport
         iUserInputRepIdx = -1
         cboReports.Items.Clear()
         For Each c In Me.tvwReports.Nodes
-            IsNodeCheckedRecursive(c)
+            AddCheckedReportsToCombo(c)
         Next
     End Sub
 
-    Private Sub IsNodeCheckedRecursive(ByRef treeNode As System.Windows.Forms.TreeNode)
+    Private Sub AddCheckedReportsToCombo(ByRef treeNode As System.Windows.Forms.TreeNode)
         Dim iTemp As Short
         Dim iIndex As Integer
         Dim objNode As System.Windows.Forms.TreeNode
@@ -339,7 +339,7 @@ Partial Friend Class frmArchiveExport
             End If
         End If
         For Each objNode In treeNode.Nodes
-            IsNodeCheckedRecursive(objNode)
+            AddCheckedReportsToCombo(objNode)
         Next
     End Sub
 End Class

@@ -10,7 +10,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Friend Class frmBrowseRegistry
 	Inherits System.Windows.Forms.Form
 	Dim blnProcessing As Boolean
-	Dim strPrevtext__1 As String
+	Dim strPrevText As String
 	
 	Private Sub cbnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cbnCancel.Click
 		Me.Close()
@@ -47,10 +47,10 @@ Friend Class frmBrowseRegistry
 	Private Sub cmbServer_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbServer.SelectedIndexChanged
 		' The first selection only remembers the server, because Load fills the tree itself. Later
 		' server changes rebuild the roots.
-		If Len(Trim(strPrevtext__1)) = 0 Then
-			strPrevtext__1 = cmbServer.Text
-		ElseIf strPrevtext__1 <> cmbServer.Text Then
-			strPrevtext__1 = cmbServer.Text
+		If Len(Trim(strPrevText)) = 0 Then
+			strPrevText = cmbServer.Text
+		ElseIf strPrevText <> cmbServer.Text Then
+			strPrevText = cmbServer.Text
 			Call FillTreeWithDefKeys()
 		End If
 	End Sub
@@ -115,7 +115,7 @@ Friend Class frmBrowseRegistry
 		rs = CreateObject("ADODB.Recordset")
 
 		Call OpenConnection(connect, mMain.GObj_DataHandler.DBName("Filter"))
-		rs.CursorLocation = 3    'CursorLocationEnum.adUseClient
+		rs.CursorLocation = CursorLocationEnum.adUseClient
 		Call OpenRecordSet(rs, "Select * from tblUsefulKeys", connect, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
 		While Not rs.EOF
 			tvwUsefulKeys.Nodes.Add(rs("Key Name").value)
@@ -225,7 +225,7 @@ Friend Class frmBrowseRegistry
 		rs = CreateObject("ADODB.Recordset")
 
 		Call OpenConnection(connect, mMain.GObj_DataHandler.DBName("ServerList"))
-		rs.cursorlocation = 3 'CursorLocationEnum.adUseClient
+		rs.cursorlocation = CursorLocationEnum.adUseClient
 		Call OpenRecordSet(rs, "Select * from tblServers where [Domain Name]='" & Replace(strDomain, "'", "''") & "'", connect, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
 		i = 0
 		ACombo.Items.Clear()
@@ -302,7 +302,7 @@ Friend Class frmBrowseRegistry
 		recordset = CreateObject("ADODB.Recordset")
 
 		Call OpenConnection(connection, Astr_DbName)
-		recordset.CursorLocation = 3 'CursorLocationEnum.adUseClient
+		recordset.CursorLocation = CursorLocationEnum.adUseClient
 		Call OpenRecordSet(recordset, AStr_Query, connection, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
 		recordset.requery()
 		mdiARK.ShowPbar()
