@@ -85,7 +85,7 @@ Partial Friend Class frmExporter
                 gstr_PrinterName = ""
             End If
 
-            'Get the impact level of the report selected
+            'Get the host input option of the report selected
             iHostInputOption = -1
             If blnSplitOk Then iHostInputOption = GetReportHostInputOption(CurrentPath("ARKInfo.src", True), mobjScheduledReportsRs("Report Name").value, mstr_SrcTask, strReportPath, profileType)
 
