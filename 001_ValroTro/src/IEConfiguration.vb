@@ -762,11 +762,11 @@ ProcError:
         rsBuffer = Nothing
 
 
-        Dim stock As Microsoft.Win32.RegistryKey
-        Dim stock1 As Microsoft.Win32.RegistryKey
-        Dim stockkey As Microsoft.Win32.RegistryKey
-        Dim stockobj As Microsoft.Win32.RegistryKey
-        Dim keyTypeInteractive As Microsoft.Win32.RegistryKey
+        Dim objIEBuildKey As Microsoft.Win32.RegistryKey
+        Dim objIERegistrationKey As Microsoft.Win32.RegistryKey
+        Dim objIEVersionKey As Microsoft.Win32.RegistryKey
+        Dim objIEAppPathKey As Microsoft.Win32.RegistryKey
+        Dim objRatingsKey As Microsoft.Win32.RegistryKey
 
         Dim strbuildNO As String
         Dim cipherStrength As String
@@ -846,11 +846,11 @@ ProcError:
                 dbConn = Nothing
             End If
 
-            stock = Nothing
-            stock1 = Nothing
-            stockkey = Nothing
-            stockobj = Nothing
-            keyTypeInteractive = Nothing
+            objIEBuildKey = Nothing
+            objIERegistrationKey = Nothing
+            objIEVersionKey = Nothing
+            objIEAppPathKey = Nothing
+            objRatingsKey = Nothing
         End Try
 
     End Sub
@@ -866,11 +866,11 @@ ProcError:
         Dim dbConn As Object = Nothing
         Dim rsBuffer As Object = Nothing
 
-        Dim stock As Microsoft.Win32.RegistryKey
-        Dim stock1 As Microsoft.Win32.RegistryKey
-        Dim stockkey As Microsoft.Win32.RegistryKey
-        Dim stockobj As Microsoft.Win32.RegistryKey
-        Dim keyTypeInteractive As Microsoft.Win32.RegistryKey
+        Dim objIEBuildKey As Microsoft.Win32.RegistryKey
+        Dim objIERegistrationKey As Microsoft.Win32.RegistryKey
+        Dim objIEVersionKey As Microsoft.Win32.RegistryKey
+        Dim objIEAppPathKey As Microsoft.Win32.RegistryKey
+        Dim objRatingsKey As Microsoft.Win32.RegistryKey
 
         Dim strbuildNO As String
         Dim cipherStrength As String
@@ -883,16 +883,16 @@ ProcError:
                 If (OpenConnection(dbConn, DataBaseName)) Then
 
                     If (OpenRecordSet(rsBuffer, "select * from tblIESummary where 1=2", dbConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic, CursorLocationEnum.adUseServer)) Then
-                        stock = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Internet Explorer", False)
-                        stockobj = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\App paths\IEXPLORE.EXE", False)
-                        stock1 = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Registration", False)
-                        stockkey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Internet Explorer", False)
+                        objIEBuildKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Internet Explorer", False)
+                        objIEAppPathKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\App paths\IEXPLORE.EXE", False)
+                        objIERegistrationKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Registration", False)
+                        objIEVersionKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Internet Explorer", False)
 
-                        keyTypeInteractive = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Ratings\.Default", False)
+                        objRatingsKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Servername).OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Ratings\.Default", False)
 
-                        If (keyTypeInteractive IsNot Nothing) Then
-                            Dim konter As String = keyTypeInteractive.GetValue("Enabled").ToString()
-                            If (CType(konter, Double) = 1) Then
+                        If (objRatingsKey IsNot Nothing) Then
+                            Dim strRatingsEnabled As String = objRatingsKey.GetValue("Enabled").ToString()
+                            If (CType(strRatingsEnabled, Double) = 1) Then
                                 strContentAdvisor = "Enabled"
                             Else
                                 strContentAdvisor = "Disabled"
@@ -902,10 +902,10 @@ ProcError:
                         End If
 
 
-                        strbuildNO = stock.GetValue("Build").ToString
-                        strpath = stockobj.GetValue("Path").ToString
-                        ProductID = stock1.GetValue("ProductId").ToString
-                        strversion = stockkey.GetValue("Version").ToString
+                        strbuildNO = objIEBuildKey.GetValue("Build").ToString
+                        strpath = objIEAppPathKey.GetValue("Path").ToString
+                        ProductID = objIERegistrationKey.GetValue("ProductId").ToString
+                        strversion = objIEVersionKey.GetValue("Version").ToString
 
                         rsBuffer.AddNew()
                         rsBuffer("Domain Name") = DomainName
@@ -948,11 +948,11 @@ ProcError:
                 rsBuffer = Nothing
             End If
 
-            stock = Nothing
-            stock1 = Nothing
-            stockkey = Nothing
-            stockobj = Nothing
-            keyTypeInteractive = Nothing
+            objIEBuildKey = Nothing
+            objIERegistrationKey = Nothing
+            objIEVersionKey = Nothing
+            objIEAppPathKey = Nothing
+            objRatingsKey = Nothing
         End Try
 
     End Sub
@@ -994,12 +994,12 @@ ProcError:
         strContentAdvisor = String.Empty
         Try
             If (IsRegistryAccessAllowed(servername, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall")) Then
-                Dim strLocalSystem As String
+                Dim strRatingsEnabled As String
 
-                strLocalSystem = GetRegistryKeyValue(servername, "SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Ratings\.Default", "Enabled")
+                strRatingsEnabled = GetRegistryKeyValue(servername, "SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\Ratings\.Default", "Enabled")
 
-                If (Not strLocalSystem = "") Then
-                    If (CType(strLocalSystem, Double) = 1) Then
+                If (Not strRatingsEnabled = "") Then
+                    If (CType(strRatingsEnabled, Double) = 1) Then
                         strContentAdvisor = "Enabled"
                     Else
                         strContentAdvisor = "Disabled"
