@@ -319,25 +319,25 @@ Partial Module mFunctions
                 Case 5
                     Select Case minorversion
                         Case 0
-                            Dim Dos4 As Integer = ostype And &H8000
-                            Dim Dos5 As Integer = ostype And 8
-                            Dim Dos7 As Integer = ostype And 16
-                            Dim w20 As Integer = ostype And 2
-                            If Dos5 > 0 Or Dos4 > 0 Or Dos7 > 0 Then
+                            Dim intServerNT As Integer = ostype And &H8000
+                            Dim intDomainController As Integer = ostype And 8
+                            Dim intBackupDomainController As Integer = ostype And 16
+                            Dim intServer As Integer = ostype And 2
+                            If intDomainController > 0 Or intServerNT > 0 Or intBackupDomainController > 0 Then
                                 osName = " OS_TYPE_WINDOWS_2000_SERVER"
-                            ElseIf w20 > 0 Then
+                            ElseIf intServer > 0 Then
                                 osName = "OS_TYPE_WINDOWS_2000_PROFESSIONAL"
                             End If
                         Case 1
-                            Dim w21 As Integer = ostype And 2
-                            If w21 > 0 Then
+                            Dim intServer As Integer = ostype And 2
+                            If intServer > 0 Then
                                 osName = "OS_TYPE_WINDOWS_XP_PROFESSIONAL"
                             End If
                         Case 2
-                            Dim Dos6 As Integer = ostype And &H8000
-                            Dim Dos7 As Integer = ostype And 8
-                            Dim Dos8 As Integer = ostype And 16
-                            If Dos6 > 0 Or Dos7 > 0 Or Dos8 > 0 Then
+                            Dim intServerNT As Integer = ostype And &H8000
+                            Dim intDomainController As Integer = ostype And 8
+                            Dim intBackupDomainController As Integer = ostype And 16
+                            If intServerNT > 0 Or intDomainController > 0 Or intBackupDomainController > 0 Then
                                 osName = " OS_TYPE_WINDOWS_2003_SERVER"
                             End If
                     End Select
@@ -347,23 +347,23 @@ Partial Module mFunctions
                 Case 6
                     Select Case minorversion
                         Case 0
-                            Dim Dos6 As Integer = ostype And &H8000
-                            Dim Dos7 As Integer = ostype And 8
-                            Dim Dos8 As Integer = ostype And 16
-                            Dim w20 As Integer = ostype And 2
-                            If Dos6 > 0 Or Dos7 > 0 Or Dos8 > 0 Then
+                            Dim intServerNT As Integer = ostype And &H8000
+                            Dim intDomainController As Integer = ostype And 8
+                            Dim intBackupDomainController As Integer = ostype And 16
+                            Dim intServer As Integer = ostype And 2
+                            If intServerNT > 0 Or intDomainController > 0 Or intBackupDomainController > 0 Then
                                 osName = "OS_TYPE_WINDOWS_2008_SERVER"
-                            ElseIf w20 > 0 Then
+                            ElseIf intServer > 0 Then
                                 osName = "OS_TYPE_WINDOWS_VISTA"
                             End If
                         Case 1
-                            Dim Dos6 As Integer = ostype And &H8000
-                            Dim Dos7 As Integer = ostype And 8
-                            Dim Dos8 As Integer = ostype And 16
-                            Dim w20 As Integer = ostype And 2
-                            If Dos6 > 0 Or Dos7 > 0 Or Dos8 > 0 Then
+                            Dim intServerNT As Integer = ostype And &H8000
+                            Dim intDomainController As Integer = ostype And 8
+                            Dim intBackupDomainController As Integer = ostype And 16
+                            Dim intServer As Integer = ostype And 2
+                            If intServerNT > 0 Or intDomainController > 0 Or intBackupDomainController > 0 Then
                                 osName = "OS_TYPE_WINDOWS_2008_SERVER_R2"
-                            ElseIf w20 > 0 Then
+                            ElseIf intServer > 0 Then
                                 osName = "WINDOWS_7"
                             End If
                     End Select
