@@ -319,24 +319,24 @@ Partial Module mFunctions
                 Case 5
                     Select Case minorversion
                         Case 0
-                            Dim intServerNT As Integer = ostype And &H8000
-                            Dim intDomainController As Integer = ostype And 8
-                            Dim intBackupDomainController As Integer = ostype And 16
-                            Dim intServer As Integer = ostype And 2
+                            Dim intServerNT As Integer = ostype And MACHINETYPE.ServerNT
+                            Dim intDomainController As Integer = ostype And MACHINETYPE.DomainController
+                            Dim intBackupDomainController As Integer = ostype And MACHINETYPE.BackupDomainController
+                            Dim intServer As Integer = ostype And MACHINETYPE.Server
                             If intDomainController > 0 Or intServerNT > 0 Or intBackupDomainController > 0 Then
                                 osName = " OS_TYPE_WINDOWS_2000_SERVER"
                             ElseIf intServer > 0 Then
                                 osName = "OS_TYPE_WINDOWS_2000_PROFESSIONAL"
                             End If
                         Case 1
-                            Dim intServer As Integer = ostype And 2
+                            Dim intServer As Integer = ostype And MACHINETYPE.Server
                             If intServer > 0 Then
                                 osName = "OS_TYPE_WINDOWS_XP_PROFESSIONAL"
                             End If
                         Case 2
-                            Dim intServerNT As Integer = ostype And &H8000
-                            Dim intDomainController As Integer = ostype And 8
-                            Dim intBackupDomainController As Integer = ostype And 16
+                            Dim intServerNT As Integer = ostype And MACHINETYPE.ServerNT
+                            Dim intDomainController As Integer = ostype And MACHINETYPE.DomainController
+                            Dim intBackupDomainController As Integer = ostype And MACHINETYPE.BackupDomainController
                             If intServerNT > 0 Or intDomainController > 0 Or intBackupDomainController > 0 Then
                                 osName = " OS_TYPE_WINDOWS_2003_SERVER"
                             End If
@@ -347,20 +347,20 @@ Partial Module mFunctions
                 Case 6
                     Select Case minorversion
                         Case 0
-                            Dim intServerNT As Integer = ostype And &H8000
-                            Dim intDomainController As Integer = ostype And 8
-                            Dim intBackupDomainController As Integer = ostype And 16
-                            Dim intServer As Integer = ostype And 2
+                            Dim intServerNT As Integer = ostype And MACHINETYPE.ServerNT
+                            Dim intDomainController As Integer = ostype And MACHINETYPE.DomainController
+                            Dim intBackupDomainController As Integer = ostype And MACHINETYPE.BackupDomainController
+                            Dim intServer As Integer = ostype And MACHINETYPE.Server
                             If intServerNT > 0 Or intDomainController > 0 Or intBackupDomainController > 0 Then
                                 osName = "OS_TYPE_WINDOWS_2008_SERVER"
                             ElseIf intServer > 0 Then
                                 osName = "OS_TYPE_WINDOWS_VISTA"
                             End If
                         Case 1
-                            Dim intServerNT As Integer = ostype And &H8000
-                            Dim intDomainController As Integer = ostype And 8
-                            Dim intBackupDomainController As Integer = ostype And 16
-                            Dim intServer As Integer = ostype And 2
+                            Dim intServerNT As Integer = ostype And MACHINETYPE.ServerNT
+                            Dim intDomainController As Integer = ostype And MACHINETYPE.DomainController
+                            Dim intBackupDomainController As Integer = ostype And MACHINETYPE.BackupDomainController
+                            Dim intServer As Integer = ostype And MACHINETYPE.Server
                             If intServerNT > 0 Or intDomainController > 0 Or intBackupDomainController > 0 Then
                                 osName = "OS_TYPE_WINDOWS_2008_SERVER_R2"
                             ElseIf intServer > 0 Then
