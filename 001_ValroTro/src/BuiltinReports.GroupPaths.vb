@@ -553,7 +553,6 @@ Partial Public Class BuiltinReports
         Dim lstSerName As System.Collections.Generic.List(Of String)
         Try
             If mFunctions.OpenConnection(connSelectedAccount, CurrentPath("ARKBR.ark")) Then
-                'RIM-U-20110802-35613
                 'Condition to extract only .xml report related data
                 strSQL = "SELECT * FROM  [tblAccountsList] Where [ReportID]=" & Quotes(ReportId)
                 ' Forward-only, read-only cursor: the rows are read once, in order.
@@ -631,7 +630,6 @@ Partial Public Class BuiltinReports
             ElseIf returnsid = "" Then
                 If CheckSessionStatus(systemname, Me.IsInteractive) Then
 
-                    'RIM-U-20140718-47163
                     If IsRegistryAccessAllowed(systemname, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall") Then
                         bandl = LookupAccountName(systemname, username, IntPtr.Zero, cbSid, value, cchDomainName, peUse)
                         Sid = Marshal.AllocHGlobal(cbSid)

@@ -57,7 +57,7 @@ Partial Module mFunctions
 								varSystemDirectory = objCurrObject.SystemDirectory
 							End If
 							
-							' VtW 163160 - Added error logging
+							' Error logging
 							If Err.Number <> 0 Then
 								WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetOSInfoOfComputer-System Directory")
 							End If
@@ -99,7 +99,7 @@ Partial Module mFunctions
 								varWindowsDirectory = objCurrObject.WindowsDirectory
 							End If
 							
-							' VtW 163160 - Added error logging
+							' Error logging
 							If Err.Number <> 0 Then
 								WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetOSInfoOfComputer-Windows Directory")
 							End If
@@ -113,7 +113,7 @@ Partial Module mFunctions
 								varBootDevice = objCurrObject.BootDevice
 							End If
 							
-							' VtW 163160 - Added error logging
+							' Error logging
 							If Err.Number <> 0 Then
 								WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetOSInfoOfComputer-Boot Device")
 							End If
@@ -202,7 +202,7 @@ ErrHandler:
 							strSytemDrive = objCurrObject.SystemDrive ' Get System Drive
 						End If
 						
-						' VtW 163160 - Added error logging
+						' Error logging
 						If Err.Number <> 0 Then
 							WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetOSInfoOfComputer-System Drive")
 						End If
@@ -279,7 +279,7 @@ ErrHandler:
 							
 						End If
 						
-						' VtW 163160 - Added error logging
+						' Error logging
 						If Err.Number <> 0 Then
 							WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetOSInfoOfComputer-System Drive")
 						End If
@@ -365,7 +365,7 @@ ErrHandler:
 							ReDim Preserve alngAdapterIndexes(lngAdapterCount)
 						End If
 						
-						' VTW 10000 - ignore empty caption field
+						' ignore empty caption field
 						Call Err.Clear()
 						If Not IsDBNull(objCurrObject.Caption) Then
 							' When Caption is DBNull, this slot keeps its default of Nothing. In
@@ -378,7 +378,7 @@ ErrHandler:
 							WriteToLog(Err.Number, Err.Description, MODULE_NAME, "GetAdapterInfoOfComputer-Adapter Name")
 						End If
 						
-						' VTW 10000 - ignore empty index field
+						' ignore empty index field
 						Call Err.Clear()
 						If Not IsDBNull(objCurrObject.Index) Then
 							alngAdapterIndexes(lngAdapterCount) = objCurrObject.Index

@@ -339,7 +339,7 @@ CollectData_Error:
                 strDBServerName = strDatabaseName
                 strDomain_Tablename = GetSQLTablesPrefixName("Inventory Summary", TimeStamp) & "tblServers"
             Else
-                'Task 10730 : Connection should be found and then scheduled items should be collected.
+                'Connection should be found and then scheduled items should be collected.
                 If objProcessingDlg.IsScheduleMode Then
                     ' The saved connection is read first, and the AD computer query that follows
                     ' runs with it.
@@ -863,7 +863,7 @@ CollectData_Error:
                     strDBServerName = strDatabaseName
                     strDomain_Tablename = GetSQLTablesPrefixName("Inventory Summary", TimeStamp) & "tblServers"
                 Else
-                    'Task 10730 : Connection should be found and then scheduled items should be collected.
+                    'Connection should be found and then scheduled items should be collected.
                     If objProcessingDlg.IsScheduleMode Then
 
                         ReadExistingConnection(Path.Combine(RetrieveDataFromConfiguration(), "Settings", "ConnectionDetails.xml"))
@@ -1639,7 +1639,7 @@ CollectData_Error:
                 strDBServerName = strDatabaseName
                 strDomain_Tablename = GetSQLTablesPrefixName("Inventory Summary", TimeStamp) & "tblServers"
             Else
-                'Task 10730 : Connection should be found and then scheduled items should be collected.
+                'Connection should be found and then scheduled items should be collected.
                 If objProcessingDlg.IsScheduleMode Then
 
                     ReadExistingConnection(Path.Combine(RetrieveDataFromConfiguration(), "Settings", "ConnectionDetails.xml"))
@@ -2046,7 +2046,7 @@ CollectData_Error:
                 strDBServerName = strDatabaseName
                 strDomain_Tablename = GetSQLTablesPrefixName("Inventory Summary", TimeStamp) & "tblServers"
             Else
-                'Task 10730 : Connection should be found and then scheduled items should be collected.
+                'Connection should be found and then scheduled items should be collected.
                 If objProcessingDlg.IsScheduleMode Then
 
                     ReadExistingConnection(Path.Combine(RetrieveDataFromConfiguration(), "Settings", "ConnectionDetails.xml"))
