@@ -460,7 +460,7 @@ Partial Public Class BuiltinReports
         Dim grouphoststrackers As System.Collections.Generic.List(Of String) = New System.Collections.Generic.List(Of String)
         Dim grouphoststrackers2 As System.Collections.Generic.List(Of String) = New System.Collections.Generic.List(Of String)
         Dim sb As System.Text.StringBuilder = New StringBuilder
-        Dim checkpoint3 As String = String.Empty
+        Dim grouptraversedpath As String = String.Empty
         Try
 
             If OnlyUserHashTable.Count > 0 Then
@@ -470,9 +470,9 @@ Partial Public Class BuiltinReports
                     ' applied whether or not any groups are present.
                     If onlyGroupTable.Count > 0 Then
                         For Each onegroup In onlyGroupTable.Keys
-                            checkpoint3 = String.Empty
-                            If CheckNestedGroupMembership(oneuser, onegroup, checkpoint3) Then
-                                grouphoststrackers.Add(checkpoint3)
+                            grouptraversedpath = String.Empty
+                            If CheckNestedGroupMembership(oneuser, onegroup, grouptraversedpath) Then
+                                grouphoststrackers.Add(grouptraversedpath)
                                 AddPermissionToList(onegroup, oneuser, GroupTable, UserHashTable)
                             End If
                         Next
@@ -599,18 +599,18 @@ Partial Public Class BuiltinReports
         Dim peUse As Integer
         Dim returnsid As String = String.Empty
         Dim ptrsid As IntPtr
-        Dim bandl As Boolean
+        Dim blnLookupSucceeded As Boolean
         Dim strSid As String = String.Empty
         Dim value As String = Nothing
         Try
             ' The first call passes no SID buffer, so LookupAccountName fails but writes the
             ' needed SID size into cbSid and the domain name length into cchDomainName. The second
             ' call then fills a buffer allocated from those sizes.
-            bandl = LookupAccountName(systemname, username, IntPtr.Zero, cbSid, value, cchDomainName, peUse)
+            blnLookupSucceeded = LookupAccountName(systemname, username, IntPtr.Zero, cbSid, value, cchDomainName, peUse)
             Sid = Marshal.AllocHGlobal(cbSid)
             sbName.EnsureCapacity(cchDomainName)
-            bandl = LookupAccountName(systemname, username, Sid, cbSid, New String(ChrW(0), cchDomainName), cchDomainName, peUse)
-            If bandl Then
+            blnLookupSucceeded = LookupAccountName(systemname, username, Sid, cbSid, New String(ChrW(0), cchDomainName), cchDomainName, peUse)
+            If blnLookupSucceeded Then
                 ' ConvertSidToStringSid allocates the text form (such as S-1-5-11) in memory the
                 ' caller must release, so ptrsid is freed as soon as it has been copied into a
                 ' managed string.
@@ -631,11 +631,11 @@ Partial Public Class BuiltinReports
                 If CheckSessionStatus(systemname, Me.IsInteractive) Then
 
                     If IsRegistryAccessAllowed(systemname, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall") Then
-                        bandl = LookupAccountName(systemname, username, IntPtr.Zero, cbSid, value, cchDomainName, peUse)
+                        blnLookupSucceeded = LookupAccountName(systemname, username, IntPtr.Zero, cbSid, value, cchDomainName, peUse)
                         Sid = Marshal.AllocHGlobal(cbSid)
                         sbName.EnsureCapacity(cchDomainName)
-                        bandl = LookupAccountName(systemname, username, Sid, cbSid, New String(ChrW(0), cchDomainName), cchDomainName, peUse)
-                        If bandl Then
+                        blnLookupSucceeded = LookupAccountName(systemname, username, Sid, cbSid, New String(ChrW(0), cchDomainName), cchDomainName, peUse)
+                        If blnLookupSucceeded Then
                             If ConvertSidToStringSid(Sid, ptrsid) Then
                                 strSid = Marshal.PtrToStringAuto(ptrsid)
                                 returnsid = strSid
