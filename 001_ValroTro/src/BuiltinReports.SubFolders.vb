@@ -181,17 +181,17 @@ Partial Public Class BuiltinReports
     ''' </summary>
     Private Sub TraverseSubFolderFiles(ByVal rootpath As String, ByVal i As Long, ByRef listedpath As List(Of String))
         Dim mycollector As List(Of String) = New List(Of String)()
-        Dim psttview As List(Of String) = New List(Of String)()
+        Dim lvltoexpand As List(Of String) = New List(Of String)()
         Dim lvlcollector As List(Of String)
         Dim l As Integer
         Try
             mycollector.Add(rootpath)
-            ' psttview is the same list as mycollector here, so mycollector must not change while
-            ' psttview is enumerated. Copyitems is called only after the inner loop has finished.
-            psttview = mycollector
+            ' lvltoexpand is the same list as mycollector here, so mycollector must not change while
+            ' lvltoexpand is enumerated. Copyitems is called only after the inner loop has finished.
+            lvltoexpand = mycollector
             For l = 0 To i - 1
                 lvlcollector = New List(Of String)()
-                For Each subfolder As String In psttview
+                For Each subfolder As String In lvltoexpand
                     ' Files cannot be expanded. Folders and paths that no longer exist are passed
                     ' on, and a failure is logged there.
                     If Not File.Exists(subfolder) Then
@@ -200,7 +200,7 @@ Partial Public Class BuiltinReports
                 Next
                 Copyitems(lvlcollector, mycollector)
                 ' The next pass expands only this level, so no earlier entry is expanded twice.
-                psttview = lvlcollector
+                lvltoexpand = lvlcollector
             Next
             listedpath = mycollector
 
