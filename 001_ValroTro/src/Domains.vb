@@ -517,7 +517,7 @@ Public Class Domains
       Dim objdestRecordSet As Object = Nothing
       Dim strReportApplicationname As String
       Dim strsqlStmt As String = String.Empty
-      Dim objkey85 As RegistryKey = Nothing
+      Dim objkey As RegistryKey = Nothing
       Dim objsubkey As RegistryKey = Nothing
       Dim objbasekey As RegistryKey = Nothing
       Dim strSubKeyList() As String
@@ -532,9 +532,9 @@ Public Class Domains
       Try
          WriteToLog(Err.Number, "Inside x64 function", "Test", "GetInstalled applications-5")
          objbasekey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, strhostname)
-         objkey85 = objbasekey.OpenSubKey("SOFTWARE\Wow6432Node\MICROSOFT\WINDOWS\CURRENTVERSION\UNINSTALL", False)
-         WriteToLog(Err.Number, "Inside x64 function", objkey85.Name, "GetInstalled applications-5")
-         strSubKeyList = objkey85.GetSubKeyNames
+         objkey = objbasekey.OpenSubKey("SOFTWARE\Wow6432Node\MICROSOFT\WINDOWS\CURRENTVERSION\UNINSTALL", False)
+         WriteToLog(Err.Number, "Inside x64 function", objkey.Name, "GetInstalled applications-5")
+         strSubKeyList = objkey.GetSubKeyNames
          If OpenConnection(objdestDB, strDatabaseName) Then
 
             'Open the Recordset
@@ -546,7 +546,7 @@ Public Class Domains
             If OpenRecordSet(objdestRecordSet, strsqlStmt, objdestDB, mVariables.CursorTypeEnum.adOpenForwardOnly, mVariables.LockTypeEnum.adLockOptimistic, mVariables.CursorLocationEnum.adUseServer) Then
                WriteToLog(Err.Number, "After Record set open", "Test", "GetInstalled applications-4")
                While Not objdestRecordSet.eof
-                  For insubkey = 0 To objkey85.SubKeyCount - 1
+                  For insubkey = 0 To objkey.SubKeyCount - 1
                      WriteToLog(Err.Number, "Inside Index count", "Test", "GetInstalled applications-5")
                      objsubkey = objbasekey.OpenSubKey("SOFTWARE\Wow6432Node\MICROSOFT\WINDOWS\CURRENTVERSION\UNINSTALL\" & strSubKeyList(insubkey), False)
                      strPublisher = String.Empty
@@ -611,7 +611,7 @@ Public Class Domains
          If objdestDB IsNot Nothing Then Call CloseConnection(objdestDB)
          If objdestRecordSet IsNot Nothing Then Call CloseRecordset(objdestRecordSet)
          If objsubkey IsNot Nothing Then objsubkey.Close()
-         If objkey85 IsNot Nothing Then objkey85.Close()
+         If objkey IsNot Nothing Then objkey.Close()
          If objbasekey IsNot Nothing Then objbasekey.Close()
       End Try
    End Sub
