@@ -419,28 +419,28 @@ ErrorHandler:
     Private Sub StoreenvironMentInfo(ByVal strDatabaseName As String, ByVal strDomainName As String, ByVal StrHostName As String, ByVal UserName As String, ByVal Password As String)
 
         Dim Connection, RecordSet As Object
-        Dim objMgmtConfiguration As RegistryKey = Nothing
-        Dim objMgmtCommConfiguration As RegistryKey = Nothing
-        Dim objXConfigInternal As RegistryKey = Nothing
-        Dim objMgmtnot As RegistryKey = Nothing
-        Dim objMgmtSubnet As RegistryKey = Nothing
-        Dim objMgmtCommonAppdir As RegistryKey = Nothing
+        Dim objEnvironmentKey As RegistryKey = Nothing
+        Dim objWinlogonKey As RegistryKey = Nothing
+        Dim objCurrentVersionKey As RegistryKey = Nothing
+        Dim objNTCurrentVersionKey As RegistryKey = Nothing
+        Dim objProfileListKey As RegistryKey = Nothing
+        Dim objShellFoldersKey As RegistryKey = Nothing
         Dim objComputerName As RegistryKey = Nothing
         Dim OSName, PathExt As String
         OSName = Nothing
-        Dim CommonFilesDir As String = Nothing
+        Dim strDefaultUserDomain As String = Nothing
         Dim strPath As String = Nothing
         Dim ProgFilesDir As String = Nothing
         Dim strTEMP As String = Nothing
         Dim strTMP As String = Nothing
         Dim strComSpec As String = Nothing
-        Dim strCommonAppData As String = Nothing
+        Dim strShellFoldersPath As String = Nothing
         Dim strSystemRoot As String = Nothing
         Dim DnsDomain As String = Nothing
         Dim strOSVER As String = Nothing
         Dim RecordsetExists As Boolean
         Dim strAllUserProfile, strCommonAllData, StrCommonProgDir, strComputerNamenew As String
-        Dim strMgmt, strDomain, strCommonFiles, strProgFiles, strProfileList, strCompName As String
+        Dim strEnvironmentPath, strWinlogonPath, strCurrentVersionPath, strNTCurrentVersionPath, strProfileList, strCompName As String
         RecordSet = Nothing
         Connection = Nothing
         strAllUserProfile = String.Empty
@@ -456,23 +456,23 @@ ErrorHandler:
                 If OpenRecordSet(RecordSet, "SELECT * From tblEnvironmentInfo " _
                 & "WHERE 1=2", Connection, CursorTypeEnum.adOpenForwardOnly, _
                 LockTypeEnum.adLockOptimistic, CursorLocationEnum.adUseServer) Then
-                    strMgmt = "SYSTEM\CurrentControlSet\Control\Session Manager\Environment"
-                    strDomain = "SOFTWARE\Microsoft\Windows NT\currentversion\winlogon"
-                    strCommonFiles = "SOFTWARE\MICROSOFT\WINDOWS\CurrentVersion"
-                    strProgFiles = "SOFTWARE\Microsoft\Windows NT\currentversion"
+                    strEnvironmentPath = "SYSTEM\CurrentControlSet\Control\Session Manager\Environment"
+                    strWinlogonPath = "SOFTWARE\Microsoft\Windows NT\currentversion\winlogon"
+                    strCurrentVersionPath = "SOFTWARE\MICROSOFT\WINDOWS\CurrentVersion"
+                    strNTCurrentVersionPath = "SOFTWARE\Microsoft\Windows NT\currentversion"
                     strProfileList = "SOFTWARE\Microsoft\Windows NT\currentversion\ProfileList"
-                    strCommonAppData = "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders"
+                    strShellFoldersPath = "SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders"
                     strCompName = "SYSTEM\CurrentControlSet\Control\ComputerName\ActiveComputerName"
                     ' Each remote base key is opened on its own. OpenRemoteBaseKey throws if the
                     ' host's registry cannot be reached, which jumps to the Catch, so no row is
                     ' saved for that host. OpenSubKey returns Nothing for a missing key, and that
                     ' case takes the Else branch further down. False opens the key read-only.
-                    objMgmtConfiguration = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strMgmt, False)
-                    objMgmtCommConfiguration = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strDomain, False)
-                    objXConfigInternal = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strCommonFiles, False)
-                    objMgmtnot = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strProgFiles, False)
-                    objMgmtSubnet = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(StrProfileList, False)
-                    objMgmtCommonAppdir = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strCommonAppData, False)
+                    objEnvironmentKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strEnvironmentPath, False)
+                    objWinlogonKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strWinlogonPath, False)
+                    objCurrentVersionKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strCurrentVersionPath, False)
+                    objNTCurrentVersionKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strNTCurrentVersionPath, False)
+                    objProfileListKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(StrProfileList, False)
+                    objShellFoldersKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(strShellFoldersPath, False)
 
                     objComputerName = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, StrHostName).OpenSubKey(StrCompName, False)
 
@@ -482,10 +482,10 @@ ErrorHandler:
                     RecordSet("Host Name") = StrHostName
 
 
-                    If Not objMgmtConfiguration Is Nothing Then
+                    If Not objEnvironmentKey Is Nothing Then
                         ' GetValue returns Nothing for an absent value, and IsDBNull does not
                         ' treat Nothing as DBNull, so the assignment on the next line still runs.
-                        OSName = objMgmtConfiguration.GetValue("OS")
+                        OSName = objEnvironmentKey.GetValue("OS")
 
                         If Not IsDBNull(OSName) Then RecordSet("OS") = OSName
                         If Err.Number <> 0 Then
@@ -493,38 +493,38 @@ ErrorHandler:
                             strMessageDetail = Nothing
                         End If
 
-                        PathExt = objMgmtConfiguration.GetValue("PATHEXT")
+                        PathExt = objEnvironmentKey.GetValue("PATHEXT")
                         If Not IsDBNull(PathExt) Then RecordSet("Path Extension") = PathExt
                         If Err.Number <> 0 Then
                             SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info -Session Manager 'PATHTEXT' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                             strMessageDetail = Nothing
                         End If
-                        strPath = objMgmtConfiguration.GetValue("Path")
+                        strPath = objEnvironmentKey.GetValue("Path")
                         If Not IsDBNull(strPath) Then RecordSet("Path") = strPath
                         If Err.Number <> 0 Then
                             SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info -Session Manager 'Path' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                             strMessageDetail = Nothing
                         End If
-                        strTEMP = objMgmtConfiguration.GetValue("TEMP")
+                        strTEMP = objEnvironmentKey.GetValue("TEMP")
                         If Not IsDBNull(strTEMP) Then RecordSet("Temp(System)") = strTEMP
                         If Err.Number <> 0 Then
                             SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info -Session Manager 'TEMP SYSTEM' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                             strMessageDetail = Nothing
                         End If
-                        strTMP = objMgmtConfiguration.GetValue("TMP")
+                        strTMP = objEnvironmentKey.GetValue("TMP")
                         If Not IsDBNull(strTMP) Then RecordSet("Tmp(System)") = strTMP
                         If Err.Number <> 0 Then
                             SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info -Session Manager 'TMP System' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                             strMessageDetail = Nothing
                         End If
-                        strComSpec = objMgmtConfiguration.GetValue("ComSpec")
+                        strComSpec = objEnvironmentKey.GetValue("ComSpec")
                         If Not IsDBNull(strComSpec) Then RecordSet("Command Prompt Location") = strComSpec
                         If Err.Number <> 0 Then
                             SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info -Session Manager 'MSDOS LOCATION' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                             strMessageDetail = Nothing
                         End If
 
-                        StrSystemDrvInfo = objMgmtConfiguration.GetValue("windir")
+                        StrSystemDrvInfo = objEnvironmentKey.GetValue("windir")
                         If Not IsDBNull(StrSystemDrvInfo) Then RecordSet("System Drive") = StrSystemDrvInfo
                         If Err.Number <> 0 Then
                             SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info -Session Manager 'SYSTEM DRIVE' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
@@ -538,9 +538,9 @@ ErrorHandler:
                     End If
                     ' The winlogon key supplies the default logon domain, which is stored as
                     ' "Default User Domain".
-                    If Not objMgmtCommConfiguration Is Nothing Then
-                        CommonFilesDir = objMgmtCommConfiguration.GetValue("DefaultDomainName")
-                        If Not IsDBNull(CommonFilesDir) Then RecordSet("Default User Domain") = CommonFilesDir
+                    If Not objWinlogonKey Is Nothing Then
+                        strDefaultUserDomain = objWinlogonKey.GetValue("DefaultDomainName")
+                        If Not IsDBNull(strDefaultUserDomain) Then RecordSet("Default User Domain") = strDefaultUserDomain
                         If Err.Number <> 0 Then
                             SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info  'DOMAIN NAME ' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                             strMessageDetail = Nothing
@@ -575,8 +575,8 @@ ErrorHandler:
                     End If
 
 
-                    If Not objXConfigInternal Is Nothing Then
-                        StrCommonProgDir = objXConfigInternal.GetValue("CommonFilesDir")
+                    If Not objCurrentVersionKey Is Nothing Then
+                        StrCommonProgDir = objCurrentVersionKey.GetValue("CommonFilesDir")
 
                         If Not IsDBNull(StrCommonProgDir) Then RecordSet("Common Program Files") = StrCommonProgDir
                         If Err.Number <> 0 Then
@@ -584,7 +584,7 @@ ErrorHandler:
                             strMessageDetail = Nothing
                         End If
 
-                        ProgFilesDir = objXConfigInternal.GetValue("ProgramFilesDir")
+                        ProgFilesDir = objCurrentVersionKey.GetValue("ProgramFilesDir")
 
                         If Not IsDBNull(ProgFilesDir) Then RecordSet("Program Files") = ProgFilesDir
                         If Err.Number <> 0 Then
@@ -612,8 +612,8 @@ ErrorHandler:
                         SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info  'SYSTEM DRIVE INFO' Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                         strMessageDetail = Nothing
                     End If
-                    If Not objMgmtnot Is Nothing Then
-                        strSystemRoot = objMgmtnot.GetValue("SystemRoot")
+                    If Not objNTCurrentVersionKey Is Nothing Then
+                        strSystemRoot = objNTCurrentVersionKey.GetValue("SystemRoot")
 
                         If Not IsDBNull(strSystemRoot) Then RecordSet("System Root") = strSystemRoot
                         If Err.Number <> 0 Then
@@ -624,16 +624,16 @@ ErrorHandler:
                         SetErrorInfo(strDatabaseName, StrHostName, mstrTabName, "Environment info -root key path PATH KEY KEY  Returned Error", strMessageDetail(0), strMessageDetail(1), MODULE_NAME, "Store Environment Info")
                         strMessageDetail = Nothing
                     End If
-                    If Not objMgmtSubnet Is Nothing Then
+                    If Not objProfileListKey Is Nothing Then
                         ' If GetOSVersion left strOSVER as Nothing, CInt gives 0, so the <=5
                         ' branch is taken. Version 5 and below build the path from two values,
                         ' e.g. "D:\Profiles" & "\" & "All Users" gives "D:\Profiles\All Users".
                         ' Later versions read the single "programdata" value.
                         Select Case CInt(strOSVER)
                             Case Is <= 5
-                                strAllUserProfile = objMgmtSubnet.GetValue("ProfilesDirectory") & "\" & objMgmtSubnet.GetValue("AllUsersProfile")
+                                strAllUserProfile = objProfileListKey.GetValue("ProfilesDirectory") & "\" & objProfileListKey.GetValue("AllUsersProfile")
                             Case Else
-                                strAllUserProfile = objMgmtSubnet.GetValue("programdata")
+                                strAllUserProfile = objProfileListKey.GetValue("programdata")
                         End Select
 
                         If Not IsDBNull(strAllUserProfile) Then RecordSet("All User Profile") = strAllUserProfile
@@ -648,9 +648,9 @@ ErrorHandler:
 
 
                     ' "Common AppData" is read from the Explorer Shell Folders key.
-                    If Not objMgmtCommonAppdir Is Nothing Then
+                    If Not objShellFoldersKey Is Nothing Then
 
-                        strCommonAllData = objMgmtCommonAppdir.GetValue("Common AppData")
+                        strCommonAllData = objShellFoldersKey.GetValue("Common AppData")
 
                         If Not IsDBNull(strCommonAllData) Then RecordSet("All Users APP Data") = strCommonAllData
                         If Err.Number <> 0 Then
