@@ -199,7 +199,7 @@ PROC_EXIT:
         If objRecordset IsNot Nothing Then CloseRecordset(objRecordset)
         Exit Function
 PROC_ERR:
-        WriteToLog(CInt(Err.Number), Err.Description(), MODULE_NAME, "GetRecordCount")
+        WriteToLog(Err.Number, Err.Description(), MODULE_NAME, "GetRecordCount")
         GetRecordCount = 0
         Resume PROC_EXIT
     End Function
@@ -223,7 +223,7 @@ PROC_EXIT:
         Exit Function
 PROC_ERR:
         OpenConnection = False
-        WriteToLog(CInt(Err.Number), Err.Description(), MODULE_NAME, "OpenConnection")
+        WriteToLog(Err.Number, Err.Description(), MODULE_NAME, "OpenConnection")
         Resume PROC_EXIT
     End Function
 
@@ -268,7 +268,7 @@ PROC_EXIT:
         Exit Function
 PROC_ERR:
         OpenRecordSet = False
-        WriteToLog(CInt(Err.Number), Err.Description(), MODULE_NAME, "OpenRecordset")
+        WriteToLog(Err.Number, Err.Description(), MODULE_NAME, "OpenRecordset")
         Resume PROC_EXIT
     End Function
 
@@ -411,7 +411,7 @@ PROC_EXIT:
 PROC_ERR:
         ' Failures while writing to tblError go only to the plain log, because calling
         ' SetErrorInfo again could loop.
-        WriteToLog(CInt(Err.Number), Err.Description(), MODULE_NAME, "SetErrorInfo")
+        WriteToLog(Err.Number, Err.Description(), MODULE_NAME, "SetErrorInfo")
         Resume PROC_EXIT
     End Sub
 
