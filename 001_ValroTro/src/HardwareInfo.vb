@@ -1048,7 +1048,7 @@ PrepareReport_Error:
                                                 Err.Clear()
                                                 ' A failure here is recorded, but the row is still
                                                 ' written without the count.
-                                                If GetNumberOfProcessors(CStr(strHostName), mstrUserName, mstrPassword, lNumOfProcessors, objWMIError) = False Then
+                                                If GetNumberOfProcessors(strHostName, mstrUserName, mstrPassword, lNumOfProcessors, objWMIError) = False Then
                                                     'Call an error handling routine
                                                     If IsNothing(objWMIError) = False Then
                                                         Call SetErrorInfo(strDatabaseName, strHostName, mstrTabName, "Processor Information", objWMIError((0)), objWMIError((1)), MODULE_NAME, "GetProcessorsInfo")
