@@ -228,7 +228,7 @@ ErrHandler:
 
         ' Scan option 0 reads servers, 1 reads the domain summary hosts, and 2 reads the profile
         ' computer list.
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             'Extracts a list of servers in the domain
             If EnumMode = 0 Then
                 ' In mode 0 the server list is rebuilt from the domain before it is read.
@@ -239,10 +239,10 @@ ErrHandler:
                 strDomainName = strDatabaseName
                 strTableName = "tblADServers"
             End If
-        ElseIf iScanOption = 1 Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strDomainName = strDatabaseName
             strTableName = "tblDomainSummaryHostsList"
-        ElseIf iScanOption = 2 Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strDomainName = strDatabaseName
             strTableName = "tblProfileComputerList"
             strComputerSQL = strComputerSQL & " AND [Profile Name] = " & Quotes(mstrScanProfileName)

@@ -414,7 +414,7 @@ PROC_ERR:
 		strConMGRDataSourceTableSQL = "[Domain Name] = " & Quotes(mstrDomainName)
 
 		'Determine DBSource
-		If iScanOption = 0 Then 'Entire domain
+		If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then 'Entire domain
 			' Only EnumMode 0 rebuilds tblServers from the domain on each run. Any other value
 			' reads tblADServers exactly as it is already stored; nothing here refreshes it.
 			If EnumMode = 0 Then
@@ -433,10 +433,10 @@ PROC_ERR:
 				strDBSourceTable = strDatabaseName
 				strWhereClause = "tblADServers"
 			End If
-		ElseIf iScanOption = 1 Then 'Select Hosts
+		ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then 'Select Hosts
 			strDBSourceTable = strDatabaseName
 			strWhereClause = "tblDomainSummaryHostsList"
-		ElseIf iScanOption = 2 Then 'Scan Profile
+		ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then 'Scan Profile
 			strDBSourceTable = strDatabaseName
 			strWhereClause = "tblProfileComputerList"
 			strConMGRDataSourceTableSQL = strConMGRDataSourceTableSQL & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -786,7 +786,7 @@ PROC_ERR:
 		strConMGRDataSourceTableSQL = "[Domain Name] = " & Quotes(mstrDomainName)
 
 		'Determine DBSource
-		If iScanOption = 0 Then 'Entire domain
+		If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then 'Entire domain
 			If EnumMode = 0 Then
 				'Get a list of hosts as well as IP addresses and store them in tblServers
 				GetComputersInDomain(mstrDomainName, strDatabaseName)
@@ -800,10 +800,10 @@ PROC_ERR:
 				strDBSourceTable = strDatabaseName
 				strWhereClause = "tblADServers"
 			End If
-		ElseIf iScanOption = 1 Then 'Select Hosts
+		ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then 'Select Hosts
 			strDBSourceTable = strDatabaseName
 			strWhereClause = "tblDomainSummaryHostsList"
-		ElseIf iScanOption = 2 Then 'Scan Profile
+		ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then 'Scan Profile
 			strDBSourceTable = strDatabaseName
 			strWhereClause = "tblProfileComputerList"
 			strConMGRDataSourceTableSQL = strConMGRDataSourceTableSQL & " AND [Profile Name] = " & Quotes(mstrScanProfileName)

@@ -278,14 +278,14 @@ Public Class Domains
 
       objConMGRStatus = mVariables.ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
       strwheraCondition = "[Domain Name] = " & Quotes(mstrDomainName)
-      If iScanoption = 0 Then
+      If iScanoption = ScanOptionEnum.SCAN_OPTION_ALL Then
          Call GetComputersInDomain(mstrDomainName, strDatabaseName)
          strTempDB = strDatabaseName
          strDBTableName = "tblServers"
-      ElseIf iScanoption = 1 Then
+      ElseIf iScanoption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
          strTempDB = strDatabaseName
          strDBTableName = "tblDomainSummaryHostsList"
-      ElseIf iScanoption = 2 Then
+      ElseIf iScanoption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
          strTempDB = strDatabaseName
          strDBTableName = "tblProfileComputerList"
          strwheraCondition = strwheraCondition & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -646,14 +646,14 @@ Public Class Domains
 
       objConMGRStatus = mVariables.ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
       strwheraCondition = "[Domain Name] = " & Quotes(mstrDomainName)
-      If iScanoption = 0 Then
+      If iScanoption = ScanOptionEnum.SCAN_OPTION_ALL Then
          Call GetComputersInDomain(mstrDomainName, strDatabaseName)
          strTempDB = strDatabaseName
          strDBTableName = "tblServers"
-      ElseIf iScanoption = 1 Then
+      ElseIf iScanoption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
          strTempDB = strDatabaseName
          strDBTableName = "tblDomainSummaryHostsList"
-      ElseIf iScanoption = 2 Then
+      ElseIf iScanoption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
          strTempDB = strDatabaseName
          strDBTableName = "tblProfileComputerList"
          strwheraCondition = strwheraCondition & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -759,14 +759,14 @@ Public Class Domains
 
       objConMGRStatus = mVariables.ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
       strwheraCondition = "[Domain Name] = " & Quotes(mstrDomainName)
-      If iScanoption = 0 Then
+      If iScanoption = ScanOptionEnum.SCAN_OPTION_ALL Then
          Call GetComputersInDomain(mstrDomainName, strDatabaseName)
          strTempDB = strDatabaseName
          strDBTableName = "tblServers"
-      ElseIf iScanoption = 1 Then
+      ElseIf iScanoption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
          strTempDB = strDatabaseName
          strDBTableName = "tblDomainSummaryHostsList"
-      ElseIf iScanoption = 2 Then
+      ElseIf iScanoption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
          strTempDB = strDatabaseName
          strDBTableName = "tblProfileComputerList"
          strwheraCondition = strwheraCondition & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -960,7 +960,7 @@ Public Class Domains
          strwheraCondition = "[Domain Name] = " & Quotes(mstrDomainName)
 
          ' Decide whether to collect data from tmp database and mst db
-         If iScanOption = 0 Then
+         If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             If (EnumMode = 0) Then
                Call GetComputersInDomain(mstrDomainName, strDataBaseName)
                strTempDB = strDataBaseName
@@ -969,10 +969,10 @@ Public Class Domains
                strTempDB = strDataBaseName
                strDBTableName = "tblDomainSummaryHostsList"
             End If
-         ElseIf iScanOption = 1 Then
+         ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strTempDB = strDataBaseName
             strDBTableName = "tblDomainSummaryHostsList"
-         ElseIf iScanOption = 2 Then
+         ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strTempDB = strDataBaseName
             strDBTableName = "tblProfileComputerList"
             strwheraCondition = strwheraCondition & " AND [Profile Name] = " & Quotes(mstrScanProfileName)

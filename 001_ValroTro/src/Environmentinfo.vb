@@ -282,7 +282,7 @@ ErrorHandler:
             ' stands. Option 1 uses the host list table. Option 2 uses the profile list and adds
             ' the profile-name condition.
             Select Case iScanOption
-                Case Is = 0
+                Case Is = ScanOptionEnum.SCAN_OPTION_ALL
                     If EnumMode = 0 Then
 
                         Call GetComputersInDomain(mstrDomainName, strDataBaseName)
@@ -293,12 +293,12 @@ ErrorHandler:
                         strDataBaseName = strDataBaseName
                         strTableName = "tblADServers"
                     End If
-                Case Is = 1
+                Case Is = ScanOptionEnum.SCAN_OPTION_SELECTED
 
                     strDataBaseName = strDataBaseName
                     strTableName = "tblDomainSummaryHostsList"
 
-                Case Is = 2
+                Case Is = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE
                     strDataBaseName = strDataBaseName
                     strTableName = "tblProfileComputerList"
                     ' Profile rows are filtered by both domain and profile name, so the same host
@@ -744,14 +744,14 @@ ErrorHandler:
             ConnStatus = mVariables.ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
             strSQLStatement = "[Domain Name] = " & Quotes(mstrDomainName)
             Select Case iScanOption
-                Case Is = 0
+                Case Is = ScanOptionEnum.SCAN_OPTION_ALL
                     Call GetComputersInDomain(mstrDomainName, strDataBaseName)
                     strDataBaseName = strDataBaseName
                     strTableName = "tblServers"
-                Case Is = 1
+                Case Is = ScanOptionEnum.SCAN_OPTION_SELECTED
                     strDataBaseName = strDataBaseName
                     strTableName = "tblDomainSummaryHostsList"
-                Case Is = 2
+                Case Is = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE
                     strDataBaseName = strDataBaseName
                     strTableName = "tblProfileComputerList"
                     strSQLStatement = strSQLStatement & " AND [Profile Name] = " & Quotes(mstrScanProfileName)

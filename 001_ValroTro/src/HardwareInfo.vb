@@ -325,7 +325,7 @@ PrepareReport_Error:
 
         ' Scan options: 0 means all computers in the domain, 1 the selected list and 2 a scan
         ' profile. Any other value leaves the table name empty.
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             'For all computers in the domain
             If EnumMode = 0 Then
                 ' Runs before the record count and the query below, which both read tblServers.
@@ -337,11 +337,11 @@ PrepareReport_Error:
                 strTableName = "tblADServers"
             End If
         Else
-            If iScanOption = 1 Then
+            If iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                 'For Selected computers
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblDomainSummaryHostsList"
-            ElseIf iScanOption = 2 Then
+            ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
                 'For Selected computers in the Group(s) (this is in Scan Profile)
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblProfileComputerList"
@@ -592,7 +592,7 @@ PrepareReport_Error:
         Dim strFilterExpression As String
         strFilterExpression = "[Domain Name] = " & Quotes(mstrDomainName)
 
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             'For all computers in the domain
             If EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
@@ -603,11 +603,11 @@ PrepareReport_Error:
                 strTableName = "tblADServers"
             End If
         Else
-            If iScanOption = 1 Then
+            If iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                 'For Selected computers
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblDomainSummaryHostsList"
-            ElseIf iScanOption = 2 Then
+            ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
                 'For Selected computers in the Group(s) (this is in Scan Profile)
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblProfileComputerList"
@@ -900,7 +900,7 @@ PrepareReport_Error:
         Dim strFilterExpression As String
         strFilterExpression = "[Domain Name] = " & Quotes(mstrDomainName)
 
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             'For all computers in the domain
             If EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
@@ -911,11 +911,11 @@ PrepareReport_Error:
                 strTableName = "tblADServers"
             End If
         Else
-            If iScanOption = 1 Then
+            If iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                 'For Selected computers
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblDomainSummaryHostsList"
-            ElseIf iScanOption = 2 Then
+            ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
                 'For Selected computers in the Group(s) (this is in Scan Profile)
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblProfileComputerList"
@@ -1191,7 +1191,7 @@ PrepareReport_Error:
         Dim strFilterExpression As String
         strFilterExpression = "[Domain Name] = " & Quotes(mstrDomainName)
 
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             'For all computers in the domain
             If EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
@@ -1202,11 +1202,11 @@ PrepareReport_Error:
                 strTableName = "tblADServers"
             End If
         Else
-            If iScanOption = 1 Then
+            If iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                 'For Selected computers
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblDomainSummaryHostsList"
-            ElseIf iScanOption = 2 Then
+            ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
                 'For Selected computers in the Group(s) (this is in Scan Profile)
                 strDBConnectionString = strDatabaseName
                 strTableName = "tblProfileComputerList"
@@ -1500,7 +1500,7 @@ PrepareReport_Error:
         Dim strFilterExpression As String
         strFilterExpression = "[Domain Name] = " & Quotes(mstrDomainName)
 
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             'For all computers in the domain
             If EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
@@ -1511,11 +1511,11 @@ PrepareReport_Error:
                 strWMITableName = "tblADServers"
             End If
         Else
-            If iScanOption = 1 Then
+            If iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                 'For Selected computers
                 strDBConnectionString = strDatabaseName
                 strWMITableName = "tblDomainSummaryHostsList"
-            ElseIf iScanOption = 2 Then
+            ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
                 'For Selected computers in the Group(s) (this is in Scan Profile)
                 strDBConnectionString = strDatabaseName
                 strWMITableName = "tblProfileComputerList"

@@ -232,7 +232,7 @@ ProcError:
         ' Chooses the host source. 0 reads the domain's computers: EnumMode 0 first refreshes
         ' tblServers via GetComputersInDomain, and any other mode reads tblADServers as stored. 1
         ' reads the domain summary host list, and 2 reads the hosts of the named scan profile.
-        If (iScanOption = 0) Then
+        If (iScanOption = ScanOptionEnum.SCAN_OPTION_ALL) Then
 
             If (EnumMode = 0) Then
 
@@ -245,10 +245,10 @@ ProcError:
 
             End If
 
-        ElseIf (iScanOption = 1) Then
+        ElseIf (iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED) Then
             strSourceDB = strDatabaseName
             strSourceTable = "tblDomainSummaryHostsList"
-        ElseIf (iScanOption = 2) Then
+        ElseIf (iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE) Then
             strSourceDB = strDatabaseName
             strSourceTable = "tblProfileComputerList"
             strCriteria = strCriteria & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -560,14 +560,14 @@ ProcError:
         enumConnectionStatus = ConMGRConnectionStatusEnum.ConMGRConnectionStatusNotConnected
 
         strCriteria = "[Domain Name] = " & Quotes(mstrDomainName)
-        If (iScanOption = 0) Then
+        If (iScanOption = ScanOptionEnum.SCAN_OPTION_ALL) Then
             Call GetComputersInDomain(mstrDomainName, strDatabaseName)
             strSourceDB = strDatabaseName
             strSourceTable = "tblServers"
-        ElseIf (iScanOption = 1) Then
+        ElseIf (iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED) Then
             strSourceDB = strDatabaseName
             strSourceTable = "tblDomainSummaryHostsList"
-        ElseIf (iScanOption = 2) Then
+        ElseIf (iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE) Then
             strSourceDB = strDatabaseName
             strSourceTable = "tblProfileComputerList"
             strCriteria = strCriteria & " AND [Profile Name] = " & Quotes(mstrScanProfileName)

@@ -255,7 +255,7 @@ ErrHandler:
         ' or tblADServers when EnumMode is nonzero. 1 uses tblDomainSummaryHostsList. 2 uses
         ' tblProfileComputerList filtered by profile name. Every option is also filtered by
         ' mstrDomainName.
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             If Me.EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
                 strServiceName = strDatabaseName
@@ -265,10 +265,10 @@ ErrHandler:
                 strTemp = "tblADServers"
             End If
 
-        ElseIf iScanOption = 1 Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strServiceName = strDatabaseName
             strTemp = "tblDomainSummaryHostsList"
-        ElseIf iScanOption = 2 Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strServiceName = strDatabaseName
             strTemp = "tblProfileComputerList"
             strSelect = strSelect & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -626,7 +626,7 @@ ErrHandler:
         ' This is the same host-list selection as in GetOSInfo.
         strSelect = "[Domain Name] = " & Quotes(mstrDomainName)
 
-        If iScanOption = 0 Then
+        If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
             If Me.EnumMode = 0 Then
                 Call GetComputersInDomain(mstrDomainName, strDatabaseName)
                 strServiceName = strDatabaseName
@@ -635,10 +635,10 @@ ErrHandler:
                 strServiceName = strDatabaseName
                 strTemp = "tblADServers"
             End If
-        ElseIf iScanOption = 1 Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
             strServiceName = strDatabaseName
             strTemp = "tblDomainSummaryHostsList"
-        ElseIf iScanOption = 2 Then
+        ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
             strServiceName = strDatabaseName
             strTemp = "tblProfileComputerList"
             strSelect = strSelect & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
@@ -1056,14 +1056,14 @@ ErrHandler:
             ' The same host-list selection, except that option 0 always uses tblServers here.
             strSelect = "[Domain Name] = " & Quotes(mstrDomainName)
 
-            If iScanOption = 0 Then
+            If iScanOption = ScanOptionEnum.SCAN_OPTION_ALL Then
                 Call GetComputersInDomain(mstrDomainName, strDataBaseName)
                 strServiceName = strDataBaseName
                 strTemp = "tblServers"
-            ElseIf iScanOption = 1 Then
+            ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED Then
                 strServiceName = strDataBaseName
                 strTemp = "tblDomainSummaryHostsList"
-            ElseIf iScanOption = 2 Then
+            ElseIf iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE Then
                 strServiceName = strDataBaseName
                 strTemp = "tblProfileComputerList"
                 strSelect = strSelect & " AND [Profile Name] = " & Quotes(mstrScanProfileName)

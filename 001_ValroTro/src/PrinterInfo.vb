@@ -222,7 +222,7 @@ ErrHandler:
 
         ' 0 uses the domain server list (refreshed first when EnumMode is 0), 1 uses the domain
         ' summary hosts, 2 uses the profile's computers filtered by profile name.
-        If (iScanOption = 0) Then
+        If (iScanOption = ScanOptionEnum.SCAN_OPTION_ALL) Then
             If EnumMode = 0 Then
                 ' Determine what servers are in the current domain
                 GetComputersInDomain(mstrDomainName, strDatabaseName)
@@ -232,10 +232,10 @@ ErrHandler:
                 strTableDatabaseName = strDatabaseName
                 strTableName = "tblADServers"
             End If
-        ElseIf (iScanOption = 1) Then
+        ElseIf (iScanOption = ScanOptionEnum.SCAN_OPTION_SELECTED) Then
             strTableDatabaseName = strDatabaseName
             strTableName = "tblDomainSummaryHostsList"
-        ElseIf (iScanOption = 2) Then
+        ElseIf (iScanOption = ScanOptionEnum.SCAN_OPTION_FROM_SCAN_PROFILE) Then
             strTableDatabaseName = strDatabaseName
             strTableName = "tblProfileComputerList"
             strQuery = strQuery & " AND [Profile Name] = " & Quotes(mstrScanProfileName)
