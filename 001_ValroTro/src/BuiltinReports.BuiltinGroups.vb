@@ -302,7 +302,7 @@ GroupIsMember:
 
             Dim strsplitstring() As String
             Dim i As Integer
-            Dim j As String
+            Dim strJoined As String
 
             ' Only names that contain a separator and do not begin with one are changed. Anything
             ' else falls through and is returned unchanged.
@@ -318,15 +318,15 @@ GroupIsMember:
 
                         Else
 
-                            j = String.Empty
+                            strJoined = String.Empty
                             For i = 0 To strsplitstring.Length - 1
                                 ' Empty pieces are skipped, so a match at either end leaves no
                                 ' gap.
                                 If Not String.IsNullOrEmpty(strsplitstring(i)) Then
-                                    j = j + strsplitstring(i)
+                                    strJoined = strJoined + strsplitstring(i)
                                 End If
                             Next
-                            Result = j
+                            Result = strJoined
 
                         End If
                     End If
