@@ -26,13 +26,11 @@ Partial Public Class BuiltinReports
                 oGroup.RefreshCache(New String() {"primarygroupid"})
 
                 Dim ienum3 As IEnumerator
-                Dim Tmp As Integer
 
                 ienum3 = oGroup.Properties("primarygroupid").GetEnumerator
                 ' The property is read as a list, and the last value read wins.
                 While ienum3.MoveNext
-                    Tmp = CInt(ienum3.Current)
-                    lngGroupToken = Tmp
+                    lngGroupToken = CInt(ienum3.Current)
                 End While
             End If
         Catch objEx As Exception
@@ -155,7 +153,6 @@ Partial Public Class BuiltinReports
     Public Sub GetGroupTypeFromPath(ByVal path As String, ByRef lngGroupToken As Integer)
         Dim oGroup As DirectoryEntry
         Dim ienum3 As IEnumerator
-        Dim Tmp As Integer
         Try
             If mblnHasRights = True Then
                 oGroup = New DirectoryEntry(path)
@@ -167,11 +164,9 @@ Partial Public Class BuiltinReports
             lngGroupToken = 0
             If Not oGroup Is Nothing Then
                 oGroup.RefreshCache(New String() {"grouptype"})
-                Tmp = 0
                 ienum3 = oGroup.Properties("grouptype").GetEnumerator
                 While ienum3.MoveNext
-                    Tmp = CInt(ienum3.Current)
-                    lngGroupToken = Tmp
+                    lngGroupToken = CInt(ienum3.Current)
                 End While
             End If
         Catch objEx As Exception
