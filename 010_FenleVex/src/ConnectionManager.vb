@@ -201,8 +201,6 @@ Imports System.Runtime.InteropServices
     End Sub
     Private Sub Class_Terminate_Renamed()
         'destroys collection when this class is terminated
-        Dim sint As Short
-        sint = 0
 
         If Not colConnectAsInfoList Is Nothing Then
             Do While colConnectAsInfoList.Count > 0
