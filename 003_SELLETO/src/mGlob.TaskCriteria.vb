@@ -74,6 +74,8 @@ Partial Friend Module mGlob
                         oRs.MoveNext()
                     Loop
                     oRs.Close()
+                Else
+                    GoTo Error_Handler_Exit
                 End If
 
                 If OpenRecordSet(oRs, strEmptyCriteria2, oSourceConn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly) Then
@@ -89,6 +91,8 @@ Partial Friend Module mGlob
                         oRs.MoveNext()
                     Loop
                     CloseRecordset(oRs, True)
+                Else
+                    GoTo Error_Handler_Exit
                 End If
                 oDestConn.CommitTrans()
                 blnInTrans = False
@@ -99,6 +103,8 @@ Partial Friend Module mGlob
 ' Reached after both the normal path and Error_Handler, so the recordset and connections are
 ' released even when a step fails midway.
 Error_Handler_Exit:
+        ' A source query that failed left the transaction open, and its deletes are undone here.
+        If blnInTrans Then oDestConn.RollbackTrans()
 
         If oRs IsNot Nothing Then
             CloseRecordset(oRs, True)
@@ -174,6 +180,8 @@ Error_Handler:
                         oRs.MoveNext()
                     Loop
                     CloseRecordset(oRs, True)
+                Else
+                    GoTo Error_Handler_Exit
                 End If
                 oDestConn.CommitTrans()
                 blnInTrans = False
@@ -183,6 +191,8 @@ Error_Handler:
             CloseConnection(oSourceConn)
         End If
 Error_Handler_Exit:
+        ' A source query that failed left the transaction open, and its deletes are undone here.
+        If blnInTrans Then oDestConn.RollbackTrans()
         If oRs IsNot Nothing Then
             CloseRecordset(oRs, True)
         End If
