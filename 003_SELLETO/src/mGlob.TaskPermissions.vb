@@ -85,6 +85,8 @@ Partial Module mGlob
           Loop
           
           rsSource.Close()
+        Else
+          GoTo LocalExit
         End If
         
         If blnHasUsersListSelection = True Then
@@ -99,6 +101,8 @@ Partial Module mGlob
             Loop
             
             rsSource.Close()
+          Else
+            GoTo LocalExit
           End If
         End If
         
@@ -137,8 +141,12 @@ Partial Module mGlob
               
               CloseRecordset(rsSource2, True)
               
+            Else
+              GoTo LocalExit
             End If
             rsSource.Close()
+          Else
+            GoTo LocalExit
           End If
         End If
         
@@ -163,6 +171,8 @@ Partial Module mGlob
           Loop
          
           CloseRecordset(rsSource, True)
+        Else
+          GoTo LocalExit
         End If
 
         cnDest.CommitTrans()
@@ -174,7 +184,9 @@ Partial Module mGlob
     
 LocalExit:
     ' Reached on success and, through Resume LocalExit, after an error, so anything still open is
-    ' released on both paths.
+    ' released on both paths. A source query that failed left the transaction open, and its
+    ' deletes are undone here.
+    If blnInTrans Then cnDest.RollbackTrans()
     If rsSource Is Nothing = False Then CloseRecordset(rsSource, True)
     If rsSource2 Is Nothing = False Then CloseRecordset(rsSource2, True)
     If cnSource Is Nothing = False Then CloseConnection(cnSource)
