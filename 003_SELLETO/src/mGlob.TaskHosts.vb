@@ -24,7 +24,8 @@ Partial Module mGlob
     ''' strTaskName, and only that task's old rows are removed first.
     ''' </summary>
     Private Sub MoveHostsInfoOfReportsForTask(ByRef strMoveDataTo As String, ByRef strSourceDB As String, ByRef strDestDB As String, ByRef blnStandardTask As Boolean, Optional ByRef strTaskName As String = "", Optional ByRef blnpermissionreport As Boolean = False, Optional ByRef blnbuiltinreports As Boolean = False)
-        ' A failing Execute or field read is logged and undoes every change made to the target.
+        ' A failing Execute, field read or source query is logged and undoes every change made to
+        ' the target.
         On Error GoTo MoveFailed
 
         Dim adoConnection_Source As Object
@@ -92,6 +93,8 @@ Partial Module mGlob
                         adoRecordset.MoveNext()
                     Loop
                     adoRecordset.Close()
+                Else
+                    GoTo MoveCleanup
                 End If
 
 
@@ -127,6 +130,8 @@ Partial Module mGlob
                             adoRecordset.MoveNext()
                         Loop
                         adoRecordset.Close()
+                    Else
+                        GoTo MoveCleanup
                     End If
 
 
@@ -136,6 +141,8 @@ Partial Module mGlob
                             adoRecordset.MoveNext()
                         Loop
                         adoRecordset.Close()
+                    Else
+                        GoTo MoveCleanup
                     End If
                 End If
 
@@ -165,6 +172,8 @@ Partial Module mGlob
                             adoConnection_Target.Execute("INSERT INTO " & strHostSettingsTable_temp & "([TaskName], [Report Name], [Host Input Option], [Profile Name], [Profile Type]) VALUES(" & Quotes(strTaskName) & "," & Quotes(adoRecordset("Report Name").Value) & "," & Quotes(adoRecordset("Host Input Option").Value) & "," & Quotes(adoRecordset("Profile Name").Value) & "," & Quotes(adoRecordset("Profile Type").Value) & ")")
                             adoRecordset.MoveNext()
                         Loop
+                    Else
+                        GoTo MoveCleanup
                     End If
                 End If
 

@@ -130,4 +130,32 @@ Public Class ProfileAndTaskTests
         Assert.False(File.Exists(Path.Combine(Data, "Tasks", _name & ".job")))
     End Sub
 
+    ' A task's settings saved back from the temporary store whose tables can't be read: the
+    ' task's saved rows stay as they were.
+    <Fact>
+    Public Sub TaskSettingsStayWhenTheSourceCannotBeRead()
+        Dim files As String() = {"source", "target"}.Select(Function(n)
+                                                                Dim handler As New ARKManager70.DataHandler With {.GStr_Path = Path.Combine(Path.GetTempPath(), _name & n) & "/"}
+                                                                Directory.CreateDirectory(handler.GStr_Path)
+                                                                handler.CheckDb("TempScheduleInfo")
+                                                                Return handler.DbName("TempScheduleInfo")
+                                                            End Function).ToArray()
+        Dim tables As String() = {"tblDomainScanOption", "tblCriteria1", "tbltCustomList", "tblFolderPermReportLevelOptions"}
+        Dim cn As Object = CreateObject("ADODB.Connection")
+        For Each file As String In files
+            cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
+            For Each table As String In tables
+                cn.Execute(If(file = files(0), "Drop Table " & table, "Insert into " & table & " ([TaskName]) values ('" & If(table = "tbltCustomList", "Task", _name) & "')"))
+            Next
+            cn.Close()
+        Next
+        For Each move As Object() In {New Object() {"MoveHostsInfoOfReportsForTask", "Perm", files(0), files(1), True, _name, False, False},
+                                      New Object() {"MoveCriteriaInfoOfReportsForTask", "Perm", files(0), files(1), _name},
+                                      New Object() {"MoveCustomDataForTask", "Perm", files(0), files(1)},
+                                      New Object() {"MoveSettingsInfoOfPermissionsReportForTask", "Perm", files(0), files(1), _name, False, False}}
+            Program.GetType("SELLETO.mGlob", True).GetMethod(CStr(move(0)), Members).Invoke(Nothing, move.Skip(1).ToArray())
+        Next
+        Assert.All(tables, Sub(t) Assert.True(CBool(Run("mGlob", "HasData", "Select * from " & t, files(1))), t))
+    End Sub
+
 End Class
