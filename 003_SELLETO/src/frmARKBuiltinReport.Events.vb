@@ -298,14 +298,14 @@ ErrHandler:
         End If
     End Sub
     ''' <summary>
-    ''' While optDom0 is checked, its Tag records the chosen account type: 0, 1, or -1 for neither.
-    ''' optDom_CheckedChanged restores it.
+    ''' While optDom0 is checked, its Tag records the chosen account type as text: "0", "1", or
+    ''' "-1" for neither. optDom_CheckedChanged restores it.
     ''' </summary>
     Private Sub optAcctType_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optAcctType2.CheckedChanged, optAcctType1.CheckedChanged, optAcctType0.CheckedChanged
         If eventSender.Checked Then
             Dim Index As Short = eventSender.TabIndex
             If optDom0.Checked Then
-                optDom0.Tag = IIf(optAcctType0.Checked, 0, IIf(optAcctType1.Checked, 1, -1))
+                optDom0.Tag = CStr(IIf(optAcctType0.Checked, 0, IIf(optAcctType1.Checked, 1, -1)))
             End If
         End If
     End Sub
@@ -318,7 +318,7 @@ ErrHandler:
             optAcctType0.Enabled = (Index = 58)
             optAcctType1.Enabled = True
 
-            If Index = 0 Then
+            If Index = 58 Then
 
                 ' A Tag that was never set, or that holds "-1", clears both account types.
                 If optDom0.Tag = "" Or optDom0.Tag = "-1" Then

@@ -107,4 +107,21 @@ Public Class SystemReportTests
         WaitUntil(Function() Not filterCustomize.Any(Function(m) CType(Item(main, m), ToolStripItem).Enabled))
     End Sub
 
+    ' frmARKBuiltinReport's account input: Server allows no Global Group and picks Local Group;
+    ' Domain again gives back the Global Group chosen under it.
+    <Fact>
+    Public Sub BuiltinReportAccountTypeComesBackWithDomain()
+        Using window As Form = CType(Activator.CreateInstance(Program.GetType("SELLETO.frmARKBuiltinReport", True)), Form)
+            Dim opt As Func(Of String, RadioButton) = Function(name) CType(Item(window, name), RadioButton)
+            opt("optDom0").Checked = True
+            opt("optAcctType0").Checked = True
+            opt("optDom1").Checked = True
+            Assert.False(opt("optAcctType0").Enabled)
+            Assert.True(opt("optAcctType1").Checked)
+            opt("optDom0").Checked = True
+            Assert.True(opt("optAcctType0").Enabled)
+            Assert.True(opt("optAcctType0").Checked)
+        End Using
+    End Sub
+
 End Class
