@@ -94,8 +94,13 @@ Imports Microsoft.VisualBasic.Compatibility
 			Select Case Replace(MObj_DataHandler.GStr_Tab, "Resources-", "")
 				Case "Folders"
 					' The grouping columns match the Fields list for this tab, which collapses
-					' duplicate rows produced by the security join.
-					GroupBy = " GROUP BY [Share Name], [Folder Path], [Sub-Folders], [Owner], [User Name], [Security], [Inherited], [Apply To]"
+					' duplicate rows produced by the security join. The Contents listing reads
+					' tblFolders alone, with its own fields, so it is not grouped.
+					If ListOption = "Contents" Then
+						GroupBy = ""
+					Else
+						GroupBy = " GROUP BY [Share Name], [Folder Path], [Sub-Folders], [Owner], [User Name], [Security], [Inherited], [Apply To]"
+					End If
 				Case "Files"
 					' [SNo] is grouped so that the ORDER BY on it stays valid in this grouped
 					' query.

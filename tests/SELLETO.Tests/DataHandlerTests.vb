@@ -75,4 +75,17 @@ Public Class DataHandlerTests
         End Try
     End Sub
 
+    ' The Folders tab's Contents listing reads tblFolders alone, so it is not grouped on the
+    ' security columns that only the permissions listing joins in.
+    <Fact>
+    Public Sub FoldersContentsQueryIsNotGrouped()
+        Dim handler As DataHandler = NewHandler("Resources")
+        handler.GStr_Tab = "Resources-Folders"
+        handler.GStr_Host = "host1"
+        Dim folders As New Resource
+        folders.GObj_DataHandler = handler
+        folders.ListOption = "Contents"
+        Assert.Equal("Select  [Folder Name], [Folder Path] From tblFolders Where tblFolders.[Host Name]='\\host1'", folders.Query)
+    End Sub
+
 End Class
