@@ -141,9 +141,12 @@ Partial Public Class DataHandler
                         Me.CopyTableStructure(Sysconnectionstring, "tblScheduleMast", "tblScheduledReports", "")
                         MoveScheduleMasterData(Sysconnectionstring, "")
                         ' These criteria text rewrites run only on the one-time migration path.
-                        ' They change "(ex: ...)" wording to "(e.g. ...)".
-                        cnSys.execute("Update tblcriteria1 set criteria1 = " & Quotes("OS type (e.g. Windows 2000 Server)") & " where criteria1 = " & Quotes("OS type (ex: Windows 2000 Server)"), , 128S)
-                        cnSys.execute("update tblcriteria1 set criteria1 = " & Quotes("Server type (e.g. Domain Controller, Member Server)") & " where criteria1 = " & Quotes("Server type (ex: Domain Controller, Member Server)"), , 128S)
+                        ' They change "(ex: ...)" wording to "(e.g. ...)". A database without
+                        ' tblCriteria1 has no such rows; that table is created further down.
+                        If Me.doesTableExits(Sysconnectionstring, "tblCriteria1") Then
+                            cnSys.execute("Update tblcriteria1 set criteria1 = " & Quotes("OS type (e.g. Windows 2000 Server)") & " where criteria1 = " & Quotes("OS type (ex: Windows 2000 Server)"), , 128S)
+                            cnSys.execute("update tblcriteria1 set criteria1 = " & Quotes("Server type (e.g. Domain Controller, Member Server)") & " where criteria1 = " & Quotes("Server type (ex: Domain Controller, Member Server)"), , 128S)
+                        End If
                     Else
                         ' Tables that already existed may hold the narrower column sizes, so they
                         ' are widened to 255 on every pass.
