@@ -654,12 +654,6 @@ Friend Class E_MailWindow
 
                     SuccessReport = True
 
-                    ' Disposing the attachment releases its open file, which the caller needs
-                    ' before it can delete the export subfolder.
-                    m.Attachments.Clear()
-                    objSmtpMail = Nothing
-                    attachement.Dispose()
-
                 Catch smtpEx As System.Net.Mail.SmtpFailedRecipientsException
 
                     ' SmtpFailedRecipientsException derives from SmtpException, so this catch must
@@ -698,6 +692,15 @@ Friend Class E_MailWindow
 
                     'Defining log error message 
                     Common.WriteToLogFile(MODULE_NAME, "SendEmail", ex.Message, mstrErrorLogFileName, 0)
+
+                Finally
+
+                    ' Disposing the attachment releases its open file, sent or not, which the caller
+                    ' needs before it can delete the export subfolder.
+                    m.Attachments.Clear()
+                    objSmtpMail = Nothing
+                    attachement.Dispose()
+                    m.Dispose()
 
                 End Try
 

@@ -29,8 +29,8 @@ Public Class DirectoryServicesTests
         Directory.Delete(_folder, True)
     End Sub
 
-    Private Function NewMailer() As Mailer
-        Dim mailer As New Mailer("Admin Report Kit", "SELLETO", "7.4.1", "Disk Usage", Path.Combine(_folder, "export"), Path.Combine(_folder, "SELLETOErrorLog.Log"), False, 10, "127.0.0.1", "reports@example.com")
+    Private Function NewMailer(Optional ByVal server As String = "127.0.0.1") As Mailer
+        Dim mailer As New Mailer("Admin Report Kit", "SELLETO", "7.4.1", "Disk Usage", Path.Combine(_folder, "export"), Path.Combine(_folder, "SELLETOErrorLog.Log"), False, 10, server, "reports@example.com")
         mailer.AddReportHeader("Report Name", "Disk Usage")
         Return mailer
     End Function
@@ -62,6 +62,20 @@ Public Class DirectoryServicesTests
         Assert.Equal("Zipped report", Received(2, "subject.txt"))
         Assert.Contains("<td>host01</td>", Received(2, Path.Combine("Disk Usage.zip.unzipped", "Disk_Usage.html")))
         Assert.Empty(Directory.GetDirectories(Path.Combine(_folder, "export")))
+    End Sub
+
+    ' No server listens on 127.0.0.2: the send fails, and the report file is let go, so that the
+    ' caller can delete it.
+    <Fact>
+    Public Sub FailedSendLetsGoOfTheReportFile()
+        Dim report As String = Path.Combine(_folder, "Disk Usage.csv")
+        File.WriteAllText(report, "host01")
+        Answer("MessageBoxForm", Sub(box) box.Close())
+        Using window As Form = CType(GetType(Mailer).GetMethod("NewMailWindow", Members).Invoke(NewMailer("127.0.0.2"), New Object() {Hosts()}), Form)
+            Assert.False(CBool(window.GetType().GetMethod("SendEmail", Members).Invoke(window, New Object() {"reports@example.com", "ops@example.com", "Report", "See attached.", "csv", "127.0.0.2", report, False, "", "", ""})))
+        End Using
+        [Stop]()
+        File.Open(report, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
     End Sub
 
     ' Runs the steps on the open windows, one per tick of a timer, while the mail window is shown
