@@ -37,13 +37,14 @@ Public Class frmAccountProfile
             ' The old rows for this profile are deleted before any insert, so finishing again
             ' replaces the saved profile instead of adding duplicate rows.
             Call Zap(UserProfInfoObject.ProfileName, UserProfInfoObject.DatabasePath, UserProfInfoObject.ErrorLogFileName)
+            Dim blnSaved As Boolean = True
             ' Each server key is saved as the Domain Name and its value as the Host Name. Entries
             ' with an empty server name are skipped.
             For Each strServerKey As String In UserProfInfoObject.SelectedServers.Keys
                 Dim strServerName As String = String.Empty
                 UserProfInfoObject.SelectedServers.TryGetValue(strServerKey, strServerName)
                 If Not String.IsNullOrEmpty(strServerName) Then
-                    Call SaveUserProfileInDB(UserProfInfoObject, strServerName, strServerKey)
+                    If Not SaveUserProfileInDB(UserProfInfoObject, strServerName, strServerKey) Then blnSaved = False
                 End If
             Next
 
@@ -56,12 +57,12 @@ Public Class frmAccountProfile
                     If arrString.Count > 0 Then
                         strHostName = arrString(0).ToString
                     End If
-                    Call SaveUserProfileDetails(UserProfInfoObject.ProfileName, UserProfInfoObject, strUserkey, arrString)
+                    If Not SaveUserProfileDetails(UserProfInfoObject.ProfileName, UserProfInfoObject, strUserkey, arrString) Then blnSaved = False
                 End If
             Next
             ' Reached only when the navigator accepts finish. On a dialog shown with ShowDialog,
-            ' setting DialogResult closes it with OK.
-            Me.DialogResult = DialogResult.OK
+            ' setting DialogResult closes it with OK; a row that failed to save leaves it open.
+            If blnSaved Then Me.DialogResult = DialogResult.OK
         End If
     End Sub
 

@@ -99,14 +99,10 @@ Public Class DomainScannerTests
         Assert.Contains("already exists", ex.Message)
     End Sub
 
-    <Fact>
-    Public Sub AccountProfileWizardTakesServersFromAScanProfileThenAccountsAndSavesTheProfile()
-        Assert.True(_profiles.CreateProfileFromComputerList("This machine", ScanProfileTypeEnum.spTypeSelectedComputerList, ScanProfileCreationDispositionEnum.spDispositionCreateNew, New String() {"WORKGROUP\" & _host}))
-        ' As 003 mGlob.AccountProfiles calls it.
-        Dim accounts As New UserProfile
-        accounts.AppPath = _folder
-        accounts.ErrorLogFileName = _folder & "\SELLETOErrorLog.Log"
-        Dim steps As New List(Of String)
+    ' Runs the account profile wizard on New: servers from the scan profile "This machine", the
+    ' account root, the name given, Finish; a wizard that Finish leaves open is closed. Returns the
+    ' name handed back.
+    Private Function AccountWizard(ByVal accounts As UserProfile, ByVal name As String, ByVal steps As List(Of String)) As String
         Dim failure As Exception = Nothing
         Dim driver As New Timer With {.Interval = 50}
         AddHandler driver.Tick,
@@ -126,8 +122,9 @@ Public Class DomainScannerTests
                     view.dgAccounts.ClearSelection()
                     view.dgAccounts.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "root").Selected = True
                     view.cmdAdd.PerformClick()
-                    view.txtProfileName.Text = "Admins"
+                    view.txtProfileName.Text = name
                     wizard.cmdFinish.PerformClick()
+                    If wizard.DialogResult = Windows.Forms.DialogResult.None Then wizard.cmdClose.PerformClick()
                 Catch ex As Exception
                     failure = ex
                     wizard.Close()
@@ -136,16 +133,34 @@ Public Class DomainScannerTests
         driver.Start()
         Dim newName As String = String.Empty
         accounts.CreateNewAccountProfile(newName)
-
         If failure IsNot Nothing Then Throw New Exception("wizard", failure)
+        Return newName
+    End Function
+
+    <Fact>
+    Public Sub AccountProfileWizardTakesServersFromAScanProfileThenAccountsAndSavesTheProfile()
+        Assert.True(_profiles.CreateProfileFromComputerList("This machine", ScanProfileTypeEnum.spTypeSelectedComputerList, ScanProfileCreationDispositionEnum.spDispositionCreateNew, New String() {"WORKGROUP\" & _host}))
+        ' As 003 mGlob.AccountProfiles calls it.
+        Dim accounts As New UserProfile
+        accounts.AppPath = _folder
+        accounts.ErrorLogFileName = _folder & "\SELLETOErrorLog.Log"
+        Dim steps As New List(Of String)
+        Assert.Equal("Admins", AccountWizard(accounts, "Admins", steps))
         Assert.Equal(New String() {"Step 1 of 2:  Select servers to view Users and Groups", "Step 2 of 2:  Select User/Group Account(s)"}, steps)
-        Assert.Equal("Admins", newName)
         Dim saved As New List(Of String)
         accounts.GetSavedUserProfile(saved)
         Assert.Equal(New String() {"Admins"}, saved.ToArray())
         Dim details As New Dictionary(Of String, List(Of String))
         Assert.True(accounts.GetProfileDetails("Admins", details))
         Assert.Equal(New String() {"root"}, details.Keys.ToArray())
+
+        ' A profile whose account row cannot be written (its table lacks a column) is not saved:
+        ' Finish leaves the wizard open.
+        Dim db As Object = CreateObject("ADODB.Connection")
+        db.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(_folder, UserProfile.ENTERPRISE_USER_PROFILE_DATABASE))
+        db.Execute("ALTER TABLE [tblUserSavedProfileDetails] DROP COLUMN [Host Name]")
+        db.Close()
+        Assert.Equal("", AccountWizard(accounts, "Auditors", New List(Of String)))
     End Sub
 
     <Fact>
