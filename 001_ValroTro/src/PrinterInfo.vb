@@ -283,6 +283,9 @@ ErrHandler:
                                 ' reported below comes from WMIOpenObjectEx.
                                 If Not IsNothing(objErr) Then objErr = Nothing
                                 If WMIOpenObjectEx(strHostName, "root\cimv2", mstrUserName, mstrPassword, objWMIConnection, objErr) Then
+                                    ' Cleared first, so a failed query leaves Nothing rather than the
+                                    ' printers of the host before.
+                                    objPrinterwmi = Nothing
                                     objPrinterwmi = objWMIConnection.ExecQuery("SELECT * FROM win32_Printer")
                                     If Not objPrinterwmi Is Nothing Then
                                         ' A host that returns no printers gets an error row with
