@@ -432,9 +432,6 @@ errhandler:
     ' mstrHostName = Enumerated Host 
 
     Public Function EnumerateGroups(ByVal mstrHostName As String, ByVal strDataBaseName As String, ByVal strDomainName As String) As Boolean
-        ' Any failing statement, whether the bind, the SID conversion or the row write, is skipped
-        ' and the loop goes on with the next entry.
-        On Error Resume Next
         Dim IsdataBase As Boolean
         Dim DirSrchr As DirectorySearcher
         Dim DirEtry As DirectoryEntry
@@ -476,6 +473,10 @@ errhandler:
         ' Each directory entry opens its own connection and recordset and closes them before the
         ' next entry. The cancel flag is checked at the start and again after the row is written.
         Dim resColl As SearchResultCollection = DirSrchr.FindAll
+        ' A failed bind or search goes to the caller, EnumerateObjects, which logs it. From here on
+        ' any failing statement, whether the SID conversion or the row write, is skipped and the
+        ' loop goes on with the next entry.
+        On Error Resume Next
         For Each resEnt In resColl
             If mbUserCanceled = True Then Exit For
             If BackEndDatabase = 0 Then
@@ -560,7 +561,6 @@ errhandler:
     ' strDomainName = Then Enumbrated Domain
     ' mstrHostName = Enumerated Host 
     Public Function EnumerateUsers(ByVal mstrHostName As String, ByVal strDataBaseName As String, ByVal strDomainName As String) As Boolean
-        On Error Resume Next
         Dim IsdataBase As Boolean
         Dim DirSrchr As DirectorySearcher
         Dim DirEtry As DirectoryEntry
@@ -595,6 +595,8 @@ errhandler:
         DirSrchr.PageSize = 1000
         objProcessingDlg.EnableCancelButton(False)
         Dim resColl As SearchResultCollection = DirSrchr.FindAll
+        ' As in EnumerateGroups, a failed bind or search goes to the caller.
+        On Error Resume Next
         For Each resEnt In resColl
             If mbUserCanceled = True Then Exit For
             If BackEndDatabase = 0 Then
