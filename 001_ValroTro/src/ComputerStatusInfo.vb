@@ -296,6 +296,7 @@ ErrHandler:
                                 If WMIOpenObjectEx(strComputerName, "root\cimv2", mstrUserName, mstrPassword, objWMIServiceObj, objErrorWMIObject) Then
                                     'GETS THE OPERATING SYSTEM AND THE VERSION OF OPERATING SYSTEM TO BE ABLE TO 
                                     'FURTHER RUN QUERIES
+                                    objComputerColl = Nothing
                                     objComputerColl = objWMIServiceObj.ExecQuery("SELECT * FROM Win32_OperatingSystem")
                                     If Not objComputerColl Is Nothing Then
                                         If objComputerColl.Count > 0 Then

@@ -526,6 +526,7 @@ PROC_ERR:
 								If WMIOpenObjectEx(strComputerName, "root\cimv2", mstrUserName, mstrPassword, objMainWMIService, varWMIConnectionContext) Then
 
 									' Get the display setting objects
+									objWMIObjectSet = Nothing
 									objWMIObjectSet = objMainWMIService.ExecQuery("SELECT * FROM Win32_VideoController")
 
 									' A result of Nothing records no error row. Only an empty
@@ -884,6 +885,7 @@ PROC_ERR:
 								If WMIOpenObjectEx(strComputerName, "root\cimv2", mstrUserName, mstrPassword, objMainWMIService, varWMIConnectionContext) Then
 
 									' Get the display setting objects
+									objWMIObjectSet = Nothing
 									objWMIObjectSet = objMainWMIService.ExecQuery("SELECT * FROM Win32_DesktopMonitor")
 
 									If Not (objWMIObjectSet Is Nothing) Then

@@ -425,6 +425,7 @@ PrepareReport_Error:
                                 If WMIOpenObjectEx((strHostName), "root\cimv2", mstrUserName, mstrPassword, objWMISvc, objWMIError) Then
 
                                     ' - instantiate the bios object
+                                    objBIOSInfo = Nothing
                                     objBIOSInfo = objWMISvc.ExecQuery("SELECT * FROM Win32_BIOS")
 
                                     If IsNothing(objBIOSInfo) = False Then
@@ -670,6 +671,7 @@ PrepareReport_Error:
                                 If WMIOpenObjectEx((strHostName), "root\cimv2", mstrUserName, mstrPassword, objWMISvc, objWMIError) Then
 
                                     ' - instantiate the physical memory object
+                                    objPhysicalMemory = Nothing
                                     objPhysicalMemory = objWMISvc.ExecQuery("SELECT * FROM Win32_PhysicalMemory")
 
                                     If IsNothing(objPhysicalMemory) = False Then
@@ -977,6 +979,7 @@ PrepareReport_Error:
                                 If WMIOpenObjectEx((strHostName), "root\cimv2", mstrUserName, mstrPassword, objWMISvc, objWMIError) Then
 
                                     ' - instantiate the processesor object
+                                    objProcessorObjList = Nothing
                                     objProcessorObjList = objWMISvc.ExecQuery("SELECT * FROM Win32_PROCESSOR")
 
                                     If IsNothing(objProcessorObjList) = False Then
@@ -1269,6 +1272,7 @@ PrepareReport_Error:
 
                                     ' - instantiate the local disk drive object
 
+                                    objCDRomDriveList = Nothing
                                     objCDRomDriveList = objWMISvc.ExecQuery("SELECT * FROM Win32_LogicalDisk WHERE DriveType=" & WMIWin32DriveType.WMIWin32DriveType_HardDisk)
 
                                     ' Only logical disks whose DriveType equals

@@ -602,6 +602,7 @@ ProcError:
                                     objServerError = Nothing
                                 End If
                                 If (WMIOpenObjectEx(strHostName, "root\cimv2\Applications\MicrosoftIE", mstrUserName, mstrPassword, objWMIService, objServerError)) Then
+                                    objItems = Nothing
                                     objItems = objWMIService.ExecQuery("SELECT * FROM MicrosoftIE_Summary")
                                     If (Not objItems Is Nothing) Then
                                         If (objItems.Count > 0) Then

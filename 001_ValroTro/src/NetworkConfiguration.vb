@@ -323,6 +323,7 @@ PrepareReport_Error:
                                 If WMIOpenObjectEx(strHostName, "root\cimv2", mstrUserName, mstrPassword, Objects, varRetVal) Then
 
                                     'Query each NetworkAdapterConfiguration instance
+                                    objItemSet = Nothing
                                     objItemSet = Objects.ExecQuery("SELECT * FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True")
                                     'Verify the results
                                     If Not objItemSet Is Nothing Then
@@ -700,6 +701,7 @@ PrepareReport_Error:
                                 End If
                                 If WMIOpenObjectEx(strHostName, "root\cimv2", mstrUserName, mstrPassword, Objects, varRetVal) Then
                                     'Query each NetworkLoginProfile instance
+                                    objItemSet = Nothing
                                     objItemSet = Objects.ExecQuery("SELECT * FROM Win32_NetworkLoginProfile")
                                     'Verify the results
                                     If Not objItemSet Is Nothing Then
@@ -900,6 +902,7 @@ PrepareReport_Error:
                                 If WMIOpenObjectEx(strHostName, "root\cimv2", mstrUserName, mstrPassword, Objects, varRetVal) Then
 
                                     'Query each NetworkAdapter instance
+                                    objItemSet = Nothing
                                     objItemSet = Objects.ExecQuery("SELECT * FROM Win32_NetworkAdapter")
                                     'Verify the results
                                     If Not objItemSet Is Nothing Then
@@ -1130,6 +1133,7 @@ PrepareReport_Error:
                                 If WMIOpenObjectEx(strHostName, "root\cimv2", mstrUserName, mstrPassword, Objects, varRetVal) Then
 
                                     'Query each Win32_NetworkProtocol instance
+                                    objItemSet = Nothing
                                     objItemSet = Objects.ExecQuery("SELECT * FROM Win32_NetworkProtocol")
                                     'Verify the results
                                     If Not objItemSet Is Nothing Then

@@ -334,6 +334,7 @@ ErrHandler:
                                 If (WMIOpenObjectEx(strHostName, "root\cimv2", mstrUserName, mstrPassword, vOperatingSystem, varConnError)) Then
                                     ' Win32_OperatingSystem normally returns one instance, but
                                     ' every returned instance is written.
+                                    vWMIObjects = Nothing
                                     vWMIObjects = vOperatingSystem.ExecQuery("SELECT * FROM Win32_OperatingSystem")
 
                                     If Not vWMIObjects Is Nothing Then
@@ -697,6 +698,7 @@ ErrHandler:
 
                                     ' Each Win32_QuickFixEngineering instance becomes one
                                     ' tblHotFixes row, unless its ID is filtered out below.
+                                    vWMIObjects = Nothing
                                     vWMIObjects = vOperatingSystem.ExecQuery("SELECT * FROM Win32_QuickFixEngineering")
 
                                     If Not vWMIObjects Is Nothing Then
