@@ -201,6 +201,7 @@ Partial Public Class DataHandler
             End If
 
         Catch ex As System.Exception
+            mGlob.WriteToLog(Err.Number, Err.Description, MODULE_NAME, "UpdateSchedulePrincipalTable")
             CloseIfOpen(rsServers)
             CloseIfOpen(rs2)
             CloseIfOpen(rsDomains)
