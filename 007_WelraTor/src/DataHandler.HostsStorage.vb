@@ -196,7 +196,7 @@ ErrHandler:
             oInfo.IsMDB = False
             ' "1=2" returns no rows, only the table layout. If this fails, the domain is not
             ' refreshed.
-            If Not GetSQLRecordSet(cnSQL, rsSQL, ADConnectionManager.GetSQLDBName(), "Select * from [MainDBtblServers] where 1=2") Then
+            If Not GetSQLRecordSet(cnSQL, rsSQL, ADConnectionManager.GetSQLDBName(), "Select * from [" & ADConnectionManager.GetSQLTablesName() & "MainDBtblServers] where 1=2") Then
                 Exit Sub
             End If
             oInfo.rsSQLConnct = rsSQL
