@@ -17,9 +17,8 @@ Partial Friend Class frmExporter
     ''' </summary>
     Private Sub CollectStandardDomainReportForProfile_Email(ByRef strReportDBName As String, ByRef strTaskName As String, ByRef strResourceName As String, ByRef strReportTabName As String, ByRef strDomainName As String, ByRef iScanOption As Short, ByRef strProfileName As String, ByRef ProfileType As ProfileTypeEnum, ByRef strExportReport As String, ByRef strExportFormat As String, ByRef strPrintReport As String, ByRef strPrinterName As String)
 
-        ' A failing statement is skipped and the next one runs. For example, if Collect raises an
-        ' error, bl_ResultValue stays False and the grid is left unfilled.
-        On Error Resume Next
+        ' Any runtime error is logged and skips the export below for this domain.
+        On Error GoTo ErrorHandler
 
         Dim bl_ResultValue As Boolean
         Dim obj_Object As Object
@@ -124,7 +123,11 @@ Status:
 Finish:
         strstart = Nothing
         obj_Object = Nothing
+        Exit Sub
 
+ErrorHandler:
+        WriteToLogFile(ApplicationPath("SELLETOErrorLog.Log"), Err.Number, Err.Description, "Schedule", "CollectStandardDomainReportForProfile_Email", strDomainName)
+        obj_Object = Nothing
     End Sub
 
     ''' <summary>
