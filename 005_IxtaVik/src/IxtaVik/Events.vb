@@ -326,9 +326,9 @@ ErrorHandler:
     ''' is read, but the connection is still opened and closed.
     ''' </summary>
     Public Sub GetEventDetailsFromSavedLogs()
-        ' Errors here are never logged. A failing statement is skipped and the next one runs, so a
-        ' row can be updated with some fields unset.
-        On Error Resume Next
+        ' A failure is recorded as in GetEventDetails and ends the copy. Rows already saved stay;
+        ' ProcExit drops the row being filled and closes what is open.
+        On Error GoTo ErrorHandler
 
         Dim blnDBOpened As Boolean
         Dim strConnectionString As String = String.Empty
@@ -438,6 +438,12 @@ ErrorHandler:
 
                 End If
             End If
+ProcExit:
+            ' Errors from here on are skipped, so every close below runs.
+            On Error Resume Next
+            If DBRecordSetObj.EditMode <> 0 Then DBRecordSetObj.CancelUpdate()
+            If objEventLogReaderTemp IsNot Nothing Then objEventLogReaderTemp.Dispose()
+            If objEventLogReader IsNot Nothing Then objEventLogReader.Dispose()
             SELLETOCommon.Utilities.RemoveSession(mstrHostName, nSessionID)
 
             If ADConnectionManager.BackEndDatabase = ConnectionManager.enumBackEndDatabase.Access Then
@@ -458,6 +464,10 @@ ErrorHandler:
         If (Not ADOConnectionObj Is Nothing) Then
             ADOConnectionObj = Nothing
         End If
+        Exit Sub
+ErrorHandler:
+        CommonFunctions.SetErrorInfo(mstrReportDBName, mstrHostName, mstrTabName, mstrTabName, Err.Number, Err.Description, c_ModuleName, "GetEventDetailsFromSavedLogs", "Events", TimeStamp)
+        Resume ProcExit
     End Sub
     ''' <summary>
     ''' Only raises the flag. The collection loops pick it up before their next entry.
