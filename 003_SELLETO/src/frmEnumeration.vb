@@ -617,11 +617,10 @@ Public Class frmEnumeration
            Dim CountofRows As Integer = 0
 
            Try
-               CountofRows = dgPass.Rows.Count
-               dgPass.Rows.Add()
-               dgPass.Rows(CountofRows + 1).Cells(0).Value = DomainName
-               dgPass.Rows(CountofRows + 1).Cells(1).Value = UserName
-               dgPass.Rows(CountofRows + 1).Cells(2).Value = Password
+               CountofRows = dgPass.Rows.Add()
+               dgPass.Rows(CountofRows).Cells(0).Value = DomainName
+               dgPass.Rows(CountofRows).Cells(1).Value = UserName
+               dgPass.Rows(CountofRows).Cells(2).Value = Password
                dgPass.Update()
            Catch ex As Exception
                WriteToLog(Err.Number, Err.Description, MODULE_NAME, "AddNewRowToGrid")

@@ -184,4 +184,16 @@ Public Class SelletoTests
         Assert.Equal({"NOSUCHHOST|Services|53|NOSUCHHOST|The network path was not found."}, listed)
     End Sub
 
+    ' The domain connection dialog writes a connection's domain, user and password into a new
+    ' row of the grid it is given.
+    <Fact>
+    Public Sub ConnectionDialogAddsAConnectionToItsGrid()
+        Using dialog As Form = CType(Activator.CreateInstance(Program.GetType("SELLETO.frmEnumeration", True)), Form), grid As New DataGridView
+            grid.ColumnCount = 3
+            CallByName(dialog, "HideGrid", CallType.Let, grid)
+            CallByName(dialog, "AddNewRowToGrid", CallType.Method, "WORKGROUP", "admin", "s3cret")
+            Assert.Equal({"WORKGROUP", "admin", "s3cret"}, grid.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
+        End Using
+    End Sub
+
 End Class
