@@ -189,8 +189,7 @@ Partial Friend Class frmPowerExport
             ' Nodes with the "Report" image key are ignored here; only category nodes propagate
             ' their check state.
             If tvwReports.SelectedNode.ImageKey <> "Report" Then
-                ' When set, this flag also makes the next NodeMouseClick exit once without
-                ' counting the selection.
+                ' Enter and Space flip the node here; any other key leaves the check states alone.
                 blnIgnoreKeyBoardInput = IgnoreKeyboardInputForNodeSelection(KeyCode)
                 If blnIgnoreKeyBoardInput = False Then
                     KeyCode = 0
@@ -211,6 +210,8 @@ Partial Friend Class frmPowerExport
                 End If
             End If
         End If
+        ' No NodeMouseClick follows a key, so the flag must not make the next mouse click exit.
+        blnIgnoreKeyBoardInput = False
     End Sub
 
     Private Sub tvwReports_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvwReports.NodeMouseClick

@@ -204,4 +204,21 @@ Public Class ExportWizardTests
         Assert.Contains("Schedule1.Type=4", SavedSchedule())
         Assert.Contains("Schedule1.StartDate=05/17/2031", SavedSchedule())
     End Sub
+
+    ' Report selection: after a key that only moves about the tree, a click on a category's check
+    ' box still checks the reports under it.
+    <Fact>
+    Public Sub PowerExportCategoryClickAfterAKeyChecksItsReports()
+        Dim user As New User
+        user.Then("frmPowerExport", Sub(w)
+                                        Dim reports As TreeView = Ctl(Of TreeView)(w, "tvwReports")
+                                        Dim category As TreeNode = reports.Nodes.Find("Services-General", True).Single().Parent
+                                        reports.SelectedNode = category
+                                        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(reports, New Object() {New KeyEventArgs(Keys.Right)})
+                                        ClickNode(reports, category, True)
+                                        Assert.True(category.Nodes.Cast(Of TreeNode).All(Function(n) n.Checked))
+                                        w.Close()
+                                    End Sub)
+        user.Run(MainItem("standardreports"))
+    End Sub
 End Class
