@@ -37,9 +37,9 @@ Partial Friend Class frmArchiveExport
         Dim shrSubfolderLevel As Short
         Dim strDomainName As String
 
-        ' With Resume Next, a statement that fails does not stop the loop, and the following
-        ' statements still run.
-        On Error Resume Next
+        ' A failing statement ends the save: it is logged, and the recordset and connection are
+        ' closed.
+        On Error GoTo ErrorHandler
 
         objRs = Nothing
         objConn = Nothing
@@ -97,6 +97,11 @@ Partial Friend Class frmArchiveExport
 
             CloseConnection(objConn)
         End If
+        Exit Sub
+ErrorHandler:
+        WriteToLog(Err.Number, Err.Description, "frmArchiveExport", "SaveSelectedSharedFolders")
+        CloseRecordset(objRs, True)
+        CloseConnection(objConn)
     End Sub
 
     Private Sub lvwFolders_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lvwFolders.DoubleClick

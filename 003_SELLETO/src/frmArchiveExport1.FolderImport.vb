@@ -15,9 +15,8 @@ Partial Friend Class frmArchiveExport1
     End Enum
 
     Private Sub SaveSelectedSharedFolders(ByRef objListView As System.Windows.Forms.ListView, ByRef strReportID As String, ByRef strTaskName As String, ByRef colFoldersInfo As Collection, ByRef strDBName As String)
-        ' Under Resume Next, an error on one folder does not stop the loop, and the remaining
-        ' checked folders are still written.
-        On Error Resume Next
+        ' An error ends the save: it is logged, and the recordset and connection are closed.
+        On Error GoTo ErrHandler
         Dim i As Short
         Dim blnIncludeSubfolders As Boolean
         Dim sFolder As String
@@ -78,6 +77,11 @@ Partial Friend Class frmArchiveExport1
             End If
             CloseConnection(sharedFolderConnection)
         End If
+        Exit Sub
+ErrHandler:
+        WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SaveSelectedSharedFolders")
+        CloseRecordset(sharedFolderRecordSet, True)
+        CloseConnection(sharedFolderConnection)
     End Sub
 
     ''' <summary>

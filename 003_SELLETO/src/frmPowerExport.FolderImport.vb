@@ -24,11 +24,11 @@ Partial Friend Class frmPowerExport
 #Region "Form Level Events"
 
     ''' <summary>
-    ''' Replaces the stored folder rows for strReportID with one row per checked list item. On Error
-    ''' Resume Next means a failing step is skipped and the loop goes on with the next line.
+    ''' Replaces the stored folder rows for strReportID with one row per checked list item. A
+    ''' failing step ends the save: it is logged, and the recordset and connection are closed.
     ''' </summary>
     Private Sub SaveSelectedSharedFolders(ByRef objListView As ListView, ByRef strReportID As String, ByRef strTaskName As String, ByRef colFoldersInfo As Collection, ByRef strDBName As String)
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim blnIncludeSubFolders As Boolean
         Dim intFolderLevel As Short
         Dim intItemIndex As Short
@@ -83,6 +83,11 @@ Partial Friend Class frmPowerExport
             End If
             Call CloseConnection(objSharedFoldersListDB)
         End If
+        Exit Sub
+ErrHandler:
+        Call WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SaveSelectedSharedFolders")
+        Call CloseRecordset(objSharedFoldersListRS, True)
+        Call CloseConnection(objSharedFoldersListDB)
     End Sub
 
 
