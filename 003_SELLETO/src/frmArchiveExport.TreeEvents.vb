@@ -162,8 +162,7 @@ Partial Friend Class frmArchiveExport
         Dim Node As System.Windows.Forms.TreeNode
         Dim chk As Boolean
         Dim Shift As Short = eventArgs.KeyData \ &H10000
-        ' Cleared on every key so that only the latest key decides whether tvwReports_NodeClick is
-        ' skipped.
+        ' Set below while this key is weighed; cleared again before the handler returns.
         blnIgnoreKeyBoardInput = False
         If Not tvwReports.SelectedNode Is Nothing Then
             If Not tvwReports.SelectedNode.ImageKey = "Report" Then
@@ -188,6 +187,8 @@ Partial Friend Class frmArchiveExport
                 End If
             End If
         End If
+        ' No NodeMouseClick follows a key, so the flag must not make the next mouse click exit.
+        blnIgnoreKeyBoardInput = False
     End Sub
 
     Private Sub tvwReports_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvwReports.NodeMouseClick
@@ -195,8 +196,7 @@ Partial Friend Class frmArchiveExport
         Dim chk As Boolean
         Dim intCount As Short
 
-        ' A key that was not handled as a check toggle makes the next node click skip exactly
-        ' once.
+        ' KeyDown clears the flag before it returns, so no key makes a node click skip.
         If blnIgnoreKeyBoardInput = True Then
             blnIgnoreKeyBoardInput = False
             Exit Sub

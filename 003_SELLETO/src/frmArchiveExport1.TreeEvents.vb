@@ -230,6 +230,8 @@ Partial Friend Class frmArchiveExport1
 			End If
 
 		End If
+		' No NodeMouseClick follows a key, so the flag must not make the next mouse click exit.
+		blnIgnoreKeyBoardInput = False
 
 	End Sub
 
@@ -251,7 +253,7 @@ Partial Friend Class frmArchiveExport1
 		'' If blnIgnoreKeyboardInput is Valid then
 		'' suppress this node click event
 		If blnIgnoreKeyBoardInput Then
-			' The flag is cleared here so that one key press swallows only the next node click.
+			' KeyDown clears the flag before it returns, so no key makes a node click skip.
 			blnIgnoreKeyBoardInput = False
 			Exit Sub
 		End If
