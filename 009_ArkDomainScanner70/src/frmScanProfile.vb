@@ -114,8 +114,8 @@ Friend Class frmScanProfile
 
         End If
 
-        ' The manager is created on the first import and reused after that, so one instance holds
-        ' the entries for whichever import type is active.
+        ' The manager is created on the first import of a chosen file and reused after that, so it
+        ' holds the entries for whichever import type is active.
         If mobjHostInfoManager Is Nothing Then
             mobjHostInfoManager = New HostInfoManager
         End If
@@ -262,6 +262,8 @@ ErrHandler:
             ElseIf Index = 1 Then
                 txtIPAddressListFileName.Text = strFileName
             End If
+            ' Entries imported before came from another file, so the chosen one must be imported.
+            mobjHostInfoManager = Nothing
             
             EnableButtons()
         End If

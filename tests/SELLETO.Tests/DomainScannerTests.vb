@@ -99,6 +99,50 @@ Public Class DomainScannerTests
         Assert.Contains("already exists", ex.Message)
     End Sub
 
+    ' Scan Profile (Computers) > New: a computer list is imported, then the IP address option's
+    ' file is chosen but not imported. OK asks for its import and saves no profile.
+    <Fact>
+    Public Sub ChosenIPAddressFileIsToBeImportedBeforeOK()
+        Dim computers As String = ListFile("WORKGROUP\" & _host)
+        Dim addresses As String = Path.Combine(_folder, "addresses.txt")
+        File.WriteAllLines(addresses, {"127.0.0.1"})
+        Dim messages As New List(Of String)
+        Dim box As Action(Of Form) = Nothing
+        box = Sub(b)
+                  messages.Add(CStr(b.GetType().GetField("msgbox_text", Members).GetValue(b)))
+                  b.Close()
+                  Answer("MessageBoxForm", box)
+              End Sub
+        Answer("MessageBoxForm", box)
+        Dim all As Func(Of Control, IEnumerable(Of Control)) = Nothing
+        all = Function(c) c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(all(x)))
+        Dim choose As Action(Of Form, String, String) = Sub(f, button, file)
+                                                             Answer("Select File", Sub(d)
+                                                                                       all(d).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                                                       all(d).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                                                                                   End Sub)
+                                                             Click(f, button)
+                                                         End Sub
+        Answer("frmScanProfile", Sub(f) f.BeginInvoke(Sub()
+                                                          WaitUntil(Function() CType(Item(f, "txtComputer"), TextBox).Visible)
+                                                          CType(Item(f, "txtProfileName"), TextBox).Text = "Addresses"
+                                                          CType(Item(f, "_optProfileType_2"), RadioButton).Checked = True
+                                                          choose(f, "_cmdBrowseFile_0", computers)
+                                                          Click(f, "_cmdImportEntries_0")
+                                                          CType(Item(f, "_optProfileType_3"), RadioButton).Checked = True
+                                                          choose(f, "_cmdBrowseFile_1", addresses)
+                                                          Click(f, "cmdOk")
+                                                          If f.Visible Then Click(f, "cmdCancel")
+                                                      End Sub))
+        Try
+            _profiles.InvokeDialog(ScanProfileCreationDispositionEnum.spDispositionCreateNew, "", Nothing)
+        Finally
+            [Stop]()
+        End Try
+        Assert.Equal("Click 'Import' to import list of IP addresses from the selected file.", messages.Last())
+        Assert.False(_profiles.ScanProfileExists("Addresses"))
+    End Sub
+
     ' Runs the account profile wizard on New: servers from the scan profile "This machine", the
     ' account root, the name given, Finish; a wizard that Finish leaves open is closed. Returns the
     ' name handed back.
