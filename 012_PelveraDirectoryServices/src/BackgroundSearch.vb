@@ -5,7 +5,7 @@ Imports System.DirectoryServices
 ''' </summary>
 Friend Class BackgroundSearch
     Event ResultFound(ByVal result As SearchResult)
-    Event SearchCompleted()
+    Event SearchCompleted(ByVal SearchError As Exception)
     Private m_FilterString As String
     Private m_PageSize As Integer
     Private m_RootPath As String
@@ -93,8 +93,9 @@ Friend Class BackgroundSearch
     End Property
 
     Public Sub StartSearch()
-        ' A failing step is skipped rather than thrown to the caller.
-        On Error Resume Next
+        ' A failing step ends the search, and its error is passed on with SearchCompleted.
+        On Error GoTo ErrHandler
+        Dim SearchError As Exception = Nothing
         Dim de As DirectoryEntry
         de = New DirectoryEntry(RootPath)
         If IntegratedAuthentication Then
@@ -117,11 +118,18 @@ Friend Class BackgroundSearch
                 Exit For
             End If
         Next
+CleanUp:
+        ' After a failed step, some of these are still Nothing.
+        On Error Resume Next
         ResultColl.Dispose()
         ds.Dispose()
         de.Dispose()
         ' Raised after a stop request too, so it cannot tell a full search from a stopped one.
-        RaiseEvent SearchCompleted()
+        RaiseEvent SearchCompleted(SearchError)
+        Exit Sub
+ErrHandler:
+        SearchError = Err.GetException()
+        Resume CleanUp
     End Sub
 
 End Class

@@ -375,9 +375,11 @@ Friend Class RecipientPickerDialog
     Private Delegate Sub hideProgressBar()
     Private Delegate Sub displayResult(ByVal ObjectName As String, ByVal ObjectPath As String)
 
-    Private Sub bkgSearch_SearchCompleted() Handles bkgSearch.SearchCompleted
+    Private Sub bkgSearch_SearchCompleted(ByVal SearchError As Exception) Handles bkgSearch.SearchCompleted
 
         Dim invocation As New hideProgressBar(AddressOf Me.HideProgressEx)
+
+        If SearchError IsNot Nothing Then Common.WriteToLogFile("BrowseForReceipientsDialog", "StartSearch", SearchError.Message, mErrLogFileName, 0)
 
         ' Completion also arrives on the search thread and must be marshalled before the controls
         ' are touched.

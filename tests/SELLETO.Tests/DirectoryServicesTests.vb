@@ -139,6 +139,22 @@ Public Class DirectoryServicesTests
         Assert.Contains("""host02""", Received(2, "Disk Usage.csv"))
     End Sub
 
+    ' The address book's search of a directory that does not answer (nothing listens on port 1)
+    ' ends with the error, not as a search that found nothing.
+    <Fact>
+    Public Sub SearchOfAnUnreachableDirectoryEndsWithItsError()
+        Dim search As Object = Activator.CreateInstance(GetType(Mailer).Assembly.GetType("Pelvera.DirectoryServices.BackgroundSearch", True), True)
+        search.RootPath = "LDAP://127.0.0.1:1/DC=selleto,DC=test"
+        search.FilterString = "(objectClass=user)"
+        search.PropertiesToLoad = New String() {"cn"}
+        Dim failure As Exception = Nothing
+        Dim completed As Action(Of Exception) = Sub(ex) failure = ex
+        Dim searchCompleted As EventInfo = search.GetType().GetEvent("SearchCompleted")
+        searchCompleted.AddEventHandler(search, [Delegate].CreateDelegate(searchCompleted.EventHandlerType, completed.Target, completed.Method))
+        search.StartSearch()
+        Assert.NotNull(failure)
+    End Sub
+
     ' The address book against the directory of this machine: stubs/samba/start-dc.sh starts a
     ' Samba AD DC on 127.0.0.1 (as root), and the logged-on user's DNS domain points there.
     <Fact>
