@@ -222,6 +222,8 @@ Option Explicit On
 		' The collectors read these fields rather than parameters, so they must be set before the
 		' dialog is shown.
 		mstrScanProfileName = strScanProfileName
+		mblnReportCollectionCanceled = False
+		mblnReportCollectionComplete = False
 
 		' Instantiate Processing Dialog
 		objProcessingDlg = New ProcessingDialog

@@ -169,6 +169,8 @@ Public Class Environmentinfo
         mstrResourceName = strResourceName
         mstrTabName = strTabName
         mstrScanProfileName = strScanProfileName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
 
         objProcessingDlg = New ProcessingDialog
         Dim dlgProgress As New frmProgressDialog

@@ -102,6 +102,8 @@ Public Class PrinterInfo
         mstrResourceName = strResourceName
         mstrTabName = strTabName
         mstrScanProfileName = strScanProfileName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
 
         objProcessingDlg = New ProcessingDialog
         Dim frm As New frmProgressDialog

@@ -196,6 +196,8 @@ Public Class InventoryReports
         mstrResourceName = strResourceName
         mstrTabName = strTabName
         mstrScanProfileName = strScanProfileName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
 
         ' A new dialog manager is created for every run; the WithEvents field rebinds the cancel
         ' handler to it.

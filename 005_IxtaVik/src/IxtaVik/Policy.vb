@@ -139,6 +139,8 @@ Public Class Policy
         mstrTabName = TabName
         mstrHostName = ServerName
         mstrDomainName = DomainName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
 
         objProcessingDlg = New ProcessingDlg
 

@@ -118,6 +118,8 @@ Public Class User
         mstrTabName = TabName
         mstrHostName = ServerName
         mstrDomainName = DomainName
+        mblnReportCollectionCanceled = False
+        mblnReportCollectionComplete = False
         objProcessingDlg = New ProcessingDlg
         Dim dlg As New ProgressDlg
         objProcessingDlg.ProgressDialog = dlg
