@@ -599,7 +599,7 @@ ErrHandler:
                         ' LsaFreeMemory below releases pbuffer. ReDim creates
                         ' MaximumAuditEventCount + 1 slots, and only MaximumAuditEventCount of
                         ' them are filled.
-                        Marshal.Copy(New IntPtr(CInt(udtPolicyAudit.EventAuditingOptions)), toggles, 0, CInt(udtPolicyAudit.MaximumAuditEventCount))
+                        Marshal.Copy(New IntPtr(udtPolicyAudit.EventAuditingOptions.ToInt64), toggles, 0, CInt(udtPolicyAudit.MaximumAuditEventCount))
 
                         intCount = strAuditEvents.GetLength(0)
 
