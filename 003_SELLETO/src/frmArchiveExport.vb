@@ -83,7 +83,7 @@ Partial Friend Class frmArchiveExport
 	Public gTaskSettings As ScheduledTask
     Private blnSaveExportOptions As Boolean
     Private strDefaultPrinter As String 'variable to store default printer
-    Private strExportFormat As String 'variable to store export format of file
+    Private strExportFormat As String = "Archive" 'variable to store export format of file
     ''' <summary>
     ''' Step count for standard reports. Keep it in step with the number of wizard panels a standard
     ''' report walks through.

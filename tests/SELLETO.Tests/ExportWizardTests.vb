@@ -121,14 +121,15 @@ Public Class ExportWizardTests
     End Sub
 
     ' The task's rows for its one report in the schedule database.
-    Private Function SavedReport(ByVal column As String) As String
+    Private Function SavedReport(ByVal column As String, Optional ByVal report As String = "Services-General") As String
         Dim cn As Object = CreateObject("ADODB.Connection")
         cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Data, "ARKInfo.src"))
         Try
             Dim cmd As Object = CreateObject("ADODB.Command")
             cmd.ActiveConnection = cn
-            cmd.CommandText = "Select r.* from tblScheduledReports r, tblScheduleMain m where m.[TaskName] = r.[TaskName] and r.[TaskName] = ? and r.[Report Name] = 'Services-General'"
+            cmd.CommandText = "Select r.* from tblScheduledReports r, tblScheduleMain m where m.[TaskName] = r.[TaskName] and r.[TaskName] = ? and r.[Report Name] = ?"
             cmd.Parameters.Append(cmd.CreateParameter("", 202, 1, _task.Length, _task))
+            cmd.Parameters.Append(cmd.CreateParameter("", 202, 1, report.Length, report))
             Dim rs As Object = cmd.Execute()
             Assert.False(rs.EOF)
             Return CStr(rs(column).Value)
@@ -203,6 +204,39 @@ Public Class ExportWizardTests
         Assert.Equal("Archive", SavedReport("Export Format"))
         Assert.Contains("Schedule1.Type=4", SavedSchedule())
         Assert.Contains("Schedule1.StartDate=05/17/2031", SavedSchedule())
+    End Sub
+
+    ' Built-in > Permissions: List of permissions for folders on this machine's first share, Archive
+    ' format left as it opens.
+    <Fact>
+    Public Sub ArchiveExportSavesAPermissionsTaskThatArchives()
+        Dim report As String = Nothing
+        Dim user As New User
+        user.Then("frmArchiveExport", Sub(w)
+                                          Dim reports As TreeView = Ctl(Of TreeView)(w, "tvwReports")
+                                          Dim node As TreeNode = reports.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "List of permissions for folders")
+                                          report = node.Name
+                                          ClickNode(reports, node)
+                                          Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                      End Sub)
+        user.Then("frmEnterprise", Sub(d)
+                                       Dim tree As TreeView = Ctl(Of TreeView)(d, "tvwEnterprise")
+                                       tree.Nodes(0).Expand()
+                                       ClickNode(tree, tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) String.Equals(n.Text, Net.Dns.GetHostName(), StringComparison.OrdinalIgnoreCase)), True)
+                                       Ctl(Of Button)(d, "cmdOK").PerformClick()
+                                   End Sub)
+        user.Then("frmArchiveExport", Sub(w)
+                                          Ctl(Of ListView)(w, "lvwFolders").Items(0).Checked = True
+                                          Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                          Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                          Ctl(Of TextBox)(w, "TxtTaskName").Text = _task
+                                          Ctl(Of Button)(w, "cmdNext").PerformClick()
+                                      End Sub)
+        PasswordAndFinish(user, "frmArchiveExport")
+
+        user.Run(MainItem("ARKHIVEPermissionMenuItem1"))
+
+        Assert.Equal("Archive", SavedReport("Export Format", report))
     End Sub
 
     ' Report selection: after a key that only moves about the tree, a click on a category's check
