@@ -99,7 +99,7 @@ Partial Friend Class frmArchiveExport
         End If
         Exit Sub
 ErrorHandler:
-        WriteToLog(Err.Number, Err.Description, "frmArchiveExport", "SaveSelectedSharedFolders")
+        WriteToLog(Err.Number, Err.Description, MODULE_NAME, "SaveSelectedSharedFolders")
         CloseRecordset(objRs, True)
         CloseConnection(objConn)
     End Sub

@@ -177,6 +177,16 @@ Public Module Desktop
         Return list.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
     End Function
 
+    Public Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+
+    ' A file dialog answered as a user would: the file's name typed in, then Open.
+    Public Sub ChooseFile(ByVal dialog As Form, ByVal file As String)
+        Controls(dialog).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+        Controls(dialog).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+    End Sub
+
     ' Pumps the window messages until the condition holds (at most a minute).
     Public Sub WaitUntil(ByVal condition As Func(Of Boolean))
         Dim until As Date = Now.AddMinutes(1)

@@ -114,13 +114,8 @@ Public Class DomainScannerTests
                   Answer("MessageBoxForm", box)
               End Sub
         Answer("MessageBoxForm", box)
-        Dim all As Func(Of Control, IEnumerable(Of Control)) = Nothing
-        all = Function(c) c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(all(x)))
         Dim choose As Action(Of Form, String, String) = Sub(f, button, file)
-                                                             Answer("Select File", Sub(d)
-                                                                                       all(d).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                                                                                       all(d).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
-                                                                                   End Sub)
+                                                             Answer("Select File", Sub(d) ChooseFile(d, file))
                                                              Click(f, button)
                                                          End Sub
         Answer("frmScanProfile", Sub(f) f.BeginInvoke(Sub()

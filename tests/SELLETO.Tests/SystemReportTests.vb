@@ -16,10 +16,6 @@ Public Class SystemReportTests
         Return CType(Item(window, "Grd1"), DataGridView).Rows.Cast(Of DataGridViewRow)
     End Function
 
-    Private Shared Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
-    End Function
-
     Private Shared Function Shows(ByVal row As DataGridViewRow, ByVal ParamArray texts() As String) As Boolean
         Return texts.All(Function(t) row.Cells.Cast(Of DataGridViewCell).Any(Function(c) CStr(c.FormattedValue) = t))
     End Function
@@ -37,10 +33,7 @@ Public Class SystemReportTests
         Dim tree As TreeView = CType(Item(window, "tvwEnterprise"), TreeView)
         Expand(tree, "WORKGROUP")
         CType(Item(window, "tabMode"), TabControl).SelectedTab = CType(Item(window, "backup"), TabPage)
-        Answer("Open", Sub(f)
-                           Controls(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strLog
-                           Controls(f).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
-                       End Sub)
+        Answer("Open", Sub(f) ChooseFile(f, strLog))
         NodeClick(tree, Host)
         WaitUntil(Function() Rows(window).Any(Function(r) Shows(r, "cron") AndAlso r.Cells.Cast(Of DataGridViewCell).Any(Function(c) IsDate(c.Value) AndAlso CDate(c.Value) = dtmWhen)))
     End Sub
